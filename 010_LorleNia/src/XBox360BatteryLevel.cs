@@ -1,0 +1,13 @@
+namespace LorleNia
+{
+    /// <summary>
+    /// Explicit values keep the levels ordered, so a higher number means more charge.
+    /// </summary>
+    public enum XBox360BatteryLevel
+    {
+        BATTERY_LEVEL_EMPTY = 0,
+        BATTERY_LEVEL_LOW = 1,
+        BATTERY_LEVEL_MEDIUM = 2,
+        BATTERY_LEVEL_FULL = 3
+    }
+}

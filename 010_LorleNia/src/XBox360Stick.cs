@@ -1,0 +1,11 @@
+namespace LorleNia
+{
+    /// <summary>
+    /// LEFT_STICK is the zero member, so an unassigned stick value means the left stick.
+    /// </summary>
+    public enum XBox360Stick
+    {
+        LEFT_STICK,
+        RIGHT_STICK
+    }
+}

@@ -1,0 +1,56 @@
+Partial Class Form1
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents LorleNia As AxLorleNia.AxLorleNiaAx
+    Friend WithEvents FolderBrowserDialog1 As System.Windows.Forms.FolderBrowserDialog
+    Friend WithEvents colMark As System.Windows.Forms.ColumnHeader
+    Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
+    Friend WithEvents TabControl1 As CalmeTia.SYRITRATabControl
+    Friend WithEvents tabBasic As System.Windows.Forms.TabPage
+    Friend WithEvents tabGSIS As System.Windows.Forms.TabPage
+    Friend WithEvents cboPlayType As CalmeTia.SYRITRAComboBox
+    Friend WithEvents drpGames As CalmeTia.SYRITRAComboBox
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents cboWeek As CalmeTia.SYRITRAComboBox
+    Friend WithEvents cboSeasonType As CalmeTia.SYRITRAComboBox
+    Friend WithEvents cboSeason As CalmeTia.SYRITRAComboBox
+    Friend WithEvents btnSearch As System.Windows.Forms.Button
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents cboSeasonTypeGSIS As CalmeTia.SYRITRAComboBox
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Friend WithEvents Label16 As System.Windows.Forms.Label
+    Friend WithEvents Label17 As System.Windows.Forms.Label
+    Friend WithEvents Label19 As System.Windows.Forms.Label
+    Friend WithEvents btnClear As System.Windows.Forms.Button
+    Friend WithEvents cboClubGSIS As CalmeTia.SYRITRAComboBox
+    Friend WithEvents txtYDGFromGSIS As CalmeTia.SYRITRATextBox
+    Friend WithEvents txtYDGThruGSIS As CalmeTia.SYRITRATextBox
+    Friend WithEvents txtYardLineThruGSIS As CalmeTia.SYRITRATextBox
+    Friend WithEvents txtYardLineFromGSIS As CalmeTia.SYRITRATextBox
+    Friend WithEvents txtPlayerGSIS As CalmeTia.SYRITRATextBox
+    Friend WithEvents txtYardsThruGSIS As CalmeTia.SYRITRATextBox
+    Friend WithEvents txtYardsFromGSIS As CalmeTia.SYRITRATextBox
+    Friend WithEvents lvwSeasonGSIS As CalmeTia.SYRITRAListView
+    Friend WithEvents lvwVideoTypeGSIS As CalmeTia.SYRITRAListView
+    Friend WithEvents lvwDownGSIS As CalmeTia.SYRITRAListView
+    Friend WithEvents lvwQtrGSIS As CalmeTia.SYRITRAListView
+    Friend WithEvents lvwStatisticsGSIS As CalmeTia.SYRITRAListView
+    Friend WithEvents lvwWeekGSIS As CalmeTia.SYRITRAListView
+    Friend WithEvents btnPlayerLookup As System.Windows.Forms.Button
+    Friend WithEvents btnPlayerClear As System.Windows.Forms.Button
+    Friend WithEvents colSeason As System.Windows.Forms.ColumnHeader
+    Friend WithEvents colSeasonType As System.Windows.Forms.ColumnHeader
+    Friend WithEvents colWeek As System.Windows.Forms.ColumnHeader
+    Friend WithEvents colGameKey As System.Windows.Forms.ColumnHeader
+    Friend WithEvents lblVideoNotFound As System.Windows.Forms.Label
+End Class

@@ -1,0 +1,54 @@
+Partial Class frmPlayLists
+    Inherits VisionDialogFormBase
+
+    Friend WithEvents cMnuExtractVideoClipsMediaItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents cMnuPropertiesMediaItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cbtnLoadGame As Telerik.WinControls.UI.CommandBarButton
+    Friend WithEvents CommandBarSeparator9 As Telerik.WinControls.UI.CommandBarSeparator
+    Friend WithEvents cbtnCutMediaItem As Telerik.WinControls.UI.CommandBarButton
+    Friend WithEvents cbtnCopyMediaItem As Telerik.WinControls.UI.CommandBarButton
+    Friend WithEvents cbtnDeleteMediaItem As Telerik.WinControls.UI.CommandBarButton
+    Friend WithEvents cbtnDuplicateMediaItem As Telerik.WinControls.UI.CommandBarButton
+    Friend WithEvents CommandBarSeparator10 As Telerik.WinControls.UI.CommandBarSeparator
+    Friend WithEvents cbtnSendMediaItem As Telerik.WinControls.UI.CommandBarButton
+    Friend WithEvents cbtnEditVideoClip As Telerik.WinControls.UI.CommandBarButton
+    Friend WithEvents cbtnAddMissingAngles As Telerik.WinControls.UI.CommandBarButton
+    Friend WithEvents cbtnAddMissingChunks As Telerik.WinControls.UI.CommandBarButton
+    Friend WithEvents cbtnMediaItemExtractVideoClips As Telerik.WinControls.UI.CommandBarButton
+    Friend WithEvents CommandBarSeparator11 As Telerik.WinControls.UI.CommandBarSeparator
+    Friend WithEvents cbtnMediaItemProperties As Telerik.WinControls.UI.CommandBarButton
+    Friend WithEvents btnApply As System.Windows.Forms.Button
+    Friend WithEvents CommandBarRowElement1 As Telerik.WinControls.UI.CommandBarRowElement
+    Friend WithEvents spltPlaylistSplitter As Telerik.WinControls.UI.RadSplitContainer
+    Friend WithEvents spnlPlaylistLeftPanel As Telerik.WinControls.UI.SplitPanel
+    Friend WithEvents spnlPlaylistRightPanel As Telerik.WinControls.UI.SplitPanel
+    Friend WithEvents trvPlayLists As Telerik.WinControls.UI.RadTreeView
+    Friend WithEvents lblPlaylists As Label
+    Friend WithEvents colNum As ColumnHeader
+    Friend WithEvents colItemGamekey As ColumnHeader
+    Friend WithEvents colItemPlayId As ColumnHeader
+    Friend WithEvents colSrc As ColumnHeader
+    Friend WithEvents colName As ColumnHeader
+    Friend WithEvents colDesc As ColumnHeader
+    Friend WithEvents tempColumn As ColumnHeader
+    Friend WithEvents panelCloudPlaylistDetails As Telerik.WinControls.UI.RadPanel
+    Friend WithEvents grpCloudVideoSelection As SYRITRAGroupBox
+    Friend WithEvents chkCloudEndzone2 As CheckBox
+    Friend WithEvents chkCloudAll29 As CheckBox
+    Friend WithEvents chkCloudNetwork As CheckBox
+    Friend WithEvents chkCloudEndzone As CheckBox
+    Friend WithEvents chkCloudSideline As CheckBox
+    Friend WithEvents lvwCloudMediaItems As ListView
+    Friend WithEvents ColumnHeader6 As ColumnHeader
+    Friend WithEvents ColumnHeader1 As ColumnHeader
+    Friend WithEvents ColumnHeader2 As ColumnHeader
+    Friend WithEvents ColumnHeader3 As ColumnHeader
+    Friend WithEvents ColumnHeader4 As ColumnHeader
+    Friend WithEvents ColumnHeader5 As ColumnHeader
+    Friend WithEvents lblCloudStatusMediaItems As Label
+    Friend WithEvents lblCloudStatusPlaylist As Label
+    Friend WithEvents lblCloudInitError As Label
+    Friend WithEvents picCloudLarge As PictureBox
+    Friend WithEvents btnCloudDownloadPlaylist As Button
+End Class
