@@ -1,0 +1,12 @@
+#!/usr/bin/env bash
+# Builds the solution and runs every test under Mono and Xvfb, with the stand-in servers the tests need.
+set -euo pipefail
+cd "$(dirname "$0")/.."
+export MONO_IOMAP=all
+log=$(mktemp)
+set +e
+xvfb-run -a dotnet test VideoAnalysis.slnx 2>&1 | tee "$log"
+rc=${PIPESTATUS[0]}
+set -e
+awk '/^(Passed|Failed)!/ { for (i=1;i<=NF;i++) { if ($i=="Failed:") f+=$(i+1); if ($i=="Passed:") p+=$(i+1) } } END { gsub(",","",p); printf "%d passed, %d failed\n", p, f }' "$log"
+exit $rc
