@@ -431,17 +431,17 @@ Public Class PivotFieldComparer
 
 	Public Overloads Function Compare(ByVal x As PivotField, ByVal y As PivotField) As Integer Implements IComparer(Of PivotField).Compare
 		If sortType = enumSortType.SumYardsASC Then
-			Return x.sumOfYards < y.sumOfYards
+			Return x.sumOfYards.CompareTo(y.sumOfYards)
 		ElseIf sortType = enumSortType.SumYardsDESC Then
-			Return x.sumOfYards > y.sumOfYards
+			Return y.sumOfYards.CompareTo(x.sumOfYards)
 		ElseIf sortType = enumSortType.PlayCountASC Then
-			Return x.playCount < y.playCount
+			Return x.playCount.CompareTo(y.playCount)
 		ElseIf sortType = enumSortType.PlayCountDESC Then
-			Return x.playCount > y.playCount
+			Return y.playCount.CompareTo(x.playCount)
 		ElseIf sortType = enumSortType.AvgYardsASC Then
-			Return x.avgYards < y.avgYards
+			Return x.avgYards.CompareTo(y.avgYards)
 		ElseIf sortType = enumSortType.AvgYardsDESC Then
-			Return x.avgYards > y.avgYards
+			Return y.avgYards.CompareTo(x.avgYards)
 		ElseIf sortType = enumSortType.None Then
 
 		End If

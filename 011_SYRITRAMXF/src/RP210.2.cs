@@ -43,7 +43,7 @@ namespace SYRITRA.MXF
             // if the reference is a match
             //
             else if (_registry_value_list.ContainsKey(key.Low)
-                && memcmp(_registry_value_list[key.Low].Bytes, key.Bytes, 7) == 0)
+                && _registry_value_list[key.Low].Bytes.Take(7).SequenceEqual(key.Bytes.Take(7)))
             {
                 // Reached only when the full key is absent but a registered label has the same low
                 // eight bytes and the first seven bytes also match, so byte 7 is the only
@@ -64,7 +64,7 @@ namespace SYRITRA.MXF
         /// SMPTE RP210 label list
         /// </summary>
         private static SortedList<SingleKey, string> _labels_list = 
-            new SortedList<SingleKey, string>()
+            new SortedList<SingleKey, string>(SingleKey.Comparer)
         {
             {
                 SingleKey.Create(new byte [] {

@@ -24,7 +24,7 @@ namespace SYRITRA.MXF
             }
             //Not exact matching, try the version independent form
             else if (_registry_value_list.ContainsKey(key.Low) &&
-                    0 == memcmp(_registry_value_list[key.Low].Bytes, key.Bytes, 7)) //Compare high words, except version byte
+                    System.Linq.Enumerable.SequenceEqual(System.Linq.Enumerable.Take(_registry_value_list[key.Low].Bytes, 7), System.Linq.Enumerable.Take(key.Bytes, 7))) //Compare high words, except version byte
             {
                 // The registered name gets the caller's version byte appended, e.g. "Name ver. 2"
                 // when key[7] is 2.

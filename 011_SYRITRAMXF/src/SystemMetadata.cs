@@ -315,6 +315,10 @@ namespace SYRITRA.MXF {
     public class SingleKey {        
         protected SingleKey() {}
 
+        public static SingleKey Create( byte[] key ) {
+            return new SingleKey( key );
+        }
+
         public SingleKey( byte[] key ) {
             if( 16 != key.Length ) {
                 throw new ArgumentException();
