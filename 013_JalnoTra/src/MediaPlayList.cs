@@ -963,7 +963,7 @@ namespace JalnoTra
         protected override void DbInsert()
         {
             int? id;
-            int? seqId;
+            float seqId;
 
             int? nextID = ParentObject.GetNextID(this);
 
@@ -992,7 +992,7 @@ namespace JalnoTra
             Data.UpdateMediaItem(this.id.Value, MediaPlayListManager.ThisUser.ID, this.Name, this.Description, this.inheritPermissions,
                                 null, null, null, null, null,
                                 null,
-                                null, null, null, this.deletedDate, this.originalParentID);
+                                null, null, null, this.DeletedDate, this.OriginalParentID);
         }
 
         #endregion

@@ -4,7 +4,6 @@ using System.Text;
 using System.Data;
 using System.Data.SqlClient;
 using System.Xml;
-using JalnoTra.media_collab.bol_classes.Enums;
 
 using System.Runtime.InteropServices;
 

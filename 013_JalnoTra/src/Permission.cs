@@ -1,5 +1,4 @@
 using System;
-using JalnoTra.media_collab.bol_classes.Enums;
 
 namespace JalnoTra
 {
