@@ -245,6 +245,79 @@ namespace CalroMex
         /// </summary>
         [DispId(126)]
         public virtual extern int PresentationTimeStampToFrameNumber([In]double pts);
+
+        public virtual extern bool AudioEnabled { get; set; }
+        public virtual extern bool AccelerateH264VideoDecoding { get; set; }
+        public virtual extern bool AccelerateMpeg2VideoDecoding { get; set; }
+        public virtual extern uint TopSize { get; set; }
+        public virtual extern uint BottomSize { get; set; }
+        public virtual extern string TopText { get; set; }
+        public virtual extern string BottomText { get; set; }
+        public virtual extern uint TopForeColor { get; set; }
+        public virtual extern uint BottomForeColor { get; set; }
+        public virtual extern bool TopVisible { get; set; }
+        public virtual extern TextAlignment BottomTextAlignment { get; set; }
+        public virtual extern int ColorLevel { get; set; }
+        public virtual extern bool GammaCorrection { get; set; }
+        public virtual extern bool DualVideoEnabled { get; set; }
+        public virtual extern bool FullScreen { get; set; }
+        public virtual extern uint FullScreenMonitor { get; set; }
+        public virtual extern bool MaintainVideoAspectRatio { get; set; }
+        public virtual extern bool LoggingEnabled { get; set; }
+        public virtual extern string LoggingOutputDirectory { get; set; }
+        public virtual extern bool OverlayEnabled { get; set; }
+        public virtual extern int Position { get; set; }
+        public virtual extern double PositionSeconds { get; set; }
+        public virtual extern int Volume { get; set; }
+        public virtual extern string PositionSMPTE { get; }
+        public virtual extern string PositionSMPTEDrop { get; }
+        public virtual extern int Duration { get; }
+        public virtual extern double DurationSeconds { get; }
+        public virtual extern string DurationSMPTEDrop { get; }
+        public virtual extern double FrameRate { get; }
+        public virtual extern double PlayRate { get; }
+        public virtual extern string CurrentMedia { get; }
+        public virtual extern uint NumberMedia { get; }
+        public virtual extern uint NumberMonitors { get; }
+        public virtual extern FrameType CurrentFrameType { get; }
+        public virtual extern VideoFrameInformation CurrentVideoFrameInformation { get; }
+        public virtual extern uint[] KeyFrameNumbersEncoded { get; }
+        public virtual extern uint[] KeyFrameNumbersDisplay { get; }
+        public virtual extern SmpteTimecode[] KeyFrameSmpteTimecode { get; }
+        public virtual extern double[] KeyFrameOffsetPTS { get; }
+        public virtual extern int VideoNativeWidth { get; }
+        public virtual extern int VideoNativeHeight { get; }
+        public virtual extern int VideoPreferredDisplayWidth { get; }
+        public virtual extern int VideoPreferredDisplayHeight { get; }
+        public virtual extern int VideoAspectRatioWidth { get; }
+        public virtual extern int VideoAspectRatioHeight { get; }
+        public virtual extern bool VideoHardwareAccelerationAvailable { get; }
+        public virtual extern bool CPUSupportsVideoAcceleration { get; }
+        public virtual extern bool CanAdjustColorLevel { get; }
+        public virtual extern VideoRenderer VideoRenderer { get; }
+        public virtual extern AudioRenderer AudioRenderer { get; }
+        public virtual extern VideoType CurrentVideoType { get; }
+        public virtual extern AudioType CurrentAudioType { get; }
+        public virtual extern ContainerFormatType CurrentContainerFormatType { get; }
+        public virtual extern uint AudioBitRate { get; }
+        public virtual extern uint AudioBitsPerSample { get; }
+        public virtual extern uint AudioChannelCount { get; }
+        public virtual extern uint AudioSampleFrequency { get; }
+
+        public virtual extern event _ICalroMexAxEvents_MediaAtStartEventHandler MediaAtStart;
+        public virtual extern event _ICalroMexAxEvents_MediaAtEndEventHandler MediaAtEnd;
+        public virtual extern event _ICalroMexAxEvents_PulseEventHandler Pulse;
+        public virtual extern event _ICalroMexAxEvents_MessageEventHandler Message;
+        public virtual extern event _ICalroMexAxEvents_MouseButtonDownEventHandler MouseButtonDown;
+        public virtual extern event _ICalroMexAxEvents_MouseButtonUpEventHandler MouseButtonUp;
+        public virtual extern event _ICalroMexAxEvents_MouseDblClkEventHandler MouseDblClk;
+        public virtual extern event _ICalroMexAxEvents_MouseMoveEventHandler MouseMove;
+        public virtual extern event _ICalroMexAxEvents_InitializedEventHandler Initialized;
+        public virtual extern event _ICalroMexAxEvents_MouseEnterEventHandler MouseEnter;
+        public virtual extern event _ICalroMexAxEvents_MouseLeaveEventHandler MouseLeave;
+        public virtual extern event _ICalroMexAxEvents_MediaPausedInternallyEventHandler MediaPausedInternally;
+        public virtual extern event _ICalroMexAxEvents_FullScreenVisibilityChangedEventHandler FullScreenVisibilityChanged;
+        public virtual extern event _ICalroMexAxEvents_MetadataEventHandler Metadata;
     }
 
     /// <summary>
@@ -302,7 +375,13 @@ namespace CalroMex
         /// This is the only member with its own bit (4), so it can be ORed onto one of the three
         /// key-frame choices, whose values 0 to 2 are mutually exclusive.
         /// </summary>
-        MOV_MP4_Disable_Audio = 0x04
+        MOV_MP4_Disable_Audio = 0x04,
+        // Names the callers use for the default split (another caller passes 0 for the same job)
+        Normal = Closest_Key_Frame,
+        Exact = Closest_Key_Frame,
+        AudioVideo = Closest_Key_Frame,
+        SplitMediaMode_Transfer = Closest_Key_Frame,
+        SplitRendererToNormal = Closest_Key_Frame
     }
 
     public enum TextAlignment

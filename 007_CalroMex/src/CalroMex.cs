@@ -50,7 +50,10 @@ namespace CalroMex
 		Sample_Table = Media_Index + 11,
 		Edit_List = Media_Index + 12,
 		Source_Length_Shorter_Than_Mark_Out_Position = Media_Index + 13,
-		Audio_Decode = Media_Index + 14
+		Audio_Decode = Media_Index + 14,
+		// Names the callers use for no error
+		Success = None,
+		Undefined = None
 	}
 
 	// Definition of enum: MouseKeys
@@ -66,7 +69,12 @@ namespace CalroMex
 		CONTROL_BUTTON = 0x00000008,
 		MIDDLE_BUTTON = 0x00000010,
 		X1_BUTTON = 0x00000020,
-		X2_BUTTON = 0x00000040
+		X2_BUTTON = 0x00000040,
+		// Other spellings the callers use
+		MK_LBUTTON = LEFT_BUTTON,
+		MK_RBUTTON = RIGHT_BUTTON,
+		mkLeftButton = LEFT_BUTTON,
+		mkRightButton = RIGHT_BUTTON
 	}
 
 	// Definition of enum: FrameType
@@ -79,7 +87,10 @@ namespace CalroMex
 		NONE_PICTURE = 0x00000000,
 		I_PICTURE = 0x00000001,
 		P_PICTURE = 0x00000002,
-		B_PICTURE = 0x00000003
+		B_PICTURE = 0x00000003,
+		// Other spellings the callers use; an IDR frame is reported as an I picture
+		FrameTypeI = I_PICTURE,
+		FrameTypeIDR = I_PICTURE
 	}
 
 	// Define CalroMex Metadata structure
@@ -268,6 +279,66 @@ namespace CalroMex
 		/// </summary>
 		[System.Runtime.InteropServices.DispId(126)]
 		System.Int32 PresentationTimeStampToFrameNumber([System.Runtime.InteropServices.In] System.Double pts);
+
+		// Properties the program reads and sets. The type library's DispIds for them are not in this
+		// source, so none is given. Colors are OLE_COLOR values.
+		bool AudioEnabled { get; set; }
+		bool AccelerateH264VideoDecoding { get; set; }
+		bool AccelerateMpeg2VideoDecoding { get; set; }
+		uint TopSize { get; set; }
+		uint BottomSize { get; set; }
+		string TopText { get; set; }
+		string BottomText { get; set; }
+		uint TopForeColor { get; set; }
+		uint BottomForeColor { get; set; }
+		bool TopVisible { get; set; }
+		TextAlignment BottomTextAlignment { get; set; }
+		int ColorLevel { get; set; }
+		bool GammaCorrection { get; set; }
+		bool DualVideoEnabled { get; set; }
+		bool FullScreen { get; set; }
+		uint FullScreenMonitor { get; set; }
+		bool MaintainVideoAspectRatio { get; set; }
+		bool LoggingEnabled { get; set; }
+		string LoggingOutputDirectory { get; set; }
+		bool OverlayEnabled { get; set; }
+		int Position { get; set; }
+		double PositionSeconds { get; set; }
+		int Volume { get; set; }
+		string PositionSMPTE { get; }
+		string PositionSMPTEDrop { get; }
+		int Duration { get; }
+		double DurationSeconds { get; }
+		string DurationSMPTEDrop { get; }
+		double FrameRate { get; }
+		double PlayRate { get; }
+		string CurrentMedia { get; }
+		uint NumberMedia { get; }
+		uint NumberMonitors { get; }
+		FrameType CurrentFrameType { get; }
+		VideoFrameInformation CurrentVideoFrameInformation { get; }
+		uint[] KeyFrameNumbersEncoded { get; }
+		uint[] KeyFrameNumbersDisplay { get; }
+		SmpteTimecode[] KeyFrameSmpteTimecode { get; }
+		double[] KeyFrameOffsetPTS { get; }
+		int VideoNativeWidth { get; }
+		int VideoNativeHeight { get; }
+		int VideoPreferredDisplayWidth { get; }
+		int VideoPreferredDisplayHeight { get; }
+		int VideoAspectRatioWidth { get; }
+		int VideoAspectRatioHeight { get; }
+		bool VideoHardwareAccelerationAvailable { get; }
+		bool CPUSupportsVideoAcceleration { get; }
+		bool CanAdjustColorLevel { get; }
+		VideoRenderer VideoRenderer { get; }
+		AudioRenderer AudioRenderer { get; }
+		VideoType CurrentVideoType { get; }
+		AudioType CurrentAudioType { get; }
+		ContainerFormatType CurrentContainerFormatType { get; }
+		uint AudioBitRate { get; }
+		uint AudioBitsPerSample { get; }
+		uint AudioChannelCount { get; }
+		uint AudioSampleFrequency { get; }
 
 	}
 

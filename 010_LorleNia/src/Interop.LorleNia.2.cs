@@ -26,6 +26,11 @@ namespace LorleNia
         [DispId(7)]
         [MethodImplAttribute(MethodImplOptions.InternalCall)]
         BatteryLevel GetBatteryLevel([In] RemoteInformation Remote);
+
+        // Properties the program reads and sets; their DispIds are not in this source.
+        bool RemoteEnabled { get; set; }
+
+        RemoteInformation[] ConnectedRemotes { get; }
     }
     
     /// <summary>
@@ -203,6 +208,41 @@ namespace LorleNia
         [DispId(7)]
         [MethodImplAttribute(MethodImplOptions.InternalCall)]
         public virtual extern BatteryLevel GetBatteryLevel([In] RemoteInformation Remote);
+
+        public virtual extern bool RemoteEnabled { get; set; }
+
+        public virtual extern RemoteInformation[] ConnectedRemotes { get; }
+
+        public virtual extern event _ILorleNiaAxEvents_DetectedEventHandler Detected;
+        public virtual extern event _ILorleNiaAxEvents_RemovedEventHandler Removed;
+        public virtual extern event _ILorleNiaAxEvents_ClickEventHandler Click;
+        public virtual extern event _ILorleNiaAxEvents_ButtonDownEventHandler ButtonDown;
+        public virtual extern event _ILorleNiaAxEvents_ButtonUpEventHandler ButtonUp;
+        public virtual extern event _ILorleNiaAxEvents_ButtonPressEventHandler ButtonPress;
+        public virtual extern event _ILorleNiaAxEvents_ButtonReleaseEventHandler ButtonRelease;
+        public virtual extern event _ILorleNiaAxEvents_XBox360ButtonClickEventHandler XBox360ButtonClick;
+        public virtual extern event _ILorleNiaAxEvents_XBox360ButtonDownEventHandler XBox360ButtonDown;
+        public virtual extern event _ILorleNiaAxEvents_XBox360ButtonUpEventHandler XBox360ButtonUp;
+        public virtual extern event _ILorleNiaAxEvents_XBox360ButtonPressEventHandler XBox360ButtonPress;
+        public virtual extern event _ILorleNiaAxEvents_XBox360ButtonReleaseEventHandler XBox360ButtonRelease;
+        public virtual extern event _ILorleNiaAxEvents_XBox360TriggerEventHandler XBox360Trigger;
+        public virtual extern event _ILorleNiaAxEvents_XBox360StickEventHandler XBox360Stick;
+        public virtual extern event _ILorleNiaAxEvents_XBox360TriggerDblTapEventHandler XBox360TriggerDblTap;
+        public virtual extern event _ILorleNiaAxEvents_XBox360StickDblTapEventHandler XBox360StickDblTap;
+        public virtual extern event _ILorleNiaAxEvents_ShuttleButtonClickEventHandler ShuttleButtonClick;
+        public virtual extern event _ILorleNiaAxEvents_ShuttleButtonDownEventHandler ShuttleButtonDown;
+        public virtual extern event _ILorleNiaAxEvents_ShuttleButtonUpEventHandler ShuttleButtonUp;
+        public virtual extern event _ILorleNiaAxEvents_ShuttleButtonPressEventHandler ShuttleButtonPress;
+        public virtual extern event _ILorleNiaAxEvents_ShuttleButtonReleaseEventHandler ShuttleButtonRelease;
+        public virtual extern event _ILorleNiaAxEvents_ShuttleJogWheelEventHandler ShuttleJogWheel;
+        public virtual extern event _ILorleNiaAxEvents_ShuttleRingEventHandler ShuttleRing;
+        public virtual extern event _ILorleNiaAxEvents_SwitchButtonClickEventHandler SwitchButtonClick;
+        public virtual extern event _ILorleNiaAxEvents_SwitchButtonDownEventHandler SwitchButtonDown;
+        public virtual extern event _ILorleNiaAxEvents_SwitchButtonUpEventHandler SwitchButtonUp;
+        public virtual extern event _ILorleNiaAxEvents_SwitchButtonPressEventHandler SwitchButtonPress;
+        public virtual extern event _ILorleNiaAxEvents_SwitchButtonReleaseEventHandler SwitchButtonRelease;
+        public virtual extern event _ILorleNiaAxEvents_SwitchStickEventHandler SwitchStick;
+        public virtual extern event _ILorleNiaAxEvents_SwitchStickDblTapEventHandler SwitchStickDblTap;
     }
 
     /// <summary>
@@ -248,5 +288,28 @@ namespace LorleNia
         SWITCH_JOYCON_RIGHT = 17,
         SWITCH_PRO_CONTROLLER = 18,
         COWBOY_14_BUTTON_REMOTE = 19,
+        // Names the callers use. Those with a counterpart above share its value; the others are
+        // remotes this version does not report and come after the last one.
+        CowboyRemote = COWBOY_REMOTE,
+        CommandoPro = COMMANDO_PRO_REMOTE,
+        SerialCommando = COMMANDO_PRO_SERIAL,
+        DVSport = DVSPORT_COMMANDO_PRO,
+        Xbox360 = XBOX_360_CONTROLLER,
+        ShuttlePROv2 = CONTOUR_SHUTTLE_PRO_V2,
+        ShuttleXpress = CONTOUR_SHUTTLE_XPRESS,
+        Keyboard = 20,
+        HiBallX = 21,
+        SerialCommandoExp = 22,
+        SerialMiniXOS = 23,
+        SerialStandardXOS = 24,
+        USBMiniXOS = 25,
+        XOS_29 = 26,
+        ElecomRemote = 27,
+        BronxRemote = 28,
+        PC4 = 29,
+        PC5 = 30,
+        ChiHdTuner = 31,
+        ChiHd3 = 32,
+        ChiHd4 = 33,
     }
 }

@@ -6,6 +6,9 @@ namespace LorleNia
     public enum XBox360Stick
     {
         LEFT_STICK,
-        RIGHT_STICK
+        RIGHT_STICK,
+        // Spellings 014 uses
+        XBox360Stick_Left = LEFT_STICK,
+        XBox360Stick_Right = RIGHT_STICK
     }
 }
