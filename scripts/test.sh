@@ -4,6 +4,7 @@ set -euo pipefail
 cd "$(dirname "$0")/.."
 export MONO_IOMAP=all
 bash stubs/SqlServerStandIn/start.sh
+bash stubs/HttpStandIn/start.sh
 log=$(mktemp)
 set +e
 xvfb-run -a dotnet test VideoAnalysis.slnx 2>&1 | tee "$log"

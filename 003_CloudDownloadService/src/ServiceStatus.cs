@@ -9,6 +9,7 @@ namespace CloudDownloadService
         NotStarted = 0,
         Running = 1,
         Closed = 2,
-        Paused = 3
+        Paused = 3,
+        NotConfigured = 4
     }
 }
