@@ -175,7 +175,7 @@ public class RecordingsClass
             {
                 // The file sits under a per-day folder; a start of 2020-01-05 14:30:00 with call
                 // letters X maps to DVR_Path\20200105\143000_X.mpg.
-                return string.Format("{0}\\{1}\\{2}", this.DVR_Path, Convert.ToDateTime(this.StartDateTime).ToString("yyyyMMdd"), this.CaptureFileName);
+                return Path.Combine(this.DVR_Path, Convert.ToDateTime(this.StartDateTime).ToString("yyyyMMdd"), this.CaptureFileName);
             }
         }
 

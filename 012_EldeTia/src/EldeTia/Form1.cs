@@ -42,6 +42,7 @@ namespace EldeTia
         private Thread _copyDataThread;
         private DirCopy oDirCopy;
         private String mExcludeFilesPattern;
+        private String mMediaPathDVR = @"C:\Media\NFLDVR";
         private Thread _checkDriveFormatThread;
         private Boolean _abortDriveFormatThread = false;
         private DateTime start;
@@ -315,7 +316,7 @@ namespace EldeTia
             arrParams.Add(srcFiles);
             foreach (ListViewItem li in lvwUSBDrives.Items)
             {
-                arrParams.Add(Path.Combine(li.Text + "\\", "DCIM"));
+                arrParams.Add(Path.Combine(li.Text + Path.DirectorySeparatorChar, "DCIM"));
             }
 
             object[] oParams = (object[])arrParams.ToArray(typeof(object));
@@ -323,6 +324,51 @@ namespace EldeTia
             // potential performance improvement by setting thread priority.. not too worried about this yet
             _copyDataThread.Priority = ThreadPriority.Highest;
             _copyDataThread.Start(oParams);
+        }
+
+        /// <summary>
+        /// The copy thread: element 0 of the parameter array is the list of source files, each
+        /// later element a destination folder. Each file is written to all destinations at once
+        /// by DirCopy, under its folder below the DVR folder (the day folder) so the copied
+        /// Recordings.xml finds it. A cancel ends the thread without allDone.
+        /// </summary>
+        private void copyData(object oParams)
+        {
+            start = DateTime.Now;
+            DirCopy dirCopy = oDirCopy;
+            object[] arrParams = (object[])oParams;
+            // Same layout for DirCopy, which skips args[0].
+            string[] args = new string[arrParams.Length];
+            for (int j = 1; j < arrParams.Length; j++)
+                args[j] = arrParams[j].ToString();
+
+            try
+            {
+                foreach (FileInfo fi in (ArrayList)arrParams[0])
+                {
+                    if (dirCopy.abortCopy) return;
+
+                    String relativepath = Path.DirectorySeparatorChar.ToString();
+                    if (fi.DirectoryName.StartsWith(mMediaPathDVR))
+                        relativepath = fi.DirectoryName.Substring(mMediaPathDVR.Length) + Path.DirectorySeparatorChar;
+
+                    for (int j = 1; j < args.Length; j++)
+                        Directory.CreateDirectory(args[j] + relativepath);
+
+                    dirCopy.CopyFiles(fi.FullName, relativepath, args);
+                }
+            }
+            catch (Exception exp)
+            {
+                if (dirCopy.abortCopy) return;
+                MessageBox.Show("Unable to copy the recordings to all drives." + Environment.NewLine + Environment.NewLine + exp.Message,
+                    "SYRITRA Drive Creator", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+                allDone(start, false);
+                return;
+            }
+
+            if (dirCopy.abortCopy) return;
+            allDone(start);
         }
 
         /// <summary>
@@ -359,6 +405,7 @@ namespace EldeTia
         {
             // Get app config values
             mExcludeFilesPattern = ConfigurationManager.AppSettings["ExcludeFilesPattern"].ToString();
+            mMediaPathDVR = ConfigurationManager.AppSettings["MediaPathDVR"] ?? mMediaPathDVR;
 
             loadSourceFiles();
             loadUSBDrives();
@@ -461,7 +508,7 @@ namespace EldeTia
                 try
                 {
 
-                    RecordingsClass recs = new RecordingsClass(@"C:\Media\NFLDVR\Recordings.xml");
+                    RecordingsClass recs = new RecordingsClass(Path.Combine(mMediaPathDVR, "Recordings.xml"));
                     RecordingsClass.Game curentGame = null;
                     // The first recording in sorted order that has a Game decides the current
                     // game.
@@ -546,7 +593,7 @@ namespace EldeTia
                 var duration = "";
 
                 // first get yesterday's recordings
-                dir = Path.Combine(@"C:\Media\NFLDVR", Convert.ToDateTime(DateTime.Now.AddDays(-1)).ToString("yyyyMMdd"));
+                dir = Path.Combine(mMediaPathDVR, Convert.ToDateTime(DateTime.Now.AddDays(-1)).ToString("yyyyMMdd"));
 
                 if (Directory.Exists(dir))
                 {
@@ -614,7 +661,7 @@ namespace EldeTia
                 }
 
                 // repeat for today's recordings
-                dir = Path.Combine(@"C:\Media\NFLDVR", Convert.ToDateTime(DateTime.Now).ToString("yyyyMMdd"));
+                dir = Path.Combine(mMediaPathDVR, Convert.ToDateTime(DateTime.Now).ToString("yyyyMMdd"));
 
                 if (Directory.Exists(dir))
                 {
@@ -695,7 +742,7 @@ namespace EldeTia
 
 
             // Add recordings.xml file
-            var recordingsXmlPath = @"C:\Media\NFLDVR\Recordings.xml";
+            var recordingsXmlPath = Path.Combine(mMediaPathDVR, "Recordings.xml");
 
             if (File.Exists(recordingsXmlPath))
             {
@@ -706,7 +753,7 @@ namespace EldeTia
             }
 
             // Add scores.xml filter to be used by other tools
-            var scoresXmlPath = string.Format("{0}\\scores.xml", Directory.GetParent(Application.UserAppDataPath).ToString())
+            var scoresXmlPath = Path.Combine(Directory.GetParent(Application.UserAppDataPath).ToString(), "scores.xml")
                                     .Replace("SYRITRA Drive Creator", "SYRITRA Vision DVR");
 
             if (File.Exists(scoresXmlPath))
@@ -718,7 +765,7 @@ namespace EldeTia
             }
 
             // Add the gsisplaybyplay.xml filter to be used by other tools
-            var playsXmlPath = string.Format("{0}\\gsisplaybyplay.xml", Directory.GetParent(Application.UserAppDataPath).ToString())
+            var playsXmlPath = Path.Combine(Directory.GetParent(Application.UserAppDataPath).ToString(), "gsisplaybyplay.xml")
                                     .Replace("SYRITRA Drive Creator", "SYRITRA Vision DVR");
 
             if (File.Exists(playsXmlPath))

@@ -1,5 +1,4 @@
 using System.Collections;
-using USBDevicesList.Core;
 using System.Management;
 
 namespace USBDevicesList
