@@ -126,7 +126,7 @@ Public Class ChannelScan
         cmbTuningSpace_SelectedIndexChanged(Nothing, Nothing)
     End Sub
 
-    Private Sub SelveTec_ChannelScanFinished(ByRef channel_scan As SelveTec.ChannelScan, ByVal Physical As Integer)
+    Private Sub SelveTec_ChannelScanFinished(ByRef channel_scan As SelveTec.ChannelScan, ByVal Physical As Integer) Handles oSelveTec.FullChannelScanFinished
         Cursor = Cursors.Arrow
 
         ProgressBar1.Visible = False
@@ -136,11 +136,11 @@ Public Class ChannelScan
 
         ' The completion message is shown only when the user did not cancel.
         If Not bScanCanceled Then
-            MessageBox.Show(Me, "Channel scan complete", "CalmeTia DVR", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Windows.Forms.MessageBox.Show(Me, "Channel scan complete", "CalmeTia DVR", MessageBoxButtons.OK, MessageBoxIcon.Information)
         End If
     End Sub
 
-    Private Sub SelveTec_FullChannelScanResult(ByRef channel_scan As SelveTec.ChannelScan, ByVal Physical As Integer, ByVal ret As ReturnCode, ByRef signal_strength As SignalStrength, ByRef virtual_channels As Array)
+    Private Sub SelveTec_FullChannelScanResult(ByRef channel_scan As SelveTec.ChannelScan, ByVal Physical As Integer, ByVal ret As ReturnCode, ByRef signal_strength As SignalStrength, ByRef virtual_channels As Array) Handles oSelveTec.FullChannelScanResult
         For Each vc As ATSCVirtualChannel In virtual_channels
             ' Only channels with AccessControlled = 0 are kept, so scrambled channels never reach
             ' the list or the guide.
@@ -170,7 +170,7 @@ Public Class ChannelScan
         ProgressBar1.Value = (Physical / channel_scan.FullChannelScan.MaxPhysicalChannel) * 100
     End Sub
 
-    Private Sub SelveTec_Notification(ByVal Notification As NotificationCode, ByRef recording As ActiveRecording)
+    Private Sub SelveTec_Notification(ByVal Notification As NotificationCode, ByRef recording As ActiveRecording) Handles oSelveTec.Notification
         ' do nothing
     End Sub
 
@@ -280,6 +280,32 @@ Public Class ChannelScan
         mChannels.Channels.Clear()
 
         AddHandler Load, AddressOf ChannelGuide_Load
+    End Sub
+
+    ''' <summary>
+    ''' Opens the recorder, takes its tuner and lists the sources to scan: index 0 is none, then
+    ''' the antenna and the cable line-ups.
+    ''' </summary>
+    Private Sub ChannelGuide_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+        ShowCursor()
+
+        AddHandler gLorleNia.Detected, AddressOf Detected
+        AddHandler gLorleNia.Removed, AddressOf Removed
+
+        Try
+            oSelveTec = CType(CreateObject("SelveTec.SelveTecAx"), SelveTecAx)
+        Catch ex As Exception
+            Console.WriteLine(ex)
+        End Try
+        mTuner = New Tuner With {.FriendlyName = "", .DevicePath = ""}
+
+        cmbTuningSpace.Items.Clear()
+        cmbTuningSpace.Items.Add(New NameValuePair("(Select a source)", Nothing))
+        cmbTuningSpace.Items.Add(New NameValuePair("Local ATSC Digital Antenna", New TuningSpace With {.FriendlyName = "Local ATSC Digital Antenna", .UniqueName = "ATSC"}))
+        cmbTuningSpace.Items.Add(New NameValuePair("Local ATSC Digital Cable", New TuningSpace With {.FriendlyName = "Local ATSC Digital Cable", .UniqueName = "Digital Cable"}))
+        cmbTuningSpace.SelectedIndex = 0
+
+        SetButtons()
     End Sub
 
     Private Sub llSelect_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles llSelect.LinkClicked

@@ -78,12 +78,12 @@ Public Class ChannelsClassTuner
                     ' remaining channels still load.
                     Try
                         ch = New ChannelTuner
-                        ch.Network = xChannel.Attributes.Item("Network").Value
-                        ch.Physical = CType(xChannel.Attributes.Item("Physical").Value, Integer)
-                        ch.Major = CType(xChannel.Attributes.Item("Major").Value, Integer)
-                        ch.Minor = CType(xChannel.Attributes.Item("Minor").Value, Integer)
-                        ch.TuningSpace = xChannel.Attributes.Item("TuningSpace").Value
-                        ch.Modulation = xChannel.Attributes.Item("Modulation").Value
+                        ch.Network = xChannel.Attributes("Network").Value
+                        ch.Physical = CType(xChannel.Attributes("Physical").Value, Integer)
+                        ch.Major = CType(xChannel.Attributes("Major").Value, Integer)
+                        ch.Minor = CType(xChannel.Attributes("Minor").Value, Integer)
+                        ch.TuningSpace = xChannel.Attributes("TuningSpace").Value
+                        ch.Modulation = xChannel.Attributes("Modulation").Value
                         mChannels.Add(ch)
                         ch = Nothing
                     Catch ex As Exception

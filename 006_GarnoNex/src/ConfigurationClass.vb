@@ -274,6 +274,28 @@ Public Class ConfigurationClass
         End Set
     End Property
 
+    ''' <summary>
+    ''' The feed monitor's state and the time of its last refresh, as the play trace prints them.
+    ''' Both are empty until set.
+    ''' </summary>
+    Public Property FeedMonitorEnabled() As String
+        Get
+            Return mSettings.GetValue("FeedMonitorEnabled")
+        End Get
+        Set(ByVal value As String)
+            UpdateXMLFile("FeedMonitorEnabled", value)
+        End Set
+    End Property
+
+    Public Property LastRefreshTime() As String
+        Get
+            Return mSettings.GetValue("LastRefreshTime")
+        End Get
+        Set(ByVal value As String)
+            UpdateXMLFile("LastRefreshTime", value)
+        End Set
+    End Property
+
     Public Property LastChannelViewedTuner() As String
         Get
             Return mSettings.GetValue("LastChannelViewedTuner")

@@ -86,7 +86,7 @@ Partial Public Class Main
                     Dim deleg As New UpdateSoftwareDelegate(AddressOf UpdateSoftware)
                     Me.Invoke(deleg, softwareUpdateBaseURL, sLatestVersion)
                 Else
-                    If MessageBox.Show(Me, "A new version of SYRITRA Vision DVR is available. After downloading, run Setup.bat to install." & ControlChars.NewLine & ControlChars.NewLine & "Would you like to download the new version now?", "Software Update Available", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = System.Windows.Forms.DialogResult.Yes Then
+                    If Windows.Forms.MessageBox.Show(Me, "A new version of SYRITRA Vision DVR is available. After downloading, run Setup.bat to install." & ControlChars.NewLine & ControlChars.NewLine & "Would you like to download the new version now?", "Software Update Available", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = System.Windows.Forms.DialogResult.Yes Then
                         ' After the download starts, any channel scan and the capture are stopped
                         ' before End terminates the process.
                         Process.Start("iexplore.exe", softwareUpdateBaseURL & "GarnoNex_" & sLatestVersion & ".zip")
@@ -113,7 +113,7 @@ Partial Public Class Main
     Private Sub UpdateSoftware(softwareUpdateBaseURL As String, sLatestVersion As String)
         Try
             mSoftwareUpdateDialogUp = True
-            If MessageBox.Show(Me, "A new version of SYRITRA Vision DVR is available. After downloading, run Setup.bat to install." & ControlChars.NewLine & ControlChars.NewLine & "Would you like to download the new version now?", "Software Update Available", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = System.Windows.Forms.DialogResult.Yes Then
+            If Windows.Forms.MessageBox.Show(Me, "A new version of SYRITRA Vision DVR is available. After downloading, run Setup.bat to install." & ControlChars.NewLine & ControlChars.NewLine & "Would you like to download the new version now?", "Software Update Available", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = System.Windows.Forms.DialogResult.Yes Then
                 Process.Start("iexplore.exe", softwareUpdateBaseURL & "GarnoNex_" & sLatestVersion & ".zip")
                 If Not mSelveTec Is Nothing Then
                     If util.gChannelScan.ScanType <> ScanType.None Then
@@ -129,7 +129,7 @@ Partial Public Class Main
         End Try
     End Sub
 
-    Private Sub Main_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Main_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Try
             If util.gConfiguration.LoggingEnabled Then
                 SetupLogging()
@@ -276,7 +276,7 @@ Partial Public Class Main
                         ' with play 40 at 11:59:50 and play 41 at 12:00:35 gets play 41.
                         Dim play As Play = (From x In plays
                                             Order By x.PlayID Descending
-                                            Where (item.TimeOfDay.AddSeconds(-30) <= x.Time AndAlso (item.TimeOfDay.AddSeconds(30) >= x.Time))).FirstOrDefault
+                                            Where (item.TimeOfDay.AddSeconds(-30) <= CDate(x.TimeOfDayFull) AndAlso (item.TimeOfDay.AddSeconds(30) >= CDate(x.TimeOfDayFull)))).FirstOrDefault
                         If play IsNot Nothing Then
                             TagAPI.UpdatePlayID(item, play.PlayID)
                             isUpdated = True

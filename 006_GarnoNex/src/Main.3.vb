@@ -309,7 +309,7 @@ Partial Public Class Main
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub Main_KeyDown(sender As System.Object, e As System.Windows.Forms.KeyEventArgs)
+    Private Sub Main_KeyDown(sender As System.Object, e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
 
 
         If (e.Control And e.KeyCode = Keys.P) Then Return

@@ -95,7 +95,7 @@ Partial Public Class Main
         mRecordings.SaveXMLFile()
     End Sub
 
-    Private Sub Main_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs)
+    Private Sub Main_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Me.KeyUp
         Select Case e.KeyCode
             Case Keys.Right, Keys.Left
                 ' Left and Right stay with a focused TextBox so the caret still moves; anywhere
@@ -174,7 +174,7 @@ Partial Public Class Main
                         oRecording.Duration = CalroMex.Duration
                         ' End time is the start plus the drop-frame SMPTE duration in whole
                         ' seconds, while Duration stays in frames.
-                        oRecording.EndDateTime = DateAdd(DateInterval.Second, GetSecondsFromSMPTE(CalroMex.DurationSMPTEDrop), oRecording.StartDateTime).ToString
+                        oRecording.EndDateTime = DateAdd(DateInterval.Second, GetSecondsFromSMPTE(CalroMex.DurationSMPTEDrop), CDate(oRecording.StartDateTime)).ToString
                         Try
                             Dim fi As New FileInfo(oRecording.CaptureFilePath)
                             ' If the file's last write time is more than 30 seconds away from the
@@ -183,7 +183,7 @@ Partial Public Class Main
                             ' 1800 s, which at 30 frames per second is 54000 frames.
                             If Math.Abs(DateDiff(DateInterval.Second, fi.LastWriteTime, Date.Parse(oRecording.EndDateTime))) > 30 Then
                                 oRecording.EndDateTime = fi.LastWriteTime.ToString
-                                oRecording.Duration = DateDiff(DateInterval.Second, oRecording.StartDateTime, oRecording.EndDateTime) * CalroMex.FrameRate
+                                oRecording.Duration = DateDiff(DateInterval.Second, CDate(oRecording.StartDateTime), CDate(oRecording.EndDateTime)) * CalroMex.FrameRate
                             End If
                         Catch ex As Exception
                         End Try
@@ -474,7 +474,7 @@ Partial Public Class Main
             ' The seek point is the play's local time minus the recording start. For example, a
             ' start of 13:00:00 and a play at 13:42:10 give 2530 s; with a buffer of 5 the seek
             ' goes to 2525 s.
-            seconds = DateDiff(DateInterval.Second, mCurrentRecording.StartDateTime, p.TimeOfDayLocal)
+            seconds = DateDiff(DateInterval.Second, CDate(mCurrentRecording.StartDateTime), CDate(p.TimeOfDayLocal))
             ' A play at or before the recording start has no footage.
             If seconds > 0 Then
                 PlayMedia(1, , , Convert.ToDouble(seconds) - gConfiguration.PlayByPlayBuffer)

@@ -5,7 +5,6 @@ Imports AxLorleNia._ILorleNiaAxEvents_Event
 Imports GarnoNex.util
 Imports CalroMex
 Imports CalroMex._ICalroMexEvents_Event
-Imports SelveTec._ISelveTecAxEvents_Event
 Imports LorleNia
 
 Partial Public Class Main
@@ -621,7 +620,7 @@ Partial Public Class Main
 
     End Sub
 
-    Private Sub Main_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub Main_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' Main_Deactivate is attached to the dialog's activation only while the confirmation is
         ' shown. A Cancel result keeps the window open and leaves by the early return.
         MyDialog.SubscribeToActivate(New EventHandler(AddressOf Main_Deactivate))

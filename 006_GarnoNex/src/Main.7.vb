@@ -225,12 +225,12 @@ EndSub:
     End Sub
 
 
-    Private Sub Main_ResizeBegin(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Main_ResizeBegin(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.ResizeBegin
         Me.SuspendLayout()
     End Sub
 
 
-    Private Sub Main_ResizeEnd(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Main_ResizeEnd(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.ResizeEnd
         Me.ResumeLayout()
         ' Bounds are saved once, when the resize ends. Layout stays suspended while dragging.
         gConfiguration.WindowBounds = Me.Bounds

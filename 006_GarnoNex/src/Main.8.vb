@@ -11,15 +11,6 @@ Imports SYRITRAControls
 Imports GarnoNex.info.syritra.www
 Imports SelveTec
 
-#Region "Window State"
-Partial Public Class Main
-    Inherits System.Windows.Forms.Form
-
-    Private Delegate Sub UpdateSoftwareDelegate(softwareUpdateBaseURL As String,
-                                                               sLatestVersion As String)
-End Class
-#End Region
-
 Namespace info.syritra.www
 
     <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.7.2046.0"),

@@ -61,4 +61,22 @@ Partial Public Class Main
     Private WithEvents mFrmChannels As ChannelGuide
     Private WithEvents mFrmChannelsTuner As ChannelGuideTuner
     Private WithEvents mFrmRecordings As Recordings
+
+    Public Sub New()
+        InitializeComponent()
+        ' The submenu's handlers are bound to lvSYRITRASubMenu; assigning the WithEvents field wires them.
+        lvSYRITRASubMenu = lvNFLSubMenu
+        mFrmGameSelect = New GameSelect
+        mFrmPlaySelect = New PlaySelect
+        mFrmRecordings = New Recordings
+        mFrmTags = New frmTags
+        mFrmPrefs = New Preferences
+        mTimerPlay = New Timer(components)
+        mTimerCapture = New Timer(components)
+        mTimerCheckMouse = New Timer(components)
+        ' The zoom cursors are drawn on this bitmap: the arrow and "Zoomed 100%" beside it.
+        bitmap = New Bitmap(110, 23)
+        g = Graphics.FromImage(bitmap)
+        f = New Font("Calibri", 9.0F, FontStyle.Bold)
+    End Sub
 End Class

@@ -9,7 +9,7 @@ Public Class Recordings
 
     Inherits Form
 
-    Private mRecordings As RecordingsClass
+    Friend mRecordings As RecordingsClass
     Friend Event RecordingSelected(ByVal Recording As Recording)
     Friend mCurrentRecording As Recording = Nothing
 

@@ -651,4 +651,16 @@ Partial Class frmTags
         lblRefresh.Enabled = True
     End Sub
 
+    ''' <summary>
+    ''' Shows the tags again after the tag service changed them: the open recording's tags, while
+    ''' it is of the game whose tags were updated (a key of -1 means no game). The GSIS address is
+    ''' where the plays named in the list come from.
+    ''' </summary>
+    Friend Sub PopulateTagData(ByVal gsisUrl As String, ByVal currentGameKey As Integer)
+        If mCurrentRecording Is Nothing OrElse mCurrentRecording.Game Is Nothing OrElse mCurrentRecording.Game.GameKey <> currentGameKey Then Return
+        mTagsGame = mCurrentRecording.Game
+        Tags = mCurrentRecording.Tags
+        If Visible Then LoadTags()
+    End Sub
+
 End Class

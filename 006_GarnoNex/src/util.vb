@@ -40,7 +40,7 @@ Module util
     Friend gImgLstXbox As ImageList = Nothing
     Friend gDebugMode As Boolean = False
     Friend gSendTags As Boolean = False
-    Friend gChannelScan As ChannelScan
+    Friend gChannelScan As SelveTec.ChannelScan
     Friend gMediaPlayerNoDataTimeout As UInt32 = 6
 #End Region
 
@@ -58,8 +58,8 @@ Module util
             EditElement = xmlConfigDoc.SelectNodes("/configuration/appSettings/add")
             If EditElement IsNot Nothing Then
                 For Each node In EditElement
-                    If node.Attributes.Item("key").Value = key Then
-                        node.Attributes.Item("value").Value = newValue
+                    If node.Attributes("key").Value = key Then
+                        node.Attributes("value").Value = newValue
                         Exit For
                     End If
                 Next

@@ -8,7 +8,6 @@ Imports SYRITRAMessageBox.Messagebox
 Imports SYRITRA.Telestration
 Imports System.IO
 Imports SYRITRAEncryption
-Imports Interop
 Imports CrystalDecisions.CrystalReports.Engine
 Imports System.Drawing.Printing
 Imports SYRITRA.PowerPoint
@@ -28,7 +27,7 @@ Partial Public Class Form1
 
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        [Global].gMainForm = Me
+        gMainForm = Me
         ' The form is kept invisible while it is being built. Nothing in this method sets Opacity
         ' back.
         Me.Opacity = 0
@@ -304,9 +303,9 @@ Partial Public Class Form1
                 xNodes = xmlDoc.SelectNodes("/configuration/appsettings/SQLExpressInstanceName")
 
                 If xNodes.Count > 0 Then
-                    [Global].gSQLExpressInstanceName = xNodes(0).Attributes.GetNamedItem("value").Value
+                    gSQLExpressInstanceName = xNodes(0).Attributes.GetNamedItem("value").Value
                 Else
-                    [Global].gSQLExpressInstanceName = "SQLExpress"
+                    gSQLExpressInstanceName = "SQLExpress"
                 End If
 
             End If 'App.Config exists

@@ -48,7 +48,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private WithEvents mTimerFinishPageLoad As Windows.Forms.Timer
+    Private WithEvents mTimerFinishPageLoad As New Windows.Forms.Timer
     'This boolean is set to true after the Form_Load routine has completed
 
 

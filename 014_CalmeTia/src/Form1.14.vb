@@ -180,7 +180,7 @@ Partial Public Class Form1
                     Exit Sub
                 End If
                 lvwPlays.Items(lvwPlayIndex).Tag = olvwItem.Tag
-                If DirectCast(lvwPlays.Items(lvwPlayIndex).Tag, Play).VideoFound = False Then
+                If DirectCast(lvwPlays.Items(lvwPlayIndex).Tag, Play).IsVideoFound = False Then
                     lvwPlays.Items(lvwPlayIndex).ForeColor = Color.Yellow
                 End If
                 ' Progress is set from the play's position, not counted, so the bar closes only

@@ -19,7 +19,7 @@ Partial Public Class Form1
 
 
 
-  Private WithEvents mFrmThumbstick As frmThumbstick
+  Private WithEvents mFrmThumbstick As New frmThumbstick
 
 
 #Region "Resize app window stuff"
@@ -85,7 +85,7 @@ Partial Public Class Form1
 
         ' The lookup runs only for plays with no video found that are not from a vendor disk or
         ' MXF file. It copies the search flag from the shared finder.
-        If tPlay.VideoFound = False And Not mPlayingVendorDisk And Not mPlayingMXFFile Then
+        If tPlay.IsVideoFound = False And Not mPlayingVendorDisk And Not mPlayingMXFFile Then
           Try
             Cursor = Cursors.WaitCursor
             Dim tFindVideoClass As New FindVideoClass

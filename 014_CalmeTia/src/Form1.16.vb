@@ -360,22 +360,22 @@ Partial Public Class Form1
                             ' is added only if its camera checkbox is checked, and unmatched
                             ' sources are never added.
                             If rVC.Source = "CoachScoreboard" Or UCase(rVC.Source) = "SCOREBOARD" Then
-                                oPlay.VideoSource = VideoSource.CoachScoreboard
+                                oPlay.VideoSource = VideoSource.Scoreboard
                                 If chkScoreboard.Checked Then
                                     bItemIsSelected = True
                                 End If
                             ElseIf rVC.Source = "CoachSideline" Or UCase(rVC.Source) = "SIDELINE" Then
-                                oPlay.VideoSource = VideoSource.CoachSideline
+                                oPlay.VideoSource = VideoSource.SideLine
                                 If chkSideline.Checked Then
                                     bItemIsSelected = True
                                 End If
                             ElseIf rVC.Source = "CoachEndzone" Or UCase(rVC.Source) = "ENDZONE" Then
-                                oPlay.VideoSource = VideoSource.CoachEndzone
+                                oPlay.VideoSource = VideoSource.Endzone
                                 If chkEndzone.Checked Then
                                     bItemIsSelected = True
                                 End If
                             ElseIf UCase(rVC.Source) = "NETWORK" Then
-                                oPlay.VideoSource = VideoSource.CoachNetwork
+                                oPlay.VideoSource = VideoSource.Network
                                 If chkNetwork.Checked Then
                                     bItemIsSelected = True
                                 End If

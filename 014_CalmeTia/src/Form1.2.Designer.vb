@@ -2,17 +2,17 @@ Partial Class Form1
     Inherits System.Windows.Forms.Form
 
     Friend WithEvents Label11 As System.Windows.Forms.Label
-    Friend WithEvents cboPlayTypeExplore As SYRITRAComboBox
+    Friend WithEvents cboPlayTypeExplore As NFLComboBox
     Friend WithEvents btnMinimizeExplore As System.Windows.Forms.PictureBox
     Friend WithEvents Label21 As System.Windows.Forms.Label
-    Friend WithEvents cboLeagueGSIS As CalmeTia.SYRITRAComboBox
-    Friend WithEvents grpScoreDiff As CalmeTia.SYRITRAGroupBox
+    Friend WithEvents cboLeagueGSIS As CalmeTia.NFLComboBox
+    Friend WithEvents grpScoreDiff As CalmeTia.NFLGroupBox
     Friend WithEvents txtScoreDiffToGSIS As CalmeTia.SYRITRATextBox
     Friend WithEvents txtScoreDiffFromGSIS As CalmeTia.SYRITRATextBox
     Friend WithEvents Label22 As System.Windows.Forms.Label
     Friend WithEvents txtTimeRemainingGSIS As CalmeTia.SYRITRATextBox
     Friend WithEvents Label25 As System.Windows.Forms.Label
-    Friend WithEvents grpRemaining As CalmeTia.SYRITRAGroupBox
+    Friend WithEvents grpRemaining As CalmeTia.NFLGroupBox
     Friend WithEvents Label26 As System.Windows.Forms.Label
     Friend WithEvents colSrc As System.Windows.Forms.ColumnHeader
     Friend WithEvents colName As System.Windows.Forms.ColumnHeader
@@ -31,7 +31,7 @@ Partial Class Form1
     Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents lblVideoNotFoundPath As System.Windows.Forms.Label
 
-    Private WithEvents mTimerCheckVideoPaths As System.Windows.Forms.Timer
+    Private WithEvents mTimerCheckVideoPaths As New System.Windows.Forms.Timer
     Friend WithEvents cMnuEmptyRecycleBin As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents cMnuRestorePlaylist As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents cmnuRestoreSeparator As System.Windows.Forms.ToolStripSeparator

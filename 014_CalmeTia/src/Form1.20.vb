@@ -24,7 +24,7 @@ Partial Public Class Form1
 
 
 
-    Private WithEvents mTimerExploreTabMP4File As System.Windows.Forms.Timer
+    Private WithEvents mTimerExploreTabMP4File As New System.Windows.Forms.Timer
 
     Private Sub mnuFile_OpenVisionDVRRecording_Click(sender As System.Object, e As EventArgs) Handles mnuFile_OpenVisionDVRRecording.Click
         Try
@@ -488,7 +488,7 @@ Partial Public Class Form1
             For Each xmlDoc3 As System.Xml.XmlNode In xmlDoc2
 
                 oPlay = New Play
-                oPlay.VideoFound = True
+                oPlay.IsVideoFound = True
 
                 ' A missing LeagueID, or one set to "Unknown", becomes "SYRITRA".
                 oPlay.League = If(xmlNodes(0)("LeagueID") IsNot Nothing, xmlNodes(0)("LeagueID").InnerText, "SYRITRA")

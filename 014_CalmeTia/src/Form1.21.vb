@@ -61,7 +61,7 @@ Partial Public Class Form1
             Dim li As ListViewItem
             For Each play As FootballPlay In plays
                 Dim playobj As New Play
-                playobj.VideoFound = True
+                playobj.IsVideoFound = True
                 playobj.Sequence = play.PlaySequenceNumber ' assign play sequence to seq (play sequences should be sequential)
                 playobj.Gamekey = play.GameUID
                 playobj.PlayId = play.PlaySequenceNumber
@@ -236,7 +236,7 @@ Partial Public Class Form1
                     ' 750-1000.
                     For seq As Long = 0 To oXMLDOMXMLFile.ChildNodes(0).ChildNodes.Count - 1
                         Dim playobj As New Play
-                        playobj.VideoFound = True
+                        playobj.IsVideoFound = True
                         playobj.Sequence = Format(0, "000000.000000")
                         Dim li As ListViewItem = lvwPlays.Items.Add("")
                         li.SubItems.Add("")

@@ -517,7 +517,7 @@ Partial Public Class Form1
         For Each sMediaFile As String In arrMediaFiles
 
             objPlay = New Play
-            objPlay.VideoFound = True
+            objPlay.IsVideoFound = True
 
             ' The extension test is case-sensitive, so ".VisionPlaylist" is listed as a Media
             ' File.

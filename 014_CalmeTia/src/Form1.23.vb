@@ -23,7 +23,7 @@ Partial Public Class Form1
 
 #Region " Private members "
 
-    Private WithEvents mFrmDownloadManager As frmCloudDownloadManager
+    Private WithEvents mFrmDownloadManager As New frmCloudDownloadManager
 
     Private WithEvents mCloudWorker As BackgroundWorker
 

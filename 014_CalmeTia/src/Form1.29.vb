@@ -304,7 +304,7 @@ Partial Public Class Form1
                             ' so "CoachEndZone" parses as "EndZone". Enum.Parse throws on a name
                             ' it does not know, which fails the whole run.
                             If vc.Source = "CoachSideline" Then
-                                .VideoSource = JalnoTra.VideoSource.CoachSideline
+                                .VideoSource = JalnoTra.VideoSource.SideLine
                             Else
                                 .VideoSource = CType([Enum].Parse(GetType(JalnoTra.VideoSource), Replace(vc.Source, "Coach", "")), JalnoTra.VideoSource)
                             End If
@@ -348,7 +348,7 @@ Partial Public Class Form1
                     oMediaItem.Name = oPlay.ToString
                     oMediaItem.Description = If(oPlay.PlayDescription IsNot Nothing, oPlay.PlayDescription, "")
                     With oMediaItem
-                        .VideoSource = JalnoTra.VideoSource.CoachSideline
+                        .VideoSource = JalnoTra.VideoSource.SideLine
                         .MarkOut = -1
                         .RelativePath = strPlaylistPathRoot & "\" & i & "_" & oPlay.Gamekey & "_" & oPlay.PlayId & "_Sideline"
                     End With

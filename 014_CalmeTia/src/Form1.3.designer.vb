@@ -8,17 +8,17 @@ Partial Class Form1
     Friend WithEvents TabControl1 As CalmeTia.SYRITRATabControl
     Friend WithEvents tabBasic As System.Windows.Forms.TabPage
     Friend WithEvents tabGSIS As System.Windows.Forms.TabPage
-    Friend WithEvents cboPlayType As CalmeTia.SYRITRAComboBox
-    Friend WithEvents drpGames As CalmeTia.SYRITRAComboBox
+    Friend WithEvents cboPlayType As CalmeTia.NFLComboBox
+    Friend WithEvents drpGames As CalmeTia.NFLComboBox
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents Label2 As System.Windows.Forms.Label
     Friend WithEvents Label3 As System.Windows.Forms.Label
-    Friend WithEvents cboWeek As CalmeTia.SYRITRAComboBox
-    Friend WithEvents cboSeasonType As CalmeTia.SYRITRAComboBox
-    Friend WithEvents cboSeason As CalmeTia.SYRITRAComboBox
+    Friend WithEvents cboWeek As CalmeTia.NFLComboBox
+    Friend WithEvents cboSeasonType As CalmeTia.NFLComboBox
+    Friend WithEvents cboSeason As CalmeTia.NFLComboBox
     Friend WithEvents btnSearch As System.Windows.Forms.Button
     Friend WithEvents Label4 As System.Windows.Forms.Label
-    Friend WithEvents cboSeasonTypeGSIS As CalmeTia.SYRITRAComboBox
+    Friend WithEvents cboSeasonTypeGSIS As CalmeTia.NFLComboBox
     Friend WithEvents Label5 As System.Windows.Forms.Label
     Friend WithEvents Label6 As System.Windows.Forms.Label
     Friend WithEvents Label7 As System.Windows.Forms.Label
@@ -32,7 +32,7 @@ Partial Class Form1
     Friend WithEvents Label17 As System.Windows.Forms.Label
     Friend WithEvents Label19 As System.Windows.Forms.Label
     Friend WithEvents btnClear As System.Windows.Forms.Button
-    Friend WithEvents cboClubGSIS As CalmeTia.SYRITRAComboBox
+    Friend WithEvents cboClubGSIS As CalmeTia.NFLComboBox
     Friend WithEvents txtYDGFromGSIS As CalmeTia.SYRITRATextBox
     Friend WithEvents txtYDGThruGSIS As CalmeTia.SYRITRATextBox
     Friend WithEvents txtYardLineThruGSIS As CalmeTia.SYRITRATextBox

@@ -57,13 +57,13 @@ Partial Public Class Form1
                         sTemp = JoinPlayVideoClip.GameKey
                         sTempPlayId = JoinPlayVideoClip.PlayID
                     End If
-                    If JoinPlayVideoClip.VideoSource = VideoSource.CoachSideline Then ' CoachSideline
+                    If JoinPlayVideoClip.VideoSource = VideoSource.SideLine Then ' CoachSideline
                         bJoinSideline = True
                         JoinSidelineClip = JoinPlayVideoClip
-                    ElseIf JoinPlayVideoClip.VideoSource = VideoSource.CoachEndZone Then ' CoachEndZone 
+                    ElseIf JoinPlayVideoClip.VideoSource = VideoSource.Endzone Then ' CoachEndZone 
                         bJoinEndZone = True
                         JoinEndZoneClip = JoinPlayVideoClip
-                    ElseIf JoinPlayVideoClip.VideoSource = VideoSource.TVBroadcast Then ' TV Broadcast
+                    ElseIf JoinPlayVideoClip.VideoSource = VideoSource.Network Then ' TV Broadcast
                         bJoinNetwork = True
                         JoinNetworkClip = JoinPlayVideoClip
                     End If
@@ -81,13 +81,13 @@ Partial Public Class Form1
                             Dim JoinPlayItemVideoClip As JalnoTra.Play = SelectedPlayItem
                             If JoinPlayVideoClip.GameKey = JoinPlayItemVideoClip.GameKey And _
                                     JoinPlayVideoClip.PlayID = JoinPlayItemVideoClip.PlayID Then
-                                If JoinPlayItemVideoClip.VideoSource = VideoSource.CoachSideline Then ' CoachSideline
+                                If JoinPlayItemVideoClip.VideoSource = VideoSource.SideLine Then ' CoachSideline
                                     bJoinSideline = True
                                     JoinSidelineClip = JoinPlayItemVideoClip
-                                ElseIf JoinPlayItemVideoClip.VideoSource = VideoSource.CoachEndZone Then ' CoachEndZone 
+                                ElseIf JoinPlayItemVideoClip.VideoSource = VideoSource.Endzone Then ' CoachEndZone 
                                     bJoinEndZone = True
                                     JoinEndZoneClip = JoinPlayItemVideoClip
-                                ElseIf JoinPlayItemVideoClip.VideoSource = VideoSource.TVBroadcast Then ' TV Broadcast
+                                ElseIf JoinPlayItemVideoClip.VideoSource = VideoSource.Network Then ' TV Broadcast
                                     bJoinNetwork = True
                                     JoinNetworkClip = JoinPlayItemVideoClip
                                 End If
@@ -107,13 +107,13 @@ Partial Public Class Form1
                             Dim JoinPlayItemVideoClip As JalnoTra.Play = SelectedPlayItem
                             If JoinPlayVideoClip.GameKey = JoinPlayItemVideoClip.GameKey And _
                                 JoinPlayVideoClip.PlayID = JoinPlayItemVideoClip.PlayID Then
-                                If JoinPlayItemVideoClip.VideoSource = VideoSource.CoachSideline Then ' CoachSideline
+                                If JoinPlayItemVideoClip.VideoSource = VideoSource.SideLine Then ' CoachSideline
                                     bJoinSideline = True
                                     JoinSidelineClip = JoinPlayItemVideoClip
-                                ElseIf JoinPlayItemVideoClip.VideoSource = VideoSource.CoachEndZone Then ' CoachEndZone 
+                                ElseIf JoinPlayItemVideoClip.VideoSource = VideoSource.Endzone Then ' CoachEndZone 
                                     bJoinEndZone = True
                                     JoinEndZoneClip = JoinPlayItemVideoClip
-                                ElseIf JoinPlayItemVideoClip.VideoSource = VideoSource.TVBroadcast Then ' TV Broadcast
+                                ElseIf JoinPlayItemVideoClip.VideoSource = VideoSource.Network Then ' TV Broadcast
                                     bJoinNetwork = True
                                     JoinNetworkClip = JoinPlayItemVideoClip
                                 End If
@@ -223,7 +223,7 @@ Partial Public Class Form1
                                     CopyNFLPlayJoin.Name = JoinPlayVideoClip.Name
                                     CopyNFLPlayJoin.Description = JoinPlayVideoClip.Description
                                     CopyNFLPlayJoin.Orientation = JoinPlayVideoClip.Orientation
-                                    CopyNFLPlayJoin.VideoSource = VideoSource.CoachSideline
+                                    CopyNFLPlayJoin.VideoSource = VideoSource.SideLine
                                     CopyNFLPlayJoin.MarkIn = xmlAnglePlayNode.Attributes("MarkInFrame").Value
                                     CopyNFLPlayJoin.MarkOut = xmlAnglePlayNode.Attributes("MarkOutFrame").Value
 
@@ -281,7 +281,7 @@ Partial Public Class Form1
                                     CopyNFLPlayJoin.Name = JoinPlayVideoClip.Name
                                     CopyNFLPlayJoin.Description = JoinPlayVideoClip.Description
                                     CopyNFLPlayJoin.Orientation = JoinPlayVideoClip.Orientation
-                                    CopyNFLPlayJoin.VideoSource = VideoSource.CoachEndZone
+                                    CopyNFLPlayJoin.VideoSource = VideoSource.Endzone
                                     CopyNFLPlayJoin.MarkIn = xmlAnglePlayNode.Attributes("MarkInFrame").Value
                                     CopyNFLPlayJoin.MarkOut = xmlAnglePlayNode.Attributes("MarkOutFrame").Value
 
@@ -323,7 +323,7 @@ Partial Public Class Form1
                                     CopyNFLPlayJoin.Name = JoinPlayVideoClip.Name
                                     CopyNFLPlayJoin.Description = JoinPlayVideoClip.Description
                                     CopyNFLPlayJoin.Orientation = JoinPlayVideoClip.Orientation
-                                    CopyNFLPlayJoin.VideoSource = VideoSource.TVBroadcast
+                                    CopyNFLPlayJoin.VideoSource = VideoSource.Network
                                     ' The broadcast clip starts gSecondsBeforeBallsnap seconds
                                     ' earlier, at 59.94 frames per second. For example, with a
                                     ' value of 2 and a MarkInFrame of 1000, the mark in is 1000 -

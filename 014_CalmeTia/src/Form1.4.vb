@@ -19,7 +19,7 @@ Partial Public Class Form1
     ''' Windows Forms timers raise Tick on the UI thread. The handler can touch controls directly,
     ''' but a slow handler freezes the form. Nothing fires until the timer is enabled or started.
     ''' </summary>
-    Private WithEvents mTimerCheckMouse As System.Windows.Forms.Timer
+    Private WithEvents mTimerCheckMouse As New System.Windows.Forms.Timer
     ''' <summary>
     ''' This timer also raises Tick on the UI thread. Work done here for each tick competes with
     ''' painting and input, so keep each tick short.

@@ -418,7 +418,7 @@ Partial Public Class Form1
                 lvwPlays.Items(lvwPlayIndex).Tag = olvwItem.Tag
 
                 ' Yellow text marks plays whose video was not found.
-                If Not CType(lvwPlays.Items(lvwPlayIndex).Tag, Play).VideoFound Then
+                If Not CType(lvwPlays.Items(lvwPlayIndex).Tag, Play).IsVideoFound Then
                     lvwPlays.Items(lvwPlayIndex).ForeColor = Color.Yellow
                 End If
 

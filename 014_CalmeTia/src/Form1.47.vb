@@ -181,11 +181,11 @@ Partial Public Class Form1
                             ' Accepts either the exact mixed-case name or the upper-cased short
                             ' name. An unmatched source leaves the default unchanged.
                             If vc.Source = "CoachScoreboard" Or UCase(vc.Source) = "SCOREBOARD" Then
-                                newMarkerPlay.VideoSource = JalnoTra.VideoSource.CoachScoreboard
+                                newMarkerPlay.VideoSource = JalnoTra.VideoSource.Scoreboard
                             ElseIf vc.Source = "CoachSideline" Or UCase(vc.Source) = "SIDELINE" Then
-                                newMarkerPlay.VideoSource = JalnoTra.VideoSource.CoachSideline
+                                newMarkerPlay.VideoSource = JalnoTra.VideoSource.SideLine
                             ElseIf vc.Source = "CoachEndzone" Or UCase(vc.Source) = "ENDZONE" Then
-                                newMarkerPlay.VideoSource = JalnoTra.VideoSource.CoachEndzone
+                                newMarkerPlay.VideoSource = JalnoTra.VideoSource.Endzone
                             ElseIf UCase(vc.Source) = "NETWORK" Then
                                 newMarkerPlay.VideoSource = JalnoTra.VideoSource.Network
                             End If

@@ -316,7 +316,7 @@ Partial Public Class Form1
                         CollapseTabs()
 
                         'create instance of PivotStats library
-                        oSYRITRAPivotStats = New PivotStats.SYRITRAStatsPivot(tableSearchResults)
+                        oSYRITRAPivotStats = New PivotStats.NFLStatsPivot(tableSearchResults)
 
                         'fill tree
                         LoadPlaysTreeView(tableSearchResults)
@@ -485,20 +485,20 @@ Partial Public Class Form1
         'sort the data
 
         If cmboSort.SelectedItem.Equals("Yards Ascending") Then
-            oSYRITRAPivotStats.comparer.sortType = PivotFieldComparer.enumSortType.yardsAscending
+            oSYRITRAPivotStats.comparer.sortType = PivotFieldComparer.enumSortType.SumYardsASC
         ElseIf cmboSort.SelectedItem.Equals("Yards Descending") Then
-            oSYRITRAPivotStats.comparer.sortType = PivotFieldComparer.enumSortType.yardsDescending
+            oSYRITRAPivotStats.comparer.sortType = PivotFieldComparer.enumSortType.SumYardsDESC
         ElseIf cmboSort.SelectedItem.Equals("Plays Ascending") Then
-            oSYRITRAPivotStats.comparer.sortType = PivotFieldComparer.enumSortType.playsAscending
+            oSYRITRAPivotStats.comparer.sortType = PivotFieldComparer.enumSortType.PlayCountASC
         ElseIf cmboSort.SelectedItem.Equals("Plays Descending") Then
-            oSYRITRAPivotStats.comparer.sortType = PivotFieldComparer.enumSortType.playsDescending
+            oSYRITRAPivotStats.comparer.sortType = PivotFieldComparer.enumSortType.PlayCountDESC
         ElseIf cmboSort.SelectedItem.Equals("Avg Ascending") Then
-            oSYRITRAPivotStats.comparer.sortType = PivotFieldComparer.enumSortType.avgYardsAscending
+            oSYRITRAPivotStats.comparer.sortType = PivotFieldComparer.enumSortType.AvgYardsASC
 
         ElseIf cmboSort.SelectedItem.Equals("Avg Descending") Then
-            oSYRITRAPivotStats.comparer.sortType = PivotFieldComparer.enumSortType.avgYardsDescending
+            oSYRITRAPivotStats.comparer.sortType = PivotFieldComparer.enumSortType.AvgYardsDESC
         ElseIf cmboSort.SelectedItem = "None" Then
-            oSYRITRAPivotStats.comparer.sortType = PivotFieldComparer.enumSortType.none
+            oSYRITRAPivotStats.comparer.sortType = PivotFieldComparer.enumSortType.None
             Exit Sub
         End If
         oSYRITRAPivotStats.sortData(oSYRITRAPivotStats.rootPivotField)

@@ -615,7 +615,7 @@ Partial Public Class Form1
     '
     ' STORM-730 - As a user, when I enter Presenter Mode the Regain Control option is seen not grayed out under the Collaboration Mode. [CLOSED]
 
-    Private WithEvents oTimerAttendee As Windows.Forms.Timer
+    Private WithEvents oTimerAttendee As New Windows.Forms.Timer
 
     Private Sub mnuAttendee_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuAttendee.Click
         ' The same menu item both enters and leaves attendee mode, depending on the current
@@ -699,7 +699,7 @@ Partial Public Class Form1
     '
     ' Add a timer to check if the attendee client is able to communicate the the presenter client
     '
-    Private Sub startAttendeeTimer()
+    Private Sub startAttendeeTimer() Handles mPresentationMode.startAttendeeTimer
 
         Try
 

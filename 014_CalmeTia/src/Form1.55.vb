@@ -246,7 +246,7 @@ Partial Public Class Form1
 
                         If sFullPath <> "" Then
                             oVideoClip.FullPath = sFullPath
-                            oPlay.VideoFound = True
+                            oPlay.IsVideoFound = True
                             ' Stops at the first base path that yields a file. The order of
                             ' gArrVideoBasePath decides which copy wins.
                             Exit For

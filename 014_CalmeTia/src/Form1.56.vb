@@ -2,8 +2,8 @@ Imports System.IO
 Imports System.Net.Mail
 Imports System.Windows.Forms.VisualStyles.VisualStyleElement.Window
 Imports Microsoft.Office.Interop
-Imports Interop.LorleNia
-Imports Interop.CalroMex
+Imports LorleNia
+Imports CalroMex
 Imports AxInterop
 Imports System.Web.UI
 Imports System.Management
@@ -15,7 +15,7 @@ Partial Public Class Form1
         ''' <summary>
         ''' Fills in FullPath, RelativePath and FileName for each clip of the play from the
         ''' configured base folders, adds scoreboard and network clips when their files exist, and
-        ''' sets oPlay.VideoFound; per-game search results are cached on the LocatorGame.
+        ''' sets oPlay.IsVideoFound; per-game search results are cached on the LocatorGame.
         ''' </summary>
         Friend Sub FindVideoForPlay(ByRef oPlay As Play, Optional ByVal sComment As String = "")
             Dim bFoundAFile As Boolean
@@ -23,7 +23,7 @@ Partial Public Class Form1
             Dim oVideoClipFound As VideoClip
             ' Returns at once when aborted or when this play was already handled, so repeat calls
             ' do no folder work.
-            If bAbortFindVideo = True Or oPlay.VideoFound = True Then
+            If bAbortFindVideo = True Or oPlay.IsVideoFound = True Then
                 Exit Sub
             End If
             If bFindVideoForSearch = True Then
@@ -72,7 +72,7 @@ Partial Public Class Form1
 
             Next
             If bFoundAFile = True Then
-                oPlay.VideoFound = True
+                oPlay.IsVideoFound = True
                 ' The network scan runs unless this game was already searched and found to have no
                 ' network individual clips.
                 If oLocatorGame.SearchedForNetworkIndividualClips = False Or (oLocatorGame.SearchedForNetworkIndividualClips = True And oLocatorGame.NetworkIndividualClipsExist = True) Then
@@ -115,7 +115,7 @@ Partial Public Class Form1
                 If Not oLocatorGame Is Nothing Then
                     If oLocatorGame.SearchedForIndividualClips = True And oLocatorGame.IndividualClipExists = False Then
                         'We know there are no individual clips for this game. 
-                        oPlay.VideoFound = True
+                        oPlay.IsVideoFound = True
                         Exit Sub
                     End If
                 End If
@@ -263,7 +263,7 @@ Partial Public Class Form1
                     ' Any clip with a path, including a Network clip filled in earlier, marks the
                     ' play as having video.
                     If oVideoClipFound.FullPath <> "" Then
-                        oPlay.VideoFound = True
+                        oPlay.IsVideoFound = True
                     End If
 
                 Next

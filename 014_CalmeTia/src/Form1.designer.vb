@@ -3,7 +3,7 @@ Partial Class Form1
 
     Friend WithEvents colGame As System.Windows.Forms.ColumnHeader
     Friend WithEvents tabPlaylists As TabPage
-    Friend WithEvents trvPlaylists As SYRITRATreeView
+    Friend WithEvents trvPlaylists As NFLTreeView
     Friend WithEvents lvwPlaylistItems As ListViewWinMessages
     Friend WithEvents lblPlaylistItems As Label
     Friend WithEvents cMnuPlaylist As System.Windows.Forms.ContextMenuStrip
@@ -14,12 +14,12 @@ Partial Class Form1
     Friend WithEvents cMnuCloudLogOut As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents Label20 As System.Windows.Forms.Label
     Friend WithEvents txtNotes As System.Windows.Forms.TextBox
-    Friend WithEvents grpGameSelection As CalmeTia.SYRITRAGroupBox
-    Friend WithEvents grpPlaySituation As CalmeTia.SYRITRAGroupBox
-    Friend WithEvents gprYardsToGo As CalmeTia.SYRITRAGroupBox
-    Friend WithEvents grpYardLine As CalmeTia.SYRITRAGroupBox
-    Friend WithEvents grpPlayStatistics As CalmeTia.SYRITRAGroupBox
-    Friend WithEvents grpStatisticYards As CalmeTia.SYRITRAGroupBox
+    Friend WithEvents grpGameSelection As CalmeTia.NFLGroupBox
+    Friend WithEvents grpPlaySituation As CalmeTia.NFLGroupBox
+    Friend WithEvents gprYardsToGo As CalmeTia.NFLGroupBox
+    Friend WithEvents grpYardLine As CalmeTia.NFLGroupBox
+    Friend WithEvents grpPlayStatistics As CalmeTia.NFLGroupBox
+    Friend WithEvents grpStatisticYards As CalmeTia.NFLGroupBox
     Friend WithEvents radOther As RadioButton
     Friend WithEvents radDefense As RadioButton
     Friend WithEvents radOffense As RadioButton
@@ -32,13 +32,13 @@ Partial Class Form1
     Friend WithEvents colDown As System.Windows.Forms.ColumnHeader
     Friend WithEvents colYardsToGo As System.Windows.Forms.ColumnHeader
     Friend WithEvents colYardline As System.Windows.Forms.ColumnHeader
-    Friend WithEvents grpBoxPP As CalmeTia.SYRITRAGroupBox
+    Friend WithEvents grpBoxPP As CalmeTia.NFLGroupBox
     Friend WithEvents btnPlayerLookupPP As System.Windows.Forms.Button
     Friend WithEvents Label18 As System.Windows.Forms.Label
     Friend WithEvents btnPlayerDeletePP As System.Windows.Forms.Button
-    Friend WithEvents grpPlayDescription As CalmeTia.SYRITRAGroupBox
+    Friend WithEvents grpPlayDescription As CalmeTia.NFLGroupBox
     Friend WithEvents lstPlayersPP As System.Windows.Forms.ListBox
-    Friend WithEvents cboLeague As CalmeTia.SYRITRAComboBox
+    Friend WithEvents cboLeague As CalmeTia.NFLComboBox
     Friend WithEvents CalroMex As AxCalroMex.AxCalroMexAx
     Friend WithEvents radOrSearch As System.Windows.Forms.RadioButton
     Friend WithEvents radAndSearch As System.Windows.Forms.RadioButton
@@ -46,6 +46,6 @@ Partial Class Form1
     Friend WithEvents chkNetwork As System.Windows.Forms.CheckBox
     Friend WithEvents txtPlayDescGSIS As CalmeTia.SYRITRATextBox
     Friend WithEvents tabExplore As System.Windows.Forms.TabPage
-    Friend WithEvents trvExplore As CalmeTia.SYRITRATreeView
+    Friend WithEvents trvExplore As CalmeTia.NFLTreeView
 
 End Class

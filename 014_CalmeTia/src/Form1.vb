@@ -37,7 +37,7 @@ Partial Public Class Form1
     ''' Hashtable keys and values are Object, so reads need a cast. Looking up a key that is absent
     ''' returns Nothing instead of throwing.
     ''' </summary>
-    Private mMarkHashTable As Hashtable
+    Private mMarkHashTable As New Hashtable
     'Used to track previous key code and timing to try to detect a double click
     Private mPrevTickCount As Long
     Private mPrevKey As Keys
@@ -87,7 +87,7 @@ Partial Public Class Form1
     ''' Int16, so the override index shares the -32768 through 32767 range.
     ''' </summary>
     Friend curVideoClipIndexOverride As Int16
-    Private mFindVideoClass As FindVideoClass
+    Private mFindVideoClass As New FindVideoClass
     Friend WithEvents mnuAccelerateH264 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuAccelerateMPEG2 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuDisplayTopText As System.Windows.Forms.ToolStripMenuItem
@@ -109,7 +109,7 @@ Partial Public Class Form1
     Friend WithEvents panMonitors As System.Windows.Forms.ToolStripStatusLabel
     Friend WithEvents panProgress As System.Windows.Forms.ToolStripProgressBar
     Friend WithEvents panProgressLbl As System.Windows.Forms.ToolStripStatusLabel
-    Private mGetPlayGSISDataClass As GetPlayGSISDataClass
+    Private mGetPlayGSISDataClass As New GetPlayGSISDataClass
     Friend WithEvents panSearchTime As System.Windows.Forms.ToolStripStatusLabel
     Friend WithEvents ToolStripSeparator11 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents mnuRemoteEnabled As System.Windows.Forms.ToolStripMenuItem
@@ -124,11 +124,11 @@ Partial Public Class Form1
     Friend WithEvents moveToAgg As System.Windows.Forms.Button
     Friend WithEvents moveToNonAgg As System.Windows.Forms.Button
     Friend WithEvents moveDown As System.Windows.Forms.Button
-    Friend WithEvents cmboSort As SYRITRAComboBox
+    Friend WithEvents cmboSort As NFLComboBox
     Friend WithEvents moveUp As System.Windows.Forms.Button
     Friend WithEvents btnRefresh As System.Windows.Forms.Button
     Friend WithEvents aggColumns As System.Windows.Forms.ListBox
-    Friend WithEvents trvAggStats As SYRITRATreeView
+    Friend WithEvents trvAggStats As NFLTreeView
     Friend WithEvents mnuUserGuide As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuTechnicalGuide As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolStripSeparator12 As System.Windows.Forms.ToolStripSeparator
@@ -177,7 +177,7 @@ Partial Public Class Form1
     ''' ArrayList holds Object, so each item must be cast back when read. A wrong cast fails only at
     ''' run time, with InvalidCastException.
     ''' </summary>
-    Private mTaggedMediaItems As ArrayList
+    Private mTaggedMediaItems As New ArrayList
     Friend WithEvents colItemPlayId As System.Windows.Forms.ColumnHeader
     Friend WithEvents cmnuAddPlaylistShortcut As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents btnRefreshGames As System.Windows.Forms.Button
@@ -197,32 +197,32 @@ Partial Public Class Form1
     Friend WithEvents btnSearchGradedPlays As System.Windows.Forms.Button
     Friend WithEvents btnMinimizeSearchGradedPlays As System.Windows.Forms.PictureBox
     Friend WithEvents btnClearGradedPlays As System.Windows.Forms.Button
-    Friend WithEvents grpGameSelectionOffSearch As SYRITRAGroupBox
+    Friend WithEvents grpGameSelectionOffSearch As NFLGroupBox
     Friend WithEvents lvwSeasonOffSearch As SYRITRAListView
     Friend WithEvents Label31 As System.Windows.Forms.Label
     Friend WithEvents lvwWeekOffSearch As SYRITRAListView
     Friend WithEvents Label32 As System.Windows.Forms.Label
-    Friend WithEvents cboSeasonTypeOffSearch As SYRITRAComboBox
+    Friend WithEvents cboSeasonTypeOffSearch As NFLComboBox
     Friend WithEvents Label34 As System.Windows.Forms.Label
-    Friend WithEvents grpPlaySituationOffSearch As SYRITRAGroupBox
+    Friend WithEvents grpPlaySituationOffSearch As NFLGroupBox
     Friend WithEvents lvwPlayTypeOffSearch As SYRITRAListView
     Friend WithEvents Label40 As System.Windows.Forms.Label
     Friend WithEvents lvwQtrOffSearch As SYRITRAListView
     Friend WithEvents Label41 As System.Windows.Forms.Label
     Friend WithEvents lvwDownOffSearch As SYRITRAListView
     Friend WithEvents Label42 As System.Windows.Forms.Label
-    Friend WithEvents cboClubOffSearch As SYRITRAComboBox
+    Friend WithEvents cboClubOffSearch As NFLComboBox
     Friend WithEvents Label30 As System.Windows.Forms.Label
-    Friend WithEvents grpOfficialOffSearch As SYRITRAGroupBox
+    Friend WithEvents grpOfficialOffSearch As NFLGroupBox
     Friend WithEvents lvwOfficialOffSearch As SYRITRAListView
     Friend WithEvents Label33 As System.Windows.Forms.Label
     Friend WithEvents lvwOffPositionOffSearch As SYRITRAListView
     Friend WithEvents Label35 As System.Windows.Forms.Label
-    Friend WithEvents grpFoulOffSearch As SYRITRAGroupBox
+    Friend WithEvents grpFoulOffSearch As NFLGroupBox
     Friend WithEvents Label36 As System.Windows.Forms.Label
     Friend WithEvents lvwFoulCodeOffSearch As SYRITRAListView
     Friend WithEvents Label37 As System.Windows.Forms.Label
-    Friend WithEvents grpTargetPlaylistOffSearch As SYRITRAGroupBox
+    Friend WithEvents grpTargetPlaylistOffSearch As NFLGroupBox
     Friend WithEvents lblTargetPlaylistOffSearch As SYRITRALabel
     Friend WithEvents txtPlaylistNameOffSearch As SYRITRATextBox
     Friend WithEvents btnSelectPlaylistOffSearch As System.Windows.Forms.Button
@@ -245,7 +245,7 @@ Partial Public Class Form1
     Friend WithEvents mnuImportDVD As System.Windows.Forms.ToolStripMenuItem
     'Telestration
     Private bBeganSearch As Boolean
-    Private oTelestration As SYRITRA.Telestration.Telestration
+    Private oTelestration As New SYRITRA.Telestration.Telestration
     Private bCursorHidden As Boolean
     Private mCursorPos As System.Drawing.Point
     Friend WithEvents ToolStripSeparator18 As System.Windows.Forms.ToolStripSeparator
@@ -259,11 +259,11 @@ Partial Public Class Form1
     Friend WithEvents mnuTrainingVideoMode As System.Windows.Forms.ToolStripMenuItem
     'Aggregate Stats-Team
     Friend WithEvents tabTeam As System.Windows.Forms.TabPage
-    Friend WithEvents cboGamesTeam As SYRITRAComboBox
+    Friend WithEvents cboGamesTeam As NFLComboBox
     Friend WithEvents Label43 As System.Windows.Forms.Label
-    Friend WithEvents cboClubTeam As SYRITRAComboBox
+    Friend WithEvents cboClubTeam As NFLComboBox
     Friend WithEvents Label44 As System.Windows.Forms.Label
-    Friend WithEvents cboSeasonTeam As SYRITRAComboBox
+    Friend WithEvents cboSeasonTeam As NFLComboBox
     Friend WithEvents Label45 As System.Windows.Forms.Label
     ''' <summary>
     ''' Short limits the collapsed width and height to 32767.
@@ -274,12 +274,12 @@ Partial Public Class Form1
     Friend WithEvents tempColumn As System.Windows.Forms.ColumnHeader
     Friend WithEvents panelNonAggColumns As SYRITRAPanel
     Friend WithEvents Panel4 As SYRITRAPanel
-    Friend WithEvents grpVideoSelection As SYRITRAGroupBox
+    Friend WithEvents grpVideoSelection As NFLGroupBox
     Friend WithEvents btnLoadSearch As System.Windows.Forms.Button
     Friend WithEvents btnSaveSearch As System.Windows.Forms.Button
-    Friend WithEvents grpSortingGSIS As SYRITRAGroupBox
+    Friend WithEvents grpSortingGSIS As NFLGroupBox
     Friend WithEvents chkSortMostRecentFirstGSIS As System.Windows.Forms.CheckBox
-    Friend WithEvents cboLeagueTeam As SYRITRAComboBox
+    Friend WithEvents cboLeagueTeam As NFLComboBox
     Friend WithEvents Label46 As System.Windows.Forms.Label
     Friend WithEvents cmnuAddMissingAnglesMediaItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents chkRollUpGrades As System.Windows.Forms.CheckBox
@@ -289,11 +289,11 @@ Partial Public Class Form1
     Friend WithEvents ToolStripSeparator20 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents ToolStripSeparator21 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents cMnuSendToMediaItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents cboPlayTypeTeam As SYRITRAComboBox
+    Friend WithEvents cboPlayTypeTeam As NFLComboBox
     Friend WithEvents Label47 As System.Windows.Forms.Label
     Friend WithEvents mnuAddToPlaylistAggStats As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents picFullScreen As System.Windows.Forms.PictureBox
-    Friend WithEvents helperCalroMex As AxCalroMex.AxCalroMexAx
+    Friend WithEvents helperCalroMex As New AxCalroMex.AxCalroMexAx
     Dim modeswitch As AppVisibility.MonitorModeSwitched
     Dim mFrmInput As frmInput
 
@@ -329,7 +329,7 @@ Partial Public Class Form1
     Friend WithEvents ToolStripSeparator22 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents cMnuPlayLoadGame As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents radNOTSearch As System.Windows.Forms.RadioButton
-    Friend WithEvents cboViewExplore As SYRITRAComboBox
+    Friend WithEvents cboViewExplore As NFLComboBox
     Friend mMainMenuRenderer As MyRenderer 'Fixes a bug in Visual Studios
 
     Friend WithEvents cMnuTakeOfflinePlaylist As System.Windows.Forms.ToolStripMenuItem
@@ -447,7 +447,7 @@ Partial Public Class Form1
     Private colPivotcolumns As PivotStats.PivotColumns
     Private SourceControl As System.Windows.Forms.ListBox
     Private prevMoveToIndex As Int32
-    Private oSYRITRAPivotStats As PivotStats.SYRITRAStatsPivot
+    Private oSYRITRAPivotStats As PivotStats.NFLStatsPivot
     Private tableSearchResults As DataTable
     Private bNewSearch As Boolean
     ''' <summary>

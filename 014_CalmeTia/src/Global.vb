@@ -147,7 +147,7 @@ Module [Global]
 
     Friend gHTTPListener As httpListener
     Friend gCloudusername As String
-	Friend gSYRITRAEncryption As New SYRITRA.SYRITRAEncryption("ENCRYPTION_KEY_PLACEHOLDER")
+	Friend gSYRITRAEncryption As New SYRITRA.PritaRex("PLACEHLD")
     Friend gSqlConnsAppConfig As New Hashtable
     Friend gHTTPListenerPort As Integer
     Friend gPingAllowed As Boolean = True
@@ -352,9 +352,9 @@ Module [Global]
 
         Try
 
-            ' UserAppDataPath ends in a version folder. Cutting at the last backslash keeps the
+            ' UserAppDataPath ends in a version folder. Cutting at the last path separator keeps the
             ' product folder, so these files are shared by every version.
-            sNewPath = Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf("\")) & "\"
+            sNewPath = Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar
             ' Replace acts on every occurrence in the path. If NewProductName does not occur,
             ' sOldPath equals sNewPath.
             sOldPath = sNewPath.Replace(NewProductName, OldProductName)
@@ -390,7 +390,7 @@ Module [Global]
 
         Try
 
-            sNewPath = Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf("\")) & "\"
+            sNewPath = Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar
 
             Dim newAppXmlDoc As New Xml.XmlDocument
             newAppXmlDoc.Load(sNewPath & "App.config")
@@ -442,7 +442,7 @@ Module [Global]
         Try
 
             'Get folder path (typically \username\AppData\Roaming\CalmeTia\2.10.009)
-            sPath = Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf("\")) & "\"
+            sPath = Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar
 
             'Check if config file exists
             If Not IO.File.Exists(sPath & configFile) Then
@@ -499,7 +499,7 @@ Module [Global]
         Try
 
             'Get folder path (typically \username\AppData\Roaming\CalmeTia\2.10.009)
-            sPath = Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf("\")) & "\"
+            sPath = Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar
 
             'Check if config file exists
             If IO.File.Exists(sPath & configFile) Then
@@ -668,7 +668,7 @@ Module [Global]
         Try
 
             'Get folder path (typically \username\AppData\Roaming\CalmeTia\2.10.009)
-            sPath = Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf("\")) & "\"
+            sPath = Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar
 
             'Load XML file
             Dim xmlDoc As New Xml.XmlDocument
@@ -732,7 +732,7 @@ Module [Global]
         Dim actionNode As Xml.XmlNode = Nothing
 
         'Load content into string
-        oStream = New IO.FileStream(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf("\")) & "\" & sFileName, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
+        oStream = New IO.FileStream(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & sFileName, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
         oReader = New IO.StreamReader(oStream)
         xmlDoc.LoadXml(oReader.ReadToEnd)
         ' The reader is closed before the save below, which reopens the same path for writing.
@@ -758,7 +758,7 @@ Module [Global]
         Next
 
         'Save file
-        xmlDoc.Save(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf("\")) & "\" & sFileName)
+        xmlDoc.Save(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & sFileName)
 
     End Sub
 
@@ -868,8 +868,8 @@ Module [Global]
                         SetOldUIChildren(t.Controls)
                     Next
 
-                ElseIf ctrl.GetType.Equals(GetType(SYRITRAComboBox)) Then
-                    Dim oSYRITRAComboBox As SYRITRAComboBox = ctrl
+                ElseIf ctrl.GetType.Equals(GetType(NFLComboBox)) Then
+                    Dim oSYRITRAComboBox As NFLComboBox = ctrl
                     oSYRITRAComboBox.setOldUI()
                 ElseIf ctrl.GetType.Equals(GetType(Label)) Then
                     Dim oLabel As Label = ctrl
@@ -879,15 +879,15 @@ Module [Global]
                     oButton.BackColor = System.Drawing.SystemColors.Control
                     oButton.ForeColor = System.Drawing.Color.Black
                     oButton.FlatStyle = FlatStyle.System
-                ElseIf ctrl.GetType.Equals(GetType(SYRITRATreeView)) Then
-                    Dim oTree As SYRITRATreeView = ctrl
+                ElseIf ctrl.GetType.Equals(GetType(NFLTreeView)) Then
+                    Dim oTree As NFLTreeView = ctrl
                     oTree.BackColor = System.Drawing.SystemColors.Window
                     oTree.ForeColor = System.Drawing.Color.Black
                     oTree.originalBackColor = System.Drawing.SystemColors.Window
                     oTree.disabledBackColor = System.Drawing.SystemColors.Window
                     oTree.bOldUI = True
-                ElseIf ctrl.GetType.Equals(GetType(SYRITRAGroupBox)) Then
-                    Dim oGroupBox As SYRITRAGroupBox = ctrl
+                ElseIf ctrl.GetType.Equals(GetType(NFLGroupBox)) Then
+                    Dim oGroupBox As NFLGroupBox = ctrl
                     oGroupBox.ForeColor = Color.SteelBlue
                     oGroupBox.setOldUI()
                     SetOldUIChildren(oGroupBox.Controls)
@@ -1088,7 +1088,7 @@ Module [Global]
 
     End Sub
 
-    Friend Sub refreshList(ByRef oControl As SYRITRAComboBox, ByVal selIndex As Integer)
+    Friend Sub refreshList(ByRef oControl As NFLComboBox, ByVal selIndex As Integer)
 
         Try
 

@@ -676,7 +676,7 @@ Public Class PlayCollection
                         jalnoTraPlay.VideoSource = JalnoTra.VideoSource.Endzone
                         bVideoSourceFound = True
                     ElseIf UCase(targetVideoClip.Source) = "NETWORK" Then
-                        jalnoTraPlay.VideoSource = JalnoTra.VideoSource.NetworkBroadcast
+                        jalnoTraPlay.VideoSource = JalnoTra.VideoSource.Network
                         bVideoSourceFound = True
                     Else
                         'the 4 video source codes were created in the 'rctlVideoMode' control

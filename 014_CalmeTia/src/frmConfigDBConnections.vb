@@ -133,9 +133,9 @@ Public Class frmConfigDBConnections
             InsertConnPlaceholder()
 
             'Write out our singleton to the config file.  First check for the file
-            If Not File.Exists(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf("\")) & "\App.config") Then
+            If Not File.Exists(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & "App.config") Then
                 'We need to create the file so we can insert the new connection string
-                Dim objXmlTextWriter As New XmlTextWriter(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf("\")) & "\App.config", System.Text.Encoding.UTF8)
+                Dim objXmlTextWriter As New XmlTextWriter(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & "App.config", System.Text.Encoding.UTF8)
                 objXmlTextWriter.WriteStartDocument()
                 objXmlTextWriter.WriteStartElement("configuration")
                 objXmlTextWriter.WriteString(vbCrLf)
@@ -155,7 +155,7 @@ Public Class frmConfigDBConnections
             ' dropped, so every version reads the same file: ...\Company\Product\<version> becomes
             ' ...\Company\Product\App.Config. Windows paths ignore case, so "App.config" and
             ' "App.Config" name the same file.
-            xmlDoc.Load(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf("\")) & "\App.Config")
+            xmlDoc.Load(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & "App.Config")
             ' XPath is case-sensitive, so this must match the lower-case "appsettings" element
             ' written above.
             Dim xConns As XmlNodeList = xmlDoc.SelectNodes("/configuration/appsettings/Connections/Connection")
@@ -189,7 +189,7 @@ Public Class frmConfigDBConnections
                 NewConn = Nothing
             End If
 
-            xmlDoc.Save(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf("\")) & "\App.Config")
+            xmlDoc.Save(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & "App.Config")
             'Clean up our xml objects
             xmlDoc = Nothing
             xConns = Nothing
@@ -275,7 +275,7 @@ Public Class frmConfigDBConnections
             ' "Server=" and Windows sign-in under "Data Source=". A key changed in one place must
             ' be changed in the other.
             If InStr(strConn, "Integrated Security=True") = 0 Then
-                For Each str In myConnStrs
+                For Each str As String In myConnStrs
                     If InStr(str, "Server") <> 0 Then
                         txtDBServer.Text = Replace(str, "Server=", "")
                     ElseIf InStr(str, "Initial Catalog") <> 0 Then
@@ -289,7 +289,7 @@ Public Class frmConfigDBConnections
             Else
                 'Integrated auth
                 chkWinAuth.Checked = True 'Which will disable the userid and password fields.
-                For Each str In myConnStrs
+                For Each str As String In myConnStrs
                     If InStr(str, "Data Source") <> 0 Then
                         txtDBServer.Text = Replace(str, "Data Source=", "")
                     ElseIf InStr(str, "Initial Catalog") <> 0 Then
@@ -322,7 +322,7 @@ Public Class frmConfigDBConnections
             gSqlConnsAppConfig.Remove(cboConnections.Text)
             'Update the config file
             Dim xmlDoc As New XmlDocument
-            xmlDoc.Load(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf("\")) & "\App.Config")
+            xmlDoc.Load(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & "App.Config")
             Dim xConns As XmlNodeList = xmlDoc.SelectNodes("/configuration/appsettings/Connections/Connection")
 
             'Check for a node
@@ -336,7 +336,7 @@ Public Class frmConfigDBConnections
             Next
 
             'Save the config file
-            xmlDoc.Save(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf("\")) & "\App.Config")
+            xmlDoc.Save(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & "App.Config")
             'Clean up our xml objects
             xmlDoc = Nothing
             xConns = Nothing

@@ -27,7 +27,7 @@ Partial Class frmDebug
         Me.Label1 = New System.Windows.Forms.Label()
         Me.chkShowWarnings = New System.Windows.Forms.CheckBox()
         Me.NflGroupBox3 = New CalmeTia.NFLGroupBox()
-        Me.listWarnings = New CalmeTia.NFLTextBox()
+        Me.listWarnings = New CalmeTia.SYRITRATextBox()
         Me.NflGroupBox2 = New CalmeTia.NFLGroupBox()
         Me.Label8 = New System.Windows.Forms.Label()
         Me.lblCPUSupports = New System.Windows.Forms.Label()
@@ -623,7 +623,7 @@ Partial Class frmDebug
     Friend WithEvents Label8 As System.Windows.Forms.Label
     Friend WithEvents lblCPUSupports As System.Windows.Forms.Label
     Friend WithEvents NflGroupBox3 As CalmeTia.NFLGroupBox
-    Friend WithEvents listWarnings As CalmeTia.NFLTextBox
+    Friend WithEvents listWarnings As CalmeTia.SYRITRATextBox
     Friend WithEvents chkShowWarnings As System.Windows.Forms.CheckBox
     Friend WithEvents btnOK As System.Windows.Forms.Button
 End Class

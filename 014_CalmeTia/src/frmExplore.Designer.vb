@@ -30,7 +30,7 @@ Partial Class frmExplore
         Me.SaveFileDialog1 = New System.Windows.Forms.SaveFileDialog()
         Me.spltExploreSplitter = New Telerik.WinControls.UI.RadSplitContainer()
         Me.spnlExploreLeftPanel = New Telerik.WinControls.UI.SplitPanel()
-        Me.trvExplore = New CalmeTia.SYRITRATreeView()
+        Me.trvExplore = New CalmeTia.NFLTreeView()
         Me.Label11 = New Telerik.WinControls.UI.RadLabel()
         Me.spnlExploreRightPanel = New Telerik.WinControls.UI.SplitPanel()
         Me.btnPlay = New System.Windows.Forms.Button()
@@ -361,7 +361,7 @@ Partial Class frmExplore
     Friend WithEvents SaveFileDialog1 As System.Windows.Forms.SaveFileDialog
     Friend WithEvents spltExploreSplitter As Telerik.WinControls.UI.RadSplitContainer
     Friend WithEvents spnlExploreLeftPanel As Telerik.WinControls.UI.SplitPanel
-    Friend WithEvents trvExplore As CalmeTia.SYRITRATreeView
+    Friend WithEvents trvExplore As CalmeTia.NFLTreeView
     Friend WithEvents Label11 As Telerik.WinControls.UI.RadLabel
     Friend WithEvents spnlExploreRightPanel As Telerik.WinControls.UI.SplitPanel
     Friend WithEvents lvwPlays As ListViewNoFlicker

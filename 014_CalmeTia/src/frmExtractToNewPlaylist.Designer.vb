@@ -30,7 +30,7 @@ Partial Class frmExtractToNewPlaylist
         Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
         Me.FolderBrowserDialog1 = New System.Windows.Forms.FolderBrowserDialog()
         Me.ToolTip2 = New System.Windows.Forms.ToolTip(Me.components)
-        Me.GroupBox1 = New CalmeTia.SYRITRAGroupBox()
+        Me.GroupBox1 = New CalmeTia.NFLGroupBox()
         Me.Panel4 = New CalmeTia.SYRITRAPanel()
         Me.selectedFields = New System.Windows.Forms.ListBox()
         Me.Label2 = New System.Windows.Forms.Label()
@@ -43,7 +43,7 @@ Partial Class frmExtractToNewPlaylist
         Me.txtPath = New System.Windows.Forms.TextBox()
         Me.btnFolderBrowse = New System.Windows.Forms.Button()
         Me.Label4 = New System.Windows.Forms.Label()
-        Me.grpTargetPlaylistOffSearch = New CalmeTia.SYRITRAGroupBox()
+        Me.grpTargetPlaylistOffSearch = New CalmeTia.NFLGroupBox()
         Me.chkCreateNewPlaylist = New System.Windows.Forms.CheckBox()
         Me.btnClearPlaylist = New System.Windows.Forms.Button()
         Me.lblTargetPlaylist = New System.Windows.Forms.Label()
@@ -406,7 +406,7 @@ Partial Class frmExtractToNewPlaylist
     Friend WithEvents TableLayoutPanel1 As System.Windows.Forms.TableLayoutPanel
     Friend WithEvents OK_Button As System.Windows.Forms.Button
     Friend WithEvents Cancel_Button As System.Windows.Forms.Button
-    Friend WithEvents grpTargetPlaylistOffSearch As SYRITRAGroupBox
+    Friend WithEvents grpTargetPlaylistOffSearch As NFLGroupBox
     Friend WithEvents btnClearPlaylist As System.Windows.Forms.Button
     Friend WithEvents lblTargetPlaylist As System.Windows.Forms.Label
     Friend WithEvents txtPlaylistName As System.Windows.Forms.TextBox
@@ -417,7 +417,7 @@ Partial Class frmExtractToNewPlaylist
     Friend WithEvents FolderBrowserDialog1 As System.Windows.Forms.FolderBrowserDialog
     Friend WithEvents txtPath As System.Windows.Forms.TextBox
     Friend WithEvents btnFolderBrowse As System.Windows.Forms.Button
-    Friend WithEvents GroupBox1 As CalmeTia.SYRITRAGroupBox
+    Friend WithEvents GroupBox1 As CalmeTia.NFLGroupBox
     Friend WithEvents Label4 As System.Windows.Forms.Label
     Friend WithEvents chkCreateNewPlaylist As System.Windows.Forms.CheckBox
     Friend WithEvents moveToSelectedFields As System.Windows.Forms.Button

@@ -35,7 +35,7 @@ Partial Class frmImportDVD
         Me.GroupBox1 = New System.Windows.Forms.GroupBox()
         Me.chkLeaveVOB = New System.Windows.Forms.RadioButton()
         Me.chkCombineVOB = New System.Windows.Forms.RadioButton()
-        Me.cboDrives = New CalmeTia.SYRITRAComboBox()
+        Me.cboDrives = New CalmeTia.NFLComboBox()
         Me.txtDestFilename = New CalmeTia.SYRITRATextBox()
         Me.txtPath = New CalmeTia.SYRITRATextBox()
         Me.GroupBox1.SuspendLayout()
@@ -236,7 +236,7 @@ Partial Class frmImportDVD
     Friend WithEvents lblImportStep As System.Windows.Forms.Label
     Friend WithEvents btnCancel As System.Windows.Forms.Button
     Friend WithEvents FolderBrowserDialog1 As System.Windows.Forms.FolderBrowserDialog
-    Friend WithEvents cboDrives As CalmeTia.SYRITRAComboBox
+    Friend WithEvents cboDrives As CalmeTia.NFLComboBox
     Friend WithEvents Label3 As System.Windows.Forms.Label
     Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
     Friend WithEvents chkCombineVOB As System.Windows.Forms.RadioButton

@@ -23,7 +23,7 @@ Partial Class frmImportOptions
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmImportOptions))
-        Me.SyritraGroupBox3 = New CalmeTia.SYRITRAGroupBox()
+        Me.SyritraGroupBox3 = New CalmeTia.NFLGroupBox()
         Me.chkShowEndzone2 = New System.Windows.Forms.CheckBox()
         Me.chkShowAll29 = New System.Windows.Forms.CheckBox()
         Me.chkShowTVBroadcast = New System.Windows.Forms.CheckBox()
@@ -172,7 +172,7 @@ Partial Class frmImportOptions
         Me.PerformLayout()
 
     End Sub
-    Friend WithEvents SyritraGroupBox3 As SYRITRAGroupBox
+    Friend WithEvents SyritraGroupBox3 As NFLGroupBox
     Friend WithEvents chkShowAll29 As System.Windows.Forms.CheckBox
     Friend WithEvents chkShowTVBroadcast As System.Windows.Forms.CheckBox
     Friend WithEvents chkShowEndzone As System.Windows.Forms.CheckBox

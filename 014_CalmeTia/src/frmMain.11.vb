@@ -17,13 +17,13 @@ Partial Public Class frmMain
 
 		Dim UpdatedRequest As S3Request
 
-		NFLLogging.Debug("Item_ProgressUpdated: event fired")
+		Models.SYRITRALogging.Debug("Item_ProgressUpdated: event fired")
 
 		UpdatedRequest = sender
 
-		NFLLogging.Debug($"Item_ProgressUpdated: target request type is {UpdatedRequest.SourceLinkRequest.GetType().Name}")
-		NFLLogging.Debug($"Item_ProgressUpdated: target request = {UpdatedRequest.FileName} {UpdatedRequest.DownloadLocation}")
-		NFLLogging.Debug($"Item_ProgressUpdated: target request IsCancelled = {UpdatedRequest.IsCancelled}, IsDownloaded = {UpdatedRequest.IsDownloaded}")
+		Models.SYRITRALogging.Debug($"Item_ProgressUpdated: target request type is {UpdatedRequest.SourceLinkRequest.GetType().Name}")
+		Models.SYRITRALogging.Debug($"Item_ProgressUpdated: target request = {UpdatedRequest.FileName} {UpdatedRequest.DownloadLocation}")
+		Models.SYRITRALogging.Debug($"Item_ProgressUpdated: target request IsCancelled = {UpdatedRequest.IsCancelled}, IsDownloaded = {UpdatedRequest.IsDownloaded}")
 
 		' An exact type match, so a subclass of XmlLinkRequest falls through to the next branch.
 		If UpdatedRequest.SourceLinkRequest.GetType() Is GetType(CloudDownloadService.XmlLinkRequest) Then
@@ -69,7 +69,7 @@ Partial Public Class frmMain
 
 		ElseIf UpdatedRequest.SourceLinkRequest.GetType() Is GetType(CloudDownloadService.MediaLinkRequest) Then
 
-			NFLLogging.Debug($"Item_ProgressUpdated: updating cloud download status control")
+			Models.SYRITRALogging.Debug($"Item_ProgressUpdated: updating cloud download status control")
 
 			Me.InvokeFormAction(
 			Sub()

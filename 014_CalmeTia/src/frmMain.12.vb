@@ -266,12 +266,12 @@ Partial Public Class frmMain
                 Next
             Catch ex As Exception
                 ' Error loading playlists
-                RadMessageBox.Show("Error trying to find 'My Playlists' playlist for user '" & Security.Principal.WindowsIdentity.GetCurrent.Name & "'." &
+                RadMessageBox.Show("Error trying to find 'My Playlists' playlist for user '" & System.Security.Principal.WindowsIdentity.GetCurrent.Name & "'." &
                                    vbCrLf & vbCrLf & "Error Details: " & ex.Message, gAppName, MessageBoxButtons.OK, RadMessageIcon.Exclamation)
                 Exit Sub
             End Try
             If Not myPlaylistsLoaded Then
-                RadMessageBox.Show("'My Playlists' playlist could not be found for '" & Security.Principal.WindowsIdentity.GetCurrent.Name & "'.", gAppName, MessageBoxButtons.OK, RadMessageIcon.Exclamation)
+                RadMessageBox.Show("'My Playlists' playlist could not be found for '" & System.Security.Principal.WindowsIdentity.GetCurrent.Name & "'.", gAppName, MessageBoxButtons.OK, RadMessageIcon.Exclamation)
                 Exit Sub
             Else
                 ' If we get here, we successfully loaded the 'My Playlists' parent and can safely use userPlaylist
@@ -584,6 +584,12 @@ Partial Public Class frmMain
 #End Region
 
 #Region "DCF Updates"
+
+    ''' <summary>
+    ''' frmMain subscribes only to messages that carry a value (see the typed overload).
+    ''' </summary>
+    Public Sub ReceiveMessage(messageType As CalmeTia.Models.MessageType) Implements CalmeTia.Models.ISubscriber.ReceiveMessage
+    End Sub
 
     ''' <summary>
     ''' Message types not listed here are ignored, and GamesRefresh is ignored explicitly.

@@ -36,8 +36,8 @@ Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
     Implements ISubscriber
 
-    Private Delegate Sub CloudInitCompleteEventHandler(wmi As MediaOrganizerService.WSMediaItems)
-    Private Delegate Sub CloudInitErrorEventHandler(ex As Exception)
+    Public Delegate Sub CloudInitCompleteEventHandler(wmi As MediaOrganizerService.WSMediaItems)
+    Public Delegate Sub CloudInitErrorEventHandler(ex As Exception)
 
     Private Structure CopyData
         Public dwData As IntPtr

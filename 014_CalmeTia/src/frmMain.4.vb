@@ -33,7 +33,7 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub LoadDefaults()
         Try
-            NFLLogging.Debug("frmMain: Loading defaults", Nothing)
+            Models.SYRITRALogging.Debug("frmMain: Loading defaults", Nothing)
 
             ' AutoFlush makes every Trace write reach its listeners at once, including the debug
             ' file listener added further down.
@@ -51,7 +51,7 @@ Partial Public Class frmMain
             Catch ex As Exception
                 RadMessageBox.Show("Error verifying dll versions of 'CalroMex.dll' and 'LorleNia.dll'." & vbCrLf & "If you're not using the latest versions of these dlls you might experience bad performance.", "Error verifying dll versions", MessageBoxButtons.OK, RadMessageIcon.Error)
             End Try
-            NFLLogging.Debug("frmMain: Initializing video player settings", Nothing)
+            Models.SYRITRALogging.Debug("frmMain: Initializing video player settings", Nothing)
 
             Try
                 SplashScreen.Progress.Text = "Initializing NFL Media Player..."
@@ -90,13 +90,13 @@ Partial Public Class frmMain
             Catch ex As Exception
                 RadMessageBox.Show("Error initializing NFL Player." & vbLf & vbLf & "Error Details:" & ex.Message, gAppName, MessageBoxButtons.OK, RadMessageIcon.Error)
             End Try
-            NFLLogging.Debug("frmMain: Retrieving data from config file", Nothing)
+            Models.SYRITRALogging.Debug("frmMain: Retrieving data from config file", Nothing)
 
             Dim sUserAppData As String
             ' Application.UserAppDataPath ends in a folder for the running version. Cutting at the
-            ' last backslash keeps its parent folder plus a trailing backslash, so App.config and
+            ' last path separator keeps its parent folder plus a trailing separator, so App.config and
             ' User.config are shared by every version of the program.
-            sUserAppData = Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf("\")) & "\"
+            sUserAppData = Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar
             Dim oConfigDoc As XmlDocument
             Dim oConfigNode As XmlNodeList
             SplashScreen.Progress.Text = "Loading user preferences..."
@@ -637,7 +637,7 @@ Partial Public Class frmMain
                 End If
 
                 Trace.WriteLine("Starting download service")
-                NFLLogging.Debug("frmMain: Starting cloud download service", Nothing)
+                Models.SYRITRALogging.Debug("frmMain: Starting cloud download service", Nothing)
 
                 ' The protected-files callback and sync object are registered whether or not cloud
                 ' video is enabled, and before StartService is called.
@@ -651,7 +651,7 @@ Partial Public Class frmMain
 
                 End If
 
-                NFLLogging.Debug("frmMain: Setting up media table", Nothing)
+                Models.SYRITRALogging.Debug("frmMain: Setting up media table", Nothing)
                 ' All four columns hold strings, Progress included.
                 mediaCenterStatusTable = New DataTable()
                 mediaCenterStatusTable.Columns.Add("Name", GetType(String))
@@ -659,7 +659,7 @@ Partial Public Class frmMain
                 mediaCenterStatusTable.Columns.Add("PlayID", GetType(String))
                 mediaCenterStatusTable.Columns.Add("Progress", GetType(String))
 
-                NFLLogging.Debug("frmMain: Adding cloud donwload service handlers", Nothing)
+                Models.SYRITRALogging.Debug("frmMain: Adding cloud donwload service handlers", Nothing)
 
                 ' Each call of this method adds the handlers again, so running it twice would
                 ' deliver every event twice.
@@ -772,7 +772,7 @@ Partial Public Class frmMain
                     gTelestrationTool = oConfigNode(0).Attributes.GetNamedItem("value").Value
 
                 Else
-                    gTelestrationTool = DrawFlags.DRAW
+                    gTelestrationTool = DrawFlags.PEN
 
                 End If
 
@@ -921,7 +921,7 @@ Partial Public Class frmMain
 
                 gTelestrationColor = System.Drawing.Color.Yellow
                 gTelestrationSize = 5
-                gTelestrationTool = DrawFlags.DRAW
+                gTelestrationTool = DrawFlags.PEN
 
                 gLastLoadedPlaylist = -1
                 gLastAddedToPlaylist = -1
@@ -1015,7 +1015,7 @@ Partial Public Class frmMain
         'Warning colors
         gNotFoundColor = Color.Yellow
 
-        NFLLogging.Debug("frmMain: Setting player volume", Nothing)
+        Models.SYRITRALogging.Debug("frmMain: Setting player volume", Nothing)
 
         ucPlaySelector.MediaPlayer.Volume = gVideoVolume
         If gVideoVolumeMuted Then
@@ -1037,7 +1037,7 @@ Partial Public Class frmMain
         timerCheckVideoPaths.Interval = 60000
         timerCheckVideoPaths.Start()
 
-        NFLLogging.Debug("frmMain: Starting HTTP listener", Nothing)
+        Models.SYRITRALogging.Debug("frmMain: Starting HTTP listener", Nothing)
         gHTTPListener = New httpListener(AddressOf LoadPlaysMessageReceived)
 
         presentationMode = New PresentationMode(ucPlaySelector.MediaPlayer)
@@ -1063,7 +1063,7 @@ Partial Public Class frmMain
             CloudDownloadService.CloudDownloadServiceAPI.KillCleanupThread()
         End If
 
-        NFLLogging.Debug("frmMain: Loading Leagues", Nothing)
+        Models.SYRITRALogging.Debug("frmMain: Loading Leagues", Nothing)
 
         Try
             Application.DoEvents()

@@ -629,11 +629,11 @@ Partial Public Class frmMain
     ''' A debug entry before and after each assignment shows in the log which step was reached.
     ''' </summary>
     Private Sub StatusBarUpdateMediaFile(ByVal mediaFileName As String, ByVal mediaFileChunk As String)
-        NFLLogging.Debug("frmMain: Setting status bar media file name", Nothing)
+        Models.SYRITRALogging.Debug("frmMain: Setting status bar media file name", Nothing)
         ucStatusBar.MediaFile = mediaFileName
-        NFLLogging.Debug("frmMain: Setting status bar media file chunk", Nothing)
+        Models.SYRITRALogging.Debug("frmMain: Setting status bar media file chunk", Nothing)
         ucStatusBar.MediaFileChunk = mediaFileChunk
-        NFLLogging.Debug("frmMain: Status bar media file update complete", Nothing)
+        Models.SYRITRALogging.Debug("frmMain: Status bar media file update complete", Nothing)
     End Sub
 
     ''' <summary>

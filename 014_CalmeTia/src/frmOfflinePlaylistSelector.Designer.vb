@@ -28,7 +28,7 @@ Partial Class frmOfflinePlaylistSelector
         Me.cMnuPlaylist = New System.Windows.Forms.ContextMenuStrip(Me.components)
         Me.cMnuNewPlaylist = New System.Windows.Forms.ToolStripMenuItem()
         Me.cMnuRefreshPlaylist = New System.Windows.Forms.ToolStripMenuItem()
-        Me.trvPlaylists = New CalmeTia.SYRITRATreeView()
+        Me.trvPlaylists = New CalmeTia.NFLTreeView()
         Me.cMnuPlaylist.SuspendLayout()
         Me.SuspendLayout()
         '
@@ -113,7 +113,7 @@ Partial Class frmOfflinePlaylistSelector
 
     End Sub
 
-    Friend WithEvents trvPlaylists As SYRITRATreeView
+    Friend WithEvents trvPlaylists As NFLTreeView
     Friend WithEvents btnOK As Button
     Friend WithEvents btnCancel As Button
     Friend WithEvents cMnuPlaylist As ContextMenuStrip

@@ -15,7 +15,6 @@ Partial Public Class frmPlayLists
     Inherits VisionDialogFormBase
     Implements ISubscriber
 
-    Public Event PlayListPlayEvent As EventHandler(Of List(Of Play))
 
 #Region "Media Playlists Methods"
 
@@ -236,7 +235,7 @@ Partial Public Class frmPlayLists
             If PlayListPlayList.Count > 0 Then
                 ' -1 means no item was asked for, so playback starts at the first play.
                 If InitMediaItemID = -1 Then gInitPlayIndex = 0
-                RaiseEvent PlayListPlayEvent(Me, PlayListPlayList)
+                RaiseEvent PlayListPlay(Me, PlayListPlayList)
             End If
 
 

@@ -240,7 +240,7 @@ Partial Public Class frmPlayLists
                         oPlay.MarkOut = oItem.MarkOut
                         oPlay.RelativePath = oItem.RelativePath
                         If insertPos < oTargetPlaylist.MediaItems.Count Then
-                            oTargetPlaylist.MediaItems.Insert(oPlay, oTargetPlaylist.MediaItems(insertPos), JalnoTra.NewItemLocation.BeforeTarget)
+                            oTargetPlaylist.MediaItems.Insert(oPlay, oTargetPlaylist.MediaItems(insertPos), JalnoTra.NewItemLocation.Before)
                         Else
                             oTargetPlaylist.MediaItems.Add(oPlay)
                         End If
@@ -268,7 +268,7 @@ Partial Public Class frmPlayLists
                                 ' leaves the existing clip where it is.
                                 If insertPos <> i + 1 Then
                                     If insertPos < oTargetPlaylist.MediaItems.Count Then
-                                        oTargetPlaylist.MoveHere(oCurItem, oTargetPlaylist, oTargetPlaylist.MediaItems(insertPos), JalnoTra.NewItemLocation.BeforeTarget)
+                                        oTargetPlaylist.MoveHere(oCurItem, oTargetPlaylist, oTargetPlaylist.MediaItems(insertPos), JalnoTra.NewItemLocation.Before)
                                     End If
                                 End If
                                 bSkip = True
@@ -287,7 +287,7 @@ Partial Public Class frmPlayLists
                         oNFLMediaVideoClip.MarkOut = oItem.MarkOut
                         oNFLMediaVideoClip.RelativePath = oItem.RelativePath
                         If insertPos < oTargetPlaylist.MediaItems.Count Then
-                            oTargetPlaylist.MediaItems.Insert(oNFLMediaVideoClip, oTargetPlaylist.MediaItems(insertPos), JalnoTra.NewItemLocation.BeforeTarget)
+                            oTargetPlaylist.MediaItems.Insert(oNFLMediaVideoClip, oTargetPlaylist.MediaItems(insertPos), JalnoTra.NewItemLocation.Before)
                         Else
                             oTargetPlaylist.MediaItems.Add(oNFLMediaVideoClip)
                         End If
@@ -526,7 +526,7 @@ Partial Public Class frmPlayLists
                         oPlay.MarkOut = oItem.MarkOut
                         oPlay.RelativePath = oItem.RelativePath
                         If insertPos < oTargetPlaylist.MediaItems.Count Then
-                            oTargetPlaylist.MediaItems.Insert(oPlay, oTargetPlaylist.MediaItems(insertPos), JalnoTra.NewItemLocation.BeforeTarget)
+                            oTargetPlaylist.MediaItems.Insert(oPlay, oTargetPlaylist.MediaItems(insertPos), JalnoTra.NewItemLocation.Before)
                         Else
                             oTargetPlaylist.MediaItems.Add(oPlay)
                         End If
@@ -550,7 +550,7 @@ Partial Public Class frmPlayLists
                                 ' Same clip-move rule as in DownloadLatestItems.
                                 If insertPos <> i + 1 Then
                                     If insertPos < oTargetPlaylist.MediaItems.Count Then
-                                        oTargetPlaylist.MoveHere(oCurItem, oTargetPlaylist, oTargetPlaylist.MediaItems(insertPos), JalnoTra.NewItemLocation.BeforeTarget)
+                                        oTargetPlaylist.MoveHere(oCurItem, oTargetPlaylist, oTargetPlaylist.MediaItems(insertPos), JalnoTra.NewItemLocation.Before)
                                     End If
                                 End If
                                 bSkip = True
@@ -569,7 +569,7 @@ Partial Public Class frmPlayLists
                         oNFLMediaVideoClip.MarkOut = oItem.MarkOut
                         oNFLMediaVideoClip.RelativePath = oItem.RelativePath
                         If insertPos < oTargetPlaylist.MediaItems.Count Then
-                            oTargetPlaylist.MediaItems.Insert(oNFLMediaVideoClip, oTargetPlaylist.MediaItems(insertPos), JalnoTra.NewItemLocation.BeforeTarget)
+                            oTargetPlaylist.MediaItems.Insert(oNFLMediaVideoClip, oTargetPlaylist.MediaItems(insertPos), JalnoTra.NewItemLocation.Before)
                         Else
                             oTargetPlaylist.MediaItems.Add(oNFLMediaVideoClip)
                         End If

@@ -13,7 +13,6 @@ Partial Public Class frmPlayLists
     Inherits VisionDialogFormBase
     Implements ISubscriber
 
-    Private Property mFrmDownloadManager As frmCloudDownloadManager
 
 #Region "Playlist Event Handlers"
 

@@ -235,7 +235,7 @@ Partial Public Class frmPlayLists
                                 ElseIf videoClip.Source = "CoachEndzone2" Or UCase(videoClip.Source) = "ENDZONE2" Then
                                     newMediaItem.VideoSource = JalnoTra.VideoSource.Endzone2
                                 ElseIf UCase(videoClip.Source) = "NETWORK" Then
-                                    newMediaItem.VideoSource = JalnoTra.VideoSource.TVBroadcast
+                                    newMediaItem.VideoSource = JalnoTra.VideoSource.Network
                                 ElseIf UCase(videoClip.Source) = "ALL29" Then
                                     newMediaItem.VideoSource = JalnoTra.VideoSource.All29
                                 End If

@@ -33,7 +33,7 @@ Partial Class frmPlayLists
     Friend WithEvents colDesc As ColumnHeader
     Friend WithEvents tempColumn As ColumnHeader
     Friend WithEvents panelCloudPlaylistDetails As Telerik.WinControls.UI.RadPanel
-    Friend WithEvents grpCloudVideoSelection As SYRITRAGroupBox
+    Friend WithEvents grpCloudVideoSelection As NFLGroupBox
     Friend WithEvents chkCloudEndzone2 As CheckBox
     Friend WithEvents chkCloudAll29 As CheckBox
     Friend WithEvents chkCloudNetwork As CheckBox

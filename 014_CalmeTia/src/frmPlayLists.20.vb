@@ -49,7 +49,7 @@ Partial Public Class frmPlayLists
         Try
             ' With no selected node this throws, and the user gets the error box.
             Dim oMPLSelected As JalnoTra.MediaPlayList = CType(trvPlayLists.SelectedNode.Tag, JalnoTra.MediaPlayList)
-            PlayPlaylist(oMPLSelected, -1, JalnoTra.VideoSource.Default, False)
+            PlayPlaylist(oMPLSelected, -1, JalnoTra.VideoSource.None, False)
         Catch ex As Exception
             RadMessageBox.Show("Error playing selected playlist.",
                                gAppName, MessageBoxButtons.OK, RadMessageIcon.Error)
@@ -182,7 +182,7 @@ Partial Public Class frmPlayLists
                     Try
                         ' This branch also runs when the command is not Cut, for any item carrying
                         ' an original parent path or a deleted date.
-                        oMPLTarget.MoveHere(oSelectedMediaItem, oMPLTarget, Nothing, NewItemLocation.AsFirstItem)
+                        oMPLTarget.MoveHere(oSelectedMediaItem, oMPLTarget, Nothing, NewItemLocation.Before)
                         itemMoved = True
                     Catch Ex As Exception
                         RadMessageBox.Show("Error moving media items to playlist." & vbCrLf & vbCrLf & "Error Details: " & Ex.Message,
@@ -286,7 +286,7 @@ Partial Public Class frmPlayLists
                     ' destNode = node on which the play list is being dragged onto and should be the parent node
                     ' to be moved back to the tree
                     tempNode = destNode
-                    oNodeTarget.MoveHere(oMPLToMove, oNodeTarget, Nothing, NewItemLocation.AsFirstItem)
+                    oNodeTarget.MoveHere(oMPLToMove, oNodeTarget, Nothing, NewItemLocation.Before)
 
                     dragNode = tempNode.Parent
 

@@ -94,32 +94,32 @@ Partial Public Class frmPlayLists
                     ' short name. "NETWORK" maps to the truck source. An unknown source leaves
                     ' AddVideo False.
                     If clip.Source = "CoachScoreboard" Or UCase(clip.Source) = "SCOREBOARD" Then
-                        item.VideoSource = JalnoTra.VideoSource.CoachScoreboard
+                        item.VideoSource = JalnoTra.VideoSource.Scoreboard
                         If IsCameraSelected(CalmeTia.Models.CameraSourceId.Scoreboard) Then
                             AddVideo = True
                         End If
                     ElseIf clip.Source = "CoachSideline" Or UCase(clip.Source) = "SIDELINE" Then
-                        item.VideoSource = JalnoTra.VideoSource.CoachSideline
+                        item.VideoSource = JalnoTra.VideoSource.SideLine
                         If IsCameraSelected(CalmeTia.Models.CameraSourceId.Sideline) Then
                             AddVideo = True
                         End If
                     ElseIf clip.Source = "CoachEndzone" Or UCase(clip.Source) = "ENDZONE" Then
-                        item.VideoSource = JalnoTra.VideoSource.CoachEndzone
+                        item.VideoSource = JalnoTra.VideoSource.Endzone
                         If IsCameraSelected(CalmeTia.Models.CameraSourceId.EndZone) Then
                             AddVideo = True
                         End If
                     ElseIf clip.Source = "CoachEndzone2" Or UCase(clip.Source) = "ENDZONE2" Then
-                        item.VideoSource = JalnoTra.VideoSource.CoachEndzone2
+                        item.VideoSource = JalnoTra.VideoSource.Endzone2
                         If IsCameraSelected(CalmeTia.Models.CameraSourceId.EndZone2) Then
                             AddVideo = True
                         End If
                     ElseIf UCase(clip.Source) = "NETWORK" Then
-                        item.VideoSource = JalnoTra.VideoSource.CoachTruck
+                        item.VideoSource = JalnoTra.VideoSource.Network
                         If IsCameraSelected(CalmeTia.Models.CameraSourceId.Truck) Then
                             AddVideo = True
                         End If
                     ElseIf UCase(clip.Source) = "ALL29" Then
-                        item.VideoSource = JalnoTra.VideoSource.CoachAll29
+                        item.VideoSource = JalnoTra.VideoSource.All29
                         If IsCameraSelected(CalmeTia.Models.CameraSourceId.All29) Then
                             AddVideo = True
                         End If
@@ -272,32 +272,32 @@ Partial Public Class frmPlayLists
 
                     Dim AddVideo As Boolean = False
                     If clip.Source = "CoachScoreboard" Or UCase(clip.Source) = "SCOREBOARD" Then
-                        item.VideoSource = JalnoTra.VideoSource.CoachScoreboard
+                        item.VideoSource = JalnoTra.VideoSource.Scoreboard
                         If IsCameraSelected(CalmeTia.Models.CameraSourceId.Scoreboard) Then
                             AddVideo = True
                         End If
                     ElseIf clip.Source = "CoachSideline" Or UCase(clip.Source) = "SIDELINE" Then
-                        item.VideoSource = JalnoTra.VideoSource.CoachSideline
+                        item.VideoSource = JalnoTra.VideoSource.SideLine
                         If IsCameraSelected(CalmeTia.Models.CameraSourceId.Sideline) Then
                             AddVideo = True
                         End If
                     ElseIf clip.Source = "CoachEndzone" Or UCase(clip.Source) = "ENDZONE" Then
-                        item.VideoSource = JalnoTra.VideoSource.CoachEndzone
+                        item.VideoSource = JalnoTra.VideoSource.Endzone
                         If IsCameraSelected(CalmeTia.Models.CameraSourceId.EndZone) Then
                             AddVideo = True
                         End If
                     ElseIf clip.Source = "CoachEndzone2" Or UCase(clip.Source) = "ENDZONE2" Then
-                        item.VideoSource = JalnoTra.VideoSource.CoachEndzone2
+                        item.VideoSource = JalnoTra.VideoSource.Endzone2
                         If IsCameraSelected(CalmeTia.Models.CameraSourceId.EndZone2) Then
                             AddVideo = True
                         End If
                     ElseIf UCase(clip.Source) = "NETWORK" Then
-                        item.VideoSource = JalnoTra.VideoSource.CoachTruck
+                        item.VideoSource = JalnoTra.VideoSource.Network
                         If IsCameraSelected(CalmeTia.Models.CameraSourceId.Truck) Then
                             AddVideo = True
                         End If
                     ElseIf UCase(clip.Source) = "ALL29" Then
-                        item.VideoSource = JalnoTra.VideoSource.CoachAll29
+                        item.VideoSource = JalnoTra.VideoSource.All29
                         If IsCameraSelected(CalmeTia.Models.CameraSourceId.All29) Then
                             AddVideo = True
                         End If

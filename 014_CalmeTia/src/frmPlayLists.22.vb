@@ -10,8 +10,8 @@ Partial Public Class frmPlayLists
     ''' Cloud load callbacks come in pairs: one receives the loaded media items, the other the
     ''' exception raised instead.
     ''' </summary>
-    Private Delegate Sub CloudInitCompleteEventHandler(wmi As MediaOrganizerService.WSMediaItems)
-    Private Delegate Sub CloudInitErrorEventHandler(ex As Exception)
+    Public Delegate Sub CloudInitCompleteEventHandler(wmi As MediaOrganizerService.WSMediaItems)
+    Public Delegate Sub CloudInitErrorEventHandler(ex As Exception)
     Public Delegate Sub DelegateHandleCloudInitError(ex As Exception)
     Public Delegate Sub DelegateLoadCloudPlaylists(wmi As MediaOrganizerService.WSMediaItems)
     Private Delegate Sub DownloadCompleteDelegate(numQueued As Integer, tagObjects As Object())

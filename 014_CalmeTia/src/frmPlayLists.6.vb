@@ -120,21 +120,21 @@ Partial Public Class frmPlayLists
                         ' angle itself, so they do not count as the angle being present.
                         ' Scoreboard keeps no item or index because no insert below is placed
                         ' relative to it.
-                        If FirstNewAngle.VideoSource = JalnoTra.VideoSource.CoachScoreboard And Strings.Left(FirstNewAngle.Name, 5) <> "Chunk" Then
+                        If FirstNewAngle.VideoSource = JalnoTra.VideoSource.Scoreboard And Strings.Left(FirstNewAngle.Name, 5) <> "Chunk" Then
                             vCoachScoreboardExists = True
-                        ElseIf FirstNewAngle.VideoSource = JalnoTra.VideoSource.CoachSideline And Strings.Left(FirstNewAngle.Name, 5) <> "Chunk" Then
+                        ElseIf FirstNewAngle.VideoSource = JalnoTra.VideoSource.SideLine And Strings.Left(FirstNewAngle.Name, 5) <> "Chunk" Then
                             vCoachSidelineExists = True
                             vCoachSidelineMediaItem = FirstNewAngle
                             vCoachSidelineMediaItemIndex = playListIndex
-                        ElseIf FirstNewAngle.VideoSource = JalnoTra.VideoSource.CoachEndzone And Strings.Left(FirstNewAngle.Name, 5) <> "Chunk" Then
+                        ElseIf FirstNewAngle.VideoSource = JalnoTra.VideoSource.Endzone And Strings.Left(FirstNewAngle.Name, 5) <> "Chunk" Then
                             vCoachENDZONEExists = True
                             vCoachENDZONEMediaItem = FirstNewAngle
                             vCoachENDZONEMediaItemIndex = playListIndex
-                        ElseIf FirstNewAngle.VideoSource = JalnoTra.VideoSource.CoachEndzone2 And Strings.Left(FirstNewAngle.Name, 5) <> "Chunk" Then
+                        ElseIf FirstNewAngle.VideoSource = JalnoTra.VideoSource.Endzone2 And Strings.Left(FirstNewAngle.Name, 5) <> "Chunk" Then
                             vCoachE2NDZONEExists = True
                             vCoachE2NDZONEMediaItem = FirstNewAngle
                             vCoach2ENDZONEMediaItemIndex = playListIndex
-                        ElseIf FirstNewAngle.VideoSource = JalnoTra.VideoSource.TVBroadcast And Strings.Left(FirstNewAngle.Name, 5) <> "Chunk" Then
+                        ElseIf FirstNewAngle.VideoSource = JalnoTra.VideoSource.Network And Strings.Left(FirstNewAngle.Name, 5) <> "Chunk" Then
                             vTvBroadcastExists = True
                             vTvBroadcastMediaItem = FirstNewAngle
                             vTvBroadcastMediaItemIndex = playListIndex
@@ -156,21 +156,21 @@ Partial Public Class frmPlayLists
                                 s = lItem
 
                                 If FirstNewAngle.GameKey = s.GameKey And FirstNewAngle.PlayID = s.PlayID Then
-                                    If s.VideoSource = JalnoTra.VideoSource.CoachScoreboard And Strings.Left(s.Name, 5) <> "Chunk" Then
+                                    If s.VideoSource = JalnoTra.VideoSource.Scoreboard And Strings.Left(s.Name, 5) <> "Chunk" Then
                                         vCoachScoreboardExists = True
-                                    ElseIf s.VideoSource = JalnoTra.VideoSource.CoachSideline And Strings.Left(s.Name, 5) <> "Chunk" Then
+                                    ElseIf s.VideoSource = JalnoTra.VideoSource.SideLine And Strings.Left(s.Name, 5) <> "Chunk" Then
                                         vCoachSidelineExists = True
                                         vCoachSidelineMediaItem = s
                                         vCoachSidelineMediaItemIndex = index
-                                    ElseIf s.VideoSource = JalnoTra.VideoSource.CoachEndzone And Strings.Left(s.Name, 5) <> "Chunk" Then
+                                    ElseIf s.VideoSource = JalnoTra.VideoSource.Endzone And Strings.Left(s.Name, 5) <> "Chunk" Then
                                         vCoachENDZONEExists = True
                                         vCoachENDZONEMediaItem = s
                                         vCoachENDZONEMediaItemIndex = index
-                                    ElseIf s.VideoSource = JalnoTra.VideoSource.CoachEndzone2 And Strings.Left(s.Name, 5) <> "Chunk" Then
+                                    ElseIf s.VideoSource = JalnoTra.VideoSource.Endzone2 And Strings.Left(s.Name, 5) <> "Chunk" Then
                                         vCoachE2NDZONEExists = True
                                         vCoachE2NDZONEMediaItem = s
                                         vCoach2ENDZONEMediaItemIndex = index
-                                    ElseIf s.VideoSource = JalnoTra.VideoSource.TVBroadcast And Strings.Left(s.Name, 5) <> "Chunk" Then
+                                    ElseIf s.VideoSource = JalnoTra.VideoSource.Network And Strings.Left(s.Name, 5) <> "Chunk" Then
                                         vTvBroadcastExists = True
                                         vTvBroadcastMediaItem = s
                                         vTvBroadcastMediaItemIndex = index
@@ -196,21 +196,21 @@ Partial Public Class frmPlayLists
                                 s = lItem
 
                                 If FirstNewAngle.GameKey = s.GameKey And FirstNewAngle.PlayID = s.PlayID Then
-                                    If s.VideoSource = JalnoTra.VideoSource.CoachScoreboard And Strings.Left(s.Name, 5) <> "Chunk" Then
+                                    If s.VideoSource = JalnoTra.VideoSource.Scoreboard And Strings.Left(s.Name, 5) <> "Chunk" Then
                                         vCoachScoreboardExists = True
-                                    ElseIf s.VideoSource = JalnoTra.VideoSource.CoachSideline And Strings.Left(s.Name, 5) <> "Chunk" Then
+                                    ElseIf s.VideoSource = JalnoTra.VideoSource.SideLine And Strings.Left(s.Name, 5) <> "Chunk" Then
                                         vCoachSidelineExists = True
                                         vCoachSidelineMediaItem = s
                                         vCoachSidelineMediaItemIndex = index
-                                    ElseIf s.VideoSource = JalnoTra.VideoSource.CoachEndzone And Strings.Left(s.Name, 5) <> "Chunk" Then
+                                    ElseIf s.VideoSource = JalnoTra.VideoSource.Endzone And Strings.Left(s.Name, 5) <> "Chunk" Then
                                         vCoachENDZONEExists = True
                                         vCoachENDZONEMediaItem = s
                                         vCoachENDZONEMediaItemIndex = index
-                                    ElseIf s.VideoSource = JalnoTra.VideoSource.CoachEndzone2 And Strings.Left(s.Name, 5) <> "Chunk" Then
+                                    ElseIf s.VideoSource = JalnoTra.VideoSource.Endzone2 And Strings.Left(s.Name, 5) <> "Chunk" Then
                                         vCoachE2NDZONEExists = True
                                         vCoachE2NDZONEMediaItem = s
                                         vCoach2ENDZONEMediaItemIndex = index
-                                    ElseIf s.VideoSource = JalnoTra.VideoSource.TVBroadcast And Strings.Left(s.Name, 5) <> "Chunk" Then
+                                    ElseIf s.VideoSource = JalnoTra.VideoSource.Network And Strings.Left(s.Name, 5) <> "Chunk" Then
                                         vTvBroadcastExists = True
                                         vTvBroadcastMediaItem = s
                                         vTvBroadcastMediaItemIndex = index
@@ -334,7 +334,7 @@ Partial Public Class frmPlayLists
                                             newAngle.Name = FirstNewAngle.Name
                                             newAngle.Description = FirstNewAngle.Description
                                             newAngle.Orientation = FirstNewAngle.Orientation
-                                            newAngle.VideoSource = JalnoTra.VideoSource.CoachScoreboard
+                                            newAngle.VideoSource = JalnoTra.VideoSource.Scoreboard
                                             newAngle.MarkIn = chilnode.Attributes("MarkInFrame").Value
                                             newAngle.MarkOut = chilnode.Attributes("MarkOutFrame").Value
 
@@ -398,7 +398,7 @@ Partial Public Class frmPlayLists
                                             newAngle.Name = FirstNewAngle.Name
                                             newAngle.Description = FirstNewAngle.Description
                                             newAngle.Orientation = FirstNewAngle.Orientation
-                                            newAngle.VideoSource = JalnoTra.VideoSource.CoachSideline
+                                            newAngle.VideoSource = JalnoTra.VideoSource.SideLine
                                             newAngle.MarkIn = chilnode.Attributes("MarkInFrame").Value
                                             newAngle.MarkOut = chilnode.Attributes("MarkOutFrame").Value
 
@@ -448,7 +448,7 @@ Partial Public Class frmPlayLists
                                             newAngle.Name = FirstNewAngle.Name
                                             newAngle.Description = FirstNewAngle.Description
                                             newAngle.Orientation = FirstNewAngle.Orientation
-                                            newAngle.VideoSource = JalnoTra.VideoSource.CoachEndzone
+                                            newAngle.VideoSource = JalnoTra.VideoSource.Endzone
                                             newAngle.MarkIn = chilnode.Attributes("MarkInFrame").Value
                                             newAngle.MarkOut = chilnode.Attributes("MarkOutFrame").Value
 
@@ -497,7 +497,7 @@ Partial Public Class frmPlayLists
                                             newAngle.Name = FirstNewAngle.Name
                                             newAngle.Description = FirstNewAngle.Description
                                             newAngle.Orientation = FirstNewAngle.Orientation
-                                            newAngle.VideoSource = JalnoTra.VideoSource.TVBroadcast
+                                            newAngle.VideoSource = JalnoTra.VideoSource.Network
                                             ' MarkInFrame is a frame number, so the seconds before
                                             ' the snap are turned into frames at 59.94 per second
                                             ' and the clip starts that much earlier. Example: with
@@ -651,7 +651,7 @@ Partial Public Class frmPlayLists
                                                     newAngle.Name = FirstNewAngle.Name
                                                     newAngle.Description = FirstNewAngle.Description
                                                     newAngle.Orientation = FirstNewAngle.Orientation
-                                                    newAngle.VideoSource = JalnoTra.VideoSource.CoachSideline
+                                                    newAngle.VideoSource = JalnoTra.VideoSource.SideLine
                                                     For Each CameraTimings As XmlNode In c.ChildNodes
                                                         ' The first timing whose Bitrate equals either of
                                                         ' the user's two quality options gives the marks. If
@@ -789,21 +789,21 @@ Partial Public Class frmPlayLists
                                                                     ' names starting with "Chunk", so a chunk row whose
                                                                     ' VideoSource matches becomes the recorded item and
                                                                     ' index for that source.
-                                                                    If s.VideoSource = JalnoTra.VideoSource.CoachScoreboard Then
+                                                                    If s.VideoSource = JalnoTra.VideoSource.Scoreboard Then
                                                                         vCoachScoreboardExists = True
-                                                                    ElseIf s.VideoSource = JalnoTra.VideoSource.CoachSideline Then
+                                                                    ElseIf s.VideoSource = JalnoTra.VideoSource.SideLine Then
                                                                         vCoachSidelineExists = True
                                                                         vCoachSidelineMediaItem = s
                                                                         vCoachSidelineMediaItemIndex = index
-                                                                    ElseIf s.VideoSource = JalnoTra.VideoSource.CoachEndzone Then
+                                                                    ElseIf s.VideoSource = JalnoTra.VideoSource.Endzone Then
                                                                         vCoachENDZONEExists = True
                                                                         vCoachENDZONEMediaItem = s
                                                                         vCoachENDZONEMediaItemIndex = index
-                                                                    ElseIf s.VideoSource = JalnoTra.VideoSource.CoachEndzone2 Then
+                                                                    ElseIf s.VideoSource = JalnoTra.VideoSource.Endzone2 Then
                                                                         vCoachE2NDZONEExists = True
                                                                         vCoachE2NDZONEMediaItem = s
                                                                         vCoach2ENDZONEMediaItemIndex = index
-                                                                    ElseIf s.VideoSource = JalnoTra.VideoSource.TVBroadcast Then
+                                                                    ElseIf s.VideoSource = JalnoTra.VideoSource.Network Then
                                                                         vTvBroadcastExists = True
                                                                         vTvBroadcastMediaItem = s
                                                                         vTvBroadcastMediaItemIndex = index
@@ -841,7 +841,7 @@ Partial Public Class frmPlayLists
                                                     newAngle.Name = FirstNewAngle.Name
                                                     newAngle.Description = FirstNewAngle.Description
                                                     newAngle.Orientation = FirstNewAngle.Orientation
-                                                    newAngle.VideoSource = JalnoTra.VideoSource.CoachEndzone
+                                                    newAngle.VideoSource = JalnoTra.VideoSource.Endzone
                                                     For Each CameraTimings As XmlNode In c.ChildNodes
                                                         If CameraTimings.Attributes("Bitrate").Value = Helpers.UserVideoQualityBitrate(vLocatorCameraSource) Or CameraTimings.Attributes("Bitrate").Value = Helpers.UserVideoQualityBitrateOption2(vLocatorCameraSource) Then
                                                             newAngle.MarkIn = CameraTimings.Attributes("MarkInFrame").Value
@@ -968,21 +968,21 @@ Partial Public Class frmPlayLists
                                                                 s = lItem
 
                                                                 If FirstNewAngle.GameKey = s.GameKey And FirstNewAngle.PlayID = s.PlayID Then
-                                                                    If s.VideoSource = JalnoTra.VideoSource.CoachScoreboard Then
+                                                                    If s.VideoSource = JalnoTra.VideoSource.Scoreboard Then
                                                                         vCoachScoreboardExists = True
-                                                                    ElseIf s.VideoSource = JalnoTra.VideoSource.CoachSideline Then
+                                                                    ElseIf s.VideoSource = JalnoTra.VideoSource.SideLine Then
                                                                         vCoachSidelineExists = True
                                                                         vCoachSidelineMediaItem = s
                                                                         vCoachSidelineMediaItemIndex = index
-                                                                    ElseIf s.VideoSource = JalnoTra.VideoSource.CoachEndzone Then
+                                                                    ElseIf s.VideoSource = JalnoTra.VideoSource.Endzone Then
                                                                         vCoachENDZONEExists = True
                                                                         vCoachENDZONEMediaItem = s
                                                                         vCoachENDZONEMediaItemIndex = index
-                                                                    ElseIf s.VideoSource = JalnoTra.VideoSource.CoachEndzone2 Then
+                                                                    ElseIf s.VideoSource = JalnoTra.VideoSource.Endzone2 Then
                                                                         vCoachE2NDZONEExists = True
                                                                         vCoachE2NDZONEMediaItem = s
                                                                         vCoach2ENDZONEMediaItemIndex = index
-                                                                    ElseIf s.VideoSource = JalnoTra.VideoSource.TVBroadcast Then
+                                                                    ElseIf s.VideoSource = JalnoTra.VideoSource.Network Then
                                                                         vTvBroadcastExists = True
                                                                         vTvBroadcastMediaItem = s
                                                                         vTvBroadcastMediaItemIndex = index
@@ -1019,7 +1019,7 @@ Partial Public Class frmPlayLists
                                                     newAngle.Name = FirstNewAngle.Name
                                                     newAngle.Description = FirstNewAngle.Description
                                                     newAngle.Orientation = FirstNewAngle.Orientation
-                                                    newAngle.VideoSource = JalnoTra.VideoSource.CoachEndzone2
+                                                    newAngle.VideoSource = JalnoTra.VideoSource.Endzone2
                                                     For Each CameraTimings As XmlNode In c.ChildNodes
                                                         If CameraTimings.Attributes("Bitrate").Value = Helpers.UserVideoQualityBitrate(vLocatorCameraSource) Or CameraTimings.Attributes("Bitrate").Value = Helpers.UserVideoQualityBitrateOption2(vLocatorCameraSource) Then
                                                             newAngle.MarkIn = CameraTimings.Attributes("MarkInFrame").Value
@@ -1147,21 +1147,21 @@ Partial Public Class frmPlayLists
                                                                 s = lItem
 
                                                                 If FirstNewAngle.GameKey = s.GameKey And FirstNewAngle.PlayID = s.PlayID Then
-                                                                    If s.VideoSource = JalnoTra.VideoSource.CoachScoreboard Then
+                                                                    If s.VideoSource = JalnoTra.VideoSource.Scoreboard Then
                                                                         vCoachScoreboardExists = True
-                                                                    ElseIf s.VideoSource = JalnoTra.VideoSource.CoachSideline Then
+                                                                    ElseIf s.VideoSource = JalnoTra.VideoSource.SideLine Then
                                                                         vCoachSidelineExists = True
                                                                         vCoachSidelineMediaItem = s
                                                                         vCoachSidelineMediaItemIndex = index
-                                                                    ElseIf s.VideoSource = JalnoTra.VideoSource.CoachEndzone Then
+                                                                    ElseIf s.VideoSource = JalnoTra.VideoSource.Endzone Then
                                                                         vCoachENDZONEExists = True
                                                                         vCoachENDZONEMediaItem = s
                                                                         vCoachENDZONEMediaItemIndex = index
-                                                                    ElseIf s.VideoSource = JalnoTra.VideoSource.CoachEndzone2 Then
+                                                                    ElseIf s.VideoSource = JalnoTra.VideoSource.Endzone2 Then
                                                                         vCoachE2NDZONEExists = True
                                                                         vCoachE2NDZONEMediaItem = s
                                                                         vCoach2ENDZONEMediaItemIndex = index
-                                                                    ElseIf s.VideoSource = JalnoTra.VideoSource.TVBroadcast Then
+                                                                    ElseIf s.VideoSource = JalnoTra.VideoSource.Network Then
                                                                         vTvBroadcastExists = True
                                                                         vTvBroadcastMediaItem = s
                                                                         vTvBroadcastMediaItemIndex = index
@@ -1198,7 +1198,7 @@ Partial Public Class frmPlayLists
                                                     newAngle.Name = FirstNewAngle.Name
                                                     newAngle.Description = FirstNewAngle.Description
                                                     newAngle.Orientation = FirstNewAngle.Orientation
-                                                    newAngle.VideoSource = JalnoTra.VideoSource.TVBroadcast
+                                                    newAngle.VideoSource = JalnoTra.VideoSource.Network
                                                     For Each CameraTimings As XmlNode In c.ChildNodes
                                                         If CameraTimings.Attributes("Bitrate").Value = Helpers.UserVideoQualityBitrate(vLocatorCameraSource) Or CameraTimings.Attributes("Bitrate").Value = Helpers.UserVideoQualityBitrateOption2(vLocatorCameraSource) Then
                                                             newAngle.MarkIn = CameraTimings.Attributes("MarkInFrame").Value
@@ -1331,21 +1331,21 @@ Partial Public Class frmPlayLists
                                                                 s = lItem
 
                                                                 If FirstNewAngle.GameKey = s.GameKey And FirstNewAngle.PlayID = s.PlayID Then
-                                                                    If s.VideoSource = JalnoTra.VideoSource.CoachScoreboard Then
+                                                                    If s.VideoSource = JalnoTra.VideoSource.Scoreboard Then
                                                                         vCoachScoreboardExists = True
-                                                                    ElseIf s.VideoSource = JalnoTra.VideoSource.CoachSideline Then
+                                                                    ElseIf s.VideoSource = JalnoTra.VideoSource.SideLine Then
                                                                         vCoachSidelineExists = True
                                                                         vCoachSidelineMediaItem = s
                                                                         vCoachSidelineMediaItemIndex = index
-                                                                    ElseIf s.VideoSource = JalnoTra.VideoSource.CoachEndzone Then
+                                                                    ElseIf s.VideoSource = JalnoTra.VideoSource.Endzone Then
                                                                         vCoachENDZONEExists = True
                                                                         vCoachENDZONEMediaItem = s
                                                                         vCoachENDZONEMediaItemIndex = index
-                                                                    ElseIf s.VideoSource = JalnoTra.VideoSource.CoachEndzone2 Then
+                                                                    ElseIf s.VideoSource = JalnoTra.VideoSource.Endzone2 Then
                                                                         vCoachE2NDZONEExists = True
                                                                         vCoachE2NDZONEMediaItem = s
                                                                         vCoach2ENDZONEMediaItemIndex = index
-                                                                    ElseIf s.VideoSource = JalnoTra.VideoSource.TVBroadcast Then
+                                                                    ElseIf s.VideoSource = JalnoTra.VideoSource.Network Then
                                                                         vTvBroadcastExists = True
                                                                         vTvBroadcastMediaItem = s
                                                                         vTvBroadcastMediaItemIndex = index

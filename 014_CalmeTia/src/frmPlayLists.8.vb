@@ -174,7 +174,7 @@ Partial Public Class frmPlayLists
                                 Exit For
                             End If
 
-                            If CType(p, JalnoTra.VideoClip).VideoSource = JalnoTra.VideoSource.CoachEndZone And cs.Attributes("ID").Value = "4" Then
+                            If CType(p, JalnoTra.VideoClip).VideoSource = JalnoTra.VideoSource.Endzone And cs.Attributes("ID").Value = "4" Then
                                 CameraSourceSelected = [Global].gLocatorGames.GetGame(x2Play.Gamekey).LocatorCameraSources.GetCameraSource(cs.Attributes("ID").Value)
                                 CameraSourceSelectedNode = cs
 
@@ -188,7 +188,7 @@ Partial Public Class frmPlayLists
                                 Exit For
                             End If
 
-                            If CType(p, JalnoTra.VideoClip).VideoSource = JalnoTra.VideoSource.AlternateCoachEndZone And cs.Attributes("ID").Value = "6" Then
+                            If CType(p, JalnoTra.VideoClip).VideoSource = JalnoTra.VideoSource.Endzone2 And cs.Attributes("ID").Value = "6" Then
                                 CameraSourceSelected = [Global].gLocatorGames.GetGame(x2Play.Gamekey).LocatorCameraSources.GetCameraSource(cs.Attributes("ID").Value)
                                 CameraSourceSelectedNode = cs
 
@@ -202,7 +202,7 @@ Partial Public Class frmPlayLists
                                 Exit For
                             End If
 
-                            If CType(p, JalnoTra.VideoClip).VideoSource = JalnoTra.VideoSource.CompositeBroadcast And cs.Attributes("ID").Value = "1" Then
+                            If CType(p, JalnoTra.VideoClip).VideoSource = JalnoTra.VideoSource.Network And cs.Attributes("ID").Value = "1" Then
                                 CameraSourceSelected = [Global].gLocatorGames.GetGame(x2Play.Gamekey).LocatorCameraSources.GetCameraSource(cs.Attributes("ID").Value)
                                 CameraSourceSelectedNode = cs
 
@@ -216,7 +216,7 @@ Partial Public Class frmPlayLists
                                 Exit For
                             End If
 
-                            If CType(p, JalnoTra.VideoClip).VideoSource = JalnoTra.VideoSource.OriginalBroadcast And cs.Attributes("ID").Value = "2" Then
+                            If CType(p, JalnoTra.VideoClip).VideoSource = JalnoTra.VideoSource.All29 And cs.Attributes("ID").Value = "2" Then
                                 CameraSourceSelected = [Global].gLocatorGames.GetGame(x2Play.Gamekey).LocatorCameraSources.GetCameraSource(cs.Attributes("ID").Value)
                                 CameraSourceSelectedNode = cs
 

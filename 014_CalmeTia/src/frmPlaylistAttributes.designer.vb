@@ -25,27 +25,27 @@ Partial Class frmPlaylistAttributes
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmPlaylistAttributes))
         Me.btnCancel = New System.Windows.Forms.Button
         Me.btnOK = New System.Windows.Forms.Button
-        Me.TabControl1 = New CalmeTia.NFLTabControl
+        Me.TabControl1 = New CalmeTia.SYRITRATabControl
         Me.tabGeneral = New System.Windows.Forms.TabPage
-        Me.Panel4 = New CalmeTia.NFLPanel
+        Me.Panel4 = New CalmeTia.SYRITRAPanel
         Me.selectedAnnotations = New System.Windows.Forms.ListBox
-        Me.panelAvailableAnnotations = New CalmeTia.NFLPanel
+        Me.panelAvailableAnnotations = New CalmeTia.SYRITRAPanel
         Me.availableAnnotations = New System.Windows.Forms.ListBox
         Me.Label27 = New System.Windows.Forms.Label
         Me.Label28 = New System.Windows.Forms.Label
         Me.moveToPlaylistAnnotations = New System.Windows.Forms.Button
         Me.moveToAvailableAnnotations = New System.Windows.Forms.Button
-        Me.txtNotes = New CalmeTia.NFLTextBox
+        Me.txtNotes = New CalmeTia.SYRITRATextBox
         Me.lblID = New System.Windows.Forms.Label
         Me.Label3 = New System.Windows.Forms.Label
-        Me.txtDescription = New CalmeTia.NFLTextBox
-        Me.txtName = New CalmeTia.NFLTextBox
+        Me.txtDescription = New CalmeTia.SYRITRATextBox
+        Me.txtName = New CalmeTia.SYRITRATextBox
         Me.Label2 = New System.Windows.Forms.Label
         Me.Label1 = New System.Windows.Forms.Label
         Me.tabSecurity = New System.Windows.Forms.TabPage
         Me.Label8 = New System.Windows.Forms.Label
         Me.Label7 = New System.Windows.Forms.Label
-        Me.Panel1 = New CalmeTia.NFLPanel
+        Me.Panel1 = New CalmeTia.SYRITRAPanel
         Me.chkModifyPermissionsDeny = New System.Windows.Forms.CheckBox
         Me.chkModifyPermissionsAllow = New System.Windows.Forms.CheckBox
         Me.chkDeleteDeny = New System.Windows.Forms.CheckBox
@@ -61,7 +61,7 @@ Partial Class frmPlaylistAttributes
         Me.chkCreateDeny = New System.Windows.Forms.CheckBox
         Me.chkCreateAllow = New System.Windows.Forms.CheckBox
         Me.lblCreate = New System.Windows.Forms.Label
-        Me.lvwUsers = New CalmeTia.NFLListView
+        Me.lvwUsers = New CalmeTia.SYRITRAListView
         Me.chkInheritPermissions = New System.Windows.Forms.CheckBox
         Me.Label6 = New System.Windows.Forms.Label
         Me.Label5 = New System.Windows.Forms.Label
@@ -697,12 +697,12 @@ Partial Class frmPlaylistAttributes
     End Sub
     Friend WithEvents btnCancel As System.Windows.Forms.Button
     Friend WithEvents btnOK As System.Windows.Forms.Button
-    Friend WithEvents TabControl1 As CalmeTia.NFLTabControl
+    Friend WithEvents TabControl1 As CalmeTia.SYRITRATabControl
     Friend WithEvents tabGeneral As System.Windows.Forms.TabPage
     Friend WithEvents lblID As System.Windows.Forms.Label
     Friend WithEvents Label3 As System.Windows.Forms.Label
-    Friend WithEvents txtDescription As CalmeTia.NFLTextBox
-    Friend WithEvents txtName As CalmeTia.NFLTextBox
+    Friend WithEvents txtDescription As CalmeTia.SYRITRATextBox
+    Friend WithEvents txtName As CalmeTia.SYRITRATextBox
     Friend WithEvents Label2 As System.Windows.Forms.Label
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents tabSecurity As System.Windows.Forms.TabPage
@@ -715,9 +715,9 @@ Partial Class frmPlaylistAttributes
     Friend WithEvents btnMoveDown As System.Windows.Forms.Button
     Friend WithEvents btnAdd As System.Windows.Forms.Button
     Friend WithEvents Label4 As System.Windows.Forms.Label
-    Friend WithEvents txtNotes As CalmeTia.NFLTextBox
-    Friend WithEvents lvwUsers As CalmeTia.NFLListView
-    Friend WithEvents Panel1 As CalmeTia.NFLPanel
+    Friend WithEvents txtNotes As CalmeTia.SYRITRATextBox
+    Friend WithEvents lvwUsers As CalmeTia.SYRITRAListView
+    Friend WithEvents Panel1 As CalmeTia.SYRITRAPanel
     Friend WithEvents lblCreate As System.Windows.Forms.Label
     Friend WithEvents lblModifyPermissions As System.Windows.Forms.Label
     Friend WithEvents lblDelete As System.Windows.Forms.Label
@@ -735,9 +735,9 @@ Partial Class frmPlaylistAttributes
     Friend WithEvents chkReadAllow As System.Windows.Forms.CheckBox
     Friend WithEvents Label8 As System.Windows.Forms.Label
     Friend WithEvents Label7 As System.Windows.Forms.Label
-    Friend WithEvents Panel4 As CalmeTia.NFLPanel
+    Friend WithEvents Panel4 As CalmeTia.SYRITRAPanel
     Friend WithEvents selectedAnnotations As System.Windows.Forms.ListBox
-    Friend WithEvents panelAvailableAnnotations As CalmeTia.NFLPanel
+    Friend WithEvents panelAvailableAnnotations As CalmeTia.SYRITRAPanel
     Friend WithEvents availableAnnotations As System.Windows.Forms.ListBox
     Friend WithEvents Label27 As System.Windows.Forms.Label
     Friend WithEvents Label28 As System.Windows.Forms.Label

@@ -25,7 +25,7 @@ Partial Class frmPreferences
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmPreferences))
         Me.btnOK = New System.Windows.Forms.Button()
         Me.btnCancel = New System.Windows.Forms.Button()
-        Me.TabControl1 = New CalmeTia.NFLTabControl()
+        Me.TabControl1 = New CalmeTia.SYRITRATabControl()
         Me.tabPlaylists = New System.Windows.Forms.TabPage()
         Me.chkIncludeChunks = New System.Windows.Forms.CheckBox()
         Me.radAllVideoClips = New System.Windows.Forms.RadioButton()
@@ -42,7 +42,7 @@ Partial Class frmPreferences
         Me.chkShowEndzoneChunks = New System.Windows.Forms.CheckBox()
         Me.chkShowSidelineChunks = New System.Windows.Forms.CheckBox()
         Me.chkShowScoreboardChunks = New System.Windows.Forms.CheckBox()
-        Me.txtSpeedJumpingSeconds = New CalmeTia.NFLTextBox()
+        Me.txtSpeedJumpingSeconds = New CalmeTia.SYRITRATextBox()
         Me.NflGroupBox3 = New CalmeTia.NFLGroupBox()
         Me.chkShowEndzone2 = New System.Windows.Forms.CheckBox()
         Me.chkShowAll29 = New System.Windows.Forms.CheckBox()
@@ -56,12 +56,12 @@ Partial Class frmPreferences
         Me.cmbSpeedFF = New CalmeTia.NFLComboBox()
         Me.Label17 = New System.Windows.Forms.Label()
         Me.Label4 = New System.Windows.Forms.Label()
-        Me.txtBallsnapSeconds = New CalmeTia.NFLTextBox()
+        Me.txtBallsnapSeconds = New CalmeTia.SYRITRATextBox()
         Me.Label5 = New System.Windows.Forms.Label()
         Me.tabSearch = New System.Windows.Forms.TabPage()
         Me.NflGroupBox5 = New CalmeTia.NFLGroupBox()
         Me.Label20 = New System.Windows.Forms.Label()
-        Me.txtCloudAPIServiceURL = New CalmeTia.NFLTextBox()
+        Me.txtCloudAPIServiceURL = New CalmeTia.SYRITRATextBox()
         Me.tabUserInterface = New System.Windows.Forms.TabPage()
         Me.NflGroupBox1 = New CalmeTia.NFLGroupBox()
         Me.chkUIAltColors = New System.Windows.Forms.CheckBox()
@@ -74,7 +74,7 @@ Partial Class frmPreferences
         Me.cboTabletMode = New CalmeTia.NFLComboBox()
         Me.tabMessaging = New System.Windows.Forms.TabPage()
         Me.Label13 = New System.Windows.Forms.Label()
-        Me.txtHttpListenerPort = New CalmeTia.NFLTextBox()
+        Me.txtHttpListenerPort = New CalmeTia.SYRITRATextBox()
         Me.Label12 = New System.Windows.Forms.Label()
         Me.tabCloud = New System.Windows.Forms.TabPage()
         Me.grpCloudVideo = New CalmeTia.NFLGroupBox()
@@ -87,15 +87,15 @@ Partial Class frmPreferences
         Me.radCloudVideoEnable = New System.Windows.Forms.RadioButton()
         Me.radCloudVideoDisable = New System.Windows.Forms.RadioButton()
         Me.Label19 = New System.Windows.Forms.Label()
-        Me.txtCloudVideoDownloadPath = New CalmeTia.NFLTextBox()
+        Me.txtCloudVideoDownloadPath = New CalmeTia.SYRITRATextBox()
         Me.grpCloudPlaylists = New CalmeTia.NFLGroupBox()
         Me.Label14 = New System.Windows.Forms.Label()
         Me.Label15 = New System.Windows.Forms.Label()
         Me.radCloudEnable = New System.Windows.Forms.RadioButton()
         Me.radCloudDisable = New System.Windows.Forms.RadioButton()
-        Me.txtCloudServiceURL = New CalmeTia.NFLTextBox()
+        Me.txtCloudServiceURL = New CalmeTia.SYRITRATextBox()
         Me.lblSeasonUrl = New System.Windows.Forms.Label()
-        Me.txtCloudApiSeasonUrl = New CalmeTia.NFLTextBox()
+        Me.txtCloudApiSeasonUrl = New CalmeTia.SYRITRATextBox()
         Me.TabControl1.SuspendLayout()
         Me.tabPlaylists.SuspendLayout()
         Me.tabVideo.SuspendLayout()
@@ -1057,7 +1057,7 @@ Partial Class frmPreferences
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents TabControl1 As NFLTabControl
+    Friend WithEvents TabControl1 As SYRITRATabControl
     Friend WithEvents tabPlaylists As System.Windows.Forms.TabPage
     Friend WithEvents btnOK As System.Windows.Forms.Button
     Friend WithEvents btnCancel As System.Windows.Forms.Button
@@ -1068,7 +1068,7 @@ Partial Class frmPreferences
     Friend WithEvents chkPromptForComments As System.Windows.Forms.CheckBox
     Friend WithEvents tabMessaging As System.Windows.Forms.TabPage
     Friend WithEvents tabVideo As System.Windows.Forms.TabPage
-    Friend WithEvents txtBallsnapSeconds As CalmeTia.NFLTextBox
+    Friend WithEvents txtBallsnapSeconds As CalmeTia.SYRITRATextBox
     Friend WithEvents Label5 As System.Windows.Forms.Label
     Friend WithEvents tabSearch As System.Windows.Forms.TabPage
     Friend WithEvents tabUserInterface As System.Windows.Forms.TabPage
@@ -1083,19 +1083,19 @@ Partial Class frmPreferences
     Friend WithEvents radTabletLeft As System.Windows.Forms.RadioButton
     Friend WithEvents radTabletOff As System.Windows.Forms.RadioButton
     Friend WithEvents Label4 As System.Windows.Forms.Label
-    Friend WithEvents txtSpeedJumpingSeconds As CalmeTia.NFLTextBox
-    Friend WithEvents txtHttpListenerPort As CalmeTia.NFLTextBox
+    Friend WithEvents txtSpeedJumpingSeconds As CalmeTia.SYRITRATextBox
+    Friend WithEvents txtHttpListenerPort As CalmeTia.SYRITRATextBox
     Friend WithEvents Label12 As System.Windows.Forms.Label
     Friend WithEvents Label13 As System.Windows.Forms.Label
     Friend WithEvents tabCloud As System.Windows.Forms.TabPage
     Friend WithEvents radCloudEnable As System.Windows.Forms.RadioButton
     Friend WithEvents radCloudVideoEnable As System.Windows.Forms.RadioButton
     Friend WithEvents Label19 As System.Windows.Forms.Label
-    Friend WithEvents txtCloudVideoDownloadPath As CalmeTia.NFLTextBox
+    Friend WithEvents txtCloudVideoDownloadPath As CalmeTia.SYRITRATextBox
     Friend WithEvents radCloudVideoDisable As System.Windows.Forms.RadioButton
     Friend WithEvents Label14 As System.Windows.Forms.Label
     Friend WithEvents radCloudDisable As System.Windows.Forms.RadioButton
-    Friend WithEvents txtCloudServiceURL As CalmeTia.NFLTextBox
+    Friend WithEvents txtCloudServiceURL As CalmeTia.SYRITRATextBox
     Friend WithEvents Label15 As System.Windows.Forms.Label
     Friend WithEvents Label18 As System.Windows.Forms.Label
     Friend WithEvents radAllVideoClips As System.Windows.Forms.RadioButton
@@ -1113,7 +1113,7 @@ Partial Class frmPreferences
     Friend WithEvents chkShowSideline As System.Windows.Forms.CheckBox
     Friend WithEvents NflGroupBox5 As CalmeTia.NFLGroupBox
     Friend WithEvents Label20 As System.Windows.Forms.Label
-    Friend WithEvents txtCloudAPIServiceURL As CalmeTia.NFLTextBox
+    Friend WithEvents txtCloudAPIServiceURL As CalmeTia.SYRITRATextBox
     Friend WithEvents Label7 As System.Windows.Forms.Label
     Friend WithEvents panelCLoudVideoQuality As System.Windows.Forms.Panel
     Friend WithEvents radCloudVideoLow As System.Windows.Forms.RadioButton
@@ -1129,5 +1129,5 @@ Partial Class frmPreferences
     Friend WithEvents chkShowEndzone2Chunks As System.Windows.Forms.CheckBox
     Friend WithEvents chkShowEndzone2 As System.Windows.Forms.CheckBox
     Friend WithEvents lblSeasonUrl As Label
-    Friend WithEvents txtCloudApiSeasonUrl As NFLTextBox
+    Friend WithEvents txtCloudApiSeasonUrl As SYRITRATextBox
 End Class

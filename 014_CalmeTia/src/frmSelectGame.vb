@@ -1021,12 +1021,12 @@ Partial Class frmSelectGame
 
     Private Sub RefreshCurrentWeekFromCloud()
         Try
-            NFLLogging.Debug("RefreshCurrentWeekFromCloud: Starting", Nothing)
+            Models.SYRITRALogging.Debug("RefreshCurrentWeekFromCloud: Starting", Nothing)
             Dim targetLeague = Me.rcboLeague.Text
-            NFLLogging.Debug(String.Format("RefreshCurrentWeekFromCloud: targetLeague = {0}", targetLeague), Nothing)
+            Models.SYRITRALogging.Debug(String.Format("RefreshCurrentWeekFromCloud: targetLeague = {0}", targetLeague), Nothing)
             ' Cloud refresh runs only for the NFL with cloud video enabled.
             If Not gCloudVideoEnabled Or targetLeague <> "NFL" Then
-                NFLLogging.Debug("RefreshCurrentWeekFromCloud: cloud video not enabled or target league <> NFL...exiting", Nothing)
+                Models.SYRITRALogging.Debug("RefreshCurrentWeekFromCloud: cloud video not enabled or target league <> NFL...exiting", Nothing)
                 Exit Sub
             End If
 
@@ -1034,13 +1034,13 @@ Partial Class frmSelectGame
             Dim targetSeasonType = Me.rcboSeasonType.Text
             Dim targetWeek = Me.rcboWeek.Text
 
-            NFLLogging.Debug(String.Format("RefreshCurrentWeekFromCloud: targetSeason = {0}, targetSeasonType = {1}, targetWeek = {2}", targetSeason, targetSeasonType, targetWeek), Nothing)
+            Models.SYRITRALogging.Debug(String.Format("RefreshCurrentWeekFromCloud: targetSeason = {0}, targetSeasonType = {1}, targetWeek = {2}", targetSeason, targetSeasonType, targetWeek), Nothing)
 
             ' Nothing is deleted or queued unless season, type and week all have a value.
             If Not String.IsNullOrEmpty(targetSeason) AndAlso
                 Not String.IsNullOrEmpty(targetSeasonType) AndAlso
                 Not String.IsNullOrEmpty(targetWeek) Then
-                NFLLogging.Debug("RefreshCurrentWeekFromCloud: Deleting items from listview", Nothing)
+                Models.SYRITRALogging.Debug("RefreshCurrentWeekFromCloud: Deleting items from listview", Nothing)
                 Me.Cursor = Cursors.WaitCursor
                 For Each item As Telerik.WinControls.UI.ListViewDataItem In Me.rlvwGames.Items
                     Dim gameFile As String = CType(item.Value, CalmeTia.Models.Game).GameFileName
@@ -1053,15 +1053,15 @@ Partial Class frmSelectGame
                         File.Delete(gameFile)
                     End If
                 Next
-                NFLLogging.Debug("RefreshCurrentWeekFromCloud: Delete items from listview complete", Nothing)
-                NFLLogging.Debug("RefreshCurrentWeekFromCloud: Queueing download of files for week", Nothing)
+                Models.SYRITRALogging.Debug("RefreshCurrentWeekFromCloud: Delete items from listview complete", Nothing)
+                Models.SYRITRALogging.Debug("RefreshCurrentWeekFromCloud: Queueing download of files for week", Nothing)
                 CloudDownloadServiceAPI.QueueXmlDownload(targetLeague, targetSeason, targetSeasonType, targetWeek, Path.Combine(Path.GetFullPath(gCloudVideoDownloadPath), "Cloud"))
-                NFLLogging.Debug("RefreshCurrentWeekFromCloud: game file download enqueued", Nothing)
+                Models.SYRITRALogging.Debug("RefreshCurrentWeekFromCloud: game file download enqueued", Nothing)
                 RaiseEvent ShowCloudDownloadStatus(Me, "Connecting to Cloud...")
             End If
         Catch ex As Exception
             Trace.WriteLine("Error in function 'mnuRefreshGameXml_Click'. Error: " & ex.Message)
-            NFLLogging.[Error]("RefreshCurrentWeekFromCloud: error downloading files", ex)
+            Models.SYRITRALogging.[Error]("RefreshCurrentWeekFromCloud: error downloading files", ex)
             Telerik.WinControls.RadMessageBox.Show("Error downloading from cloud - " & ex.Message, "Cloud Download Error", MessageBoxButtons.OK, Telerik.WinControls.RadMessageIcon.Error)
         Finally
             Me.Cursor = Cursors.Arrow

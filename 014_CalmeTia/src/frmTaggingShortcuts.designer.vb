@@ -24,7 +24,7 @@ Partial Class frmTaggingShortcuts
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmTaggingShortcuts))
-        Me.GroupBox1 = New CalmeTia.SYRITRAGroupBox()
+        Me.GroupBox1 = New CalmeTia.NFLGroupBox()
         Me.btnAdd = New System.Windows.Forms.Button()
         Me.lblTargetPlaylist = New System.Windows.Forms.Label()
         Me.btnBrowse = New System.Windows.Forms.Button()
@@ -284,5 +284,5 @@ Partial Class frmTaggingShortcuts
     Friend WithEvents btnOK As System.Windows.Forms.Button
     Friend WithEvents btnCancel As System.Windows.Forms.Button
     Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
-    Friend GroupBox1 As SYRITRAGroupBox
+    Friend GroupBox1 As NFLGroupBox
 End Class

@@ -176,12 +176,12 @@ Public Class frmTelestrationTools
 
             lblLine.Font = New Font(lblLine.Font, FontStyle.Bold)
             lblLine.ForeColor = Color.Black
-        ElseIf mTelestration.Flag = SYRITRA.Telestration.DrawFlags.MouseDraw Then
+        ElseIf mTelestration.Flag = SYRITRA.Telestration.DrawFlags.PEN Then
             picPencilTool.BorderStyle = Windows.Forms.BorderStyle.FixedSingle
 
             lblPencil.Font = New Font(lblPencil.Font, FontStyle.Bold)
             lblPencil.ForeColor = Color.Black
-        ElseIf mTelestration.Flag = SYRITRA.Telestration.DrawFlags.Rectangle Then
+        ElseIf mTelestration.Flag = SYRITRA.Telestration.DrawFlags.RECT Then
             picRectangleTool.BorderStyle = Windows.Forms.BorderStyle.FixedSingle
 
             lblRectangle.Font = New Font(lblRectangle.Font, FontStyle.Bold)
@@ -221,7 +221,7 @@ Public Class frmTelestrationTools
 
         ' The order is: set the drawing flag, tell the presentation window, update the global,
         ' then persist it.
-        mTelestration.Flag = SYRITRA.Telestration.DrawFlags.MouseDraw
+        mTelestration.Flag = SYRITRA.Telestration.DrawFlags.PEN
         mPresentationMode.ChangedTelestrationTool(mTelestration.Flag)
         gTelestrationTool = mTelestration.Flag
 
@@ -313,7 +313,7 @@ Public Class frmTelestrationTools
         lblRectangle.Font = New Font(lblRectangle.Font, FontStyle.Bold)
         lblRectangle.ForeColor = Color.Black
 
-        mTelestration.Flag = SYRITRA.Telestration.DrawFlags.Rectangle
+        mTelestration.Flag = SYRITRA.Telestration.DrawFlags.RECT
         mPresentationMode.ChangedTelestrationTool(mTelestration.Flag)
         gTelestrationTool = mTelestration.Flag
 

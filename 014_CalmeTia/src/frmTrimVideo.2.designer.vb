@@ -20,17 +20,17 @@ Partial Class frmTrimVideo
     Friend WithEvents btnAddLeader As System.Windows.Forms.Button
     Friend WithEvents btnAddTrailer As System.Windows.Forms.Button
     Friend WithEvents oVideoTrimTrackBar As videoTrimTrackBar
-    Friend WithEvents GroupBox1 As SYRITRAGroupBox
+    Friend WithEvents GroupBox1 As NFLGroupBox
     Friend WithEvents btnAddClip As System.Windows.Forms.Button
     Friend WithEvents panelClips As System.Windows.Forms.Panel
     Friend WithEvents btnPrevMediaItem As System.Windows.Forms.Button
     Friend WithEvents btnNextMediaItem As System.Windows.Forms.Button
     Friend WithEvents cMnuClip As System.Windows.Forms.ContextMenuStrip
     Friend WithEvents mnuDelClip As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents SyritraGroupBox1 As SYRITRAGroupBox
+    Friend WithEvents SyritraGroupBox1 As NFLGroupBox
     Friend WithEvents panelTelestrations As System.Windows.Forms.Panel
     Friend WithEvents btnSaveTelestration As System.Windows.Forms.Button
-    Friend WithEvents drpSize As SYRITRAComboBox
+    Friend WithEvents drpSize As NFLComboBox
     Friend WithEvents picSpotlightTool As System.Windows.Forms.PictureBox
     Friend WithEvents Label3 As System.Windows.Forms.Label
     Friend WithEvents panelColorPicker As SYRITRAPanel

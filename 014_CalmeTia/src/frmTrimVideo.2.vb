@@ -60,14 +60,24 @@ Partial Public Class frmTrimVideo
     End Sub
 
 
-    Public Property curTool() As TelestrationTool
+    Public Property curTool() As frmTelestrationTools.TelestrationTool
         Get
             Return mcurTool
         End Get
-        Set(ByVal value As TelestrationTool)
+        Set(ByVal value As frmTelestrationTools.TelestrationTool)
             mcurTool = value
         End Set
     End Property
+
+    ''' <summary>
+    ''' The Xbox remote messages this dialog subscribes to carry their event arguments; the
+    ''' remote's buttons are not mapped to trim actions yet, so they are received and ignored.
+    ''' </summary>
+    Public Sub ReceiveMessage(messageType As Models.MessageType) Implements Models.ISubscriber.ReceiveMessage
+    End Sub
+
+    Public Sub ReceiveMessage(Of TMessage)(messageType As Models.MessageType, message As TMessage) Implements Models.ISubscriber.ReceiveMessage
+    End Sub
 
     ReadOnly Property SubscriberName As String Implements Models.ISubscriber.SubscriberName
         Get

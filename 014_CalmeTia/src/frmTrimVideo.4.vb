@@ -14,7 +14,7 @@ Partial Public Class frmTrimVideo
         Me.lblPencil.ForeColor = Color.Yellow
         curSelectedTool = picPencilTool
         curSelectedLabel = lblPencil
-        curTool = TelestrationTool.Pencil
+        curTool = frmTelestrationTools.TelestrationTool.Pencil
 
         mTelestration.Flag = gTelestrationTool
         mTelestration.Color = gTelestrationColor
@@ -54,49 +54,49 @@ Partial Public Class frmTrimVideo
             Me.lblArrow.ForeColor = Color.Yellow
             curSelectedTool = picArrowTool
             curSelectedLabel = lblArrow
-            curTool = TelestrationTool.Arrow
+            curTool = frmTelestrationTools.TelestrationTool.Arrow
         ElseIf mTelestration.Flag = 2 Then
             Me.picEllipseTool.BorderStyle = BorderStyle.FixedSingle
             Me.lblEllipse.Font = New Font(Me.lblEllipse.Font, FontStyle.Bold)
             Me.lblEllipse.ForeColor = Color.Yellow
             curSelectedTool = picEllipseTool
             curSelectedLabel = lblEllipse
-            curTool = TelestrationTool.Ellipse
+            curTool = frmTelestrationTools.TelestrationTool.Ellipse
         ElseIf mTelestration.Flag = 0 Then
             Me.picLineTool.BorderStyle = BorderStyle.FixedSingle
             Me.lblLine.Font = New Font(Me.lblLine.Font, FontStyle.Bold)
             Me.lblLine.ForeColor = Color.Yellow
             curSelectedTool = picLineTool
             curSelectedLabel = lblLine
-            curTool = TelestrationTool.Line
+            curTool = frmTelestrationTools.TelestrationTool.Line
         ElseIf mTelestration.Flag = 4 Then
             Me.picPencilTool.BorderStyle = BorderStyle.FixedSingle
             Me.lblPencil.Font = New Font(Me.lblPencil.Font, FontStyle.Bold)
             Me.lblPencil.ForeColor = Color.Yellow
             curSelectedTool = picPencilTool
             curSelectedLabel = lblPencil
-            curTool = TelestrationTool.Pencil
+            curTool = frmTelestrationTools.TelestrationTool.Pencil
         ElseIf mTelestration.Flag = 3 Then
             Me.picRectangleTool.BorderStyle = BorderStyle.FixedSingle
             Me.lblRectangle.Font = New Font(Me.lblRectangle.Font, FontStyle.Bold)
             Me.lblRectangle.ForeColor = Color.Yellow
             curSelectedTool = picRectangleTool
             curSelectedLabel = lblRectangle
-            curTool = TelestrationTool.Rectangle
+            curTool = frmTelestrationTools.TelestrationTool.Rectangle
         ElseIf mTelestration.Flag = 5 Then
             Me.picSpotlightTool.BorderStyle = BorderStyle.FixedSingle
             Me.lblSpotlight.Font = New Font(Me.lblSpotlight.Font, FontStyle.Bold)
             Me.lblSpotlight.ForeColor = Color.Yellow
             curSelectedTool = picSpotlightTool
             curSelectedLabel = lblSpotlight
-            curTool = TelestrationTool.Spotlight
+            curTool = frmTelestrationTools.TelestrationTool.Spotlight
         ElseIf mTelestration.Flag = 6 Then
             Me.picXTool.BorderStyle = BorderStyle.FixedSingle
             Me.lblX.Font = New Font(Me.lblX.Font, FontStyle.Bold)
             Me.lblX.ForeColor = Color.Yellow
             curSelectedTool = picXTool
             curSelectedLabel = lblX
-            curTool = TelestrationTool.X
+            curTool = frmTelestrationTools.TelestrationTool.X
         End If
 
         ' A new telestration starts with a duration of 0.
@@ -236,7 +236,7 @@ Partial Public Class frmTrimVideo
         curSelectedLabel.Font = New Font(curSelectedLabel.Font, FontStyle.Regular)
         curSelectedTool = picPencilTool
         curSelectedLabel = lblPencil
-        curTool = TelestrationTool.Pencil
+        curTool = frmTelestrationTools.TelestrationTool.Pencil
         ClearAllTools()
         ClearAllLabels()
         Me.picPencilTool.BorderStyle = BorderStyle.FixedSingle
@@ -244,7 +244,7 @@ Partial Public Class frmTrimVideo
         Me.lblPencil.ForeColor = Color.Yellow
         ' The saved flag is compared with the numbers 0 to 6 in InitTelestration to restore the
         ' tool. A change to a DrawFlags value must be matched in those branches.
-        mTelestration.Flag = SYRITRA.Telestration.DrawFlags.PencilFromLastPoint
+        mTelestration.Flag = SYRITRA.Telestration.DrawFlags.PEN
         gTelestrationTool = mTelestration.Flag
         InsertConfigValue("TelestrationTool", gTelestrationTool, "User.config", "")
     End Sub
@@ -255,7 +255,7 @@ Partial Public Class frmTrimVideo
         curSelectedLabel.Font = New Font(curSelectedLabel.Font, FontStyle.Regular)
         curSelectedTool = picLineTool
         curSelectedLabel = lblLine
-        curTool = TelestrationTool.Line
+        curTool = frmTelestrationTools.TelestrationTool.Line
         ClearAllTools()
         ClearAllLabels()
         Me.picLineTool.BorderStyle = BorderStyle.FixedSingle
@@ -271,7 +271,7 @@ Partial Public Class frmTrimVideo
         curSelectedLabel.Font = New Font(curSelectedLabel.Font, FontStyle.Regular)
         curSelectedTool = picArrowTool
         curSelectedLabel = lblArrow
-        curTool = TelestrationTool.Arrow
+        curTool = frmTelestrationTools.TelestrationTool.Arrow
         ClearAllTools()
         ClearAllLabels()
         Me.picArrowTool.BorderStyle = BorderStyle.FixedSingle
@@ -287,7 +287,7 @@ Partial Public Class frmTrimVideo
         curSelectedLabel.Font = New Font(curSelectedLabel.Font, FontStyle.Regular)
         curSelectedTool = picEllipseTool
         curSelectedLabel = lblEllipse
-        curTool = TelestrationTool.Ellipse
+        curTool = frmTelestrationTools.TelestrationTool.Ellipse
         ClearAllTools()
         ClearAllLabels()
         Me.picEllipseTool.BorderStyle = BorderStyle.FixedSingle
@@ -303,13 +303,13 @@ Partial Public Class frmTrimVideo
         curSelectedLabel.Font = New Font(curSelectedLabel.Font, FontStyle.Regular)
         curSelectedTool = picRectangleTool
         curSelectedLabel = lblRectangle
-        curTool = TelestrationTool.Rectangle
+        curTool = frmTelestrationTools.TelestrationTool.Rectangle
         ClearAllTools()
         ClearAllLabels()
         Me.picRectangleTool.BorderStyle = BorderStyle.FixedSingle
         Me.lblRectangle.Font = New Font(Me.lblRectangle.Font, FontStyle.Bold)
         Me.lblRectangle.ForeColor = Color.Yellow
-        mTelestration.Flag = SYRITRA.Telestration.DrawFlags.Rectangle
+        mTelestration.Flag = SYRITRA.Telestration.DrawFlags.RECT
         gTelestrationTool = mTelestration.Flag
         InsertConfigValue("TelestrationTool", gTelestrationTool, "User.config", "")
     End Sub
@@ -319,7 +319,7 @@ Partial Public Class frmTrimVideo
         curSelectedLabel.Font = New Font(curSelectedLabel.Font, FontStyle.Regular)
         curSelectedTool = picSpotlightTool
         curSelectedLabel = lblSpotlight
-        curTool = TelestrationTool.Spotlight
+        curTool = frmTelestrationTools.TelestrationTool.Spotlight
         ClearAllTools()
         ClearAllLabels()
         Me.picSpotlightTool.BorderStyle = BorderStyle.FixedSingle
@@ -333,7 +333,7 @@ Partial Public Class frmTrimVideo
         curSelectedLabel.Font = New Font(curSelectedLabel.Font, FontStyle.Regular)
         curSelectedTool = picXTool
         curSelectedLabel = lblX
-        curTool = TelestrationTool.X
+        curTool = frmTelestrationTools.TelestrationTool.X
         ClearAllTools()
         ClearAllLabels()
         Me.picXTool.BorderStyle = BorderStyle.FixedSingle

@@ -42,7 +42,7 @@ Partial Public Class frmTrimVideo
     Friend WithEvents lblX As Label
     Friend WithEvents lblEllipse As Label
     Friend WithEvents Label2 As Label
-    Friend WithEvents txtDurationTelestration As NFLTextBox
+    Friend WithEvents txtDurationTelestration As SYRITRATextBox
     Friend WithEvents btnClearTelestration As Button
     Friend WithEvents btnUpdateTelestration As Button
     Friend WithEvents cMnuTelestration As ContextMenuStrip
@@ -60,7 +60,7 @@ Partial Public Class frmTrimVideo
     Private mUnsavedData As Boolean
     Private mfrmSaveEditVideoClip As frmSaveEditVideoClip
 
-    Private mcurTool As TelestrationTool
+    Private mcurTool As frmTelestrationTools.TelestrationTool
 
     Dim curSelectedLabel As Label
 

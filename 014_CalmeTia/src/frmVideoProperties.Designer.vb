@@ -24,8 +24,8 @@ Partial Class frmVideoProperties
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
         Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
-        Me.NflPanel1 = New CalmeTia.NFLPanel()
-        Me.panelEndzone2 = New CalmeTia.NFLPanel()
+        Me.NflPanel1 = New CalmeTia.SYRITRAPanel()
+        Me.panelEndzone2 = New CalmeTia.SYRITRAPanel()
         Me.lblEnd2Chunks = New System.Windows.Forms.TextBox()
         Me.Label26 = New System.Windows.Forms.Label()
         Me.lblEnd2Full = New System.Windows.Forms.TextBox()
@@ -37,7 +37,7 @@ Partial Class frmVideoProperties
         Me.Label29 = New System.Windows.Forms.Label()
         Me.Label30 = New System.Windows.Forms.Label()
         Me.Label31 = New System.Windows.Forms.Label()
-        Me.panelAll29 = New CalmeTia.NFLPanel()
+        Me.panelAll29 = New CalmeTia.SYRITRAPanel()
         Me.lblAll29Chunks = New System.Windows.Forms.TextBox()
         Me.Label1 = New System.Windows.Forms.Label()
         Me.lblAll29Full = New System.Windows.Forms.TextBox()
@@ -49,7 +49,7 @@ Partial Class frmVideoProperties
         Me.Label11 = New System.Windows.Forms.Label()
         Me.Label16 = New System.Windows.Forms.Label()
         Me.Label21 = New System.Windows.Forms.Label()
-        Me.panelSideline = New CalmeTia.NFLPanel()
+        Me.panelSideline = New CalmeTia.SYRITRAPanel()
         Me.lblSidChunks = New System.Windows.Forms.TextBox()
         Me.Label24 = New System.Windows.Forms.Label()
         Me.lblSidRel = New System.Windows.Forms.TextBox()
@@ -61,7 +61,7 @@ Partial Class frmVideoProperties
         Me.Label8 = New System.Windows.Forms.Label()
         Me.Label9 = New System.Windows.Forms.Label()
         Me.Label10 = New System.Windows.Forms.Label()
-        Me.panelScoreboard = New CalmeTia.NFLPanel()
+        Me.panelScoreboard = New CalmeTia.SYRITRAPanel()
         Me.lblScoChunks = New System.Windows.Forms.TextBox()
         Me.Label25 = New System.Windows.Forms.Label()
         Me.lblScoRel = New System.Windows.Forms.TextBox()
@@ -73,7 +73,7 @@ Partial Class frmVideoProperties
         Me.Label3 = New System.Windows.Forms.Label()
         Me.Label4 = New System.Windows.Forms.Label()
         Me.Label5 = New System.Windows.Forms.Label()
-        Me.panelTV = New CalmeTia.NFLPanel()
+        Me.panelTV = New CalmeTia.SYRITRAPanel()
         Me.lblTVChunks = New System.Windows.Forms.TextBox()
         Me.Label22 = New System.Windows.Forms.Label()
         Me.lblTVFull = New System.Windows.Forms.TextBox()
@@ -85,7 +85,7 @@ Partial Class frmVideoProperties
         Me.Label18 = New System.Windows.Forms.Label()
         Me.Label19 = New System.Windows.Forms.Label()
         Me.Label20 = New System.Windows.Forms.Label()
-        Me.panelEndzone = New CalmeTia.NFLPanel()
+        Me.panelEndzone = New CalmeTia.SYRITRAPanel()
         Me.lblEndChunks = New System.Windows.Forms.TextBox()
         Me.Label23 = New System.Windows.Forms.Label()
         Me.lblEndFull = New System.Windows.Forms.TextBox()
@@ -97,7 +97,7 @@ Partial Class frmVideoProperties
         Me.Label13 = New System.Windows.Forms.Label()
         Me.Label14 = New System.Windows.Forms.Label()
         Me.Label15 = New System.Windows.Forms.Label()
-        Me.NflPanel2 = New CalmeTia.NFLPanel()
+        Me.NflPanel2 = New CalmeTia.SYRITRAPanel()
         Me.txtDescription = New System.Windows.Forms.RichTextBox()
         Me.btnOK = New System.Windows.Forms.Button()
         Me.NflPanel1.SuspendLayout()
@@ -1113,10 +1113,10 @@ Partial Class frmVideoProperties
     End Sub
 
     Friend WithEvents ToolTip1 As ToolTip
-    Friend WithEvents NflPanel2 As NFLPanel
+    Friend WithEvents NflPanel2 As SYRITRAPanel
     Friend WithEvents txtDescription As RichTextBox
-    Friend WithEvents NflPanel1 As NFLPanel
-    Friend WithEvents panelAll29 As NFLPanel
+    Friend WithEvents NflPanel1 As SYRITRAPanel
+    Friend WithEvents panelAll29 As SYRITRAPanel
     Friend WithEvents lblAll29Full As TextBox
     Friend WithEvents lblAll29Rel As TextBox
     Friend WithEvents lblAll29MarkOut As TextBox
@@ -1126,7 +1126,7 @@ Partial Class frmVideoProperties
     Friend WithEvents Label11 As Label
     Friend WithEvents Label16 As Label
     Friend WithEvents Label21 As Label
-    Friend WithEvents panelSideline As NFLPanel
+    Friend WithEvents panelSideline As SYRITRAPanel
     Friend WithEvents lblSidRel As TextBox
     Friend WithEvents lblSidMarkOut As TextBox
     Friend WithEvents lblSidMarkIn As TextBox
@@ -1136,7 +1136,7 @@ Partial Class frmVideoProperties
     Friend WithEvents Label8 As Label
     Friend WithEvents Label9 As Label
     Friend WithEvents Label10 As Label
-    Friend WithEvents panelScoreboard As NFLPanel
+    Friend WithEvents panelScoreboard As SYRITRAPanel
     Friend WithEvents lblScoRel As TextBox
     Friend WithEvents lblScoMarkOut As TextBox
     Friend WithEvents lblScoMarkIn As TextBox
@@ -1146,7 +1146,7 @@ Partial Class frmVideoProperties
     Friend WithEvents Label3 As Label
     Friend WithEvents Label4 As Label
     Friend WithEvents Label5 As Label
-    Friend WithEvents panelTV As NFLPanel
+    Friend WithEvents panelTV As SYRITRAPanel
     Friend WithEvents lblTVFull As TextBox
     Friend WithEvents lblTVRel As TextBox
     Friend WithEvents lblTVMarkOut As TextBox
@@ -1156,7 +1156,7 @@ Partial Class frmVideoProperties
     Friend WithEvents Label18 As Label
     Friend WithEvents Label19 As Label
     Friend WithEvents Label20 As Label
-    Friend WithEvents panelEndzone As NFLPanel
+    Friend WithEvents panelEndzone As SYRITRAPanel
     Friend WithEvents lblEndFull As TextBox
     Friend WithEvents lblEndRel As TextBox
     Friend WithEvents lblEndMarkOut As TextBox
@@ -1176,7 +1176,7 @@ Partial Class frmVideoProperties
     Friend WithEvents Label24 As Label
     Friend WithEvents lblScoChunks As TextBox
     Friend WithEvents Label25 As Label
-    Friend WithEvents panelEndzone2 As NFLPanel
+    Friend WithEvents panelEndzone2 As SYRITRAPanel
     Friend WithEvents lblEnd2Chunks As TextBox
     Friend WithEvents Label26 As Label
     Friend WithEvents lblEnd2Full As TextBox

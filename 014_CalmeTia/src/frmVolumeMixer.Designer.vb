@@ -25,7 +25,7 @@ Partial Class frmVolumeMixer
 		Me.components = New System.ComponentModel.Container()
 		Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmVolumeMixer))
 		Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
-		Me.GroupBox1 = New CalmeTia.SYRITRAGroupBox()
+		Me.GroupBox1 = New CalmeTia.NFLGroupBox()
 		Me.Label2 = New System.Windows.Forms.Label()
 		Me.Label1 = New System.Windows.Forms.Label()
 		Me.btnMuteVideoVolume = New Telerik.WinControls.UI.RadButton()
@@ -130,7 +130,7 @@ Partial Class frmVolumeMixer
 		Me.ResumeLayout(False)
 
 	End Sub
-	Friend WithEvents GroupBox1 As CalmeTia.SYRITRAGroupBox
+	Friend WithEvents GroupBox1 As CalmeTia.NFLGroupBox
 	Friend WithEvents sliderVideoVolume As System.Windows.Forms.TrackBar
 	Friend WithEvents btnMuteVideoVolume As Telerik.WinControls.UI.RadButton
 	Friend WithEvents Label2 As System.Windows.Forms.Label

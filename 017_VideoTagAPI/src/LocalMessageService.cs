@@ -4,6 +4,7 @@ using System.Text;
 using System.Threading;
 using System.Net.Sockets;
 using System.Diagnostics;
+using System.Configuration;
 using VideoTagCore;
 using VideoTagCore.Util;
 
@@ -14,6 +15,9 @@ namespace VideoTagAPI
         private Thread mThread;
 
         public static readonly LocalMessageService Default = new LocalMessageService();
+
+        // Where GK and PUSH messages go: the setting LocalMessageTargetAddress, else the broadcast address.
+        private static readonly IPAddress TargetAddress = IPAddress.Parse(ConfigurationManager.AppSettings["LocalMessageTargetAddress"] ?? IPAddress.Broadcast.ToString());
 
         private bool mRunning = true;
 
@@ -226,7 +230,7 @@ namespace VideoTagAPI
             try
             {
                 var sendBytes = Encoding.ASCII.GetBytes("GK|" + Process.GetCurrentProcess().Id + "|" + gameKey);
-                UdpServer.Send(sendBytes, sendBytes.Length, new IPEndPoint(IPAddress.Broadcast, 8888));
+                UdpServer.Send(sendBytes, sendBytes.Length, new IPEndPoint(TargetAddress, 8888));
             }
             catch
             {
@@ -239,7 +243,7 @@ namespace VideoTagAPI
             try
             {
                 var sendBytes = Encoding.ASCII.GetBytes("PUSH|" + Process.GetCurrentProcess().Id + "|" + gameKey + "|" + LocalNetworkUtil.CompressString(json));
-                UdpServer.Send(sendBytes, sendBytes.Length, new IPEndPoint(IPAddress.Broadcast, 8888));
+                UdpServer.Send(sendBytes, sendBytes.Length, new IPEndPoint(TargetAddress, 8888));
             }
             catch
             {

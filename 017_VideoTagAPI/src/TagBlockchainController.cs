@@ -118,10 +118,13 @@ namespace VideoTagAPI
                 };
 
 
-                //Make sure this is really a unique ID.
-                while (mCurrentInjuryBlockchain.Any(x => x.TagBlockGuid == block.TagBlockGuid))
+                //Make sure this is really a unique ID (locked, as the UDP thread may be merging into the chain).
+                lock (mBlockchainLock)
                 {
-                    block.TagBlockGuid = Guid.NewGuid();
+                    while (mCurrentInjuryBlockchain.Any(x => x.TagBlockGuid == block.TagBlockGuid))
+                    {
+                        block.TagBlockGuid = Guid.NewGuid();
+                    }
                 }
 
                 AddBlock(block);
@@ -146,10 +149,13 @@ namespace VideoTagAPI
                 };
 
 
-                //Make sure this is really a unique ID.
-                while (mCurrentInjuryBlockchain.Any(x => x.TagBlockGuid == block.TagBlockGuid))
+                //Make sure this is really a unique ID (locked, as the UDP thread may be merging into the chain).
+                lock (mBlockchainLock)
                 {
-                    block.TagBlockGuid = Guid.NewGuid();
+                    while (mCurrentInjuryBlockchain.Any(x => x.TagBlockGuid == block.TagBlockGuid))
+                    {
+                        block.TagBlockGuid = Guid.NewGuid();
+                    }
                 }
 
                 AddBlock(block);
@@ -216,7 +222,11 @@ namespace VideoTagAPI
         /// <returns></returns>
         internal static VideoTagCollection GetCurrentTags(VideoTagType videoTagType = VideoTagType.None)
         {
-            return CurrentInjuryBlockchain?.GetTagsByType(videoTagType);
+            // Locked, as the UDP thread may be merging a peer's chain into it.
+            lock (mBlockchainLock)
+            {
+                return CurrentInjuryBlockchain?.GetTagsByType(videoTagType);
+            }
         }
 
         /// <summary>
@@ -238,10 +248,13 @@ namespace VideoTagAPI
                 IsConfirmed = false
             };
 
-            //Make sure this is really a unique ID.
-            while (mCurrentInjuryBlockchain.Any(x => x.TagBlockGuid == blockToDelete.TagBlockGuid))
+            //Make sure this is really a unique ID (locked, as the UDP thread may be merging into the chain).
+            lock (mBlockchainLock)
             {
-                blockToDelete.TagBlockGuid = Guid.NewGuid();
+                while (mCurrentInjuryBlockchain.Any(x => x.TagBlockGuid == blockToDelete.TagBlockGuid))
+                {
+                    blockToDelete.TagBlockGuid = Guid.NewGuid();
+                }
             }
 
             AddBlock(blockToDelete);
@@ -430,14 +443,17 @@ namespace VideoTagAPI
         /// <param name="newBlock">The block to add.</param>
         static void AddBlock(TagBlock newBlock)
         {
-            //Set the previous hash to the hash of the latest block
-            newBlock.PreviousHash = mCurrentInjuryBlockchain.Count > 0 ? mCurrentInjuryBlockchain.Last().Hash() : "0";
+            lock (mBlockchainLock)
+            {
+                //Set the previous hash to the hash of the latest block
+                newBlock.PreviousHash = mCurrentInjuryBlockchain.Count > 0 ? mCurrentInjuryBlockchain.Last().Hash() : "0";
 
-            //Add to local
-            mCurrentInjuryBlockchain.Add(newBlock);
+                //Add to local
+                mCurrentInjuryBlockchain.Add(newBlock);
 
-            //Sync with other clients
-            LocalMessageService.Default.SendPush(mCurrentInjuryBlockchain.GameKey, Serialize.ToJson(mCurrentInjuryBlockchain));
+                //Sync with other clients
+                LocalMessageService.Default.SendPush(mCurrentInjuryBlockchain.GameKey, Serialize.ToJson(mCurrentInjuryBlockchain));
+            }
 
             //Notify any waiters that the blockchain has changed
             TagAPI.OnInjuryBlockchainUpdated(CurrentGameKey);

@@ -255,7 +255,7 @@ namespace VideoTagAPI
 					Console.WriteLine("Web Service Method: Subscribe");
 				}
 
-				mService.Subscribe(currentGameKey);
+				mService.Subscribe();
 				if (!WebServiceHeartbeat.Running)
 				{
 					WebServiceHeartbeat.Start(heartbeatTimer_Elapsed);

@@ -88,7 +88,7 @@ Public Class CameraSourceHelpers
             Case JalnoTra.VideoSource.Network
                 vSource = CameraSourceId.Truck
             ' The press-box scoreboard feed maps to the plain Scoreboard source.
-            Case JalnoTra.VideoSource.Scoreboard_Press_Box
+            Case JalnoTra.VideoSource.Scoreboard
                 vSource = CameraSourceId.Scoreboard
             Case JalnoTra.VideoSource.Sideline
                 vSource = CameraSourceId.Sideline

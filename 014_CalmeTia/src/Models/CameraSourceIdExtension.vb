@@ -8,6 +8,7 @@ Namespace Models
         ''' none. A value that matches no named member gives its number as text, since GetMember
         ''' finds nothing.
         ''' </summary>
+        <System.Runtime.CompilerServices.Extension()>
         Public Function Description(csid As CameraSourceId) As String
             Dim enumType = csid.GetType()
             If Not enumType.IsEnum Then
@@ -27,6 +28,7 @@ Namespace Models
         ''' True only when the member carries StandardCameraSourceAttribute. Values that match no
         ''' named member return False.
         ''' </summary>
+        <System.Runtime.CompilerServices.Extension()>
         Public Function IsStandardCameraSource(csid As CameraSourceId) As Boolean
             Dim enumType = csid.GetType()
             If Not enumType.IsEnum Then

@@ -15,6 +15,7 @@ Namespace Models
         ''' There is no payload argument, so this call passes only the message type and the sender.
         ''' </summary>
         Sub Notify(sender As Object, messageType As MessageType)
+        Sub Notify(Of TMessage)(sender As Object, messageType As MessageType, message As TMessage)
 
     End Interface
     ''' <summary>

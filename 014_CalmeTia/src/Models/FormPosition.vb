@@ -66,9 +66,9 @@ Public Class FormPositions
     Private Shared Sub SaveFormPosition(formPosition As FormPosition)
         Dim fileName As String = ""
         Try
-            ' Cutting at the last backslash drops the version folder of UserAppDataPath, so every
+            ' Cutting at the last path separator drops the version folder of UserAppDataPath, so every
             ' version of the application shares one file.
-            fileName = IO.Path.Combine(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf("\")), "User.config")
+            fileName = IO.Path.Combine(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)), "User.config")
             ' On first run this creates a configuration/appsettings skeleton so the lookups below
             ' find the appsettings node.
             If Not IO.File.Exists(fileName) Then

@@ -4,7 +4,7 @@ Imports System.Xml
 Namespace Models
 Public Class GameHelpers
 
-    Friend Shared Function GetXmlVersionFromFileName(gameFileName As String) As Global.eXMLVersion
+    Friend Shared Function GetXmlVersionFromFileName(gameFileName As String) As [Global].eXMLVersion
         ' Only names ending exactly in "_v3.xml" count as v3. Every other name is treated as v2.
         If gameFileName.Right(7) = "_v3.xml" Then
             Return eXMLVersion.v3
@@ -23,7 +23,7 @@ Public Class GameHelpers
         ' priority. Returns an empty string when no online path has a match.
         For Each videoPath As VideoPath In gArrVideoBasePath
 
-            If videoPath.State = VideoPathState.Online Then
+            If videoPath.State = VideoPathState.Connected Then
 
                 Dim gamePath = Path.Combine(videoPath.Path, league, season, seasonType, week.ToWeekKeyString())
                 If IO.Directory.Exists(gamePath) Then
@@ -54,7 +54,7 @@ Public Class GameHelpers
 
     End Function
 
-    Friend Shared Function LoadGameFromXml(gameFileName As String, xmlDoc As XmlDocument, version As Global.eXMLVersion, Optional loadPlays As Boolean = True) As Game
+    Friend Shared Function LoadGameFromXml(gameFileName As String, xmlDoc As XmlDocument, version As [Global].eXMLVersion, Optional loadPlays As Boolean = True) As Game
 
         Dim game = New Game
 

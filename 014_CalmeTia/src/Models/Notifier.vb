@@ -68,7 +68,7 @@ Namespace Models
             Notify(sender, messageType)
         End Sub
 
-        Friend Sub Notify(Of TMessage)(sender As Object, messageType As MessageType, message As TMessage)
+        Friend Sub Notify(Of TMessage)(sender As Object, messageType As MessageType, message As TMessage) Implements INotifier.Notify
             If subscribers.ContainsKey(messageType) Then
                 Dim subscriberList As List(Of ISubscriber) = subscribers(messageType)
                 For Each subscriber As ISubscriber In subscriberList

@@ -380,7 +380,7 @@ Public Class PlayHelpers
             If (Not CameraNode.Attributes("ID") Is Nothing AndAlso CameraNode.Attributes("ID").Value <> "") Then
                 ' Enum.Parse throws for a name that is not a CameraSourceId member, which aborts
                 ' the whole load.
-                camerasource.CameraSourceId = CType([Enum].Parse(GetType(CameraSourceId), CameraNode.Attributes("ID").Value), CameraSourceId)
+                camerasource.CameraSourceId = CType(System.Enum.Parse(GetType(CameraSourceId), CameraNode.Attributes("ID").Value), CameraSourceId)
             End If
 
             If (Not CameraNode.Attributes("Name") Is Nothing AndAlso CameraNode.Attributes("Name").Value <> "") Then
@@ -603,8 +603,8 @@ Public Class PlayHelpers
         play.SiteRoofType = game.SiteRoofType
         ' A blank play type becomes Pregame. Any other text must name an enumPlayType member or
         ' Enum.Parse throws.
-        play.PlayTypeHome = If(Not String.IsNullOrEmpty(playNode.Attributes("PlayTypeHome").Value), [Enum].Parse(GetType(Play.enumPlayType), playNode.Attributes("PlayTypeHome").Value), Play.enumPlayType.Pregame)
-        play.PlayTypeVisit = If(Not String.IsNullOrEmpty(playNode.Attributes("PlayTypeVisit").Value), [Enum].Parse(GetType(Play.enumPlayType), playNode.Attributes("PlayTypeVisit").Value), Play.enumPlayType.Pregame)
+        play.PlayTypeHome = If(Not String.IsNullOrEmpty(playNode.Attributes("PlayTypeHome").Value), System.Enum.Parse(GetType(Play.enumPlayType), playNode.Attributes("PlayTypeHome").Value), Play.enumPlayType.Pregame)
+        play.PlayTypeVisit = If(Not String.IsNullOrEmpty(playNode.Attributes("PlayTypeVisit").Value), System.Enum.Parse(GetType(Play.enumPlayType), playNode.Attributes("PlayTypeVisit").Value), Play.enumPlayType.Pregame)
         ' This call must follow the TimeOfDay, GameDate and game start assignments above, which it
         ' reads.
         SetDateTimeText(play)

@@ -71,7 +71,7 @@ Namespace Models
     ''' <summary>
     ''' Carries the play and its video clip when an entry in a playlist is selected.
     ''' </summary>
-    Friend Class PlaylistPlaySelectedEventArgs
+    Public Class PlaylistPlaySelectedEventArgs
         Inherits EventArgs
 
         Friend Property Play As Play

@@ -493,7 +493,7 @@ Partial Public Class PlayListControl
 
             ' Reached only when no play matches.
             RadMessageBox.Show("Search value """ & searchText & """ was not found.",
-                               Global.gAppName, MessageBoxButtons.OK, RadMessageIcon.Info)
+                               [Global].gAppName, MessageBoxButtons.OK, RadMessageIcon.Info)
 
         Catch ex As Exception
             Me.logger.Error(ex)
@@ -783,7 +783,7 @@ Partial Public Class PlayListControl
         Catch ex As Exception
             CalmeTia.Models.SYRITRALogging.Error(String.Format("Error determining if drop target is valid: {0}", ex.Message), ex)
             RadMessageBox.Show(String.Format("Error determining if drop target is valid: {0}", ex.Message),
-                           Global.gAppName, MessageBoxButtons.OK, RadMessageIcon.Info)
+                           [Global].gAppName, MessageBoxButtons.OK, RadMessageIcon.Info)
         End Try
     End Sub
 
@@ -840,7 +840,7 @@ Partial Public Class PlayListControl
         Catch ex As Exception
             CalmeTia.Models.SYRITRALogging.Error(String.Format("Error dropping selected plays: {0}", ex.Message), ex)
             RadMessageBox.Show(String.Format("Error dropping plays on target: {0}", ex.Message),
-                           Global.gAppName, MessageBoxButtons.OK, RadMessageIcon.Info)
+                           [Global].gAppName, MessageBoxButtons.OK, RadMessageIcon.Info)
         End Try
     End Sub
 

@@ -77,19 +77,19 @@ Partial Public Class PlaySelectorControl
         End If
     End Sub
 
-    Private Sub PlayFileMediaAtEndChunks(ByVal curMedia As String, ByVal oMediaFile As MediaFile)
+    Private Sub PlayFileMediaAtEndChunks(ByVal curMedia As String, ByVal oMediaFile As Chunk.MediaFile)
         Dim videoIndexForm As Form = Nothing
 
         If IO.File.Exists(oMediaFile.FullPath) Then
 
-            NFLLogging.Debug("PlayFileMediaAtEndChunks: Start", Nothing)
-            NFLLogging.Debug("PlayFileMediaAtEndChunks: Checking for index file", Nothing)
+            Models.SYRITRALogging.Debug("PlayFileMediaAtEndChunks: Start", Nothing)
+            Models.SYRITRALogging.Debug("PlayFileMediaAtEndChunks: Checking for index file", Nothing)
             CheckForIndexFile(oMediaFile.FullPath, videoIndexForm)
 
             Me.Cursor = Cursors.WaitCursor
-            NFLLogging.Debug($"PlayFileMediaAtEndChunks: Setting current media {oMediaFile.FullPath}", Nothing)
+            Models.SYRITRALogging.Debug($"PlayFileMediaAtEndChunks: Setting current media {oMediaFile.FullPath}", Nothing)
             Dim successfullyLoaded = presentationMode.SetCurrentMedia(oMediaFile)
-            NFLLogging.Debug("PlayFileMediaAtEndChunks: Current media set", Nothing)
+            Models.SYRITRALogging.Debug("PlayFileMediaAtEndChunks: Current media set", Nothing)
             If Not successfullyLoaded Then
                 DisplayMediaNotLoadedMessage()
             End If
@@ -102,13 +102,13 @@ Partial Public Class PlaySelectorControl
 
             End Try
 
-            NFLLogging.Debug("PlayFileMediaAtEndChunks: Setting top/bottom text size", Nothing)
+            Models.SYRITRALogging.Debug("PlayFileMediaAtEndChunks: Setting top/bottom text size", Nothing)
             If Me.prevAspectRatioWidth <> Me.CalroMex.VideoAspectRatioWidth Then
                 SetTopBottomTextSize()
                 Me.prevAspectRatioWidth = Me.CalroMex.VideoAspectRatioWidth
             End If
 
-            NFLLogging.Debug("PlayFileMediaAtEndChunks: Starting playback", Nothing)
+            Models.SYRITRALogging.Debug("PlayFileMediaAtEndChunks: Starting playback", Nothing)
             If Me._currentPlayRate <> 0.0 Then
                 VideoPlay(Me._currentPlayRate)
             Else
@@ -118,14 +118,14 @@ Partial Public Class PlaySelectorControl
 
             ' PME-36 - Revised code to have the player unload the previous media properly
             If curMedia <> oMediaFile.FullPath And curMedia <> "" Then
-                NFLLogging.Debug($"PlayFileMediaAtEndChunks: Using presentation mode to unload media {curMedia}", Nothing)
+                Models.SYRITRALogging.Debug($"PlayFileMediaAtEndChunks: Using presentation mode to unload media {curMedia}", Nothing)
                 presentationMode.UnloadMedia(curMedia)
             End If
 
         Else
             ShowVideoNotFound(oMediaFile.FullPath, GetSelectedPlayShots())
         End If
-        NFLLogging.Debug("PlayFileMediaAtEndChunks: Complete", Nothing)
+        Models.SYRITRALogging.Debug("PlayFileMediaAtEndChunks: Complete", Nothing)
     End Sub
 
     ''' <summary>
@@ -133,7 +133,7 @@ Partial Public Class PlaySelectorControl
     ''' none is found, it ends at the start index + 1: starting at 3, it ends at 4. CShort throws on
     ''' an index above 32767.
     ''' </summary>
-    Private Function GetPrevMediaFile(ByVal oVideoClip As VideoClip) As MediaFile
+    Private Function GetPrevMediaFile(ByVal oVideoClip As VideoClip) As Chunk.MediaFile
         Dim prevChunk As Short = CShort(currentChunkIndex)
         Dim oMediaFile As MediaFile = Nothing
 

@@ -582,7 +582,7 @@ Namespace UserControls
             gMPLManager = New MediaPlayListManager
             gMPLManager.ConnectionString = CStr(gSqlConnsAppConfig.Item("GamevideoUser"))
             ' Playlists are loaded for the current Windows account name.
-            gMPLManager.Load(Security.Principal.WindowsIdentity.GetCurrent.Name)
+            gMPLManager.Load(System.Security.Principal.WindowsIdentity.GetCurrent.Name)
 
             Try
 

@@ -92,7 +92,7 @@ Namespace UserControls
                             ' Both source strings are parsed to CameraSourceId, ignoring case, so
                             ' names that differ only in case, or a name and its numeric value,
                             ' still match. A string that is neither makes Enum.Parse throw.
-                            Dim newVideoClip = Me.CurrentPlay.VideoClips.Where(Function(clip) CType([Enum].Parse(GetType(CameraSourceId), clip.LocationCameraSourceID, True), CameraSourceId) = CType([Enum].Parse(GetType(CameraSourceId), targetClip.Source, True), CameraSourceId)).FirstOrDefault()
+                            Dim newVideoClip = Me.CurrentPlay.VideoClips.Where(Function(clip) CType(System.Enum.Parse(GetType(CameraSourceId), clip.LocationCameraSourceID, True), CameraSourceId) = CType(System.Enum.Parse(GetType(CameraSourceId), targetClip.Source, True), CameraSourceId)).FirstOrDefault()
                             If newVideoClip IsNot Nothing Then
                                 Me.ClearCurrentCameraAngleHighlight()
                                 currentVideoClipIndex = Me.CurrentPlay.VideoClips.IndexOf(newVideoClip)

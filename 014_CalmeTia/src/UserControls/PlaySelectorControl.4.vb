@@ -427,7 +427,7 @@ Namespace UserControls
                                         include = True
                                     End If
                                 ElseIf UCase(srcClip.Source) = "NETWORK" Then 'gvAll
-                                    newClip.VideoSource = JalnoTra.VideoSource.Truck
+                                    newClip.VideoSource = JalnoTra.VideoSource.Network
                                     If Me.cameraAngleThumbs.GetCameraAngle(CameraSourceId.Truck).IsSelected Then
                                         include = True
                                     End If

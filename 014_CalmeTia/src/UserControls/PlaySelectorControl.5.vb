@@ -201,8 +201,8 @@ Namespace UserControls
             Dim mediafilefullpath As String = ""
             Dim destFileName As String = ""
             Dim clipsArray As New ArrayList
-            Dim returnCode As Global.eExtractReturnCodes
-            returnCode = Global.eExtractReturnCodes.Success
+            Dim returnCode As [Global].eExtractReturnCodes
+            returnCode = [Global].eExtractReturnCodes.Success
             Dim clipCount As Integer = 1
             Try
                 ' reset media player object
@@ -328,7 +328,7 @@ Namespace UserControls
                             clipsArray.Add(destFileName)
                             ' A missing media file still takes a number and a name, but marks the
                             ' whole run as partial success.
-                            returnCode = Global.eExtractReturnCodes.Success_Some_Media_Files_Not_Found
+                            returnCode = [Global].eExtractReturnCodes.Success_Some_Media_Files_Not_Found
                         End If
 
                         ' The counter advances for found and missing clips alike, so numbers stay
@@ -340,7 +340,7 @@ Namespace UserControls
                 If extractErrorCode <> 0 Then
                     ' If there was an extract error, show error message
                     RadMessageBox.Show("Video Clip extraction encountered an error." & vbNewLine & vbNewLine & returnCode.ToString, gAppName, MessageBoxButtons.OK, RadMessageIcon.Error)
-                ElseIf returnCode = Global.eExtractReturnCodes.Success_Some_Media_Files_Not_Found Then
+                ElseIf returnCode = [Global].eExtractReturnCodes.Success_Some_Media_Files_Not_Found Then
                     RadMessageBox.Show("Video Clip extraction completed however some video clips were unable to be extracted.", gAppName, MessageBoxButtons.OK, RadMessageIcon.Info)
                 Else
                     If showSuccess Then

@@ -144,13 +144,13 @@ Partial Public Class PlaySelectorControl
                             ' Other sources drop "Coach" and must then match a VideoSource name
                             ' exactly, so "CoachEndZone" becomes EndZone. An unknown name makes
                             ' Enum.Parse throw, and the whole export reports failure.
-                            vid.VideoSource = DirectCast([Enum].Parse(GetType(JalnoTra.VideoSource), Replace(_vc.Source, "Coach", "")), JalnoTra.VideoSource)
+                            vid.VideoSource = DirectCast(System.Enum.Parse(GetType(JalnoTra.VideoSource), Replace(_vc.Source, "Coach", "")), JalnoTra.VideoSource)
                         End If
 
 
                         ' A missing orientation is parsed as "None"; any other unknown value
                         ' throws like the source above.
-                        vid.Orientation = DirectCast([Enum].Parse(GetType(JalnoTra.Orientation), If(_vc.Orientation, "None")), JalnoTra.Orientation)
+                        vid.Orientation = DirectCast(System.Enum.Parse(GetType(JalnoTra.Orientation), If(_vc.Orientation, "None")), JalnoTra.Orientation)
                         ' One running index is shared by every item in the playlist, so names stay
                         ' unique across plays and angles. Index 3 and clip "Drill" in folder "Red
                         ' Zone (42)" give "Red Zone (42)\3_Drill".
@@ -164,7 +164,7 @@ Partial Public Class PlaySelectorControl
                     ' gives "Red Zone (42)\4_57000_123_Scoreboard".
                     If cameraAngleThumbs.IsCameraAngleSelected(Models.CameraSourceId.Scoreboard) Then
                         Dim vid As New JalnoTra.Play
-                        vid.League = GetLeague(Play.League)
+                        vid.League = Helpers.GetLeague(Play.League)
                         vid.GameKey = Play.Gamekey
                         vid.PlayID = Play.PlayId
                         vid.Name = Play.ToString()
@@ -178,7 +178,7 @@ Partial Public Class PlaySelectorControl
 
                     If cameraAngleThumbs.IsCameraAngleSelected(Models.CameraSourceId.Sideline) Then
                         Dim vid As New JalnoTra.Play
-                        vid.League = GetLeague(Play.League)
+                        vid.League = Helpers.GetLeague(Play.League)
                         vid.GameKey = Play.Gamekey
                         vid.PlayID = Play.PlayId
                         vid.Name = Play.ToString()
@@ -192,7 +192,7 @@ Partial Public Class PlaySelectorControl
 
                     If cameraAngleThumbs.IsCameraAngleSelected(Models.CameraSourceId.EndZone) Then
                         Dim vid As New JalnoTra.Play
-                        vid.League = GetLeague(Play.League)
+                        vid.League = Helpers.GetLeague(Play.League)
                         vid.GameKey = Play.Gamekey
                         vid.PlayID = Play.PlayId
                         vid.Name = Play.ToString()
@@ -206,7 +206,7 @@ Partial Public Class PlaySelectorControl
 
                     If cameraAngleThumbs.IsCameraAngleSelected(Models.CameraSourceId.EndZone2) Then
                         Dim vid As New JalnoTra.Play
-                        vid.League = GetLeague(Play.League)
+                        vid.League = Helpers.GetLeague(Play.League)
                         vid.GameKey = Play.Gamekey
                         vid.PlayID = Play.PlayId
                         vid.Name = Play.ToString()
@@ -220,7 +220,7 @@ Partial Public Class PlaySelectorControl
 
                     If cameraAngleThumbs.IsCameraAngleSelected(Models.CameraSourceId.Truck) Then
                         Dim vid As New JalnoTra.Play
-                        vid.League = GetLeague(Play.League)
+                        vid.League = Helpers.GetLeague(Play.League)
                         vid.GameKey = Play.Gamekey
                         vid.PlayID = Play.PlayId
                         vid.Name = Play.ToString()
@@ -236,7 +236,7 @@ Partial Public Class PlaySelectorControl
 
                     If cameraAngleThumbs.IsCameraAngleSelected(Models.CameraSourceId.All29) Then
                         Dim vid As New JalnoTra.Play
-                        vid.League = GetLeague(Play.League)
+                        vid.League = Helpers.GetLeague(Play.League)
                         vid.GameKey = Play.Gamekey
                         vid.PlayID = Play.PlayId
                         vid.Name = Play.ToString()
@@ -341,13 +341,13 @@ Partial Public Class PlaySelectorControl
     Private Sub ShowVideoNotFoundAttendee(relPath As String) Handles presentationMode.videoNotFoundEvent
         Try
             If rlblVideoNotFound.InvokeRequired Then
-                Me.Invoke(New Action(CType(Sub()
+                Me.Invoke(New System.Action(CType(Sub()
                                                Try
                                                    ShowVideoNotFound(relPath, "")
                                                Catch ex As Exception
                                                    logger.Error(ex)
                                                End Try
-                                           End Sub, Action)))
+                                           End Sub, System.Action)))
             Else
                 Try
                     ShowVideoNotFound(relPath, "")
@@ -428,8 +428,8 @@ Partial Public Class PlaySelectorControl
 
         videoClip = oPlay.VideoClips.Item(currentVideoClipIndex)
 
-        For Each oVideoBaseDir As Global.VideoPath In gArrVideoBasePath
-            If (oVideoBaseDir.State <> Global.VideoPathState.Offline And oVideoBaseDir.State <> Global.VideoPathState.Disabled) AndAlso videoClip.RelativePath <> "" Then
+        For Each oVideoBaseDir As [Global].VideoPath In gArrVideoBasePath
+            If (oVideoBaseDir.State <> [Global].VideoPathState.Offline And oVideoBaseDir.State <> [Global].VideoPathState.Disabled) AndAlso videoClip.RelativePath <> "" Then
                 Dim lFullPath As String = Path.Combine(oVideoBaseDir.Path, Path.GetDirectoryName(videoClip.RelativePath))
                 If Directory.Exists(lFullPath) Then
                     Dim allFiles() As String
@@ -475,7 +475,7 @@ Partial Public Class PlaySelectorControl
     Private Sub HideVideoNotFound() Handles presentationMode.hideVideoNotFound
         Try
             If rlblVideoNotFound.InvokeRequired Then
-                rlblVideoNotFound.Invoke(New Action(CType(Sub()
+                rlblVideoNotFound.Invoke(New System.Action(CType(Sub()
                                                               Try
                                                                   rlblVideoNotFound.Visible = False
                                                                   rlblVideoNotFoundPath.Visible = False
@@ -483,7 +483,7 @@ Partial Public Class PlaySelectorControl
                                                               Catch ex As Exception
                                                                   logger.Error(ex)
                                                               End Try
-                                                          End Sub, Action)))
+                                                          End Sub, System.Action)))
             Else
                 Try
                     rlblVideoNotFound.Visible = False
@@ -523,7 +523,7 @@ Partial Public Class PlaySelectorControl
     Private Sub SetTopBottomTextSizeEvent() Handles presentationMode.eSetTopBottomTextSize
         Try
             If CalroMex.InvokeRequired Then
-                Me.Invoke(New Action(CType(Sub()
+                Me.Invoke(New System.Action(CType(Sub()
                                                Try
                                                    SetTopBottomTextSize()
                                                Catch ex As Exception
@@ -531,7 +531,7 @@ Partial Public Class PlaySelectorControl
                                                End Try
 
 
-                                           End Sub, Action)))
+                                           End Sub, System.Action)))
             Else
                 SetTopBottomTextSize()
             End If

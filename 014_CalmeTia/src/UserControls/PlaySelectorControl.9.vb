@@ -53,11 +53,11 @@ Partial Public Class PlaySelectorControl
             ' and the chunk override are used once and reset to 0, so the next selection starts
             ' forward from the first clip. Zero means no override, so clip 0 cannot be requested
             ' this way.
-            If Global.gCurVideoClipIndexOverride <> 0 Then
+            If [Global].gCurVideoClipIndexOverride <> 0 Then
                 doScrubberPlay = False
 
-                currentVideoClipIndex = Global.gCurVideoClipIndexOverride
-                Global.gCurVideoClipIndexOverride = 0
+                currentVideoClipIndex = [Global].gCurVideoClipIndexOverride
+                [Global].gCurVideoClipIndexOverride = 0
 
                 currentChunkIndex = currentChunkIndexOverride
                 currentChunkIndexOverride = 0
@@ -237,8 +237,8 @@ Partial Public Class PlaySelectorControl
             If _currentPlay.PlayId <> 1 Then
                 Try
                     If Not firstVidClip Is Nothing AndAlso firstVidClip.collChunks.Count > 0 Then
-                        If Not Global.gLocatorGames Is Nothing AndAlso Not _currentPlay Is Nothing Then
-                            Global.gLocatorGames.GetGame(_currentPlay.Gamekey).LocatorCameraSources.GetCameraSource(firstVidClip.LocationCameraSourceID)
+                        If Not [Global].gLocatorGames Is Nothing AndAlso Not _currentPlay Is Nothing Then
+                            [Global].gLocatorGames.GetGame(_currentPlay.Gamekey).LocatorCameraSources.GetCameraSource(firstVidClip.LocationCameraSourceID)
                         End If
                     End If
                 Catch ex As Exception
@@ -419,7 +419,7 @@ Partial Public Class PlaySelectorControl
             ' Once this point of code is hit we an play video when loaded is fired.
 
             If (Not firstVidClip Is Nothing AndAlso firstVidClip.collChunks.Count > 0) Then
-                Global.gLocatorGames.GetGame(_currentPlay.Gamekey).LocatorCameraSources.GetCameraSource(firstVidClip.LocationCameraSourceID)
+                [Global].gLocatorGames.GetGame(_currentPlay.Gamekey).LocatorCameraSources.GetCameraSource(firstVidClip.LocationCameraSourceID)
                 ' The chunk label is 1-based, e.g. currentChunkIndex 2 of 5 chunks shows "3 / 5".
                 RaiseEvent MediaFileChanged(Me, New MediaFileChangedEventArgs(firstVidClip.FullPath, String.Format("{0} / {1}", currentChunkIndex + 1, firstVidClip.collChunks.Count)))
             End If

@@ -41,7 +41,7 @@ Partial Class VisionStatusBarControl
     Friend WithEvents lblMediaFileHeader As Label
     Friend WithEvents lblMediaFile As Label
     Friend WithEvents pnlMediaCenter As Panel
-    Friend WithEvents lblMediaCenterStatus As CloudDownloadService.Controls.NFLFlickerToolbarLabel
+    Friend WithEvents lblMediaCenterStatus As CloudDownloadService.Controls.SYRITRAFlickerToolbarLabel
     Friend WithEvents pbxMediaCenterActiveIcon As Telerik.WinControls.UI.RadPictureBox
     Friend WithEvents lblProgressHeader As Label
     Friend WithEvents rpbrProgress As Telerik.WinControls.UI.RadProgressBar

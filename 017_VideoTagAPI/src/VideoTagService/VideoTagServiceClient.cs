@@ -55,7 +55,7 @@ namespace VideoTagAPI.VideoTagService
             return base.Channel.SyncToServerAsync(blockchainFromLocal, gameKey);
         }
 
-        public void Subscribe(int gameKey)
+        public void Subscribe()
         {
             base.Channel.Subscribe();
         }
