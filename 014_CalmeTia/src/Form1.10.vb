@@ -15,8 +15,8 @@ Partial Public Class Form1
             ' The Nothing check keeps the handlers from being attached twice if this runs again.
             If modeswitch Is Nothing Then
                 modeswitch = New AppVisibility.MonitorModeSwitched(Me)
-                AddHandler modeswitch.MonitorVisibilityChanged, New AppVisibility.MonitorVisibilityChangedEventHandler(AddressOf modeswitch_MonitorVisibilityChanged)
-                AddHandler modeswitch.StartScreenVisibilityChanged, New AppVisibility.StartScreenVisibilityChangedEventHandler(AddressOf modeswitch_StartScreenVisibilityChanged)
+                AddHandler modeswitch.MonitorVisibilityChanged, AddressOf modeswitch_MonitorVisibilityChanged
+                AddHandler modeswitch.StartScreenVisibilityChanged, AddressOf modeswitch_StartScreenVisibilityChanged
             End If
         Catch ex As Exception
 

@@ -10,7 +10,6 @@ Imports System.IO
 Imports SYRITRAEncryption
 Imports CrystalDecisions.CrystalReports.Engine
 Imports System.Drawing.Printing
-Imports SYRITRA.PowerPoint
 Imports JalnoTra
 Imports MXF.MXF
 Imports System.Reflection
@@ -223,16 +222,16 @@ Partial Public Class Form1
             Application.DoEvents()
 
             ' UserAppDataPath ends in a version folder (...\Company\Product\Version). Cutting at
-            ' the last backslash gives the product folder with a trailing "\", so these config
+            ' the last path separator gives the product folder with a trailing separator, so these config
             ' files are shared by every version. The outcomes are: neither file present, so copy;
             ' App.Config only, so migrate; User.Config present, so nothing is done here.
             ' File.Exists ignores case on Windows, so "App.Config" and "App.config" name the same
             ' file.
-            Dim sTempConfigPath As String = Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf("\")) & "\"
+            Dim sTempConfigPath As String = Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar
 
             'If the user.config file doesn't exist (except in case where App.Config exists but User.Config dosen't since we can migrate those - handled below)
             If Not File.Exists(sTempConfigPath & "App.Config") And Not File.Exists(sTempConfigPath & "User.Config") Then
-                CopyUserConfigSettings()
+                CopyUserConfigSettings("CalmeTia", "CalmeTia Cloud")
             ElseIf File.Exists(sTempConfigPath & "App.Config") And Not File.Exists(sTempConfigPath & "User.Config") Then
                 MigrateUserConfigSettings()
             End If
@@ -789,7 +788,7 @@ Partial Public Class Form1
         mTimerCheckVideoPaths.Start()
 
         ' This is created after the config has set gHTTPListenerPort.
-        gHTTPListener = New httpListener()
+        gHTTPListener = New httpListener(AddressOf LoadPlaysMessageReceived)
 
         mPresentationMode = New PresentationMode(CalroMex)
         mPresentationMode.mTelestration = oTelestration

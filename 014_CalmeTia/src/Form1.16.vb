@@ -347,13 +347,13 @@ Partial Public Class Form1
                             oPlay.Description = IIf(Not rP.PlayDescription Is Nothing, rP.PlayDescription, "")
                             ' An orientation matching none of these leaves the Play's default.
                             If rVC.Orientation = "North" Then
-                                oPlay.Orientation = Orientation.FieldNorth
+                                oPlay.Orientation = Orientation.North
                             ElseIf rVC.Orientation = "South" Then
-                                oPlay.Orientation = Orientation.FieldSouth
+                                oPlay.Orientation = Orientation.South
                             ElseIf rVC.Orientation = "East" Then
-                                oPlay.Orientation = Orientation.FieldEast
+                                oPlay.Orientation = Orientation.East
                             ElseIf rVC.Orientation = "West" Then
-                                oPlay.Orientation = Orientation.FieldWest
+                                oPlay.Orientation = Orientation.West
                             End If
                             Dim bItemIsSelected As Boolean = False
                             ' A source matches in exact form or upper-cased short form. A clip

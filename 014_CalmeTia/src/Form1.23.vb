@@ -230,12 +230,12 @@ Partial Public Class Form1
                     End If
                 Next
             Catch ex As Exception
-                Messagebox.Show("Error trying to find 'My Playlists' playlist for user '" + Security.Principal.WindowsIdentity.GetCurrent().Name + "'." + vbCrLf + vbCrLf + _
+                Messagebox.Show("Error trying to find 'My Playlists' playlist for user '" + System.Security.Principal.WindowsIdentity.GetCurrent().Name + "'." + vbCrLf + vbCrLf + _
                 "Error Details: " + ex.Message, [Global].gAppName, Messagebox.MessageBoxButtons.OK, MessageBoxIcon.Warning, ex)
                 Exit Sub
             End Try
             If Not foundMyPlaylists Then
-                Messagebox.Show("'My Playlists' playlist could not be found for '" + Security.Principal.WindowsIdentity.GetCurrent().Name + "'.", [Global].gAppName, Messagebox.MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                Messagebox.Show("'My Playlists' playlist could not be found for '" + System.Security.Principal.WindowsIdentity.GetCurrent().Name + "'.", [Global].gAppName, Messagebox.MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Sub
             End If
 
@@ -353,7 +353,7 @@ QueueFile:
                 If i = itemCount - 1 Then
                     mQueueingCloudDownloads = False
                 End If
-                mFrmDownloadManager.ListViewEx.StartDownload(relFilePath, targetDir, mediaitem, targetPlaylist)
+                mFrmDownloadManager.ListViewEx.StartDownload(relFilePath, targetDir, New Object() {mediaitem, targetPlaylist})
                 ' The button text shows how many downloads are queued.
                 btnCloudDownloadManager.Text = mFrmDownloadManager.ListViewEx.mNumQueued
                 ' On the first item only, the manager button is placed beside Find Next, or in

@@ -332,7 +332,7 @@ Partial Public Class Form1
                 Dim oNode As TreeNode
 
                 For Each oMI In wmi.MediaItems
-                    If oMI.MediaTypeID = MediaType.MediaTypeEnum.PlayList Then
+                    If oMI.MediaTypeID = JalnoTra.MediaType.PlayList Then
                         oNode = New TreeNode
                         oNode.Text = oMI.Name
                         oNode.Tag = oMI
@@ -479,7 +479,7 @@ Partial Public Class Form1
 
             Dim oNode As TreeNode
             For Each oSubMI_Item As WSMediaItem In oSubMI.MediaItems
-                If oSubMI_Item.MediaTypeID = MediaType.MediaTypeEnum.PlayList Then
+                If oSubMI_Item.MediaTypeID = JalnoTra.MediaType.PlayList Then
                     oNode = New TreeNode
                     oNode.Text = oSubMI_Item.Name
                     oNode.Tag = oSubMI_Item
@@ -543,12 +543,12 @@ Partial Public Class Form1
             Dim iCount As Integer = 0
 
             For Each itmMI As WSMediaItem In oMI.MediaItems.MediaItems
-                If itmMI.MediaTypeID <> MediaType.MediaTypeEnum.PlayList Then
+                If itmMI.MediaTypeID <> JalnoTra.MediaType.PlayList Then
                     lvi = New ListViewItem
                     ' Position is 1-based and counts only non-playlist items, so nested playlists
                     ' leave no gaps in the numbering.
                     lvi.SubItems.Add(iCount + 1)
-                    If itmMI.MediaTypeID = MediaType.MediaTypeEnum.Play Then
+                    If itmMI.MediaTypeID = JalnoTra.MediaType.Play Then
                         lvi.SubItems.Add(itmMI.PlayID)
                     Else
                         lvi.SubItems.Add("")

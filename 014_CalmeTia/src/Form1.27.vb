@@ -353,7 +353,7 @@ Partial Public Class Form1
                 End If
             Next
 
-            ParentMPL.MoveHere(MPL, ParentMPL, newLoc, NewItemLocation.BeforeCurrentItem)
+            ParentMPL.MoveHere(MPL, ParentMPL, newLoc, NewItemLocation.Before)
 
             ' Selection is cleared before the node being moved is removed from the tree.
             trvPlaylists.SelectedNode = Nothing
@@ -406,7 +406,7 @@ Partial Public Class Form1
                 End If
             Next
 
-            ParentMPL.MoveHere(MPL, ParentMPL, newLoc, NewItemLocation.AfterCurrentItem)
+            ParentMPL.MoveHere(MPL, ParentMPL, newLoc, NewItemLocation.After)
 
             trvPlaylists.SelectedNode = Nothing
 

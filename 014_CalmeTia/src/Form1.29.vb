@@ -306,7 +306,7 @@ Partial Public Class Form1
                             If vc.Source = "CoachSideline" Then
                                 .VideoSource = JalnoTra.VideoSource.SideLine
                             Else
-                                .VideoSource = CType([Enum].Parse(GetType(JalnoTra.VideoSource), Replace(vc.Source, "Coach", "")), JalnoTra.VideoSource)
+                                .VideoSource = CType([Enum].Parse(GetType(JalnoTra.VideoSource), Strings.Replace(vc.Source, "Coach", "")), JalnoTra.VideoSource)
                             End If
                             ' A null orientation is parsed as "None".
                             .Orientation = CType([Enum].Parse(GetType(JalnoTra.Orientation), If(vc.Orientation IsNot Nothing, vc.Orientation, "None")), JalnoTra.Orientation)

@@ -180,7 +180,7 @@ Partial Public Class Form1
         End Try
     End Sub
 
-    Private Function IsVideoClipSelected(ByVal oVideoClip As JalnoTra.VideoClip) As Boolean
+    Private Function IsVideoClipSelected(ByVal oVideoClip As VideoClip) As Boolean
         Dim bRtn As Boolean = True
         Dim strVideoClipSource As String = oVideoClip.Source
         ' Sources other than these four are always treated as selected.
@@ -226,7 +226,7 @@ Partial Public Class Form1
                 panProgressLbl.Text = "Adding item #" & i & " to Playlist"
                 System.Windows.Forms.Application.DoEvents()
                 Dim oNewMediaItem As MediaItem = oMI.Clone
-                Dim oNewVideoClip As VideoClip = CType(oNewMediaItem, JalnoTra.VideoClip)
+                Dim oNewVideoClip As JalnoTra.VideoClip = CType(oNewMediaItem, JalnoTra.VideoClip)
                 ' The marks are reset because RelativePath now points at the extracted copy
                 ' instead of the original video.
                 oNewVideoClip.MarkIn = 0
@@ -354,7 +354,7 @@ Partial Public Class Form1
                     panProgressLbl.Text = "Adding item #" & seq & " to Offline Playlist"
                     System.Windows.Forms.Application.DoEvents()
                     Dim oNewMediaItem As MediaItem = oMI.Clone
-                    Dim oNewVideoClip As VideoClip = CType(oNewMediaItem, JalnoTra.VideoClip)
+                    Dim oNewVideoClip As JalnoTra.VideoClip = CType(oNewMediaItem, JalnoTra.VideoClip)
                     oNewVideoClip.MarkIn = 0
                     oNewVideoClip.MarkOut = -1
                     ' This must match the folder name built for extraction. Sub-playlists continue

@@ -38,7 +38,9 @@ Partial Public Class Form1
         If lvwPlaylistItems.Items.Count > 0 Then
             ' The first row is handed over only when the list has rows; with an empty list the
             ' example stays unset.
-            extractMediaForm.olvwItemExample = lvwPlaylistItems.Items(0)
+            ' The dialog takes the example row as its own list item: the row's cells, copied in column order.
+            extractMediaForm.olvwItemExample = New Telerik.WinControls.UI.ListViewDataItem(lvwPlaylistItems.Items(0).Text)
+            For Each oSubItem As ListViewItem.ListViewSubItem In lvwPlaylistItems.Items(0).SubItems : extractMediaForm.olvwItemExample.SubItems.Add(oSubItem.Text) : Next
         End If
 
         ' A node must be selected and its Tag must hold the playlist.
@@ -241,7 +243,7 @@ Partial Public Class Form1
             Dim iTotal As Integer
             Dim successCount As Integer
             Dim listFileName As String
-            Dim vc As VideoClip
+            Dim vc As JalnoTra.VideoClip
             Dim extractReturnCode As eExtractReturnCodes
             Dim splitterValidSegments As Boolean
             Dim files() As String
@@ -277,7 +279,7 @@ Partial Public Class Form1
                 panProgressLbl.Text = "Extracting item # " & iCnt & " / " & iTotal
                 Application.DoEvents()
 
-                vc = CType(oMI, VideoClip)
+                vc = CType(oMI, JalnoTra.VideoClip)
 
                 ' Cleared for each row so that a file found for an earlier row is never reused.
                 mediaFound = ""
@@ -369,7 +371,9 @@ jump:
         Next
 
         If lvwPlaylistItems.Items.Count > 0 Then
-            extractMediaForm.olvwItemExample = lvwPlaylistItems.Items(0)
+            ' The dialog takes the example row as its own list item: the row's cells, copied in column order.
+            extractMediaForm.olvwItemExample = New Telerik.WinControls.UI.ListViewDataItem(lvwPlaylistItems.Items(0).Text)
+            For Each oSubItem As ListViewItem.ListViewSubItem In lvwPlaylistItems.Items(0).SubItems : extractMediaForm.olvwItemExample.SubItems.Add(oSubItem.Text) : Next
         End If
 
         extractMediaForm.mSourcePlaylistName = trvPlaylists.SelectedNode.Tag.Name

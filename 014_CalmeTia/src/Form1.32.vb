@@ -218,7 +218,7 @@ Partial Public Class Form1
 
                     For xIdx = 0 To rootNode.ChildNodes(0).ChildNodes.Count - 1
 
-                        Dim mc As VideoClip = New VideoClip
+                        Dim mc As JalnoTra.VideoClip = New JalnoTra.VideoClip
 
                         If bMultiplePlayLists Then
                             ' Clip names are 1-based positions within their master clip. In

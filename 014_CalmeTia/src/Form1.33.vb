@@ -135,13 +135,13 @@ Partial Public Class Form1
                             vc.Description = IIf(selPlay.PlayDescription IsNot Nothing, selPlay.PlayDescription, "")
                             ' Any other orientation value leaves vc.Orientation at its default.
                             If PlayVC.Orientation = "North" Then
-                                vc.Orientation = JalnoTra.Orientation.Offense
+                                vc.Orientation = JalnoTra.Orientation.North
                             ElseIf PlayVC.Orientation = "South" Then
-                                vc.Orientation = JalnoTra.Orientation.Defense
+                                vc.Orientation = JalnoTra.Orientation.South
                             ElseIf PlayVC.Orientation = "East" Then
-                                vc.Orientation = JalnoTra.Orientation.OffenseLeft
+                                vc.Orientation = JalnoTra.Orientation.East
                             ElseIf PlayVC.Orientation = "West" Then
-                                vc.Orientation = JalnoTra.Orientation.OffenseRight
+                                vc.Orientation = JalnoTra.Orientation.West
                             End If
 
 
@@ -186,7 +186,7 @@ Partial Public Class Form1
                                     annot = New UserAnnotation
                                     annot.AnnotationName = "Comment"
                                     annot.Value = DlgClipSelection.txtComment.Text
-                                    vc.UserAnnotations.Annotations.ContainsKey(UserAnnotation.eUserAnnotations.TagName)
+                                    vc.UserAnnotations.Annotations.ContainsKey(annot.ID)
                                     vc.UserAnnotations.Add(annot)
                                 End If
                             End If
@@ -211,7 +211,7 @@ Partial Public Class Form1
                                 annot = New UserAnnotation
                                 annot.AnnotationName = "Comment"
                                 annot.Value = DlgClipSelection.txtComment.Text
-                                vcMl.UserAnnotations.Annotations.ContainsKey(UserAnnotation.eUserAnnotations.TagName)
+                                vcMl.UserAnnotations.Annotations.ContainsKey(annot.ID)
                                 vcMl.UserAnnotations.Add(annot)
                             End If
 

@@ -5,6 +5,7 @@ Imports System.IO
 Imports System.Threading
 Imports JalnoTra.PlayAnnotationConverter
 Imports NFLMessageBox.Messagebox
+Imports Messagebox = NFLMessageBox.Messagebox
 Imports NFLEncryption
 Imports System.Security.Cryptography
 Imports NFLMotionJPEG
@@ -59,10 +60,10 @@ Partial Public Class Form1
 #End Region
 
 #Region " Helper Methods"
-    Private Function GenerateAnnotationString(ByVal oMPLVideoClip As VideoClip) As String
-        ' Definitions are sorted by ListOrder, so the values come out in the order telestration
+    Private Function GenerateAnnotationString(ByVal oMPLVideoClip As JalnoTra.VideoClip) As String
+        ' Definitions are sorted by AnnotationOrder, so the values come out in the order telestration
         ' shows them.
-        Dim lstUserAnnotationDefinitions As List(Of MediaItemUserAnnotationDefinition) = oMPLVideoClip.ParentObject.UserAnnotationDefinitions.Definitions.Values.OrderBy(Function(x) x.ListOrder).ToList
+        Dim lstUserAnnotationDefinitions As List(Of MediaItemUserAnnotationDefinition) = oMPLVideoClip.ParentObject.UserAnnotationDefinitions.Definitions.Values.OrderBy(Function(x) x.AnnotationOrder).ToList
         Dim lstUserAnnotations As List(Of UserAnnotation) = oMPLVideoClip.UserAnnotations.Annotations.Values.Cast(Of UserAnnotation).ToList
 
         Dim lstAnnotationValues As List(Of String) = New List(Of String)
@@ -74,7 +75,7 @@ Partial Public Class Form1
         ' that is in the list of available annotations but does not have a definition anymore.
         For Each NFLMediaItemUserAnnotationDefinition In lstUserAnnotationDefinitions
 
-            Dim oUserAnnotation As UserAnnotation = lstUserAnnotations.FirstOrDefault(Function(x) x.Name = NFLMediaItemUserAnnotationDefinition.Name)
+            Dim oUserAnnotation As UserAnnotation = lstUserAnnotations.FirstOrDefault(Function(x) x.AnnotationName = NFLMediaItemUserAnnotationDefinition.UserAnnotationDefinition.AnnotationName)
 
             If Not oUserAnnotation Is Nothing Then
 
@@ -125,8 +126,8 @@ Partial Public Class Form1
             ' is reported as a playback error.
             Dim oMPL As MediaPlayList = DirectCast(trvPlaylists.SelectedNode.Tag, MediaPlayList)
 
-            ' -1 with VideoSource.NotSet plays the playlist from its start.
-            PlayPlaylist(oMPL, -1, VideoSource.NotSet, False)
+            ' -1 with VideoSource.None plays the playlist from its start.
+            PlayPlaylist(oMPL, -1, VideoSource.None, False)
 
         Catch ex As Exception
             Messagebox.Show("Error playing selected playlist.", gAppName, MessageBoxButtons.OK, MessageBoxIcon.Warning, ex)
@@ -341,7 +342,7 @@ Partial Public Class Form1
 
             Dim oMPL As MediaPlayList = DirectCast(trvPlaylists.SelectedNode.Tag, MediaPlayList)
 
-            Dim oVCSelected As VideoClip = DirectCast(lvwPlaylistItems.SelectedItems(0).Tag, VideoClip)
+            Dim oVCSelected As JalnoTra.VideoClip = DirectCast(lvwPlaylistItems.SelectedItems(0).Tag, JalnoTra.VideoClip)
 
             ' Playback starts at the selected clip, found by its MediaItemID and VideoSource.
             PlayPlaylist(oMPL, oVCSelected.MediaItemID, oVCSelected.VideoSource, False)

@@ -61,7 +61,7 @@ Partial Public Class Form1
 
                 If objMPL.UserAnnotationDefinitions.Count <> 0 Then
 
-                    For Each objUAD As MediaItemUserAnnotationDefinition In objMPL.UserAnnotationDefinitions.Definitions.Values.OrderBy(Function(ud) ud.UserAnnotationDefinition.DisplayOrder)
+                    For Each objUAD As MediaItemUserAnnotationDefinition In objMPL.UserAnnotationDefinitions.Definitions.Values.OrderBy(Function(ud) ud.AnnotationOrder)
 
                         Dim oColumnHeader1 As ColumnHeader
                         oColumnHeader1 = New ColumnHeader
@@ -201,7 +201,7 @@ Partial Public Class Form1
 
                         oLVI.Text = iIndex
                         oLVI.SubItems.Add(objPlay.PlayID)
-                        oLVI.SubItems.Add(CType(DirectCast(objPlay, VideoClip).VideoSource, [Enum]).ToString)
+                        oLVI.SubItems.Add(CType(DirectCast(objPlay, JalnoTra.VideoClip).VideoSource, System.Enum).ToString)
                         oLVI.SubItems.Add(objPlay.Name)
                         oLVI.SubItems.Add(objPlay.Description)
 
@@ -308,7 +308,7 @@ Partial Public Class Form1
                                     Dim lviPrev As ListViewItem = lvwPlaylistItems.Items(g - 1)
                                     Dim objObjPrev As MediaItem = DirectCast(lviPrev.Tag, MediaItem)
                                     If objObjPrev.GetType.ToString = "JalnoTra.Play" Then
-                                        Dim objPlayPrev As Play = DirectCast(objObjPrev, Play)
+                                        Dim objPlayPrev As JalnoTra.Play = DirectCast(objObjPrev, JalnoTra.Play)
                                         If objPlay.GameKey = objPlayPrev.GameKey And objPlay.PlayID = objPlayPrev.PlayID Then
                                             oLVI.BackColor = lviPrev.BackColor
                                         ElseIf gOldUI Then
@@ -355,7 +355,7 @@ Partial Public Class Form1
 
                         oLVI.Text = iIndex
                         oLVI.SubItems.Add("")
-                        oLVI.SubItems.Add(CType(objVideoClip.VideoSource, [Enum]).ToString)
+                        oLVI.SubItems.Add(CType(objVideoClip.VideoSource, System.Enum).ToString)
                         oLVI.SubItems.Add(objVideoClip.Name)
                         oLVI.SubItems.Add(objVideoClip.Description)
 

@@ -283,8 +283,8 @@ Partial Public Class Form1
                     ' omediaitem is reused as the loop variable below, so the edited play is
                     ' captured here first. This line is reached only when a neighbour matched,
                     ' which requires this item to be a Play.
-                    Dim oplayData As Play = omediaitem
-                    Dim oFoundPlay As Play
+                    Dim oplayData As JalnoTra.Play = omediaitem
+                    Dim oFoundPlay As JalnoTra.Play
                     Dim olvwItemFound As ListViewItem
 
 
@@ -406,8 +406,8 @@ Partial Public Class Form1
             olvwItem = lvwPlaylistItems.Items(currentIndex + 1)
             omediaitemnext = olvwItem.Tag
             If omediaitem.GetType.ToString = "JalnoTra.Play" And omediaitemnext.GetType.ToString = "JalnoTra.Play" Then
-                Dim oplayData As Play = omediaitem
-                Dim onextPlay As Play = omediaitemnext
+                Dim oplayData As JalnoTra.Play = omediaitem
+                Dim onextPlay As JalnoTra.Play = omediaitemnext
                 If oplayData.GameKey = onextPlay.GameKey And oplayData.PlayID = onextPlay.PlayID Then
                     bUpdateNext = True
                 Else
@@ -420,8 +420,8 @@ Partial Public Class Form1
             olvwItem = lvwPlaylistItems.Items(currentIndex - 1)
             omediaitemnext = olvwItem.Tag
             If omediaitem.GetType.ToString = "JalnoTra.Play" And omediaitemnext.GetType.ToString = "JalnoTra.Play" Then
-                Dim oplayData As Play = omediaitem
-                Dim onextPlay As Play = omediaitemnext
+                Dim oplayData As JalnoTra.Play = omediaitem
+                Dim onextPlay As JalnoTra.Play = omediaitemnext
                 If oplayData.GameKey = onextPlay.GameKey And oplayData.PlayID = onextPlay.PlayID Then
                     bUpdatePrev = True
                 Else
@@ -490,8 +490,8 @@ Partial Public Class Form1
                 If processPlayInfo = True Then
                     ' The conversion holds because a True result needs a matched neighbour,
                     ' and that needs this item to be a Play.
-                    Dim oplayData As Play = omediaitem
-                    Dim oFoundPlay As Play
+                    Dim oplayData As JalnoTra.Play = omediaitem
+                    Dim oFoundPlay As JalnoTra.Play
                     Dim olvwItemFound As ListViewItem
                     ' The name walk follows the same run rule as annotations, stopping at the
                     ' first non-Play row or at a different play.

@@ -478,7 +478,7 @@ Partial Public Class Form1
                     duplicatedVideoClip.MarkOut = CType(selectedMediaItem, JalnoTra.VideoClip).MarkOut
                     duplicatedVideoClip.RelativePath = CType(selectedMediaItem, JalnoTra.VideoClip).RelativePath
 
-                    playList.MediaItems.Insert(duplicatedVideoClip, selectedMediaItem, JalnoTra.NewItemLocation.addBelowCurrent)
+                    playList.MediaItems.Insert(duplicatedVideoClip, selectedMediaItem, JalnoTra.NewItemLocation.After)
 
                     ' Media item properties copied from selected media item to duplicated media item.
                     For Each annotation As UserAnnotation In selectedMediaItem.UserAnnotations
@@ -497,7 +497,7 @@ Partial Public Class Form1
                 Else
                     ' Else media item is a group of media clips.
                     duplicatedMediaItem = selectedMediaItem.Clone()
-                    playList.MediaItems.Insert(duplicatedMediaItem, selectedMediaItem, JalnoTra.NewItemLocation.addBelowCurrent)
+                    playList.MediaItems.Insert(duplicatedMediaItem, selectedMediaItem, JalnoTra.NewItemLocation.After)
 
                     ' Media item properties copied from selected media item to duplicated media item.
                     For Each annotation As UserAnnotation In selectedMediaItem.UserAnnotations

@@ -283,7 +283,7 @@ Partial Public Class Form1
                     movedItm = itm.Clone
 
                     'new version of videovault, MoveHere creates the new parent
-                    selPlaylist.MoveHere(itm.Tag, selPlaylist, selPlaylist.MediaItems.Item(selPlaylist.MediaItems.Count - 1), NewItemLocation.mnuAfter)
+                    selPlaylist.MoveHere(itm.Tag, selPlaylist, selPlaylist.MediaItems.Item(selPlaylist.MediaItems.Count - 1), NewItemLocation.After)
 
                     selPlaylist.MediaItems.Refresh()
                     lvwPlaylistItems.Items.Add(movedItm)
@@ -302,7 +302,7 @@ Partial Public Class Form1
                         movedItm = temp(i).clone
 
                         'new version of videovault, MoveHere creates the new parent
-                        selPlaylist.MoveHere(temp(i).Tag, selPlaylist, selItem.Tag, NewItemLocation.mnuBefore)
+                        selPlaylist.MoveHere(temp(i).Tag, selPlaylist, selItem.Tag, NewItemLocation.Before)
 
                         selPlaylist.MediaItems.Refresh()
                         lvwPlaylistItems.Items.Insert(newOrder + i, movedItm)
@@ -316,7 +316,7 @@ Partial Public Class Form1
                         movedItm = temp(i).Clone
 
                         'new version of videovault, MoveHere creates the new parent
-                        selPlaylist.MoveHere(temp(i).Tag, selPlaylist, selPlaylist.MediaItems.Item(newOrder), NewItemLocation.mnuBefore)
+                        selPlaylist.MoveHere(temp(i).Tag, selPlaylist, selPlaylist.MediaItems.Item(newOrder), NewItemLocation.Before)
 
                         selPlaylist.MediaItems.Refresh()
                         lvwPlaylistItems.Items.Insert(newOrder, movedItm)
@@ -345,15 +345,15 @@ Partial Public Class Form1
                         Dim itemIndex As Integer = lvItem.Index
                         'gray out clips that are the same angle
                         Dim m As MediaItem = lvItem.Tag
-                        If m.GetType.ToString = GetType(Play).ToString Then
-                            Dim p1 As Play = m
+                        If m.GetType.ToString = GetType(JalnoTra.Play).ToString Then
+                            Dim p1 As JalnoTra.Play = m
 
                             If itemIndex - 1 >= 0 Then
                                 Dim prevItem As ListViewItem = lvwPlaylistItems.Items(itemIndex - 1)
                                 Dim sameAngle As Boolean = False
                                 m = prevItem.Tag
-                                If m.GetType.ToString = GetType(Play).ToString Then
-                                    Dim p0 As Play
+                                If m.GetType.ToString = GetType(JalnoTra.Play).ToString Then
+                                    Dim p0 As JalnoTra.Play
                                     p0 = m
                                     ' The same GameKey and PlayID means another angle of the same
                                     ' play. It takes the previous row's colour so angles stay

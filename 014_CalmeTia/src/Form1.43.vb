@@ -175,7 +175,7 @@ Partial Public Class Form1
                                           CStr(reader.Item("Gamekey")), _
                                           CStr(reader.Item("Season")), _
                                           CStr(reader.Item("Season_Type")), _
-                                          Format(CInt(reader.Item("Week")), "00"), _
+                                          Strings.Format(CInt(reader.Item("Week")), "00"), _
                                           CStr(reader.Item("HomeClubName")), _
                                           CStr(reader.Item("VisitClubName")))
 

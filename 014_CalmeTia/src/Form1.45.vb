@@ -373,7 +373,7 @@ Partial Public Class Form1
             ' league.
             If gOSqlConn IsNot Nothing Then gOSqlConn.Dispose() : gOSqlConn = Nothing
             gLeagueSearch = cboLeagueGSIS.Text
-            InsertConfigValue("LeagueSearch", cboLeagueGSIS.Text)
+            InsertConfigValue("LeagueSearch", cboLeagueGSIS.Text, "User.config", "")
             InitAdvancedSearchTab()
             InitTeamTab()
         End If

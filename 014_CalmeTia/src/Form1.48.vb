@@ -1,7 +1,7 @@
 Imports System.IO
 Imports System.Data.OleDb
 
-Imports SYRITRAMessageBox.Messagebox
+Imports Messagebox = SYRITRAMessageBox.Messagebox
 Imports SYRITRAEncryption.Classes.Encryption
 Imports SYRITRADownloadFileAsync.Classes.DownloadUtility
 

@@ -541,8 +541,8 @@ Partial Public Class Form1
 
             ' Reconnect when there is no worker connection or it points at another league. If
             ' connecting fails, the result is an empty string.
-            If gOsqlConnWorkerThread Is Nothing Or gSqlConnLeagueWorkerThread <> oPlay.League.LeagueName Then
-                connectToDB(oPlay.League.LeagueName, True)
+            If gOsqlConnWorkerThread Is Nothing Or gSqlConnLeagueWorkerThread <> oPlay.League Then
+                connectToDB(oPlay.League, True)
             End If
         Catch ex As Exception
             GetGsisDataRow = ""

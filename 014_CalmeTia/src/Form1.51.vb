@@ -251,7 +251,7 @@ Partial Public Class Form1
         For i As Int16 = 0 To aRemotes.Length - 1
             Dim oRemote As LorleNia.RemoteInformation = aRemotes(i)
 
-            If oRemote.Remote = LorleNia.RemoteType.ElecomRemote Then
+            If oRemote.Remote = Global.LorleNia.RemoteType.ElecomRemote Then
                 bElecExists = True
             End If
         Next

@@ -506,7 +506,11 @@ Partial Public Class Form1
             ' The mixer gets the player and the mute button so it can change volume and mute state
             ' itself.
             frm.mPlayer = CalroMex
-            frm.mBtnMuteStatusStrip = btnVolumeMute
+            ' The mixer clicks the mute button it is given, a RadButton; this one passes the click on
+            ' to btnVolumeMute.
+            Dim rbtnMute As New Telerik.WinControls.UI.RadButton
+            AddHandler rbtnMute.Click, Sub() btnVolumeMute.PerformClick()
+            frm.mBtnMuteStatusStrip = rbtnMute
             frm.ShowDialog(Me)
             ' The mixer may have changed gVideoVolumeMuted, so the tooltip is set from it after
             ' the dialog closes.

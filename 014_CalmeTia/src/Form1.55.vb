@@ -196,8 +196,9 @@ Partial Public Class Form1
                         End If
                         GetFullPaths(item.Tag)
 
-                        ' The reported index is 1-based, from the item's position in arrPlayItems.
-                        RaiseEvent FinishedFindVideo(arrPlayItems.IndexOf(item) + 1, item)
+                        ' The reported index is the item's position in arrPlayItems, which holds the
+                        ' plays list's rows in order, so the handler finds the same row.
+                        RaiseEvent FinishedFindVideo(arrPlayItems.IndexOf(item), item)
                     Next
                 End If
             Catch ex As Exception
@@ -277,7 +278,7 @@ Partial Public Class Form1
                             FindVideoForPlay(item.Tag, "")
                         End If
 
-                        RaiseEvent FinishedFindVideo(arrPlayItems.IndexOf(item) + 1, item)
+                        RaiseEvent FinishedFindVideo(arrPlayItems.IndexOf(item), item)
                     Next
                 End If
             Catch ex As Exception

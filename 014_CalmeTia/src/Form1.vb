@@ -441,7 +441,7 @@ Partial Public Class Form1
     ''' <summary>
     ''' Items come back as Object and need a cast; a wrong type shows up only at run time.
     ''' </summary>
-    Dim mArrAnnGradedPlays As System.Collections.ArrayList
+    Dim mArrAnnGradedPlays As New System.Collections.ArrayList
 
     'Aggregate Stats Tab
     Private colPivotcolumns As PivotStats.PivotColumns

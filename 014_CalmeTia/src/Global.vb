@@ -33,6 +33,7 @@ Module [Global]
     Friend Enum eXMLVersion
         v2
         v3
+        NotSet
     End Enum
 
     Friend Enum eCloudVideoQuality
@@ -760,6 +761,205 @@ Module [Global]
         'Save file
         xmlDoc.Save(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & sFileName)
 
+    End Sub
+
+    ''' <summary>
+    ''' Loads Actions.xml and InterfaceDevices.xml from the configuration folder into gActions and
+    ''' gInterfaceDevices, first copying the embedded defaults there when missing or older.
+    ''' </summary>
+    Friend Sub LoadActionsInterfaceDevices()
+        Dim xmlDocGet As New Xml.XmlDocument
+        Dim xmlDoc_ As New Xml.XmlDocument
+        Dim oXmlNode As Xml.XmlNode = Nothing
+        Dim xmlNode_ As Xml.XmlNode = Nothing
+        Dim xmlNode__ As Xml.XmlNode = Nothing
+        Dim dblCurVersion As Double
+        Dim oXmlNodeList As Xml.XmlNodeList
+        Dim streamD As System.IO.Stream = Nothing
+        Dim oStreamReader As IO.StreamReader = Nothing
+
+        ' No resolver, so DTDs or external entities in these files are never fetched.
+        xmlDocGet.XmlResolver = Nothing
+        xmlDoc_.XmlResolver = Nothing
+
+        Try
+            ' The manifest resource name must match the namespace plus file name, or Nothing is
+            ' returned and the reader throws into the Catch below.
+            streamD = Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("CalmeTia.Actions.xml")
+            oStreamReader = New IO.StreamReader(streamD)
+            xmlDocGet.LoadXml(oStreamReader.ReadToEnd)
+            oStreamReader.Close()
+
+            oXmlNodeList = xmlDocGet.ChildNodes
+            For Each oXmlNode In oXmlNodeList
+                If (UCase(oXmlNode.Name) = "ACTIONS") Then Exit For
+            Next
+
+            ' The version element must be the first child of ACTIONS. Otherwise dblCurVersion
+            ' keeps its previous value.
+            oXmlNode = oXmlNode.ChildNodes(0)
+            If (UCase(oXmlNode.Name) = "VERSION") Then
+                dblCurVersion = CDbl(oXmlNode.Attributes.GetNamedItem("Value").Value)
+            End If
+
+            ' The parent of UserAppDataPath drops the version folder, so one copy of the file is
+            ' shared by every application version.
+            If (Not System.IO.File.Exists(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & "Actions.xml")) Then
+                xmlDocGet.Save(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & "Actions.xml")
+            Else
+                streamD = New IO.FileStream(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & "Actions.xml", IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
+                oStreamReader = New IO.StreamReader(streamD)
+                xmlDoc_.LoadXml(oStreamReader.ReadToEnd)
+                oStreamReader.Close()
+
+                oXmlNodeList = xmlDoc_.ChildNodes
+                For Each oXmlNode In oXmlNodeList
+                    If (UCase(oXmlNode.Name) = "ACTIONS") Then Exit For
+                Next
+
+                oXmlNode = oXmlNode.ChildNodes(0)
+                If (UCase(oXmlNode.Name) = "VERSION") Then
+                    Dim dblVersionDoc_ As Double = CDbl(oXmlNode.Attributes.GetNamedItem("Value").Value)
+                    ' The user's copy is replaced by the embedded default only when the embedded
+                    ' version is strictly higher. Edits in the user's copy are lost on such an
+                    ' upgrade.
+                    If (dblCurVersion > dblVersionDoc_) Then
+                        xmlDocGet.Save(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & "Actions.xml")
+                    End If
+                Else
+                    ' A user file without a leading version element is always overwritten with the
+                    ' default.
+                    xmlDocGet.Save(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & "Actions.xml")
+                End If
+            End If
+
+
+            ' Always re-read from disk so the user's edits, or the freshly saved default, are what
+            ' gets loaded.
+            streamD = New IO.FileStream(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & "Actions.xml", IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
+            oStreamReader = New IO.StreamReader(streamD)
+            xmlDoc_.LoadXml(oStreamReader.ReadToEnd)
+            oStreamReader.Close()
+
+            oXmlNodeList = xmlDoc_.ChildNodes
+            For Each oXmlNode In oXmlNodeList
+                If (UCase(oXmlNode.Name) = "ACTIONS") Then Exit For
+            Next
+
+
+            ' The collection is evaluated once before the loop variable is reassigned, so reusing
+            ' oXmlNode here walks the children of ACTIONS.
+            For Each oXmlNode In oXmlNode.ChildNodes
+                If (UCase(oXmlNode.Name) = "ACTION") Then
+                    ' An empty FuncParam is stored as Nothing. A missing attribute throws and
+                    ' lands in the restore prompt below.
+                    gActions.Add(New Action(oXmlNode.Attributes.GetNamedItem("Name").Value, oXmlNode.Attributes.GetNamedItem("FuncName").Value, IIf(oXmlNode.Attributes.GetNamedItem("FuncParam").Value = "", Nothing, oXmlNode.Attributes.GetNamedItem("FuncParam").Value)))
+                End If
+            Next
+
+            'Get Interface Device configurations from xml file
+            streamD = Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("CalmeTia.InterfaceDevices.xml")
+            oStreamReader = New IO.StreamReader(streamD)
+            xmlDocGet.LoadXml(oStreamReader.ReadToEnd)
+            oStreamReader.Close()
+
+            oXmlNodeList = xmlDocGet.ChildNodes
+            For Each oXmlNode In oXmlNodeList
+                If (UCase(oXmlNode.Name) = "ACTIONS") Then Exit For
+            Next
+
+            oXmlNode = oXmlNode.ChildNodes(0)
+            If (UCase(oXmlNode.Name) = "VERSION") Then
+                dblCurVersion = CDbl(oXmlNode.Attributes.GetNamedItem("Value").Value)
+            End If
+
+            If (Not System.IO.File.Exists(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & "InterfaceDevices.xml")) Then
+                xmlDocGet.Save(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & "InterfaceDevices.xml")
+            Else
+                streamD = New IO.FileStream(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & "InterfaceDevices.xml", IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
+                oStreamReader = New IO.StreamReader(streamD)
+                xmlDoc_.LoadXml(oStreamReader.ReadToEnd)
+                oStreamReader.Close()
+
+                oXmlNodeList = xmlDoc_.ChildNodes
+                For Each oXmlNode In oXmlNodeList
+                    If (UCase(oXmlNode.Name) = "ACTIONS") Then Exit For
+                Next
+
+                oXmlNode = oXmlNode.ChildNodes(0)
+                If (UCase(oXmlNode.Name) = "VERSION") Then
+                    Dim dblVersionDoc_ As Double = CDbl(oXmlNode.Attributes.GetNamedItem("Value").Value)
+                    If (dblCurVersion > dblVersionDoc_) Then
+                        xmlDocGet.Save(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & "InterfaceDevices.xml")
+                    End If
+                Else
+                    xmlDocGet.Save(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & "InterfaceDevices.xml")
+                End If
+            End If
+
+
+            streamD = New IO.FileStream(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & "InterfaceDevices.xml", IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
+            oStreamReader = New IO.StreamReader(streamD)
+            xmlDoc_.LoadXml(oStreamReader.ReadToEnd)
+            oStreamReader.Close()
+
+            oXmlNodeList = xmlDoc_.ChildNodes
+            For Each oXmlNode In oXmlNodeList
+                If (UCase(oXmlNode.Name) = "INTERFACEDEVICES") Then Exit For
+            Next
+
+            oXmlNodeList = oXmlNode.ChildNodes
+            For Each oXmlNode In oXmlNodeList
+                If (UCase(oXmlNode.Name) = "INTERFACEDEVICE") Then
+                    Dim iDevice As New InterfaceDevice(oXmlNode.Attributes.GetNamedItem("Name").Value)
+                    For Each xmlNode_ In oXmlNode.ChildNodes
+                        If (UCase(xmlNode_.Name) = "BUTTON") Then
+                            Dim iButton As New InterfaceDevice.Button(xmlNode_.Attributes.GetNamedItem("Name").Value, CBool(xmlNode_.Attributes.GetNamedItem("Visible").Value), CSng(xmlNode_.Attributes.GetNamedItem("PositionX").Value), CSng(xmlNode_.Attributes.GetNamedItem("PositionY").Value), xmlNode_.Attributes.GetNamedItem("TextLine1").Value, xmlNode_.Attributes.GetNamedItem("TextLine2").Value)
+                            For Each xmlNode__ In xmlNode_.ChildNodes
+                                ' An empty CurPlayRate is stored as Double.NaN rather than parsed.
+                                Dim iBehavior As New InterfaceDevice.Behavior(xmlNode__.Attributes.GetNamedItem("BtnEvent").Value, IIf(xmlNode__.Attributes.GetNamedItem("CurPlayRate").Value = "", Double.NaN, xmlNode__.Attributes.GetNamedItem("CurPlayRate").Value), gGetAction(xmlNode__.Attributes.GetNamedItem("Action").Value))
+                                iButton.mBehaviors.Add(iBehavior)
+                            Next
+                            iDevice.mButtons.Add(iButton)
+                        End If
+                    Next
+                    gInterfaceDevices.Add(iDevice)
+                End If
+            Next
+        Catch ex As Exception
+            ' Any failure above, such as a missing attribute, a bad number or unreadable XML, ends
+            ' here.
+            If oStreamReader IsNot Nothing Then
+                oStreamReader.Close()
+            End If
+
+            If SYRITRAMessageBox.Messagebox.Show("The configuration files 'Action.xml' and 'InterfaceDevices.xml' located in directory" & vbCrLf & "'" & Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & "' are corrupt or contain improper values." & vbCrLf & vbCrLf & "Restore default settings?", "Error Loading Config Files", SYRITRAMessageBox.Messagebox.MessageBoxButtons.YesNo, MessageBoxIcon.Question, "", SYRITRAMessageBox.Messagebox.MsgBoxStyle.Standard, Nothing) = SYRITRAMessageBox.Messagebox.DialogResult.Yes Then
+
+                Try
+                    If IO.File.Exists(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & "Actions.xml") Then
+                        IO.File.Delete(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & "Actions.xml")
+                    End If
+
+                    If IO.File.Exists(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & "InterfaceDevices.xml") Then
+                        IO.File.Delete(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & "InterfaceDevices.xml")
+                    End If
+
+                    ' Cleared before reloading so entries added before the failure are not
+                    ' duplicated. With both files deleted, the recursive call rebuilds them from
+                    ' the embedded defaults.
+                    gActions.Clear()
+                    gInterfaceDevices.Clear()
+                    LoadActionsInterfaceDevices()
+                Catch ex_ As Exception
+                    SYRITRAMessageBox.Messagebox.Show("Error restoring default configuration files 'Action.xml' and 'InterfaceDevices.xml' in directory" & vbCrLf & "'" & Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & "'.", gAppName, SYRITRAMessageBox.Messagebox.MessageBoxButtons.OK, MessageBoxIcon.Error, ex_)
+                End Try
+            Else
+                ' Declining the restore ends the process; End stops execution immediately after.
+                Application.Exit()
+                End
+            End If
+
+        End Try
     End Sub
 
     Friend Function GetRemoteName(ByVal remote As LorleNia.RemoteType) As String

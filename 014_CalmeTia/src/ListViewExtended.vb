@@ -201,7 +201,7 @@ Public Class ListViewExtended
     Private Sub DownloadCompleted(ByVal sender As System.Object, ByVal e As NFLDownloadFileAsync.FileDownloadCompletedEventArgs)
         Dim lvitm As ListViewItem = CType(e.userToken, ListViewItem)
         If e.ErrorMessage IsNot Nothing Then
-            lvitm.SubItems(2).Text = e.ErrorMessage.Message.ToString
+            lvitm.SubItems(2).Text = e.ErrorMessage.ToString
             lvitm.ImageKey = "Error"
             If mNumDownloading <> 0 Then mNumDownloading -= 1
             If mNumQueued <> 0 Then mNumQueued -= 1

@@ -44,9 +44,36 @@ Public Class PresentationMode
     Friend Event playerMouseButtonMove(ByVal mkflags As Integer, ByVal x As Integer, ByVal y As Integer, width As Integer, height As Integer)
     Friend Event playerMouseLeave()
     Friend Event eClearTelestration()
+    ''' <summary>
+    ''' The address of User.config's CollaborationIPAddress setting, listened on and announced in
+    ''' place of every interface and the host's addresses (a presenter and an attendee on one
+    ''' machine take two loopback addresses). Nothing when the setting is absent.
+    ''' </summary>
+    Friend mLocalIPAddress As System.Net.IPAddress
 
     Friend Sub New(ByRef CalroMex As AxCalroMex.AxCalroMexAx)
         mCalroMex = CalroMex
+        Dim sUserConfig As String = Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(Path.DirectorySeparatorChar)) & Path.DirectorySeparatorChar & "User.config"
+        If File.Exists(sUserConfig) Then
+            Dim oConfigDoc As New Xml.XmlDocument
+            oConfigDoc.Load(sUserConfig)
+            Dim oConfigNode As Xml.XmlNode = oConfigDoc.SelectSingleNode("/configuration/appsettings/CollaborationIPAddress")
+            If oConfigNode IsNot Nothing Then mLocalIPAddress = System.Net.IPAddress.Parse(oConfigNode.Attributes.GetNamedItem("value").Value)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' UDPSocket.ReadPort listens on every interface; with mLocalIPAddress set the listener is bound
+    ''' to that address and handed to the same receive loop.
+    ''' </summary>
+    Private Sub ReadPort(ByVal PortNumber As Integer)
+        If mLocalIPAddress Is Nothing Then
+            oUDPSocket.ReadPort(PortNumber)
+        Else
+            oUDPSocket.mUDPClient = New Sockets.UdpClient(New IPEndPoint(mLocalIPAddress, PortNumber))
+            oUDPSocket.mReadPort = PortNumber
+            oUDPSocket.mUDPClient.BeginReceive(AddressOf oUDPSocket.ReceiveCallback, oUDPSocket.mUDPClient)
+        End If
     End Sub
 
     Friend ReadOnly Property PresentationAttendees() As ArrayList
@@ -62,7 +89,7 @@ Public Class PresentationMode
         Set(ByVal value As Boolean)
             mIsPresenter = value
             If mIsPresenter Then
-                oUDPSocket.ReadPort(PRESENTER_PORTNUMBER)
+                ReadPort(PRESENTER_PORTNUMBER)
             Else
                 'Unregister all attendees
                 If (Not bPromotingPresenter) Then
@@ -99,6 +126,7 @@ Public Class PresentationMode
             Dim arrIPAddresses As New ArrayList
             Dim CurrentIP As Integer
 
+            If mLocalIPAddress IsNot Nothing Then Return mLocalIPAddress.ToString()
             sIPAddresses = Dns.GetHostEntry(Dns.GetHostName())
             For CurrentIP = 0 To sIPAddresses.AddressList.Length - 1
                 If (Not sIPAddresses.AddressList(CurrentIP).IsIPv6LinkLocal) AndAlso (Not System.Net.IPAddress.IsLoopback(sIPAddresses.AddressList(CurrentIP))) Then
@@ -113,7 +141,7 @@ Public Class PresentationMode
     Friend Sub EnterAttendeeMode(ByVal PresenterIPAddress As System.Net.IPAddress)
         oUDPSocket.lExpectedNumber = 0
         mPresenterIPAddress = PresenterIPAddress
-        oUDPSocket.ReadPort(ATTENDEE_PORTNUMBER)
+        ReadPort(ATTENDEE_PORTNUMBER)
         oUDPSocket.SendMessage("SYRITRAVideoAttendeeRegister" & DELIMITER & IPAddresses & DELIMITER & PresenterIPAddress.ToString, ATTENDEE_PORTNUMBER, PresenterIPAddress)
 
         'Clear any telestration
@@ -374,7 +402,7 @@ Public Class PresentationMode
                         'ClearAttendees
                         RaiseEvent exitPresenter()
                         oUDPSocket.lExpectedNumber = 0
-                        oUDPSocket.ReadPort(PRESENTER_PORTNUMBER)
+                        ReadPort(PRESENTER_PORTNUMBER)
 
                         'Register attendees with newly promoted presenter
                         Dim s() As String = Split(sMessageParts(1), ",")

@@ -33,6 +33,13 @@ Friend Class VideoFinder
     End Sub
 
     ''' <summary>
+    ''' A finder of its own, for a single play: no shared download list, nobody notified.
+    ''' </summary>
+    Friend Sub New()
+        Me.New(New SynchronizedCollection(Of CloudDownloadService.S3Request), New Models.Notifier())
+    End Sub
+
+    ''' <summary>
     ''' Runs GetFullPaths on each play and raises FindVideoCompleted with the play's index. On abort
     ''' it raises one event with the abort flag set and stops. The passed list is emptied afterwards
     ''' in every case. IndexOf gives the first position, so a play listed twice reports that

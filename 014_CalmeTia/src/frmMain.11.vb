@@ -110,7 +110,7 @@ Partial Public Class frmMain
 		' The status bar is only updated while a play is selected.
 		If ucPlaySelector.ucPlayList.SelectedPlayIndex <> -1 Then
 
-			Dim oPlay As PlayInfo
+			Dim oPlay As Play
 
 			oPlay = ucPlaySelector.ucPlayList.SelectedPlays(0)
 

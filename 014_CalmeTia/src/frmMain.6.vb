@@ -708,7 +708,7 @@ Partial Public Class frmMain
                 findVideo.abortFindVideo = True
             End If
 
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
 
         Catch ex As Exception
         End Try

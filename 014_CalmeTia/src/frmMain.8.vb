@@ -401,7 +401,7 @@ Partial Public Class frmMain
                 ' Releasing capture and sending WM_NCLBUTTONDOWN with HTCAPTION makes Windows
                 ' treat the press as a title-bar drag, so the native move loop moves the form.
                 ReleaseCapture()
-                SendMessage(Handle, WM_NCLBUTTONDOWN, HTCAPTION, New IntPtr(0))
+                SendMessage(Handle, WM_NCLBUTTONDOWN, HT_CAPTION, New IntPtr(0))
             End If
         End If
     End Sub
@@ -577,7 +577,7 @@ Partial Public Class frmMain
             ' The form is shown before the manager loads. DoEvents lets it paint while the
             ' database call blocks the UI thread.
             playListsForm.Show(Me)
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
             Try
                 ' The manager is created once but reloaded on every new playlist form, using the
                 ' current Windows account name.

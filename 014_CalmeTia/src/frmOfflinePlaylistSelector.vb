@@ -47,7 +47,7 @@ Public Class frmOfflinePlaylistSelector
 
     Private Sub AddTreeViewChildNodes(parentNodes As TreeNodeCollection, mediaPlaylist As JalnoTra.MediaPlayListMemory)
 
-        For Each childObject In mediaPlaylist.MediaItemsMemory
+        For Each childObject As Object In mediaPlaylist.MediaItemsMemory
 
             ' Exact type match, so items that are not playlists are left out, and so are instances
             ' of any subclass.

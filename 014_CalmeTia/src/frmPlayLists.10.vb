@@ -97,12 +97,12 @@ Partial Public Class frmPlayLists
           ' Update the annotation on subsequent items for currently selectedItem's GameKey & PlayID (same Play).
 
           If selectedMediaItem.GetType().ToString() = "JalnoTra.Play" Then
-            Dim selectedPlay As Play = CType(selectedMediaItem, Play)
+            Dim selectedPlay As JalnoTra.Play = CType(selectedMediaItem, JalnoTra.Play)
             uniqueValue2 = selectedPlay.GameKey
             uniqueValue3 = selectedPlay.PlayID
           ElseIf selectedMediaItem.GetType().ToString() = "JalnoTra.VideoClip" Then
             ' Extract game key and play id from "0000_00000_00_00_000.mp4"   => "0000" & "00000"
-            Dim selectedVideoClip As VideoClip = CType(selectedMediaItem, VideoClip)
+            Dim selectedVideoClip As JalnoTra.VideoClip = CType(selectedMediaItem, JalnoTra.VideoClip)
             ' The file name splits into five parts, for example "0012_00345_01_02_003.mp4". CInt
             ' drops leading zeros, giving game key "12" and play ID "345". When the name does not
             ' fit this pattern, both values stay empty.
@@ -127,7 +127,7 @@ Partial Public Class frmPlayLists
 
               If selectedItemMediaItem.GetType().ToString() = "JalnoTra.Play" Then
 
-                Dim selectedItemPlay As Play = CType(selectedItemMediaItem, Play)
+                Dim selectedItemPlay As JalnoTra.Play = CType(selectedItemMediaItem, JalnoTra.Play)
                 If Not (uniqueValue2 = selectedItemPlay.GameKey And uniqueValue3 = selectedItemPlay.PlayID) Then
                   Exit While
                 End If
@@ -159,7 +159,7 @@ Partial Public Class frmPlayLists
                   End If
                 End If
               ElseIf selectedItemMediaItem.GetType().ToString() = "JalnoTra.VideoClip" Then
-                Dim selectedItemVideoClip As VideoClip = CType(selectedItemMediaItem, VideoClip)
+                Dim selectedItemVideoClip As JalnoTra.VideoClip = CType(selectedItemMediaItem, JalnoTra.VideoClip)
                 Dim tmpSplitClipNameArray As String() = System.IO.Path.GetFileName(selectedItemVideoClip.RelativePath).Split("_")
 
                 ' The neighbour's clip name is parsed the same way as the selected clip's, so both
@@ -222,7 +222,7 @@ Partial Public Class frmPlayLists
 
               If prevSelectedItemMediaItem.GetType().ToString() = "JalnoTra.Play" Then
 
-                Dim prevSelectedItemPlay As Play = CType(prevSelectedItemMediaItem, Play)
+                Dim prevSelectedItemPlay As JalnoTra.Play = CType(prevSelectedItemMediaItem, JalnoTra.Play)
                 If Not (uniqueValue2 = prevSelectedItemPlay.GameKey And uniqueValue3 = prevSelectedItemPlay.PlayID) Then
                   Exit While
                 End If
@@ -255,7 +255,7 @@ Partial Public Class frmPlayLists
                 End If
 
               ElseIf prevSelectedItemMediaItem.GetType().ToString() = "JalnoTra.VideoClip" Then
-                Dim prevSelectedItemVideoClip As VideoClip = CType(prevSelectedItemMediaItem, VideoClip)
+                Dim prevSelectedItemVideoClip As JalnoTra.VideoClip = CType(prevSelectedItemMediaItem, JalnoTra.VideoClip)
                 Dim tmpSplitClipNameArray As String() = System.IO.Path.GetFileName(prevSelectedItemVideoClip.RelativePath).Split("_")
 
                 If tmpSplitClipNameArray.Count = 5 AndAlso IsNumeric(tmpSplitClipNameArray(0)) AndAlso IsNumeric(tmpSplitClipNameArray(1)) Then
@@ -404,7 +404,7 @@ Partial Public Class frmPlayLists
       ' Only simple list visual items are replaced, and DirectCast requires the bound item to be a
       ' PlaylistItem.
       Dim oPlayItem As PlaylistItem = DirectCast(e.DataItem.DataBoundItem, PlaylistItem)
-      If (oPlayItem.ItemType = PlaylistItem.eItemType.Play) Then
+      If (oPlayItem.ItemType = PlaylistItemType.Playlist) Then
           e.VisualItem = New PlaylistVisualItem()
       Else
           e.VisualItem = New MediaItemVisualItem()

@@ -31,8 +31,8 @@ Partial Public Class frmPlayLists
             Dim oPlayList As MediaPlayList = CType(oSelectedNode.Tag, MediaPlayList)
             oPlayList.MediaItems.Refresh()
 
-            Dim oPlay As Play
-            Dim oVideoClip As VideoClip
+            Dim oPlay As JalnoTra.Play
+            Dim oVideoClip As JalnoTra.VideoClip
             Dim oUserAnnotation As JalnoTra.UserAnnotation
             Dim lvi As ListViewDataItem
             Dim iIndex As Integer
@@ -149,7 +149,7 @@ Partial Public Class frmPlayLists
                 Select Case oMediaItem.GetType().ToString
                     Case "JalnoTra.Play"
                         iIndex += 1
-                        oPlay = CType(oMediaItem, Play)
+                        oPlay = CType(oMediaItem, JalnoTra.Play)
                         lvi = New ListViewDataItem()
                         lvi.GradientStyle = Telerik.WinControls.GradientStyles.Solid
 
@@ -251,7 +251,7 @@ Partial Public Class frmPlayLists
                                     Dim previous As ListViewDataItem = Me.rlvwPlaylistItems.Items(lvii - 1)
                                     Dim mi As MediaItem = CType(previous.Tag, MediaItem)
                                     If (mi.GetType().ToString() = "JalnoTra.Play") Then
-                                        Dim prevPlay As Play = CType(mi, Play)
+                                        Dim prevPlay As JalnoTra.Play = CType(mi, JalnoTra.Play)
                                         If (oPlay.GameKey = prevPlay.GameKey And oPlay.PlayID = prevPlay.PlayID) Then
                                             lvi.BackColor = previous.BackColor
                                             lvi.BackColor2 = previous.BackColor2
@@ -302,7 +302,7 @@ Partial Public Class frmPlayLists
                     ' Video clips have no game key or play ID, so those two cells stay blank.
                     Case "JalnoTra.VideoClip"
                         iIndex += 1
-                        oVideoClip = CType(oMediaItem, VideoClip)
+                        oVideoClip = CType(oMediaItem, JalnoTra.VideoClip)
                         lvi = New ListViewDataItem()
                         lvi.GradientStyle = Telerik.WinControls.GradientStyles.Solid
 

@@ -191,10 +191,10 @@ Partial Public Class frmPlayLists
             For Each wsItem As MediaOrganizerService.WSMediaItem In oMPL.MediaItems.MediaItems
                 ' Nested playlists are not listed and not counted, so the numbering in the second
                 ' column runs 1, 2, 3 without gaps.
-                If wsItem.MediaTypeID <> MediaOrganizerService.MediaTypes.Playlist Then
+                If wsItem.MediaTypeID <> JalnoTra.MediaType.PlayList Then
                     lstItem = New ListViewItem()
                     lstItem.SubItems.Add(itemCount + 1)
-                    If wsItem.MediaTypeID = MediaOrganizerService.MediaTypes.Play Then
+                    If wsItem.MediaTypeID = JalnoTra.MediaType.Play Then
                         lstItem.SubItems.Add("" & wsItem.PlayID)
                     Else
                         lstItem.SubItems.Add("")
@@ -415,12 +415,12 @@ Partial Public Class frmPlayLists
             ' falls to the Else branch. Pairs not listed there, such as clip next to clip, count
             ' as a match.
             If oCurrentMediaItem.GetType.ToString = "JalnoTra.Play" And oAdjacentMediaItem.GetType.ToString = "JalnoTra.Play" Then
-                Dim tmpCPlay As Play = CType(oCurrentMediaItem, Play)
-                Dim tmpAPlay As Play = CType(oAdjacentMediaItem, Play)
+                Dim tmpCPlay As JalnoTra.Play = CType(oCurrentMediaItem, JalnoTra.Play)
+                Dim tmpAPlay As JalnoTra.Play = CType(oAdjacentMediaItem, JalnoTra.Play)
                 bUpdateNext = If(tmpCPlay.GameKey = tmpAPlay.GameKey And tmpCPlay.PlayID = tmpAPlay.PlayID, True, False)
             ElseIf oCurrentMediaItem.GetType.ToString = "JalnoTra.VideoClip" And oAdjacentMediaItem.GetType.ToString = "JalnoTra.Play" Then
-                Dim tmpCVClip As VideoClip = CType(oCurrentMediaItem, VideoClip)
-                Dim tmpAPlay As Play = CType(oAdjacentMediaItem, Play)
+                Dim tmpCVClip As JalnoTra.VideoClip = CType(oCurrentMediaItem, JalnoTra.VideoClip)
+                Dim tmpAPlay As JalnoTra.Play = CType(oAdjacentMediaItem, JalnoTra.Play)
 
                 ' Only file names with exactly five underscore-separated parts and numeric first
                 ' two parts yield a game key and play ID. CInt drops leading zeros, so
@@ -433,8 +433,8 @@ Partial Public Class frmPlayLists
 
                 bUpdateNext = If(sGameKey = tmpAPlay.GameKey And sPlayID = tmpAPlay.PlayID, True, False)
             ElseIf oCurrentMediaItem.GetType.ToString = "JalnoTra.Play" And oAdjacentMediaItem.GetType.ToString = "JalnoTra.VideoClip" Then
-                Dim tmpCPlay As Play = CType(oCurrentMediaItem, Play)
-                Dim tmpAVClip As VideoClip = CType(oAdjacentMediaItem, VideoClip)
+                Dim tmpCPlay As JalnoTra.Play = CType(oCurrentMediaItem, JalnoTra.Play)
+                Dim tmpAVClip As JalnoTra.VideoClip = CType(oAdjacentMediaItem, JalnoTra.VideoClip)
 
                 Dim fileParts = System.IO.Path.GetFileName(tmpAVClip.RelativePath).Split("_"c)
                 If fileParts.Count = 5 AndAlso IsNumeric(fileParts(0)) AndAlso IsNumeric(fileParts(1)) Then
@@ -451,12 +451,12 @@ Partial Public Class frmPlayLists
             olvwItem = rlvwPlaylistItems.Items(iLVWItemIndex - 1)
             oAdjacentMediaItem = CType(olvwItem.Tag, MediaItem)
             If oCurrentMediaItem.GetType.ToString = "JalnoTra.Play" And oAdjacentMediaItem.GetType.ToString = "JalnoTra.Play" Then
-                Dim tmpCPlay As Play = CType(oCurrentMediaItem, Play)
-                Dim tmpAPlay As Play = CType(oAdjacentMediaItem, Play)
+                Dim tmpCPlay As JalnoTra.Play = CType(oCurrentMediaItem, JalnoTra.Play)
+                Dim tmpAPlay As JalnoTra.Play = CType(oAdjacentMediaItem, JalnoTra.Play)
                 bUpdatePrev = If(tmpCPlay.GameKey = tmpAPlay.GameKey And tmpCPlay.PlayID = tmpAPlay.PlayID, True, False)
             ElseIf oCurrentMediaItem.GetType.ToString = "JalnoTra.VideoClip" And oAdjacentMediaItem.GetType.ToString = "JalnoTra.Play" Then
-                Dim tmpCVClip As VideoClip = CType(oCurrentMediaItem, VideoClip)
-                Dim tmpAPlay As Play = CType(oAdjacentMediaItem, Play)
+                Dim tmpCVClip As JalnoTra.VideoClip = CType(oCurrentMediaItem, JalnoTra.VideoClip)
+                Dim tmpAPlay As JalnoTra.Play = CType(oAdjacentMediaItem, JalnoTra.Play)
 
                 Dim fileParts = System.IO.Path.GetFileName(tmpCVClip.RelativePath).Split("_"c)
                 If fileParts.Count = 5 AndAlso IsNumeric(fileParts(0)) AndAlso IsNumeric(fileParts(1)) Then
@@ -466,8 +466,8 @@ Partial Public Class frmPlayLists
 
                 bUpdatePrev = If(sGameKey = tmpAPlay.GameKey And sPlayID = tmpAPlay.PlayID, True, False)
             ElseIf oCurrentMediaItem.GetType.ToString = "JalnoTra.Play" And oAdjacentMediaItem.GetType.ToString = "JalnoTra.VideoClip" Then
-                Dim tmpCPlay As Play = CType(oCurrentMediaItem, Play)
-                Dim tmpAVClip As VideoClip = CType(oAdjacentMediaItem, VideoClip)
+                Dim tmpCPlay As JalnoTra.Play = CType(oCurrentMediaItem, JalnoTra.Play)
+                Dim tmpAVClip As JalnoTra.VideoClip = CType(oAdjacentMediaItem, JalnoTra.VideoClip)
                 Dim fileParts = System.IO.Path.GetFileName(tmpAVClip.RelativePath).Split("_"c)
                 If fileParts.Count = 5 AndAlso IsNumeric(fileParts(0)) AndAlso IsNumeric(fileParts(1)) Then
                     sGameKey = CInt(System.IO.Path.GetFileName(tmpAVClip.RelativePath).Split("_"c)(0)).ToString

@@ -227,7 +227,7 @@ Partial Public Class frmPlayLists
                 Task.Run(
                   Sub()
                       '== Get all plays GSIS Data ==
-                      gsisData.GetListPlayGSISData(PlayListPlayList, bGetPlayGSISData, False)
+                      gsisData.GetGSISDataForPlays(PlayListPlayList)
 
                   End Sub)
             End If
@@ -265,7 +265,7 @@ Partial Public Class frmPlayLists
         '== Loop through Ordered Template Anotations 1st ==
         For Each annotationDefItem In oMediaItemAnnotationDefRecords
 
-            Dim annotationItem = oMediaItemAnnotationRecords.FirstOrDefault(Function(a) a.Key = annotationDefItem.AnnotationKey)
+            Dim annotationItem = oMediaItemAnnotationRecords.FirstOrDefault(Function(a) a.AnnotationName = annotationDefItem.UserAnnotationDefinition.AnnotationName)
             If annotationItem Is Nothing = False Then
                 orderAnnotationKeys.Add(annotationItem.Value)
                 ' The matched annotation is removed so the second loop does not output it again.

@@ -127,7 +127,7 @@ Partial Public Class frmPlayLists
     ''' Expects an entry for every camera source. First throws when none matches.
     ''' </summary>
     Private Function IsCameraSelected(cameraSourceId As CameraSourceId) As Boolean
-        Return cameraAngleSelections.First(Function(p) p.CameraSourceId = cameraSourceId).IsSelected
+        Return cameraAngleSelections.First(Function(p) p.CameraSource.CameraSourceId = cameraSourceId).IsSelected
     End Function
 
     ''' <summary>
@@ -162,7 +162,7 @@ Partial Public Class frmPlayLists
             Dim bAllVideoExtractedOk As Boolean = False
 
             Dim FileNamewithoutExt As String = ""
-            Dim CurrentVideoClip As VideoClip
+            Dim CurrentVideoClip As JalnoTra.VideoClip
 
             Dim MediaFilePath As String = ""
             Dim files As String()
@@ -393,7 +393,7 @@ Partial Public Class frmPlayLists
             Else
                 System.Windows.Forms.Application.DoEvents()
                 Dim oCloneMediaItem As MediaItem = c.Clone
-                Dim overlayvideo As VideoClip = CType(oCloneMediaItem, VideoClip)
+                Dim overlayvideo As JalnoTra.VideoClip = CType(oCloneMediaItem, JalnoTra.VideoClip)
                 ' The extracted file already holds only the marked range, so the new clip plays it
                 ' whole.
                 overlayvideo.MarkIn = 0
@@ -411,7 +411,7 @@ Partial Public Class frmPlayLists
                     ' The extracted file starts at the old MarkIn, so overlay frames are shifted
                     ' back. For example, MarkIn 250 and overlay frame 300 give frame 50 in the new
                     ' clip.
-                    Dim MarkOverlay As New Overlay(ol.ID, ol.Frame - CType(c, VideoClip).MarkIn, ol.Duration, ol.Image, oCloneMediaItem.MediaItemID)
+                    Dim MarkOverlay As New Overlay(ol.ID, ol.Frame - CType(c, JalnoTra.VideoClip).MarkIn, ol.Duration, ol.Image, oCloneMediaItem.MediaItemID)
                     oCloneMediaItem.Overlays.Add(MarkOverlay)
 
                 Next

@@ -66,7 +66,7 @@ Partial Public Class frmPlayLists
             ' With no selected node, or a Tag that is not a playlist, this throws and the user
             ' sees the error message below.
             Dim oPlayList As MediaPlayList = trvPlayLists.SelectedNode.Tag
-            PlayPlaylist(oPlayList, -1, VideoSource.Local, False)
+            PlayPlaylist(oPlayList, -1, VideoSource.None, False)
         Catch ex As Exception
             RadMessageBox.Show("Error playing selected playlist.", gAppName, MessageBoxButtons.OK, Telerik.WinControls.RadMessageIcon.Exclamation)
         End Try

@@ -95,7 +95,7 @@ Partial Public Class frmPlayLists
             Dim playlist As MediaPlayList = CType(trvPlayLists.SelectedNode.Tag, MediaPlayList)
             ' Only the first selected clip is played. With no selection, the exception is caught
             ' and the generic error is shown.
-            Dim videoItem As VideoClip = CType(rlvwPlaylistItems.SelectedItems(0).Tag, VideoClip)
+            Dim videoItem As JalnoTra.VideoClip = CType(rlvwPlaylistItems.SelectedItems(0).Tag, JalnoTra.VideoClip)
 
             Call PlayPlaylist(playlist, videoItem.MediaItemID, videoItem.VideoSource, False)
         Catch ex As Exception
@@ -120,13 +120,13 @@ Partial Public Class frmPlayLists
 
             Me.Cursor = Cursors.WaitCursor
 
-            Dim playItem As Play = Nothing
+            Dim playItem As JalnoTra.Play = Nothing
             Dim mediaItem As MediaItem = CType(rlvwPlaylistItems.SelectedItems(0).Tag, MediaItem)
 
             ' This compares the exact runtime type name, so a subclass of Play is not treated as a
             ' play. Renaming the namespace or the class also breaks this check.
             If mediaItem.GetType.ToString = "JalnoTra.Play" Then
-                playItem = CType(mediaItem, Play)
+                playItem = CType(mediaItem, JalnoTra.Play)
 
                 Owner.Cursor = Cursors.WaitCursor
                 selectGameForm.LoadGameWeek(playItem.League.LeagueName, playItem.GameKey, playItem.PlayID)
@@ -261,13 +261,13 @@ Partial Public Class frmPlayLists
                 If mediaItem.GetType.ToString = "JalnoTra.Play" Then
                     'mediaItem is a play and must be handled differently
                     'must add as a new videoclip
-                    Dim newVideoClip As New VideoClip()
+                    Dim newVideoClip As New JalnoTra.VideoClip()
                     newVideoClip.Name = mediaItem.Name
                     newVideoClip.Description = mediaItem.Description
-                    newVideoClip.MarkIn = CType(mediaItem, VideoClip).MarkIn
-                    newVideoClip.MarkOut = CType(mediaItem, VideoClip).MarkOut
-                    newVideoClip.RelativePath = CType(mediaItem, VideoClip).RelativePath
-                    newVideoClip.VideoSource = CType(mediaItem, VideoClip).VideoSource
+                    newVideoClip.MarkIn = CType(mediaItem, JalnoTra.VideoClip).MarkIn
+                    newVideoClip.MarkOut = CType(mediaItem, JalnoTra.VideoClip).MarkOut
+                    newVideoClip.RelativePath = CType(mediaItem, JalnoTra.VideoClip).RelativePath
+                    newVideoClip.VideoSource = CType(mediaItem, JalnoTra.VideoClip).VideoSource
 
                     ' The copy is placed right after its source in the playlist itself. The list
                     ' view row is added separately below.
@@ -417,7 +417,7 @@ Partial Public Class frmPlayLists
         If editVideoForm Is Nothing Then editVideoForm = New frmTrimVideo(notifier)
 
         Try
-            Dim clip As VideoClip = CType(rlvwPlaylistItems.SelectedItems(0).Tag, VideoClip)
+            Dim clip As JalnoTra.VideoClip = CType(rlvwPlaylistItems.SelectedItems(0).Tag, JalnoTra.VideoClip)
 
             editVideoForm.mVideoClip = clip
             editVideoForm.mFileRelPath = clip.RelativePath

@@ -224,15 +224,15 @@ Partial Public Class frmPlayLists
                     Dim priorPlayTag As MediaItem
                     Dim priorPlay As ListViewDataItem
 
-                    Dim currentPlay As Play = Nothing
-                    Dim compPlay As Play = Nothing
+                    Dim currentPlay As JalnoTra.Play = Nothing
+                    Dim compPlay As JalnoTra.Play = Nothing
 
                     currentPlayTag = CType(it.Tag, MediaItem)
 
                     ' This compares the full type name, so only an exact Play matches. A type
                     ' derived from Play is handled like any other media item.
                     If currentPlayTag.GetType().ToString() = "JalnoTra.Play" Then
-                        currentPlay = CType(currentPlayTag, Play)
+                        currentPlay = CType(currentPlayTag, JalnoTra.Play)
                     End If
 
 
@@ -244,7 +244,7 @@ Partial Public Class frmPlayLists
 
                         If priorPlayTag.GetType().ToString() = "JalnoTra.Play" And
                         priorPlayTag.GetType().ToString() = "JalnoTra.Play" And Not currentPlay Is Nothing Then
-                            compPlay = CType(priorPlayTag, Play)
+                            compPlay = CType(priorPlayTag, JalnoTra.Play)
 
                             ' A row with the same GameKey and PlayID as the row above takes that
                             ' row's colours, so repeats of one play share a band. Other rows

@@ -105,7 +105,7 @@ Partial Public Class frmPlayLists
 
                 ' Only a file name ending in "_v3.xml" is treated as v3; every other name falls
                 ' back to v2.
-                If Right(mostRecentVersion, 7) = "_v3.xml" Then
+                If Strings.Right(mostRecentVersion, 7) = "_v3.xml" Then
                     xmlVersionUsed = [Global].eXMLVersion.v3
                 Else
                     xmlVersionUsed = [Global].eXMLVersion.v2
@@ -387,7 +387,7 @@ Partial Public Class frmPlayLists
             ' the wrong files.
             Dim erc As [Global].eExtractReturnCodes = ExtractVideoClipsMediaItems(mpl, ef.mFullPath, alName, alPathRelToSourcePlaylist, ecErrorCode)
             ' Both success codes continue. Only the second means some files were skipped.
-            If erc <> [Global].eExtractReturnCodes.Success_All_Media_Extracted AndAlso erc <> [Global].eExtractReturnCodes.Success_Some_Media_Files_Not_Found Then
+            If erc <> [Global].eExtractReturnCodes.Success AndAlso erc <> [Global].eExtractReturnCodes.Success_Some_Media_Files_Not_Found Then
                 RadMessageBox.Show("Error extracting video clips." & vbCrLf & vbCrLf & ecErrorCode.ToString, [Global].gAppName, MessageBoxButtons.OK, RadMessageIcon.Exclamation)
                 Exit Sub
             End If
@@ -395,7 +395,7 @@ Partial Public Class frmPlayLists
             If ef.chkCreateNewPlaylist.Checked = False Then
                 If erc = [Global].eExtractReturnCodes.Success_Some_Media_Files_Not_Found Then
                     RadMessageBox.Show("Video Clip extraction completed however some video clips were unable to be extracted.", [Global].gAppName, MessageBoxButtons.OK, RadMessageIcon.Exclamation)
-                ElseIf erc = [Global].eExtractReturnCodes.Success_All_Media_Extracted Then
+                ElseIf erc = [Global].eExtractReturnCodes.Success Then
                     RadMessageBox.Show("Video Clip extraction was successfully completed.", [Global].gAppName, MessageBoxButtons.OK, RadMessageIcon.Info)
                 End If
                 Exit Sub

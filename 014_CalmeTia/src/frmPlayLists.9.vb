@@ -30,7 +30,7 @@ Partial Public Class frmPlayLists
 
             Dim videoFn As String = ""
 
-            Dim oVideoClip As VideoClip
+            Dim oVideoClip As JalnoTra.VideoClip
 
             Dim srcVideoDirPath As String = ""
             Dim videoFileNames() As String = Nothing
@@ -54,7 +54,7 @@ Partial Public Class frmPlayLists
                 iItem = lvitem.Index + 1
                 Application.DoEvents()
 
-                oVideoClip = CType(oMediaItem, VideoClip)
+                oVideoClip = CType(oMediaItem, JalnoTra.VideoClip)
 
                 'first, we need to find the source video filename
                 videoFn = ""
@@ -252,7 +252,7 @@ Partial Public Class frmPlayLists
                 If needToUpdatePropAtAdjacentPlays.GetValueOrDefault Then
                     ' Propagation needs the edited item to be a Play. For any other type this cast
                     ' throws after this row was already changed, and the error message is shown.
-                    Dim oPlay As Play = CType(oNewMediaItem, Play)
+                    Dim oPlay As JalnoTra.Play = CType(oNewMediaItem, JalnoTra.Play)
 
                     If dnUp Then
                         'set name of each video clip of subsequent plays for the same game key (stop once we hit a video clip with differing game key)
@@ -267,7 +267,7 @@ Partial Public Class frmPlayLists
                             ' The match is on the exact runtime type name, so a subclass of Play
                             ' or VideoClip ends the walk like any other type.
                             If nextMI.GetType.ToString = "JalnoTra.Play" Then
-                                Dim nextPlay = CType(nextMI, Play)
+                                Dim nextPlay = CType(nextMI, JalnoTra.Play)
                                 If oPlay.GameKey = nextPlay.GameKey And oPlay.PlayID = nextPlay.PlayID Then
                                     nextPlay.Name = txtEdit.Text
                                     lvi.SubItems(4) = nextPlay.Name
@@ -275,7 +275,7 @@ Partial Public Class frmPlayLists
                                     Exit Do
                                 End If
                             ElseIf nextMI.GetType.ToString = "JalnoTra.VideoClip" Then
-                                Dim nextPC = CType(nextMI, VideoClip)
+                                Dim nextPC = CType(nextMI, JalnoTra.VideoClip)
 
                                 Dim bSub = System.IO.Path.GetFileName(nextPC.RelativePath)
                                 Dim bSplit = bSub.Split("_")
@@ -308,7 +308,7 @@ Partial Public Class frmPlayLists
                             lvi = Me.rlvwPlaylistItems.Items(lvi.Index - 1)
                             Dim prevMI = CType(lvi.Tag, MediaItem)
                             If prevMI.GetType.ToString = "JalnoTra.Play" Then
-                                Dim prevP = CType(prevMI, Play)
+                                Dim prevP = CType(prevMI, JalnoTra.Play)
 
                                 If oPlay.GameKey = prevP.GameKey And oPlay.PlayID = prevP.PlayID Then
                                     prevP.Name = txtEdit.Text
@@ -401,7 +401,7 @@ Partial Public Class frmPlayLists
 
                 If needToUpdatePropAtAdjacentPlays.GetValueOrDefault Then
 
-                    Dim oPlay As Play = CType(oNewMediaItem, Play)
+                    Dim oPlay As JalnoTra.Play = CType(oNewMediaItem, JalnoTra.Play)
 
                     If dnUp Then
                         'set field for each video clip of subsequent plays for the same game key (stop once we hit a video clip with differing game key)
@@ -413,7 +413,7 @@ Partial Public Class frmPlayLists
                             ' This is the same walk as for Name, but it writes the Description
                             ' column, sub-item 5.
                             If nextMI.GetType.ToString = "JalnoTra.Play" Then
-                                Dim nextPlay = CType(nextMI, Play)
+                                Dim nextPlay = CType(nextMI, JalnoTra.Play)
                                 If oPlay.GameKey = nextPlay.GameKey And oPlay.PlayID = nextPlay.PlayID Then
                                     nextPlay.Description = sNewDescription
                                     lvi.SubItems(5) = nextPlay.Description
@@ -421,7 +421,7 @@ Partial Public Class frmPlayLists
                                     Exit Do
                                 End If
                             ElseIf nextMI.GetType.ToString = "JalnoTra.VideoClip" Then
-                                Dim nextPC = CType(nextMI, VideoClip)
+                                Dim nextPC = CType(nextMI, JalnoTra.VideoClip)
 
                                 Dim bSub = System.IO.Path.GetFileName(nextPC.RelativePath)
                                 Dim bSplit = bSub.Split("_"c)
@@ -453,7 +453,7 @@ Partial Public Class frmPlayLists
                             Dim prevMI = CType(lvi.Tag, MediaItem)
 
                             If prevMI.GetType.ToString = "JalnoTra.Play" Then
-                                Dim prevP = CType(prevMI, Play)
+                                Dim prevP = CType(prevMI, JalnoTra.Play)
 
                                 If oPlay.GameKey = prevP.GameKey And oPlay.PlayID = prevP.PlayID Then
                                     prevP.Description = sNewDescription

@@ -162,13 +162,13 @@ Partial Public Class frmPlayLists
                     ' lookup instead of a list view column. Rows whose Tag is not a Play get an
                     ' empty string for these.
                     If oTextValuePair.mValue.ToString.StartsWith("gsis") Then
-                        If oLVItem.Tag IsNot Nothing AndAlso TypeOf (oLVItem.Tag) Is Play Then
-                            Dim oPlay As Play
+                        If oLVItem.Tag IsNot Nothing AndAlso TypeOf (oLVItem.Tag) Is JalnoTra.Play Then
+                            Dim oPlay As JalnoTra.Play
                             If oTextValuePair.mValue.Equals("gsisGameKey") Then
-                                oPlay = CType(oLVItem.Tag, Play)
+                                oPlay = CType(oLVItem.Tag, JalnoTra.Play)
                                 sTextVal = oPlay.GameKey
                             Else
-                                oPlay = CType(oLVItem.Tag, Play)
+                                oPlay = CType(oLVItem.Tag, JalnoTra.Play)
                                 sTextVal = GetGsisDataRow(oPlay, oTextValuePair.mText)
                             End If
 
@@ -221,7 +221,7 @@ Partial Public Class frmPlayLists
         End Try
     End Sub
 
-    Private Function GetGsisDataRow(ByRef oPlay As Play, ByVal sDataType As String) As String
+    Private Function GetGsisDataRow(ByRef oPlay As JalnoTra.Play, ByVal sDataType As String) As String
         Dim sDataRow As String = String.Empty
         Dim MyPlaylist As PlayCollection
         Try

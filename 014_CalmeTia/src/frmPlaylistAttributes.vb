@@ -390,56 +390,56 @@ Public Class frmPlaylistAttributes
                 btnRemove.Enabled = True
             End If
 
-            If oPerm.CreateRightsID = Global.JalnoTra.Enum.Rights.RightsAllow Then
+            If oPerm.CreateRightsID = Global.JalnoTra.Enum.Rights.Allow Then
                 chkCreateAllow.Checked = True
             Else
                 chkCreateAllow.Checked = False
             End If
-            If oPerm.CreateRightsID = Global.JalnoTra.Enum.Rights.RightsDeny Then
+            If oPerm.CreateRightsID = Global.JalnoTra.Enum.Rights.Deny Then
                 chkCreateDeny.Checked = True
             Else
                 chkCreateDeny.Checked = False
             End If
 
-            If oPerm.ReadRightsID = Global.JalnoTra.Enum.Rights.RightsAllow Then
+            If oPerm.ReadRightsID = Global.JalnoTra.Enum.Rights.Allow Then
                 chkReadAllow.Checked = True
             Else
                 chkReadAllow.Checked = False
             End If
-            If oPerm.ReadRightsID = Global.JalnoTra.Enum.Rights.RightsDeny Then
+            If oPerm.ReadRightsID = Global.JalnoTra.Enum.Rights.Deny Then
                 chkReadDeny.Checked = True
             Else
                 chkReadDeny.Checked = False
             End If
 
-            If oPerm.EditRightsID = Global.JalnoTra.Enum.Rights.RightsAllow Then
+            If oPerm.EditRightsID = Global.JalnoTra.Enum.Rights.Allow Then
                 chkEditAllow.Checked = True
             Else
                 chkEditAllow.Checked = False
             End If
-            If oPerm.EditRightsID = Global.JalnoTra.Enum.Rights.RightsDeny Then
+            If oPerm.EditRightsID = Global.JalnoTra.Enum.Rights.Deny Then
                 chkEditDeny.Checked = True
             Else
                 chkEditDeny.Checked = False
             End If
 
-            If oPerm.DeleteRightsID = Global.JalnoTra.Enum.Rights.RightsAllow Then
+            If oPerm.DeleteRightsID = Global.JalnoTra.Enum.Rights.Allow Then
                 chkDeleteAllow.Checked = True
             Else
                 chkDeleteAllow.Checked = False
             End If
-            If oPerm.DeleteRightsID = Global.JalnoTra.Enum.Rights.RightsDeny Then
+            If oPerm.DeleteRightsID = Global.JalnoTra.Enum.Rights.Deny Then
                 chkDeleteDeny.Checked = True
             Else
                 chkDeleteDeny.Checked = False
             End If
 
-            If oPerm.ModifyPermissionsRightsID = Global.JalnoTra.Enum.Rights.RightsAllow Then
+            If oPerm.ModifyPermissionsRightsID = Global.JalnoTra.Enum.Rights.Allow Then
                 chkModifyPermissionsAllow.Checked = True
             Else
                 chkModifyPermissionsAllow.Checked = False
             End If
-            If oPerm.ModifyPermissionsRightsID = Global.JalnoTra.Enum.Rights.RightsDeny Then
+            If oPerm.ModifyPermissionsRightsID = Global.JalnoTra.Enum.Rights.Deny Then
                 chkModifyPermissionsDeny.Checked = True
             Else
                 chkModifyPermissionsDeny.Checked = False
@@ -532,7 +532,7 @@ Public Class frmPlaylistAttributes
                         ' The constructor takes Read, Edit, Create, Delete, ModifyPermissions,
                         ' User (see the copy in chkInheritPermissions_Click), so a new entry
                         ' grants Read only.
-                        oPermission = New JalnoTra.Permission(JalnoTra.Enum.Rights.RightsAllow, JalnoTra.Enum.Rights.RightsNotAssigned, JalnoTra.Enum.Rights.RightsNotAssigned, JalnoTra.Enum.Rights.RightsNotAssigned, JalnoTra.Enum.Rights.RightsNotAssigned, .arrSelectedUsers(x))
+                        oPermission = New JalnoTra.Permission(JalnoTra.Enum.Rights.Allow, JalnoTra.Enum.Rights.NotSet, JalnoTra.Enum.Rights.NotSet, JalnoTra.Enum.Rights.NotSet, JalnoTra.Enum.Rights.NotSet, .arrSelectedUsers(x))
                         mMPL.Permissions.Add(oPermission)
                         oNewItem = lvwUsers.Items.Add(.arrSelectedUsers(x).Name)
                         oNewItem.Tag = oPermission
@@ -574,13 +574,13 @@ Public Class frmPlaylistAttributes
         Try
             oPermission = CType(lvwUsers.SelectedItems(0).Tag, JalnoTra.Permission)
             If chkCreateAllow.Checked = True Then
-                oPermission.CreateRightsID = Global.JalnoTra.Enum.Rights.RightsAllow
+                oPermission.CreateRightsID = Global.JalnoTra.Enum.Rights.Allow
                 mMPL.Permissions.Add(oPermission)
                 ' Allow and Deny for one right are exclusive. Unchecking either box sets the right
                 ' to NotAssigned rather than to the opposite value.
                 chkCreateDeny.Checked = False
             Else
-                oPermission.CreateRightsID = Global.JalnoTra.Enum.Rights.RightsNotAssigned
+                oPermission.CreateRightsID = Global.JalnoTra.Enum.Rights.NotSet
                 mMPL.Permissions.Add(oPermission)
             End If
             mPermissionsDirty = True
@@ -598,11 +598,11 @@ Public Class frmPlaylistAttributes
         Try
             oPermission = CType(lvwUsers.SelectedItems(0).Tag, JalnoTra.Permission)
             If chkReadAllow.Checked = True Then
-                oPermission.ReadRightsID = Global.JalnoTra.Enum.Rights.RightsAllow
+                oPermission.ReadRightsID = Global.JalnoTra.Enum.Rights.Allow
                 mMPL.Permissions.Add(oPermission)
                 chkReadDeny.Checked = False
             Else
-                oPermission.ReadRightsID = Global.JalnoTra.Enum.Rights.RightsNotAssigned
+                oPermission.ReadRightsID = Global.JalnoTra.Enum.Rights.NotSet
                 mMPL.Permissions.Add(oPermission)
             End If
 
@@ -621,11 +621,11 @@ Public Class frmPlaylistAttributes
         Try
             oPermission = CType(lvwUsers.SelectedItems(0).Tag, JalnoTra.Permission)
             If chkEditAllow.Checked = True Then
-                oPermission.EditRightsID = Global.JalnoTra.Enum.Rights.RightsAllow
+                oPermission.EditRightsID = Global.JalnoTra.Enum.Rights.Allow
                 mMPL.Permissions.Add(oPermission)
                 chkEditDeny.Checked = False
             Else
-                oPermission.EditRightsID = Global.JalnoTra.Enum.Rights.RightsNotAssigned
+                oPermission.EditRightsID = Global.JalnoTra.Enum.Rights.NotSet
                 mMPL.Permissions.Add(oPermission)
             End If
 
@@ -644,11 +644,11 @@ Public Class frmPlaylistAttributes
         Try
             oPermission = CType(lvwUsers.SelectedItems(0).Tag, JalnoTra.Permission)
             If chkDeleteAllow.Checked = True Then
-                oPermission.DeleteRightsID = Global.JalnoTra.Enum.Rights.RightsAllow
+                oPermission.DeleteRightsID = Global.JalnoTra.Enum.Rights.Allow
                 mMPL.Permissions.Add(oPermission)
                 chkDeleteDeny.Checked = False
             Else
-                oPermission.DeleteRightsID = Global.JalnoTra.Enum.Rights.RightsNotAssigned
+                oPermission.DeleteRightsID = Global.JalnoTra.Enum.Rights.NotSet
                 mMPL.Permissions.Add(oPermission)
             End If
 
@@ -667,11 +667,11 @@ Public Class frmPlaylistAttributes
         Try
             oPermission = CType(lvwUsers.SelectedItems(0).Tag, JalnoTra.Permission)
             If chkModifyPermissionsAllow.Checked = True Then
-                oPermission.ModifyPermissionsRightsID = Global.JalnoTra.Enum.Rights.RightsAllow
+                oPermission.ModifyPermissionsRightsID = Global.JalnoTra.Enum.Rights.Allow
                 mMPL.Permissions.Add(oPermission)
                 chkModifyPermissionsDeny.Checked = False
             Else
-                oPermission.ModifyPermissionsRightsID = Global.JalnoTra.Enum.Rights.RightsNotAssigned
+                oPermission.ModifyPermissionsRightsID = Global.JalnoTra.Enum.Rights.NotSet
                 mMPL.Permissions.Add(oPermission)
             End If
 
@@ -700,12 +700,12 @@ Public Class frmPlaylistAttributes
         Try
             oPermission = CType(lvwUsers.SelectedItems(0).Tag, JalnoTra.Permission)
             If chkCreateDeny.Checked = True Then
-                oPermission.CreateRightsID = Global.JalnoTra.Enum.Rights.RightsDeny
+                oPermission.CreateRightsID = Global.JalnoTra.Enum.Rights.Deny
                 mMPL.Permissions.Add(oPermission)
                 chkCreateAllow.Checked = False
                 DisplayDenyWarning()
             Else
-                oPermission.CreateRightsID = Global.JalnoTra.Enum.Rights.RightsNotAssigned
+                oPermission.CreateRightsID = Global.JalnoTra.Enum.Rights.NotSet
                 mMPL.Permissions.Add(oPermission)
             End If
 
@@ -724,12 +724,12 @@ Public Class frmPlaylistAttributes
         Try
             oPermission = CType(lvwUsers.SelectedItems(0).Tag, JalnoTra.Permission)
             If chkReadDeny.Checked = True Then
-                oPermission.ReadRightsID = Global.JalnoTra.Enum.Rights.RightsDeny
+                oPermission.ReadRightsID = Global.JalnoTra.Enum.Rights.Deny
                 mMPL.Permissions.Add(oPermission)
                 chkReadAllow.Checked = False
                 DisplayDenyWarning()
             Else
-                oPermission.ReadRightsID = Global.JalnoTra.Enum.Rights.RightsNotAssigned
+                oPermission.ReadRightsID = Global.JalnoTra.Enum.Rights.NotSet
                 mMPL.Permissions.Add(oPermission)
             End If
 
@@ -748,12 +748,12 @@ Public Class frmPlaylistAttributes
         Try
             oPermission = CType(lvwUsers.SelectedItems(0).Tag, JalnoTra.Permission)
             If chkEditDeny.Checked = True Then
-                oPermission.EditRightsID = Global.JalnoTra.Enum.Rights.RightsDeny
+                oPermission.EditRightsID = Global.JalnoTra.Enum.Rights.Deny
                 mMPL.Permissions.Add(oPermission)
                 chkEditAllow.Checked = False
                 DisplayDenyWarning()
             Else
-                oPermission.EditRightsID = Global.JalnoTra.Enum.Rights.RightsNotAssigned
+                oPermission.EditRightsID = Global.JalnoTra.Enum.Rights.NotSet
                 mMPL.Permissions.Add(oPermission)
             End If
 
@@ -772,12 +772,12 @@ Public Class frmPlaylistAttributes
         Try
             oPermission = CType(lvwUsers.SelectedItems(0).Tag, JalnoTra.Permission)
             If chkDeleteDeny.Checked = True Then
-                oPermission.DeleteRightsID = Global.JalnoTra.Enum.Rights.RightsDeny
+                oPermission.DeleteRightsID = Global.JalnoTra.Enum.Rights.Deny
                 mMPL.Permissions.Add(oPermission)
                 chkDeleteAllow.Checked = False
                 DisplayDenyWarning()
             Else
-                oPermission.DeleteRightsID = Global.JalnoTra.Enum.Rights.RightsNotAssigned
+                oPermission.DeleteRightsID = Global.JalnoTra.Enum.Rights.NotSet
                 mMPL.Permissions.Add(oPermission)
             End If
 
@@ -796,12 +796,12 @@ Public Class frmPlaylistAttributes
         Try
             oPermission = CType(lvwUsers.SelectedItems(0).Tag, JalnoTra.Permission)
             If chkModifyPermissionsDeny.Checked = True Then
-                oPermission.ModifyPermissionsRightsID = Global.JalnoTra.Enum.Rights.RightsDeny
+                oPermission.ModifyPermissionsRightsID = Global.JalnoTra.Enum.Rights.Deny
                 mMPL.Permissions.Add(oPermission)
                 chkModifyPermissionsAllow.Checked = False
                 DisplayDenyWarning()
             Else
-                oPermission.ModifyPermissionsRightsID = Global.JalnoTra.Enum.Rights.RightsNotAssigned
+                oPermission.ModifyPermissionsRightsID = Global.JalnoTra.Enum.Rights.NotSet
                 mMPL.Permissions.Add(oPermission)
             End If
 

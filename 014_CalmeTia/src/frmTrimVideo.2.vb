@@ -30,6 +30,8 @@ Partial Public Class frmTrimVideo
 
     Private bResetTrigger As Boolean = True
     Private mShuttleProPauseMode As Boolean = False
+
+    Private notifier As Models.INotifier
 #End Region
 
 #Region "Form Functions"
@@ -52,6 +54,7 @@ Partial Public Class frmTrimVideo
     Friend Sub New(ByVal notifier As Models.INotifier)
         MyBase.New()
         InitializeComponent()
+        Me.notifier = notifier
         ' The dialog receives Xbox remote messages only when built with a notifier. The
         ' parameterless constructor subscribes to nothing.
         notifier.Subscribe(Me, Models.MessageType.XboxRemoteDetected, Models.MessageType.XboxRemoteRemoved,
@@ -70,13 +73,82 @@ Partial Public Class frmTrimVideo
     End Property
 
     ''' <summary>
-    ''' The Xbox remote messages this dialog subscribes to carry their event arguments; the
-    ''' remote's buttons are not mapped to trim actions yet, so they are received and ignored.
+    ''' The Xbox remote messages this dialog subscribes to are all sent with their event
+    ''' arguments, so none arrives here.
     ''' </summary>
     Public Sub ReceiveMessage(messageType As Models.MessageType) Implements Models.ISubscriber.ReceiveMessage
     End Sub
 
+    ''' <summary>
+    ''' The play selector sends the remote's events here while this dialog is the active form.
+    ''' Detection and removal need nothing more: Load reads gXBOX360Present for the button images.
+    ''' </summary>
     Public Sub ReceiveMessage(Of TMessage)(messageType As Models.MessageType, message As TMessage) Implements Models.ISubscriber.ReceiveMessage
+        Select Case messageType
+            Case Models.MessageType.XboxRemoteButtonDown
+                XBox360ButtonDown(Me, CObj(message))
+            Case Models.MessageType.XboxRemoteButtonUp
+                XBox360ButtonUp(Me, CObj(message))
+            Case Models.MessageType.XboxRemoteStick
+                XBox360Stick(Me, CObj(message))
+            Case Models.MessageType.XboxRemoteTrigger
+                XBox360Triggers(Me, CObj(message))
+        End Select
+    End Sub
+
+    ''' <summary>
+    ''' The buttons whose images and tooltips name the remote: A is OK, Y adds a clip, up and down
+    ''' step to the previous and next media item. A shoulder held turns the stick into frame
+    ''' steps.
+    ''' </summary>
+    Friend Sub XBox360ButtonDown(ByVal sender As Object, ByVal e As AxLorleNia._ILorleNiaAxEvents_XBox360ButtonDownEvent)
+        Select Case e.button
+            Case Global.LorleNia.XBox360Button.LEFT_SHOULDER, Global.LorleNia.XBox360Button.RIGHT_SHOULDER
+                bXBOX360LeftShoulderDown = True
+            Case Global.LorleNia.XBox360Button.A
+                btnOK_Click(sender, EventArgs.Empty)
+            Case Global.LorleNia.XBox360Button.Y
+                btnAddClip_Click(sender, EventArgs.Empty)
+            Case Global.LorleNia.XBox360Button.DPAD_UP
+                btnPrevMediaItem_Click(sender, EventArgs.Empty)
+            Case Global.LorleNia.XBox360Button.DPAD_DOWN
+                btnNextMediaItem_Click(sender, EventArgs.Empty)
+        End Select
+    End Sub
+
+    Friend Sub XBox360ButtonUp(ByVal sender As Object, ByVal e As AxLorleNia._ILorleNiaAxEvents_XBox360ButtonUpEvent)
+        If e.button = Global.LorleNia.XBox360Button.LEFT_SHOULDER Or e.button = Global.LorleNia.XBox360Button.RIGHT_SHOULDER Then
+            bXBOX360LeftShoulderDown = False
+            btnPause_Click(sender, EventArgs.Empty)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Pushed right the stick plays, or with a shoulder held steps one frame; pushed left with a
+    ''' shoulder held it steps one frame back.
+    ''' </summary>
+    Friend Sub XBox360Stick(ByVal sender As Object, ByVal e As AxLorleNia._ILorleNiaAxEvents_XBox360StickEvent)
+        If e.x > 20000 Then
+            If bXBOX360LeftShoulderDown Then btnNextFrame_Click(sender, EventArgs.Empty) Else btnPlay_Click(sender, EventArgs.Empty)
+        ElseIf e.x < -20000 And bXBOX360LeftShoulderDown Then
+            btnPrevFrame_Click(sender, EventArgs.Empty)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The left trigger sets the mark-in and the right one the mark-out. As in the main window, a
+    ''' trigger fires once above 230 and is armed again only after it falls below 10.
+    ''' </summary>
+    Friend Sub XBox360Triggers(ByVal sender As Object, ByVal e As AxLorleNia._ILorleNiaAxEvents_XBox360TriggerEvent)
+        If e.value < 10 Then bResetTrigger = True
+        If e.value <= 230 Or Not bResetTrigger Then Exit Sub
+        bResetTrigger = False
+
+        If e.trigger = Global.LorleNia.XBox360Trigger.Left Then
+            btnSetMarkIn_Click(sender, EventArgs.Empty)
+        Else
+            btnSetMarkOut_Click(sender, EventArgs.Empty)
+        End If
     End Sub
 
     ReadOnly Property SubscriberName As String Implements Models.ISubscriber.SubscriberName

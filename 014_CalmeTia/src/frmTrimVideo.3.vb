@@ -70,14 +70,15 @@ Partial Public Class frmTrimVideo
 
             If arrClips.Count = 1 Then
                 ' With one clip, a mark is written back only when its flag is set and the trackbar
-                ' differs from the stored value. The value written is the clip's own mark.
-                If mMarkInChanged And mVideoClip.MarkIn <> oVideoTrimTrackBar.mMarkIn Then
+                ' mark, made absolute again, differs from the stored value. The value written is the
+                ' clip's own mark.
+                If mMarkInChanged And mVideoClip.MarkIn <> oVideoTrimTrackBar.mMarkIn + mInitMarkIn Then
                     lClip = arrClips(0)
 
                     mVideoClip.MarkIn = lClip.mMarkIn
                 End If
 
-                If mMarkOutChanged And mVideoClip.MarkOut <> oVideoTrimTrackBar.mMarkOut Then
+                If mMarkOutChanged And mVideoClip.MarkOut <> oVideoTrimTrackBar.mMarkOut + mInitMarkIn Then
                     lClip = arrClips(0)
 
                     mVideoClip.MarkOut = lClip.mMarkOut
@@ -89,7 +90,7 @@ Partial Public Class frmTrimVideo
 
                 Dim lPlaylistFrm As frmPlayLists = CType(Owner, frmPlayLists)
 
-                Dim lMediaItem As VideoClip
+                Dim lMediaItem As JalnoTra.VideoClip
                 Dim i As Short
                 ' All copies must exist before any marks are assigned. They are expected directly
                 ' after the selected item, so clip i maps to the selected index + i.
@@ -154,7 +155,7 @@ Partial Public Class frmTrimVideo
                 Exit Sub
             End If
 
-            Dim lVideoMediaClip As VideoClip
+            Dim lVideoMediaClip As JalnoTra.VideoClip
             Dim mClipsAdded As Short = 0
 
             If mUnsavedData Then
@@ -241,7 +242,7 @@ Partial Public Class frmTrimVideo
             lPlaylistFrm.rlvwPlaylistItems.SelectedItems.Clear()
             lPlaylistFrm.rlvwPlaylistItems.SelectedItem = lMediaItem
 
-            Dim lVideoMediaClip As VideoClip = lMediaItem.Tag
+            Dim lVideoMediaClip As JalnoTra.VideoClip = lMediaItem.Tag
             mVideoClip = lVideoMediaClip
             mFileRelPath = lVideoMediaClip.RelativePath
             mInitMarkIn = lVideoMediaClip.MarkIn
@@ -285,6 +286,7 @@ Partial Public Class frmTrimVideo
 
             arrTelestrations.Clear()
             panelTelestrations.Controls.Clear()
+            ClearTelestration()
 
             CalroMex.ClearMedia()
 
@@ -442,7 +444,7 @@ Partial Public Class frmTrimVideo
         End Try
     End Sub
 
-    Private Sub JumpToPosition()
+    Private Sub JumpToPosition() Handles toolJumpToPosition.Click
         ' Without loaded media there is no position or duration to seed the dialog with.
         If CalroMex.CurrentMedia = "" Then
             RadMessageBox.Show("No media is currently loaded in the player.", gAppName, MessageBoxButtons.OK, RadMessageIcon.Error)
@@ -569,4 +571,80 @@ Partial Public Class frmTrimVideo
 
         Return Convert.ToInt32(lframe)
     End Function
+
+    ''' <summary>
+    ''' The instance is reused and FormClosing clears its state, so when it is shown again the
+    ''' item is loaded as btnNextMediaItem loads one. The first showing is loaded by the player's
+    ''' Initialized event instead.
+    ''' </summary>
+    Private Sub frmTrimVideo_Shown(sender As Object, e As EventArgs) Handles Me.Shown
+        If Not mPlayerInitiliazed OrElse arrClips.Count > 0 Then Exit Sub
+
+        arrTelestrations.Clear()
+        panelTelestrations.Controls.Clear()
+        LoadTelestrationsFromDB()
+
+        CalroMex_Initialized(sender, e)
+    End Sub
+
+    ''' <summary>
+    ''' Playback keys are forwarded to the subscribers, as the other forms forward them. The
+    ''' dialog built without a notifier has no one to forward to.
+    ''' </summary>
+    Private Sub frmTrimVideo_KeyUp(sender As Object, e As KeyEventArgs) Handles Me.KeyUp
+        If notifier IsNot Nothing AndAlso Helpers.IsVideoPlaybackKey(e) Then
+            notifier.Notify(Of KeyEventArgs)(Me, MessageType.VideoPlaybackKeyUp, e)
+            e.Handled = True
+        Else
+            e.Handled = False
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Moves the current clip's mark-in back by 10 seconds of frames, but not before the start of
+    ''' the media. When the clip then starts before mInitMarkIn, the range loaded in the player
+    ''' and the trackbar grow with it.
+    ''' </summary>
+    Private Sub btnAddLeader_Click(sender As Object, e As EventArgs) Handles btnAddLeader.Click
+        Try
+            If CalroMex.PlayRate > 0 Then btnPause_Click(sender, e)
+
+            Dim oClip As Clip = arrClips.Item(mCurClip)
+            oClip.mMarkIn = Math.Max(0, oClip.mMarkIn - CInt(10 * CalroMex.FrameRate))
+            If oClip.mMarkIn < mInitMarkIn Then
+                mInitMarkIn = oClip.mMarkIn
+                CalroMex.SetCurrentMedia(mFilePath, mInitMarkIn, mInitMarkOut)
+            End If
+
+            LoadClip(oClip.mMarkIn, oClip.mMarkOut)
+            oVideoTrimTrackBar.PaintMarkInMarkOut()
+            mMarkInChanged = True
+            mUnsavedData = True
+        Catch ex As Exception
+            RadMessageBox.Show("Unable to add a leader to the video clip." & vbNewLine & vbNewLine & ex.Message, gAppName, MessageBoxButtons.OK, RadMessageIcon.Error)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Moves the current clip's mark-out forward by 10 seconds of frames, but not past the end of
+    ''' the media, which the player reports as its duration when loaded to the end (-1).
+    ''' </summary>
+    Private Sub btnAddTrailer_Click(sender As Object, e As EventArgs) Handles btnAddTrailer.Click
+        Try
+            If CalroMex.PlayRate > 0 Then btnPause_Click(sender, e)
+
+            Dim oClip As Clip = arrClips.Item(mCurClip)
+            CalroMex.SetCurrentMedia(mFilePath, mInitMarkIn, -1)
+            oClip.mMarkOut = Math.Min(CalroMex.Duration, oClip.mMarkOut + CInt(10 * CalroMex.FrameRate))
+            mInitMarkOut = Math.Max(mInitMarkOut, oClip.mMarkOut)
+            CalroMex.SetCurrentMedia(mFilePath, mInitMarkIn, mInitMarkOut)
+
+            LoadClip(oClip.mMarkIn, oClip.mMarkOut)
+            oVideoTrimTrackBar.PaintMarkInMarkOut()
+            mMarkOutChanged = True
+            mUnsavedData = True
+        Catch ex As Exception
+            RadMessageBox.Show("Unable to add a trailer to the video clip." & vbNewLine & vbNewLine & ex.Message, gAppName, MessageBoxButtons.OK, RadMessageIcon.Error)
+        End Try
+    End Sub
 End Class

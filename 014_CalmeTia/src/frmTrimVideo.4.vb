@@ -574,4 +574,223 @@ Partial Public Class frmTrimVideo
         Next
 
     End Sub
+
+    ''' <summary>
+    ''' Mirrors ClearAllTools for the tool labels: every label goes back to regular white text.
+    ''' </summary>
+    Private Sub ClearAllLabels()
+        lblPencil.Font = New Font(lblPencil.Font, FontStyle.Regular)
+        lblPencil.ForeColor = Color.White
+        lblArrow.Font = New Font(lblArrow.Font, FontStyle.Regular)
+        lblArrow.ForeColor = Color.White
+        lblLine.Font = New Font(lblLine.Font, FontStyle.Regular)
+        lblLine.ForeColor = Color.White
+        lblEllipse.Font = New Font(lblEllipse.Font, FontStyle.Regular)
+        lblEllipse.ForeColor = Color.White
+        lblRectangle.Font = New Font(lblRectangle.Font, FontStyle.Regular)
+        lblRectangle.ForeColor = Color.White
+        lblX.Font = New Font(lblX.Font, FontStyle.Regular)
+        lblX.ForeColor = Color.White
+        lblSpotlight.Font = New Font(lblSpotlight.Font, FontStyle.Regular)
+        lblSpotlight.ForeColor = Color.White
+    End Sub
+
+    ''' <summary>
+    ''' The player overlay is detached with a zero rectangle and null handle, the drawing is
+    ''' cleared, and Refresh repaints the frame without it.
+    ''' </summary>
+    Private Sub ClearTelestration()
+        CalroMex.SetOverlay(0, 0, 0, 0, IntPtr.Zero)
+        mTelestration.Clear()
+        CalroMex.Refresh()
+    End Sub
+
+    ''' <summary>
+    ''' Hands the drawing to the player as its overlay. Scan0 is valid only while the bits are
+    ''' locked, so SetOverlay runs before UnlockBits.
+    ''' </summary>
+    Private Sub ShowTelestration()
+        Dim oImage As Bitmap = mTelestration.CurrentImage
+        Dim data As Imaging.BitmapData = oImage.LockBits(New Rectangle(0, 0, oImage.Width, oImage.Height), Imaging.ImageLockMode.ReadOnly, Imaging.PixelFormat.Format32bppArgb)
+        CalroMex.SetOverlay(data.Width, data.Height, data.Stride, 32, data.Scan0)
+        oImage.UnlockBits(data)
+    End Sub
+
+    ''' <summary>
+    ''' Selects a telestration thumbnail, whose Tag holds its index in arrTelestrations: the
+    ''' player goes to its frame and shows a copy of its drawing, so new strokes change the
+    ''' saved one only through Update.
+    ''' </summary>
+    Private Sub ClickTelestration(ByVal sender As Object, ByVal e As EventArgs)
+        Try
+            If CalroMex.PlayRate > 0 Then btnPause_Click(sender, e)
+
+            Dim pB As PictureBox = CType(sender, PictureBox)
+            mCurTelestration = CShort(pB.Tag)
+            Dim oTelestration As Telestration = arrTelestrations(mCurTelestration)
+            panelTelestrations.ScrollControlIntoView(pB)
+            panelTelestrations.Refresh()
+
+            CalroMex.Position = oTelestration.mFrame
+            updatePositionLabel()
+            mTelestration.CurrentImage = New Bitmap(oTelestration.mTelestration.CurrentImage)
+            ShowTelestration()
+            txtDurationTelestration.Text = oTelestration.mDuration
+            btnUpdateTelestration.Enabled = True
+
+            oVideoTrimTrackBar.TrackBar1.Value = CalroMex.Position - mInitMarkIn
+            enableDisableSetMarkBtns()
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private Sub Telestration_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+        If e.Button = MouseButtons.Right Then
+            Dim tPicBox As PictureBox = CType(sender, PictureBox)
+            If Not tPicBox Is Nothing Then
+                Me.cMnuTelestration.Show(tPicBox, New Drawing.Point(e.X, e.Y))
+            Else
+                Me.cMnuTelestration.Hide()
+            End If
+            Exit Sub
+        End If
+        Me.cMnuTelestration.Hide()
+    End Sub
+
+    Private Sub panelTelestrations_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles panelTelestrations.Paint
+        Try
+            ' As for the clips, a 5-pixel frame surrounds the selected telestration. An index of
+            ' -1 leaves the panel without a frame.
+            Dim oGraphics As Graphics = panelTelestrations.CreateGraphics
+            oGraphics.Clear(panelTelestrations.BackColor)
+            If mCurTelestration >= 0 Then
+                Dim oPicBox As PictureBox = CType(arrTelestrations.Item(mCurTelestration), Telestration).mPicBox
+                oGraphics.DrawRectangle(New Pen(Color.RoyalBlue, 5), New Rectangle(oPicBox.Location.X - 3, oPicBox.Location.Y - 3, oPicBox.Width + 5, oPicBox.Height + 5))
+            End If
+            oGraphics.Dispose()
+        Catch ex As Exception
+
+        End Try
+    End Sub
+
+    Private Sub btnClearTelestration_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnClearTelestration.Click
+        ClearTelestration()
+    End Sub
+
+    ''' <summary>
+    ''' The drawing as PNG bytes, which keep its transparency; LoadTelestrationsFromDB reads
+    ''' them back with Bitmap.FromStream.
+    ''' </summary>
+    Private Function TelestrationImage() As Byte()
+        Dim oStream As New IO.MemoryStream
+        mTelestration.CurrentImage.Save(oStream, Imaging.ImageFormat.Png)
+        Return oStream.ToArray()
+    End Function
+
+    ''' <summary>
+    ''' Saves the drawing as a new overlay of the clip at the player's position, for the
+    ''' duration in the field. Overlays.Add writes it to the database. Its thumbnail and entry
+    ''' are added below the others as LoadTelestrationsFromDB lays them out.
+    ''' </summary>
+    Private Sub btnSaveTelestration_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnSaveTelestration.Click
+        Try
+            If CalroMex.PlayRate > 0 Then btnPause_Click(sender, e)
+
+            Dim image As Byte() = TelestrationImage()
+            Dim ov As New Overlay(0, CalroMex.Position, CInt(txtDurationTelestration.Text), image, mVideoClip.MediaItemID)
+            mVideoClip.Overlays.Add(ov)
+
+            Dim picBox As New System.Windows.Forms.PictureBox
+            picBox.BackColor = Color.Black
+            AddHandler picBox.Click, AddressOf ClickTelestration
+            AddHandler picBox.MouseClick, AddressOf Telestration_MouseClick
+            picBox.Size = New Size(128, 96)
+            picBox.SizeMode = PictureBoxSizeMode.Zoom
+            Me.panelTelestrations.Controls.Add(picBox)
+            If arrTelestrations.Count = 0 Then
+                picBox.Location = New System.Drawing.Point(12, 10)
+            Else
+                Dim lastPicBox As PictureBox = CType(arrTelestrations(arrTelestrations.Count - 1), Telestration).mPicBox
+                picBox.Location = New Point(12, lastPicBox.Location.Y + lastPicBox.Height + 10)
+            End If
+            ' The player shows the drawing, so the captured frame is the thumbnail with it.
+            Dim oBitmap As Image = CalroMex.CurrentFrame
+            picBox.Image = oBitmap.GetThumbnailImage(oBitmap.Width / 5, oBitmap.Height / 5, Nothing, IntPtr.Zero)
+            oBitmap.Dispose()
+
+            Dim aTelestration As New SYRITRA.Telestration.Telestration
+            aTelestration.Color = mTelestration.Color
+            aTelestration.PenWidth = mTelestration.PenWidth
+            aTelestration.Flag = mTelestration.Flag
+            aTelestration.CurrentImage = Bitmap.FromStream(New IO.MemoryStream(image))
+
+            arrTelestrations.Add(New Telestration(ov.Frame, ov.Duration, picBox, aTelestration))
+            mCurTelestration = arrTelestrations.Count - 1
+            picBox.Tag = mCurTelestration
+            Me.panelTelestrations.ScrollControlIntoView(picBox)
+            Me.panelTelestrations.Refresh()
+            btnUpdateTelestration.Enabled = True
+
+            ' The reverse of mnuDelTelestration: the owner's row of an item with overlays is marked
+            ' with " *" after its number, as the playlist lists it.
+            Dim frmPL As frmPlayLists = TryCast(Me.Owner, frmPlayLists)
+            If frmPL IsNot Nothing AndAlso mVideoClip.Overlays.Count = 1 Then
+                Dim curTelestrationIndex As Integer = frmPL.rlvwPlaylistItems.Items.IndexOf(frmPL.rlvwPlaylistItems.SelectedItems(0))
+                frmPL.rlvwPlaylistItems.Items(curTelestrationIndex)(0) = (curTelestrationIndex + 1) & " *"
+            End If
+        Catch ex As Exception
+            Telerik.WinControls.RadMessageBox.Show("Error saving telestration." & vbCrLf & vbCrLf & ex.Message, gAppName, MessageBoxButtons.OK, Telerik.WinControls.RadMessageIcon.Error)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Rewrites the selected telestration's overlay with the drawing and the duration in the
+    ''' field. The overlay is found by its frame, as mnuDelTelestration finds it.
+    ''' </summary>
+    Private Sub btnUpdateTelestration_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnUpdateTelestration.Click
+        Try
+            Dim oTelestration As Telestration = arrTelestrations(mCurTelestration)
+            Dim image As Byte() = TelestrationImage()
+            Dim duration As Integer = CInt(txtDurationTelestration.Text)
+
+            mVideoClip.Overlays.Reset()
+            For Each ov As Overlay In mVideoClip.Overlays
+                If ov.Frame = oTelestration.mFrame Then
+                    ov.Duration = duration
+                    ov.Image = image
+                    Exit For
+                End If
+            Next
+
+            oTelestration.mDuration = duration
+            oTelestration.mTelestration.CurrentImage = Bitmap.FromStream(New IO.MemoryStream(image))
+            Dim oBitmap As Image = CalroMex.CurrentFrame
+            oTelestration.mPicBox.Image = oBitmap.GetThumbnailImage(oBitmap.Width / 5, oBitmap.Height / 5, Nothing, IntPtr.Zero)
+            oBitmap.Dispose()
+        Catch ex As Exception
+            Telerik.WinControls.RadMessageBox.Show("Error updating telestration." & vbCrLf & vbCrLf & ex.Message, gAppName, MessageBoxButtons.OK, Telerik.WinControls.RadMessageIcon.Error)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Drawing on the player goes into mTelestration while the telestration tools are enabled,
+    ''' which ClickFrame allows for the first clip only.
+    ''' </summary>
+    Private Sub CalroMex_MouseButtonDown(ByVal sender As Object, ByVal e As AxCalroMex._ICalroMexAxEvents_MouseButtonDownEvent) Handles CalroMex.MouseButtonDown
+        If Not SyritraGroupBox1.Enabled Then Exit Sub
+        mTelestration.MouseButtonDown(CInt(e.mkflags), e.x, e.y, e.width, e.height)
+    End Sub
+
+    Private Sub CalroMex_MouseButtonUp(ByVal sender As Object, ByVal e As AxCalroMex._ICalroMexAxEvents_MouseButtonUpEvent) Handles CalroMex.MouseButtonUp
+        If Not SyritraGroupBox1.Enabled Then Exit Sub
+        mTelestration.MouseButtonUp(CInt(e.mkflags), e.x, e.y, e.width, e.height)
+        ShowTelestration()
+    End Sub
+
+    Private Sub CalroMex_MouseMoveEvent(ByVal sender As Object, ByVal e As AxCalroMex._ICalroMexAxEvents_MouseMoveEvent) Handles CalroMex.MouseMoveEvent
+        ' Only a left-button drag draws.
+        If Not SyritraGroupBox1.Enabled OrElse e.mkflags <> Global.CalroMex.MouseKeys.MK_LBUTTON Then Exit Sub
+        mTelestration.MouseMove(CInt(e.mkflags), e.x, e.y, e.width, e.height)
+        ShowTelestration()
+    End Sub
 End Class

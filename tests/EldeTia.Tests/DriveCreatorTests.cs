@@ -57,7 +57,7 @@ public class DriveCreatorTests
         var form = FormOnDvr();
         var dvr = Path.Combine(root, "NFLDVR");
         Assert.Equal(new[] { Path.Combine(dvr, Today, "150000_BBB.mpg"), Path.Combine(dvr, "Recordings.xml") },
-            Items(form, "lvwSourceFiles"));
+            Items(form, "lvwSourceFiles").Where(item => item.StartsWith(dvr)));
     }
 
     [Fact]

@@ -118,7 +118,7 @@ Public Class PlayHelpers
                 If (xmlPlay.TimeOfDay <> "") Then
                     ' This is the number of seconds from the recording start to the play's local
                     ' time of day. It is negative when the play comes before the recording start.
-                    timeOfDayOffset = (DateDiff(DateInterval.Second, selectedRecording.StartDateTime, xmlPlay.TimeOfDayLocal))
+                    timeOfDayOffset = (DateDiff(DateInterval.Second, CDate(selectedRecording.StartDateTime), CDate(xmlPlay.TimeOfDayLocal)))
                 Else
                     timeOfDayOffset = -1
                 End If

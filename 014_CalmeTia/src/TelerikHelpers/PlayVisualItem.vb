@@ -144,10 +144,10 @@ Public Class PlayVisualItem
         Me.Text = ""
         ' With no bound item, the child elements keep whatever they last showed.
         If Me.Data.DataBoundItem IsNot Nothing Then
-            ' The bound item must be a Models.Play, or DirectCast throws InvalidCastException.
-            Dim playItem As Models.Play = DirectCast(Me.Data.DataBoundItem, Models.Play)
+            ' The bound item must be a Play, or DirectCast throws InvalidCastException.
+            Dim playItem As Play = DirectCast(Me.Data.DataBoundItem, Play)
             ' Every media type other than GameFilm uses the video clip layout.
-            If playItem.MediaItemType = MediaItemType.GameFilm Then
+            If playItem.MediaItemType = Models.MediaItemType.Play Then
                 logoStack.Visibility = ElementVisibility.Visible
                 videoClipStack.Visibility = ElementVisibility.Hidden
 

@@ -697,7 +697,7 @@ Partial Public Class PlayListControl
                 Dim play As Play = CType(e.VisualItem.Data.DataBoundItem, Play)
                 ' The logo follows the possession team and is set only for SYRITRA video plays.
                 ' Its image is looked up by club code plus ".png".
-                If play.MediaItemType = MediaItemType.Video AndAlso play.League = "SYRITRA" Then simpleVisualItem.logo.Image = GetImageResource(play.PossessionTeam & ".png")
+                If play.MediaItemType = MediaItemType.Play AndAlso play.League = "SYRITRA" Then simpleVisualItem.logo.Image = GetImageResource(play.PossessionTeam & ".png")
 
             ElseIf TypeOf e.VisualItem Is CalmeTia.TelerikHelpers.InjuryPlayVisualItem Then
                 If e.VisualItem.Selected Then

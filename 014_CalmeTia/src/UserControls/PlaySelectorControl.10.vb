@@ -135,7 +135,7 @@ Partial Public Class PlaySelectorControl
     ''' </summary>
     Private Function GetPrevMediaFile(ByVal oVideoClip As VideoClip) As Chunk.MediaFile
         Dim prevChunk As Short = CShort(currentChunkIndex)
-        Dim oMediaFile As MediaFile = Nothing
+        Dim oMediaFile As Chunk.MediaFile = Nothing
 
         Do While currentChunkIndex >= 0
             Dim oChunk As Chunk = oVideoClip.collChunks(currentChunkIndex)

@@ -23,7 +23,7 @@ Partial Public Class PlaySelectorControl
 
 #Region "Local Variables"
 
-    Private gsisData As GSISData
+    Private gsisData As New GSISData
 #End Region
 
 #Region "Local Properties"
@@ -504,7 +504,11 @@ Partial Public Class PlaySelectorControl
                 gsisData.mError = False
                 ' Wait blocks the calling thread until the lookup finishes, so the play list below
                 ' is loaded only after it.
-                Task.Run(Sub() gsisData.GetPlayInformation(Game?.GSISGameCode, PlayId)).Wait()
+                Task.Run(Sub()
+                             For Each mediaPlay As Play In mediaPlays
+                                 gsisData.GetPlayGSISData(mediaPlay, gsisData.mError, gsisData.bGetPlayDescription)
+                             Next
+                         End Sub).Wait()
             End If
             LoadPlayList(mediaPlays, True)
         Catch ex As Exception
@@ -528,7 +532,7 @@ Partial Public Class PlaySelectorControl
         Dim oClips As VideoClips
         Dim oClip As VideoClip
         Dim oPlay As Play
-        For Each tag In selectedRecording.Tags
+        For Each tag As TagsClass.Tag In selectedRecording.Tags
 
             oPlay = New Play
             oPlay.League = ""

@@ -21,7 +21,7 @@ Namespace UserControls
 
 #Region "Private Variables"
 
-        Private logger As ILogger
+        Private logger As ILogger = LogManager.GetCurrentClassLogger()
 
         Private numMonitors As Short
 
@@ -170,7 +170,7 @@ Namespace UserControls
 
 #Region "Event Handlers"
 
-        Private Sub PlaySelectorControl_Load(sender As Object, e As EventArgs)
+        Private Sub PlaySelectorControl_Load(sender As Object, e As EventArgs) Handles MyBase.Load
             ' Collapsed splitters leave the panel sizes fixed for the user.
             For Each splitter As SplitterElement In rspltHorizontalSplit.Splitters
                 splitter.Layout.Visibility = Telerik.WinControls.ElementVisibility.Collapsed
@@ -350,7 +350,7 @@ Namespace UserControls
                     UpdateStatus("Finding video")
                     Dim videoPlays = New SynchronizedCollection(Of Play)
                     Dim i As Integer = 0
-                    For Each videoPlay In playItems
+                    For Each videoPlay As Play In playItems
                         If i > 0 Then
                             videoPlays.Add(videoPlay.ShallowCopy())
                         End If

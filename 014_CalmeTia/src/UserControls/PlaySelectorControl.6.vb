@@ -341,13 +341,13 @@ Partial Public Class PlaySelectorControl
     Private Sub ShowVideoNotFoundAttendee(relPath As String) Handles presentationMode.videoNotFoundEvent
         Try
             If rlblVideoNotFound.InvokeRequired Then
-                Me.Invoke(New System.Action(CType(Sub()
+                Me.Invoke(CType(Sub()
                                                Try
                                                    ShowVideoNotFound(relPath, "")
                                                Catch ex As Exception
                                                    logger.Error(ex)
                                                End Try
-                                           End Sub, System.Action)))
+                                           End Sub, System.Action))
             Else
                 Try
                     ShowVideoNotFound(relPath, "")
@@ -475,7 +475,7 @@ Partial Public Class PlaySelectorControl
     Private Sub HideVideoNotFound() Handles presentationMode.hideVideoNotFound
         Try
             If rlblVideoNotFound.InvokeRequired Then
-                rlblVideoNotFound.Invoke(New System.Action(CType(Sub()
+                rlblVideoNotFound.Invoke(CType(Sub()
                                                               Try
                                                                   rlblVideoNotFound.Visible = False
                                                                   rlblVideoNotFoundPath.Visible = False
@@ -483,7 +483,7 @@ Partial Public Class PlaySelectorControl
                                                               Catch ex As Exception
                                                                   logger.Error(ex)
                                                               End Try
-                                                          End Sub, System.Action)))
+                                                          End Sub, System.Action))
             Else
                 Try
                     rlblVideoNotFound.Visible = False
@@ -523,7 +523,7 @@ Partial Public Class PlaySelectorControl
     Private Sub SetTopBottomTextSizeEvent() Handles presentationMode.eSetTopBottomTextSize
         Try
             If CalroMex.InvokeRequired Then
-                Me.Invoke(New System.Action(CType(Sub()
+                Me.Invoke(CType(Sub()
                                                Try
                                                    SetTopBottomTextSize()
                                                Catch ex As Exception
@@ -531,7 +531,7 @@ Partial Public Class PlaySelectorControl
                                                End Try
 
 
-                                           End Sub, System.Action)))
+                                           End Sub, System.Action))
             Else
                 SetTopBottomTextSize()
             End If

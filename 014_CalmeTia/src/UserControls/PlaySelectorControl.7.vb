@@ -173,7 +173,7 @@ Partial Public Class PlaySelectorControl
         CopyTo.PenWidth = CopyFrom.PenWidth
     End Sub
 
-    Friend Sub ShowCloudDownloadStatus(message As String)
+    Friend Sub ShowCloudDownloadStatus(Optional message As String = "")
         Me.ctrlCloudDownloadStatus.ResetProgress(5)
         ' The status overlay is sized and placed over the player, then brought to the front so it
         ' covers the video.
@@ -324,7 +324,7 @@ Partial Public Class PlaySelectorControl
 
             Dim time_counter As String
 
-            If Me._timeCodeDisplay = enumTimeCodeDisplay.DropFrame Then
+            If Me._timeCodeDisplay = enumTimeCodeDisplay.Drop Then
                 time_counter = Me.CalroMex.PositionSMPTEDrop.ToString()
             ElseIf Me._timeCodeDisplay = enumTimeCodeDisplay.NonDrop Then
                 time_counter = Me.CalroMex.PositionSMPTE.ToString()

@@ -20,7 +20,7 @@ Partial Public Class PlaySelectorControl
     'Make sure it contained on this form (don't use Global variable, this is blowing away something!)
     Dim currentChunkIndexOverride As Integer
 
-    Private Event MediaFileChanged As EventHandler(Of MediaFileChangedEventArgs)
+    Friend Event MediaFileChanged As EventHandler(Of MediaFileChangedEventArgs)
 
     ''' <summary>
     ''' Loads the selected play: finds its video, sets the top and bottom text, picks the clip or

@@ -54,7 +54,7 @@ Partial Public Class PlaySelectorControl
     Private WithEvents timerOverlays As Timer
     Private WithEvents timerTelestration As Timer
     Private notifier As INotifier
-    Friend cameraAngleThumbs As CameraAngleThumbnails
+    Friend cameraAngleThumbs As New CameraAngleThumbnails
 
     Private _Game As Game
     Private _PlayId As Integer
