@@ -31,9 +31,8 @@ Partial Public Class Main
             Return ConfigurationManager.AppSettings("MediaPath").ToString()
         End Get
         Set(ByVal value As String)
-            ' Both the in-memory setting and the saved config are updated. CheckMediaPath reads
-            ' the in-memory value, so it must run after this.
-            System.Configuration.ConfigurationManager.AppSettings.Set("MediaPath", value)
+            ' The saved config is updated and read again. CheckMediaPath reads the new value, so
+            ' it must run after this.
             util.saveConfigKey("MediaPath", value)
             CheckMediaPath()
         End Set
@@ -54,7 +53,6 @@ Partial Public Class Main
             Return ConfigurationManager.AppSettings("GSIS_URL").ToString()
         End Get
         Set(ByVal value As String)
-            System.Configuration.ConfigurationManager.AppSettings.Set("GSIS_URL", value)
             util.saveConfigKey("GSIS_URL", value)
         End Set
     End Property

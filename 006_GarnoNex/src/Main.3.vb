@@ -137,7 +137,6 @@ Partial Public Class Main
                 ' InputBox returns an empty string on Cancel, so cancelling ends the process at
                 ' once.
                 If mediaPath.Trim() = "" Then End
-                System.Configuration.ConfigurationManager.AppSettings.Set("MediaPath", mediaPath)
                 util.saveConfigKey("MediaPath", mediaPath)
                 ' Checked again now that a path has been entered.
                 CheckMediaPath()
@@ -146,7 +145,6 @@ Partial Public Class Main
             If System.Configuration.ConfigurationManager.AppSettings("GSIS_URL").ToString = "" Then
                 gameStats_GSIS_URL = InputBox("Please enter the GSIS URL", "Enter media path", "http://stats.example")
                 If gameStats_GSIS_URL.Trim() = "" Then End
-                System.Configuration.ConfigurationManager.AppSettings.Set("GSIS_URL", gameStats_GSIS_URL)
                 util.saveConfigKey("GSIS_URL", gameStats_GSIS_URL)
             End If
 

@@ -593,7 +593,7 @@ Partial Public Class Main
         End Try
     End Function
 
-    Private Sub SelveTec_Notification(Notification As SelveTec.NotificationCode, ByRef recording As SelveTec.ActiveRecording)
+    Private Sub SelveTec_Notification(Notification As SelveTec.NotificationCode, ByRef recording As SelveTec.ActiveRecording) Handles mSelveTec.Notification
         If (Notification = SelveTec.NotificationCode.CaptureStopped Or Notification = SelveTec.NotificationCode.CaptureFailed) AndAlso mCurrentRecording.CaptureFilePath = recording.FileName Then
             ' When the recorder reports a stop or failure, the stop is not forced. This happens
             ' only for the file of the current recording.

@@ -80,11 +80,9 @@ Public Class Preferences
     Private Sub Save()
         'App settings
         If ConfigurationManager.AppSettings("GSIS_URL").ToString <> tbGSISPath.Text Then
-            ConfigurationManager.AppSettings.Set("GSIS_URL", tbGSISPath.Text)
             util.saveConfigKey("GSIS_URL", tbGSISPath.Text)
         End If
         If ConfigurationManager.AppSettings("MediaPath").ToString <> tbMediaPath.Text Then
-            ConfigurationManager.AppSettings.Set("MediaPath", tbMediaPath.Text)
             util.saveConfigKey("MediaPath", tbMediaPath.Text)
         End If
 

@@ -66,6 +66,8 @@ Module util
             End If
             xmlConfigDoc.Save(AppDomain.CurrentDomain.SetupInformation.ConfigurationFile)
             xmlConfigDoc = Nothing
+            ' AppSettings is read-only here, so the saved file is read again for the new value.
+            ConfigurationManager.RefreshSection("appSettings")
         Catch ex As Exception
             MsgBox("Unable to save '" & key & "' to application config file.", MsgBoxStyle.Exclamation, "SYRITRA Vision DVR")
         End Try

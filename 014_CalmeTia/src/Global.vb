@@ -408,7 +408,7 @@ Module [Global]
                         Try
                             ' An element without a value attribute throws here and is left in
                             ' App.config.
-                            InsertConfigValue(node.Name.ToString, node.Attributes.Item("value").Value, "User.config")
+                            InsertConfigValue(node.Name.ToString, node.Attributes.GetNamedItem("value").Value, "User.config")
                             node.ParentNode.RemoveChild(node)
                         Catch ex As Exception
                             'Ignore error
@@ -525,7 +525,7 @@ Module [Global]
                     Dim oNewNode As Xml.XmlElement
                     oNewNode = xmlDoc.CreateElement(Key)
                     oNewNode.Attributes.Append(xmlDoc.CreateAttribute("value"))
-                    oNewNode.Attributes.Item("value").Value = Value
+                    oNewNode.Attributes.GetNamedItem("value").Value = Value
 
                     oNodes = xmlDoc.SelectNodes("/configuration/appsettings")
                     If oNodes.Count <> 0 Then
@@ -558,7 +558,7 @@ Module [Global]
                 Else
 
                     'Key found, update key value
-                    oNodes(0).Attributes.Item("value").Value = Value
+                    oNodes(0).Attributes.GetNamedItem("value").Value = Value
 
                 End If
 
@@ -695,10 +695,10 @@ Module [Global]
                 Dim oGamevideoUserNode As Xml.XmlElement
                 oGamevideoUserNode = xmlDoc.CreateElement("Connection")
                 oGamevideoUserNode.Attributes.Append(xmlDoc.CreateAttribute("ID"))
-                oGamevideoUserNode.Attributes.Item("ID").Value = "GamevideoUser"
+                oGamevideoUserNode.Attributes.GetNamedItem("ID").Value = "GamevideoUser"
 
                 oGamevideoUserNode.Attributes.Append(xmlDoc.CreateAttribute("connStr"))
-                oGamevideoUserNode.Attributes.Item("connStr").Value = "" 'This is blank to force user to provide password
+                oGamevideoUserNode.Attributes.GetNamedItem("connStr").Value = "" 'This is blank to force user to provide password
 
                 'Insert node
                 oChildNode.InsertAfter(oGamevideoUserNode, oChildNode.FirstChild)

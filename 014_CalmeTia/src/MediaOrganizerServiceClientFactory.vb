@@ -96,6 +96,10 @@ Public Class MediaOrganizerServiceClientFactory
             Dim operations = contractDesc.Operations
             For Each operationDescription In operations
                 dcSerializer = operationDescription.Behaviors.Find(Of DataContractSerializerOperationBehavior)()
+                If dcSerializer Is Nothing Then
+                    dcSerializer = New DataContractSerializerOperationBehavior(operationDescription)
+                    operationDescription.Behaviors.Add(dcSerializer)
+                End If
                 dcSerializer.MaxItemsInObjectGraph = Int32.MaxValue 'This increases the default value from 65,536 to 2,147,483,647
             Next
         Else

@@ -208,7 +208,7 @@ Partial Public Class frmMain
                 ' still holds the value it had before User.config is read further down. Reading
                 ' entry 0 requires the list to hold at least one path; an empty list throws here
                 ' and the outer Catch skips every later setting.
-                If gArrVideoBasePath(0).Path = Path.Combine(gCloudVideoDownloadPath, "Cloud") Then
+                If CType(gArrVideoBasePath(0), VideoPath).Path = Path.Combine(gCloudVideoDownloadPath, "Cloud") Then
                     gArrVideoBasePath.RemoveAt(0)
                     gArrVideoBasePath.Insert(gArrVideoBasePath.Count, New VideoPath(Path.Combine(gCloudVideoDownloadPath, "Cloud"), VideoPathState.Connected))
                     [Global].SaveVideoPaths()
@@ -220,8 +220,8 @@ Partial Public Class frmMain
                 For Each node As XmlNode In oConfigNode
                     ' Connections with an empty connStr are skipped. A Connection element without
                     ' an ID or connStr attribute throws.
-                    If node.Attributes.Item("connStr").Value <> "" Then
-                        AddConnStr(node.Attributes.Item("ID").Value, node.Attributes.Item("connStr").Value)
+                    If node.Attributes.GetNamedItem("connStr").Value <> "" Then
+                        AddConnStr(node.Attributes.GetNamedItem("ID").Value, node.Attributes.GetNamedItem("connStr").Value)
 
                     End If
                 Next

@@ -300,6 +300,7 @@ Partial Class frmPlayLists
         Me.rlvwPlaylistItems.Columns.Add(New ListViewDetailColumn("colSrc", "Source"))
         Me.rlvwPlaylistItems.Columns.Add(New ListViewDetailColumn("colName", "Name"))
         Me.rlvwPlaylistItems.Columns.Add(New ListViewDetailColumn("colDesc", "Description"))
+        Me.rlvwPlaylistItems.Columns.Add(New ListViewDetailColumn("tempColumn", ""))
         'cloudPingTimer
         'cloudBackgroundWorker
         'cmnuPlaylist
@@ -382,11 +383,11 @@ Partial Class frmPlayLists
         'rcbrPlaylistTools
         Me.rcbrPlaylistTools.Name = "rcbrPlaylistTools"
         Me.rcbrPlaylistTools.Dock = DockStyle.Top
-        Me.rcbrPlaylistTools.Height = 64
+        Me.rcbrPlaylistTools.Height = 32
         Me.rcbrPlaylistTools.Rows.Add(Me.cbrowMain)
-        Me.rcbrPlaylistTools.Rows.Add(Me.CommandBarRowElement1)
         'cbrowMain
         Me.cbrowMain.Strips.Add(Me.CommandBarStripElement1)
+        Me.cbrowMain.Strips.Add(Me.CommandBarStripElement2)
         'CommandBarStripElement1
         Me.CommandBarStripElement1.Name = "CommandBarStripElement1"
         Me.CommandBarStripElement1.Items.AddRange(Me.cbtnPlaylistNew, Me.cbtnPlaylistRefresh, Me.CommandBarSeparator1, Me.cbtnPlaylistCut, Me.cbtnPlaylistCopy, Me.cbtnPlaylistPaste, Me.cbtnPlaylistDelete, Me.cbtnPlaylistTag, Me.cbtnPlaylistRestore, Me.CommandBarSeparator2, Me.cbtnPlaylistEmptyRecycleBin, Me.CommandBarSeparator3, Me.cbtnPlaylistSendTo, Me.CommandBarSeparator4, Me.cbtnPlaylistSortChildPlaylists, Me.CommandBarSeparator5, Me.cbtnPlaylistExport, Me.cbtnPlaylistExportToPP, Me.cbtnPlaylistExtractVideoClips, Me.cbtnPlaylistTakeOffline, Me.CommandBarSeparator6, Me.cbddPlaylistImport, Me.CommandBarSeparator7, Me.cbtnPlaylistPrint, Me.CommandBarSeparator8, Me.cbtnPlaylistProperties)
@@ -466,7 +467,6 @@ Partial Class frmPlayLists
         Me.btnApply.Location = New Point(600, 8)
         Me.btnApply.Size = New Size(80, 26)
         'CommandBarRowElement1
-        Me.CommandBarRowElement1.Strips.Add(Me.CommandBarStripElement2)
         'spltPlaylistSplitter
         Me.spltPlaylistSplitter.Name = "spltPlaylistSplitter"
         Me.spltPlaylistSplitter.Dock = DockStyle.Fill

@@ -290,10 +290,9 @@ Partial Public Class frmPlaySearch
         ' Every page of the page view is searched, so a group's buttons can be spread over several
         ' pages.
         For Each pg As RadPageViewPage In rpgvwSearchPages.Pages
-            For Each c As Control In pg.Controls
-                ' Only direct children of each page are checked. A toggle button placed inside a
-                ' panel or group box on a page is not found, and it will not be turned off with
-                ' the rest of its group. The Tag must equal the group name passed in.
+            For Each c As Control In pg.Controls.Cast(Of Control).Concat(pg.Controls.Cast(Of Control).SelectMany(Function(panel) panel.Controls.Cast(Of Control)))
+                ' The children of each page and of the panels that lay out a page are checked.
+                ' The Tag must equal the group name passed in.
                 If TypeOf c Is RadToggleButton AndAlso c.Tag = groupName Then
                     Dim btn As RadToggleButton = DirectCast(c, RadToggleButton)
                     ' The button that just turned on is skipped, and buttons that are already off

@@ -561,6 +561,49 @@ Partial Public Class frmPlaySearch
     End Sub
 
     ''' <summary>
+    ''' Restores the position, fills the lists that Init and SetFormDefaults select from, joins the
+    ''' toggle groups and the player box, then fills the rest through Init.
+    ''' </summary>
+    Private Sub frmPlaySearch_Load(sender As Object, e As EventArgs) Handles Me.Load
+
+        FormPositions.SetFormPosition(Me)
+
+        ' The leagues of the older main window's search tabs; Init selects gLeagueSearch among them.
+        rddlLeague.Items.AddRange({"NFL", "NCAA"})
+        ' Positions as rddlSituation_SelectedIndexChanged reads them: 1 the last two minutes, 2 the red zone.
+        rddlSituation.Items.AddRange({"ALL", "Two Minute", "Red Zone"})
+        ' Positions as LoadSearchParameters reads them, texts as LoadStatistics reads them.
+        rddlStatsCategory.Items.AddRange({"ALL", "Offense", "Defense", "Kicks", "Team", "Other"})
+        Dim playType As Integer = 0
+        For Each text As String In {"ALL", "Offense", "Defense", "Kicks"}
+            rddlPlaySituationPlayType.Items.Add(New RadListDataItem(text) With {.Tag = CStr(playType)})
+            playType += 1
+        Next
+
+        For Each btn As RadToggleButton In {rtbStartingYardLineOwn, rtbStartingYardLineOpp}
+            btn.Tag = "startingYardLine"
+            AddHandler btn.ToggleStateChanging, AddressOf StartingYardLineToggleStateChanging
+            AddHandler btn.ToggleStateChanged, AddressOf StartingYardLineToggleStateChanged
+        Next
+        For Each btn As RadToggleButton In {rtbEndingYardLineOwn, rtbEndingYardLineOpp}
+            btn.Tag = "endingYardLine"
+            AddHandler btn.ToggleStateChanging, AddressOf EndingYardLineToggleStateChanging
+            AddHandler btn.ToggleStateChanged, AddressOf EndingYardLineToggleStateChanged
+        Next
+        For Each btn As RadToggleButton In {rtbPlayersAnd, rtbPlayersOr, rtbPlayersNot}
+            btn.Tag = "players"
+            AddHandler btn.ToggleStateChanging, AddressOf PlayersToggleStateChanging
+            AddHandler btn.ToggleStateChanged, AddressOf PlayersToggleStateChanged
+        Next
+
+        AddHandler rtxtPlayer.Click, AddressOf rtxtPlayerSearch_Click
+        AddHandler rtxtPlayer.TextChanged, AddressOf PlayerClearHandler
+
+        Init()
+
+    End Sub
+
+    ''' <summary>
     ''' Runs on every close path, so the position is saved whichever way the dialog closes.
     ''' </summary>
     Private Sub frmPlaySearch_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing

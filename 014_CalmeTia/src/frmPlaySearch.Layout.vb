@@ -377,6 +377,12 @@ Partial Class frmPlaySearch
         flowAdvanced.Controls.Add(Me.rddlConferenceNCAA)
         flowAdvanced.Controls.Add(Me.rddlDivisionNCAA)
         flowAdvanced.Controls.Add(Me.rlblSepLine1)
+        ' The list, spin and text controls have no size of their own: each gets one to show in the flow.
+        For Each c As Control In flowGames.Controls.Cast(Of Control).Concat(flowAdvanced.Controls.Cast(Of Control))
+            If c.Width = 0 Then c.Size = New Size(150, If(c Is Me.rlstPlayers, 80, 24))
+        Next
+        ' The docked command bar, pages and Apply sit below the dialog's title line.
+        Me.Padding = New Padding(0, 42, 0, 0)
         Me.ClientSize = New Size(720, 640)
         Me.Text = "Play Search"
         Me.ShowInTaskbar = False

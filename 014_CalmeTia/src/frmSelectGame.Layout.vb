@@ -9,11 +9,9 @@ Partial Class frmSelectGame
         Dim pnlTop As New Panel()
         pnlTop.Dock = DockStyle.Top
         pnlTop.Height = 96
-        pnlTop.Controls.AddRange(New Control() {Me.lblFormTitle, Me.rbtnClose, Me.rlblLine1, Me.rcboLeague, Me.rcboSeason, Me.rcboSeasonType, Me.rlblWeek, Me.rcboWeek, Me.rlblTeams, Me.rcboTeams})
         Dim pnlBottom As New Panel()
         pnlBottom.Dock = DockStyle.Bottom
         pnlBottom.Height = 40
-        pnlBottom.Controls.AddRange(New Control() {Me.cbFullCloudGame, Me.rbtnRefreshFromCloud, Me.btnApply, Me.btnClose})
         Me.rlvwGames = New Telerik.WinControls.UI.RadListView()
         Me.toolTip1 = New System.Windows.Forms.ToolTip()
         Me.lblFormTitle = New Label()
@@ -69,6 +67,7 @@ Partial Class frmSelectGame
         Me.rcboTeams.Name = "rcboTeams"
         Me.rcboTeams.Location = New Point(412, 60)
         Me.rcboTeams.Width = 200
+        Me.rcboTeams.Items.Add(New Telerik.WinControls.UI.RadListDataItem("Select a Team...", 0))
         'rlblTeams
         Me.rlblTeams.Name = "rlblTeams"
         Me.rlblTeams.Text = "Team"
@@ -98,6 +97,9 @@ Partial Class frmSelectGame
         Me.cbFullCloudGame.Text = "Download full game"
         Me.cbFullCloudGame.Location = New Point(8, 10)
         Me.cbFullCloudGame.Width = 160
+
+        pnlTop.Controls.AddRange(New Control() {Me.lblFormTitle, Me.rbtnClose, Me.rlblLine1, Me.rcboLeague, Me.rcboSeason, Me.rcboSeasonType, Me.rlblWeek, Me.rcboWeek, Me.rlblTeams, Me.rcboTeams})
+        pnlBottom.Controls.AddRange(New Control() {Me.cbFullCloudGame, Me.rbtnRefreshFromCloud, Me.btnApply, Me.btnClose})
 
         Me.Controls.Add(Me.rlvwGames)
         Me.Controls.Add(pnlTop)

@@ -1082,8 +1082,9 @@ Partial Class frmSelectGame
     Private Sub NotifyGameSelected(downloadFullGame As Boolean)
         If rlvwGames.SelectedIndex >= 0 Then
             RaiseEvent GameSelected(Me, New GameSelectedEventArgs(Me.SelectedGameFile, Me.SelectedGame, Me.SelectedLeague, downloadFullGame))
-            ' Hide the dialog.
-            Me.Hide()
+            ' Hide the dialog. A modal one is ended through DialogResult: under Mono a modal form that
+            ' only hides leaves the menus of its owner dead.
+            If Me.Modal Then Me.DialogResult = DialogResult.OK Else Me.Hide()
         Else
             Telerik.WinControls.RadMessageBox.Show("Please select a game to load.", "No Game Selected", MessageBoxButtons.OK)
         End If
@@ -1379,7 +1380,7 @@ Partial Class frmSelectGame
     End Sub
 
     Private Sub btnClose_Click(sender As Object, e As EventArgs) Handles btnClose.Click
-        Me.Hide()
+        If Me.Modal Then Me.DialogResult = DialogResult.Cancel Else Me.Hide()
     End Sub
 
     Private Sub btnApply_Click(sender As Object, e As EventArgs) Handles btnApply.Click

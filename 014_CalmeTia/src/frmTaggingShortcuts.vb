@@ -86,7 +86,7 @@ Public Class frmTaggingShortcuts
             Next
 
             'Insert the new shortcuts into the user XML config file
-            InsertTaggingShortcuts(xmlConfig, "User.Config")
+            InsertTaggingShortcuts(xmlConfig, "User.config")
         Catch ex As Exception
             RadMessageBox.Show("Error saving tagging shortcuts." + vbCrLf + vbCrLf + "" + ex.Message, gAppName, MessageBoxButtons.OK, Global.Telerik.WinControls.RadMessageIcon.Error)
         End Try

@@ -76,6 +76,9 @@ Public Class httpListener
 
         Catch ex As System.Net.HttpListenerException
             Exit Sub
+        Catch ex As System.Net.Sockets.SocketException
+            ' Mono reports a port that is already taken so.
+            Exit Sub
         Finally
             If listener IsNot Nothing Then
                 If listener.IsListening Then

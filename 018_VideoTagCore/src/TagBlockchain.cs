@@ -63,17 +63,19 @@ namespace VideoTagCore
         }
 
         /// <summary>
-        /// The tags added and not deleted, of one type (None: all types).
+        /// The tags added, of one type (None: all types); those a Delete block removed are marked Deleted.
         /// </summary>
         public VideoTagCollection GetTagsByType(VideoTagType videoTagType)
         {
             var deleted = new HashSet<System.Guid>(this.Where(x => x.Operation == BlockOperation.Delete && x.TargetGuid.HasValue).Select(x => x.TargetGuid.Value));
             var tags = new VideoTagCollection();
-            foreach (TagBlock block in this.Where(x => x.Operation == BlockOperation.Add && !deleted.Contains(x.TagBlockGuid)))
+            foreach (TagBlock block in this.Where(x => x.Operation == BlockOperation.Add))
             {
                 if (videoTagType == VideoTagType.None || block.TagType == videoTagType)
                 {
-                    tags.Add(block.TagType == VideoTagType.Play ? (VideoTag)new PlayTag(block) : new InjuryTag(block));
+                    VideoTag tag = block.TagType == VideoTagType.Play ? (VideoTag)new PlayTag(block) : new InjuryTag(block);
+                    tag.Deleted = deleted.Contains(block.TagBlockGuid);
+                    tags.Add(tag);
                 }
             }
             return tags;

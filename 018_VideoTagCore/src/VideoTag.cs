@@ -20,6 +20,11 @@ namespace VideoTagCore
         /// </summary>
         public Guid TagBlockGuid { get; set; }
 
+        /// <summary>
+        /// True when a Delete block of the chain removed this tag.
+        /// </summary>
+        public bool Deleted { get; set; }
+
         public DateTime TimeOfDay { get; private set; }
 
         public long PresentationTimeStamp { get; private set; }

@@ -84,7 +84,7 @@ namespace VideoTagAPI.Tests
         }
 
         [Fact]
-        public async Task DeletedTagIsGone()
+        public async Task DeletedTagIsMarkedDeleted()
         {
             await LoadGame(90002);
             InjuryTag first = NewInjuryTag("09"), second = NewInjuryTag("97");
@@ -93,8 +93,8 @@ namespace VideoTagAPI.Tests
             TagAPI.DeleteTag(first);
 
             VideoTagCollection tags = TagAPI.GetTags(VideoTagType.Injury);
-            Assert.DoesNotContain(tags, x => x.TagBlockGuid == first.TagBlockGuid);
-            Assert.Contains(tags, x => x.TagBlockGuid == second.TagBlockGuid);
+            Assert.True(tags.Single(x => x.TagBlockGuid == first.TagBlockGuid).Deleted);
+            Assert.False(tags.Single(x => x.TagBlockGuid == second.TagBlockGuid).Deleted);
         }
 
         [Fact]

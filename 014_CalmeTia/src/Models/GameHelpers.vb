@@ -63,9 +63,9 @@ Public Class GameHelpers
         ' differently.
         isFromCloudDownload = Path.GetDirectoryName(gameFileName).StartsWith(gCloudVideoDownloadPath)
 
-        Dim gv As XmlNodeList = xmlDoc.GetElementsByTagName("SYRITRAGameVideo")
+        Dim gv As XmlNodeList = xmlDoc.GetElementsByTagName("NFLGameVideo")
 
-        ' Header fields are filled only when there is exactly one SYRITRAGameVideo element.
+        ' Header fields are filled only when there is exactly one NFLGameVideo element.
         ' Otherwise the game keeps its defaults, but plays are still loaded if requested.
         If gv.Count = 1 Then
 

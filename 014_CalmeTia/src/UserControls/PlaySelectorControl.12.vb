@@ -362,7 +362,7 @@ Partial Public Class PlaySelectorControl
         Me.remoteType = newRemoteName
     End Sub
 
-    Private Sub LorleNia_Detected(sender As Object, e As AxLorleNia._ILorleNiaAxEvents_DetectedEvent)
+    Private Sub LorleNia_Detected(sender As Object, e As AxLorleNia._ILorleNiaAxEvents_DetectedEvent) Handles LorleNia.Detected
         _remoteName = [Global].GetRemoteName(e.remote.Remote)
         RaiseEvent RemoteStatus(Me, RemoteName)
 
@@ -388,7 +388,7 @@ Partial Public Class PlaySelectorControl
         End If
     End Sub
 
-    Private Sub LorleNia_Removed(sender As Object, e As AxLorleNia._ILorleNiaAxEvents_RemovedEvent)
+    Private Sub LorleNia_Removed(sender As Object, e As AxLorleNia._ILorleNiaAxEvents_RemovedEvent) Handles LorleNia.Removed
         RaiseEvent RemoteStatus(Me, "None")
         remoteType = ""
 
@@ -401,7 +401,7 @@ Partial Public Class PlaySelectorControl
         notifier.Notify(Me, MessageType.XboxRemoteRemoved, e)
     End Sub
 
-    Private Sub LorleNia_ClickEvent(sender As Object, e As AxLorleNia._ILorleNiaAxEvents_ClickEvent)
+    Private Sub LorleNia_ClickEvent(sender As Object, e As AxLorleNia._ILorleNiaAxEvents_ClickEvent) Handles LorleNia.ClickEvent
         If [Global].gAppState <> [Global].eAppState.Tagging Then
             ' Single clicks are ignored. Only double clicks map to an action.
             If e.nClicks = 2 Then
@@ -410,14 +410,14 @@ Partial Public Class PlaySelectorControl
         End If
     End Sub
 
-    Private Sub LorleNia_ButtonDown(sender As Object, e As AxLorleNia._ILorleNiaAxEvents_ButtonDownEvent)
+    Private Sub LorleNia_ButtonDown(sender As Object, e As AxLorleNia._ILorleNiaAxEvents_ButtonDownEvent) Handles LorleNia.ButtonDown
         If [Global].gAppState <> [Global].eAppState.Tagging Then
             PerformAction(remoteType, e.command, "Down")
             RaiseEvent RemoteCommand(Me, e.command)
         End If
     End Sub
 
-    Private Sub LorleNia_ButtonUp(sender As Object, e As AxLorleNia._ILorleNiaAxEvents_ButtonUpEvent)
+    Private Sub LorleNia_ButtonUp(sender As Object, e As AxLorleNia._ILorleNiaAxEvents_ButtonUpEvent) Handles LorleNia.ButtonUp
         If [Global].gAppState <> [Global].eAppState.Tagging Then
             PerformAction(remoteType, e.command, "Up")
             ' An empty command tells listeners the button was released.
@@ -425,7 +425,7 @@ Partial Public Class PlaySelectorControl
         End If
     End Sub
 
-    Private Sub LorleNia_XBox360ButtonDown(sender As Object, e As AxLorleNia._ILorleNiaAxEvents_XBox360ButtonDownEvent)
+    Private Sub LorleNia_XBox360ButtonDown(sender As Object, e As AxLorleNia._ILorleNiaAxEvents_XBox360ButtonDownEvent) Handles LorleNia.XBox360ButtonDown
         Try
             If [Global].gAppState = [Global].eAppState.Tagging Then
                 Exit Sub
@@ -492,7 +492,7 @@ Partial Public Class PlaySelectorControl
         End Try
     End Sub
 
-    Private Sub LorleNia_XBox360ButtonUp(sender As Object, e As AxLorleNia._ILorleNiaAxEvents_XBox360ButtonUpEvent)
+    Private Sub LorleNia_XBox360ButtonUp(sender As Object, e As AxLorleNia._ILorleNiaAxEvents_XBox360ButtonUpEvent) Handles LorleNia.XBox360ButtonUp
         Try
             If Me.Enabled = False Then Exit Sub
 
@@ -518,7 +518,7 @@ Partial Public Class PlaySelectorControl
         End Try
     End Sub
 
-    Private Sub LorleNia_XBox360Stick(sender As Object, e As AxLorleNia._ILorleNiaAxEvents_XBox360StickEvent)
+    Private Sub LorleNia_XBox360Stick(sender As Object, e As AxLorleNia._ILorleNiaAxEvents_XBox360StickEvent) Handles LorleNia.XBox360Stick
         Try
             If Me.Enabled = False Then Exit Sub
 
@@ -620,7 +620,7 @@ Partial Public Class PlaySelectorControl
         End Try
     End Sub
 
-    Private Sub LorleNia_XBox360Triggers(sender As Object, e As AxLorleNia._ILorleNiaAxEvents_XBox360TriggerEvent)
+    Private Sub LorleNia_XBox360Triggers(sender As Object, e As AxLorleNia._ILorleNiaAxEvents_XBox360TriggerEvent) Handles LorleNia.XBox360Trigger
         Try
             If Me.Enabled = False Then Exit Sub
             If Form.ActiveForm Is Nothing = False Then

@@ -19,7 +19,7 @@ Namespace UserControls
         ''' each side, then the center. Each rate is compared with _currentPlayRate first, so
         ''' holding the ring in one band does not restart playback on every event.
         ''' </summary>
-        Private Sub LorleNia_ShuttleRing(ByVal sender As Object, ByVal e As AxLorleNia._ILorleNiaAxEvents_ShuttleRingEvent)
+        Private Sub LorleNia_ShuttleRing(ByVal sender As Object, ByVal e As AxLorleNia._ILorleNiaAxEvents_ShuttleRingEvent) Handles LorleNia.ShuttleRing
             Try
                 If gAppState = eAppState.Tagging Then Exit Sub
                 If e.value < -3 Then
@@ -85,7 +85,7 @@ Namespace UserControls
             End Try
         End Sub
 
-        Private Sub LorleNia_ShuttleJogWheel(ByVal sender As Object, ByVal e As AxLorleNia._ILorleNiaAxEvents_ShuttleJogWheelEvent)
+        Private Sub LorleNia_ShuttleJogWheel(ByVal sender As Object, ByVal e As AxLorleNia._ILorleNiaAxEvents_ShuttleJogWheelEvent) Handles LorleNia.ShuttleJogWheel
             Try
                 If gAppState = eAppState.Tagging Then Exit Sub
                 ' Any jog turn switches to pause mode, so later ring moves give slow rates until
@@ -104,7 +104,7 @@ Namespace UserControls
             End Try
         End Sub
 
-        Private Sub LorleNia_ShuttleButtonUp(ByVal sender As Object, ByVal e As AxLorleNia._ILorleNiaAxEvents_ShuttleButtonUpEvent)
+        Private Sub LorleNia_ShuttleButtonUp(ByVal sender As Object, ByVal e As AxLorleNia._ILorleNiaAxEvents_ShuttleButtonUpEvent) Handles LorleNia.ShuttleButtonUp
             Try
                 If gAppState = eAppState.Tagging Then Exit Sub
                 ' Releasing shtlbtn4 or the shuttle In/Out button pauses. shtlbtn4 jumps forward
@@ -119,7 +119,7 @@ Namespace UserControls
             End Try
         End Sub
 
-        Private Sub LorleNia_ShuttleButtonDown(ByVal sender As Object, ByVal e As AxLorleNia._ILorleNiaAxEvents_ShuttleButtonDownEvent)
+        Private Sub LorleNia_ShuttleButtonDown(ByVal sender As Object, ByVal e As AxLorleNia._ILorleNiaAxEvents_ShuttleButtonDownEvent) Handles LorleNia.ShuttleButtonDown
             Try
                 ' Unlike the other shuttle handlers, this one has no early exit for the Tagging
                 ' state.
@@ -220,7 +220,7 @@ Namespace UserControls
             End Try
         End Sub
 
-        Private Sub LorleNia_ShuttleButtonClick(ByVal sender As Object, ByVal e As AxLorleNia._ILorleNiaAxEvents_ShuttleButtonClickEvent)
+        Private Sub LorleNia_ShuttleButtonClick(ByVal sender As Object, ByVal e As AxLorleNia._ILorleNiaAxEvents_ShuttleButtonClickEvent) Handles LorleNia.ShuttleButtonClick
             Try
                 If gAppState = eAppState.Tagging Then Exit Sub
                 ' The ShuttleXpress prev/next identifiers count only when that device is present.

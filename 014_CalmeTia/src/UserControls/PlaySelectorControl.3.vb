@@ -213,6 +213,15 @@ Namespace UserControls
             ChangeSelectedIndex()
         End Sub
 
+        ''' <summary>
+        ''' The play picked in the list becomes the current play; the timer then loads it.
+        ''' </summary>
+        Private Sub ucPlayList_PlayChanged(sender As Object, e As PlayChangedEventArgs) Handles ucPlayList.PlayChanged
+            _currentPlay = e.SelectedPlay
+            currentPlayIndex = e.PlayIndex
+            mTimerSelectPlay.Start()
+        End Sub
+
 
 #End Region
 
@@ -382,6 +391,7 @@ Namespace UserControls
                 csc.Init(defaultCamera, True)
                 csc.HighlightColor = CameraAngleHighlightColor
                 AddHandler csc.PlayClicked, AddressOf PlayClickedHandler
+                AddHandler csc.StarClicked, AddressOf StarClickedHandler
                 cameraAngleThumbs.Add(defaultCamera, csc, True)
 
                 splitLeftBottom.Controls.Add(csc)
@@ -429,6 +439,7 @@ Namespace UserControls
                     sourceControl.Init(currentCamera, True)
                     sourceControl.HighlightColor = CameraAngleHighlightColor
                     AddHandler sourceControl.PlayClicked, AddressOf PlayClickedHandler
+                    AddHandler sourceControl.StarClicked, AddressOf StarClickedHandler
                     cameraAngleThumbs.Add(currentCamera, sourceControl, True)
 
                     splitLeftBottom.Controls.Add(sourceControl)
@@ -454,6 +465,7 @@ Namespace UserControls
                         sourceControl.Init(currentCamera, True)
                         sourceControl.HighlightColor = CameraAngleHighlightColor
                         AddHandler sourceControl.PlayClicked, AddressOf PlayClickedHandler
+                        AddHandler sourceControl.StarClicked, AddressOf StarClickedHandler
                         cameraAngleThumbs.Add(currentCamera, sourceControl, True)
 
                         splitLeftBottom.Controls.Add(sourceControl)

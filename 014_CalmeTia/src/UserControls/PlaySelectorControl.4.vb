@@ -268,6 +268,145 @@ Namespace UserControls
         End Sub
 
         ''' <summary>
+        ''' Sends the clips of the selected plays to the users picked in a dialog, through a carrier
+        ''' playlist under the sender's "My Clipboard" that is removed again once sent, and opens an
+        ''' e-mail to them on request.
+        ''' </summary>
+        Private Sub cMnuPlaySendTo_Click(sender As Object, e As EventArgs) Handles cMnuPlaySendTo.Click
+            Dim dlgUserSelection As frmUserSelection = Nothing
+            Dim sendToPlaylist As JalnoTra.MediaPlayList = Nothing
+            Dim msgTxt As String = ""
+            Dim emailMsgTxt As String = ""
+            Try
+                If ucPlayList.SelectedPlays.Count = 0 Or currentVideoClipIndex = -1 Or [Global].gAppState = [Global].eAppState.Tagging Or [Global].gAppState = [Global].eAppState.Telestration Or [Global].gAppState = [Global].eAppState.TrainingVideo Or gDisableTagging Or (isPlayingMXFFile And Not isTagAvailable) Then Exit Sub
+
+                VideoStill()
+
+                If gMPLManager Is Nothing Then
+                    Try
+                        Cursor = Cursors.WaitCursor
+                        ' Initializing marks the playlists dirty although nothing changed.
+                        Dim playlistsDirty As Boolean = gPlaylistsDirty
+                        Me.InitializePlaylistManager()
+                        gPlaylistsDirty = playlistsDirty
+                    Catch ex As Exception
+                        RadMessageBox.Show("Error initializing Playlist Manager." & vbCrLf & vbCrLf & ex.Message, gAppName, MessageBoxButtons.OK, RadMessageIcon.Error)
+                        Exit Sub
+                    Finally
+                        Cursor = Cursors.Arrow
+                    End Try
+                End If
+
+                dlgUserSelection = New frmUserSelection With {.mDialogType = frmUserSelection.dialogType.SendToWithComment}
+                ShowCursor()
+                If dlgUserSelection.ShowDialog(Me) = DialogResult.Cancel Then Exit Sub
+
+                Cursor = Cursors.WaitCursor
+                For Each clipboard As JalnoTra.MediaPlayList In gMPLManager.GetMediaPlaylist(gMPLManager.CurrentUser.RootMediaItemID).MediaItems
+                    If clipboard.Name = "My Clipboard" And clipboard.IsSystemPlaylist Then
+                        sendToPlaylist = New JalnoTra.MediaPlayList With {.InheritPermissions = True, .Name = "From " + gMPLManager.CurrentUser.Description + " " + Date.Now, .Description = ""}
+                        clipboard.MediaItems.Add(sendToPlaylist)
+                        Exit For
+                    End If
+                Next
+
+                For Each selPlay As Play In ucPlayList.SelectedPlays
+                    Dim playLeague As JalnoTra.League = Nothing
+                    If selPlay.League <> "" Then
+                        playLeague = Helpers.GetLeague(selPlay.League)
+                        If playLeague Is Nothing Then
+                            RadMessageBox.Show(String.Format("League '{0}' was not found in the 'GameVideoUser' database. The selected Play can't be sent to a user.", selPlay.League), gAppName, MessageBoxButtons.OK, RadMessageIcon.Exclamation)
+                            Exit Sub
+                        End If
+                    End If
+
+                    For Each playClip As VideoClip In selPlay.VideoClips
+                        If playClip.RelativePath = "" Then Continue For
+                        Dim sentItem As Object
+                        If selPlay.League <> "" And selPlay.Gamekey <> -1 And selPlay.Gamekey <> 0 And selPlay.PlayId <> -1 And selPlay.PlayId <> 0 Then
+                            Dim sentPlay As New JalnoTra.Play With {.League = playLeague, .GameKey = selPlay.Gamekey, .PlayID = selPlay.PlayId,
+                                                                    .Description = IIf(selPlay.PlayDescription IsNot Nothing, selPlay.PlayDescription, "")}
+                            sentPlay.Name = If(selPlay.Down = 0 Or selPlay.YardsToGo = 0, "", selPlay.PossessionTeam & " " & selPlay.Down & "-" & selPlay.YardsToGo & " " & selPlay.YardLine)
+                            If {"North", "South", "East", "West"}.Contains(playClip.Orientation) Then sentPlay.Orientation = [Enum].Parse(GetType(JalnoTra.Orientation), playClip.Orientation)
+
+                            ' In current-clip mode the clip in the player is sent, once per play.
+                            Dim sendClip As Boolean = False
+                            If gPreferencesPlaylistsPlayTagging = ePreferencesPlaylistsPlayTagging.CurrentVideoClip Then
+                                playClip = selPlay.VideoClips.Item(currentVideoClipIndex)
+                                sendClip = True
+                            End If
+
+                            Dim angle As CameraSourceId? = Nothing
+                            If playClip.Source = "CoachScoreboard" Or UCase(playClip.Source) = "SCOREBOARD" Then
+                                sentPlay.VideoSource = JalnoTra.VideoSource.Scoreboard
+                                angle = CameraSourceId.Scoreboard
+                            ElseIf playClip.Source = "CoachSideline" Or UCase(playClip.Source) = "SIDELINE" Then
+                                sentPlay.VideoSource = JalnoTra.VideoSource.Sideline
+                                angle = CameraSourceId.Sideline
+                            ElseIf playClip.Source = "CoachEndzone" Or UCase(playClip.Source) = "ENDZONE" Then
+                                sentPlay.VideoSource = JalnoTra.VideoSource.EndZone
+                                angle = CameraSourceId.EndZone
+                            ElseIf UCase(playClip.Source) = "NETWORK" Then
+                                sentPlay.VideoSource = JalnoTra.VideoSource.Network
+                                angle = CameraSourceId.Truck
+                            End If
+                            ' A known source goes along in all-clips mode, or in selected-clips mode while its angle is selected.
+                            If angle.HasValue AndAlso (gPreferencesPlaylistsPlayTagging = ePreferencesPlaylistsPlayTagging.AllVideoClips Or
+                                (gPreferencesPlaylistsPlayTagging = ePreferencesPlaylistsPlayTagging.AllSelectedVideoClips AndAlso cameraAngleThumbs.GetCameraAngle(angle.Value).IsSelected)) Then sendClip = True
+                            If Not sendClip Then Continue For
+                            sentPlay.MarkIn = playClip.MarkIn
+                            sentPlay.MarkOut = playClip.MarkOut
+                            sentPlay.RelativePath = playClip.RelativePath
+                            sentItem = sentPlay
+                        Else
+                            sentItem = New JalnoTra.VideoClip With {.Name = playClip.Name, .Description = playClip.Description, .MarkIn = playClip.MarkIn, .MarkOut = playClip.MarkOut, .RelativePath = playClip.RelativePath}
+                        End If
+
+                        sendToPlaylist.MediaItems.Add(sentItem)
+                        If dlgUserSelection.txtComment.Text <> "" Then
+                            sentItem.UserAnnotations.Add(New JalnoTra.UserAnnotation With {.AnnotationName = "Comment", .Value = dlgUserSelection.txtComment.Text})
+                        End If
+                        If TypeOf sentItem Is JalnoTra.Play And gPreferencesPlaylistsPlayTagging = ePreferencesPlaylistsPlayTagging.CurrentVideoClip Then Exit For
+                    Next
+                Next
+
+                For Each user In dlgUserSelection.arrSelectedUsers
+                    If user Is Nothing Then Exit For
+                    sendToPlaylist.SendTo(user, True)
+                    msgTxt += user.Name + "; "
+                    ' "DOMAIN\jdoe" is mailed as "jdoe".
+                    emailMsgTxt += CStr(user.Name).Substring(InStr(user.Name, "\")) + "; "
+                Next
+                If msgTxt <> "" Then msgTxt = msgTxt.Substring(0, msgTxt.Length - 2)
+                If emailMsgTxt <> "" Then emailMsgTxt = emailMsgTxt.Substring(0, emailMsgTxt.Length - 2)
+                ' The carrier playlist has done its work once every user has a copy.
+                sendToPlaylist.ParentObject.MediaItems.Remove(sendToPlaylist, True)
+
+                RadMessageBox.Show("The selected " + If(ucPlayList.SelectedPlays.Count = 1, "play was", "plays were") + " successfully sent to the following users:" + vbCrLf + msgTxt, gAppName, MessageBoxButtons.OK, RadMessageIcon.Info)
+
+                Try
+                    If dlgUserSelection.chkSendEmail.Checked Then
+                        ' Opens a draft in Outlook for the user to send.
+                        Dim outlookApplication As Object = CreateObject("Outlook.Application")
+                        Dim mailItem As Object = outlookApplication.CreateItem(0)
+                        mailItem.Recipients.Add(emailMsgTxt)
+                        mailItem.Subject = "CalmeTia"
+                        mailItem.Body = "I sent you playlist '" & sendToPlaylist.Name & "' in your CalmeTia Inbox"
+                        mailItem.BodyFormat = 2
+                        mailItem.Display()
+                    End If
+                Catch exc As Exception
+                    RadMessageBox.Show("Email to recipients of playlist could not be sent." + vbCrLf + vbCrLf + "Microsoft Outlook is required for this feature.", gAppName, MessageBoxButtons.OK, RadMessageIcon.Exclamation)
+                End Try
+            Catch ex As Exception
+                RadMessageBox.Show("Error sending selected play." + vbCrLf + vbCrLf + "Error Details: " + ex.Message, gAppName, MessageBoxButtons.OK, RadMessageIcon.Exclamation)
+            Finally
+                If dlgUserSelection IsNot Nothing Then dlgUserSelection.Dispose()
+                Cursor = Cursors.Arrow
+            End Try
+        End Sub
+
+        ''' <summary>
         ''' Adds the clips of the selected plays to a playlist chosen in a dialog and, for a single
         ''' play, prompts for comments over the video.
         ''' </summary>

@@ -1,0 +1,123 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports CalmeTia
+Imports Xunit
+
+''' <summary>
+''' Form1's Search tab handlers. The form is built but not shown (its Load needs the splash
+''' screen); each event is raised on its control, so the Handles clauses are what calls the handler.
+''' </summary>
+Public Class Form1HandlerTests
+    Const AnyMember As BindingFlags = BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic
+
+    Private Shared Function Member(owner As Object, name As String) As Object
+        Dim type As Type = If(TypeOf owner Is Type, CType(owner, Type), owner.GetType())
+        Dim target As Object = If(TypeOf owner Is Type, Nothing, owner)
+        Dim p = type.GetProperty(name, AnyMember)
+        If p IsNot Nothing Then Return p.GetValue(target)
+        Return type.GetField(name, AnyMember).GetValue(target)
+    End Function
+
+    Private Shared Sub Raise(control As Control, onEvent As String)
+        GetType(Control).GetMethod(onEvent, AnyMember).Invoke(control, {EventArgs.Empty})
+    End Sub
+
+    ' Mono's ListView keeps its selection only once it has a window handle, as a shown form's lists do.
+    Private Shared Function NewForm1() As Form1
+        Dim form As New Form1
+        Dim createHandles As Action(Of Control) = Sub(parent)
+                                                      For Each child As Control In parent.Controls
+                                                          Dim handle = child.Handle
+                                                          createHandles(child)
+                                                      Next
+                                                  End Sub
+        createHandles(form)
+        Return form
+    End Function
+
+    ' Form1's Search tab as InitAdvancedSearchTab leaves it, read from the sample league through the stand-in.
+    Private Shared Function InitializedForm() As Form1
+        Dim globals As Type = GetType(Form1).Assembly.GetType("CalmeTia.Global")
+        CType(Member(globals, "gSqlConnsAppConfig"), Hashtable)("NFL") = "Data Source=127.0.0.1,14330;User ID=sa;Password=StandIn1"
+        globals.GetField("gLeagueSearch", AnyMember).SetValue(Nothing, "NFL")
+        Dim form = NewForm1()
+        GetType(Form1).GetMethod("InitAdvancedSearchTab", AnyMember).Invoke(form, Nothing)
+        Return form
+    End Function
+
+    <Fact>
+    Public Sub DesignerGivesEveryControlItsPlace()
+        Dim form As New Form1
+        ' helperCalroMex is added on load; the context menus are shown by their owners.
+        Dim orphans = GetType(Form1).GetFields(AnyMember).Where(Function(f) GetType(Control).IsAssignableFrom(f.FieldType)).
+            Select(Function(f) CType(f.GetValue(form), Control)).
+            Where(Function(c) c IsNot Nothing AndAlso c.Parent Is Nothing AndAlso Not TypeOf c Is Form AndAlso Not TypeOf c Is ToolStripDropDown AndAlso c.Name <> "").
+            Select(Function(c) c.Name)
+        Assert.Empty(orphans)
+        Assert.Equal("Search", CType(Member(form, "tabGSIS"), TabPage).Text)
+        Assert.Same(Member(form, "tabPlaylists"), CType(Member(form, "trvPlaylists"), Control).Parent)
+    End Sub
+
+    <Fact>
+    Public Sub SearchTabInitFillsSeasonsAndTheSeasonTypesWeeks()
+        Dim form = InitializedForm()
+        Dim seasons = CType(Member(form, "lvwSeasonGSIS"), ListView)
+        Dim weeks = CType(Member(form, "lvwWeekGSIS"), ListView)
+        Dim seasonType = CType(Member(form, "cboSeasonTypeGSIS"), ComboBox)
+
+        Assert.Equal("2012", seasons.Items(1).Text)
+        Assert.Equal(18, weeks.Items.Count)
+        seasonType.SelectedIndex = 3
+        Assert.Equal({"ALL", "Wildcard", "Divisional", "Conference", "Super Bowl", "Pro Bowl"}, weeks.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
+        Assert.Equal("4", weeks.Items(4).Tag)
+        Assert.True(weeks.Items(0).Selected)
+    End Sub
+
+    <Fact>
+    Public Sub ClearPutsEveryCriterionBack()
+        Dim form = InitializedForm()
+        Dim weeks = CType(Member(form, "lvwWeekGSIS"), ListView)
+        CType(Member(form, "cboSeasonTypeGSIS"), ComboBox).SelectedIndex = 1
+        weeks.Items(0).Selected = False
+        weeks.Items(3).Selected = True
+        CType(Member(form, "radKicks"), RadioButton).Checked = True
+        CType(Member(form, "txtYDGFromGSIS"), TextBox).Text = "5"
+        CType(Member(form, "txtPlayDescGSIS"), TextBox).Text = "run"
+        CType(Member(form, "lstPlayersPP"), ListBox).Items.Add("Smith, Sam")
+
+        Raise(CType(Member(form, "btnClear"), Button), "OnClick")
+
+        Assert.Equal("Regular", CType(Member(form, "cboSeasonTypeGSIS"), ComboBox).Text)
+        Assert.Equal({0}, weeks.SelectedIndices.Cast(Of Integer))
+        Assert.True(CType(Member(form, "radOffense"), RadioButton).Checked)
+        Assert.Equal("Fumble - Forced", CType(Member(form, "lvwStatisticsGSIS"), ListView).Items(1).Text)
+        Assert.Equal("0", CType(Member(form, "txtYDGFromGSIS"), TextBox).Text)
+        Assert.Equal("", CType(Member(form, "txtPlayDescGSIS"), TextBox).Text)
+        Assert.Empty(CType(Member(form, "lstPlayersPP"), ListBox).Items)
+    End Sub
+
+    <Fact>
+    Public Sub PlayerLookupFillsThePlayerAndPlayerClearEmptiesIt()
+        Dim form = NewForm1()
+        Dim player = CType(Member(form, "txtPlayerGSIS"), TextBox)
+        ' Answers the lookup dialog once it is up, as picking a player does.
+        Dim answer As New Timer With {.Interval = 100}
+        AddHandler answer.Tick, Sub()
+                                    For Each lookup In Application.OpenForms.OfType(Of frmPlayerLookup)().ToList()
+                                        answer.Stop()
+                                        GetType(frmPlayerLookup).GetField("mLookupPlayerName", AnyMember).SetValue(lookup, "Smith, Sam")
+                                        GetType(frmPlayerLookup).GetField("mLookupGSISPlayerId", AnyMember).SetValue(lookup, "SMI123456")
+                                        lookup.DialogResult = DialogResult.OK
+                                    Next
+                                End Sub
+        answer.Start()
+
+        Raise(CType(Member(form, "btnPlayerLookup"), Button), "OnClick")
+
+        Assert.Equal("Smith, Sam", player.Text)
+        Assert.Equal("SMI123456", Member(form, "mLookupPlayerId"))
+        Raise(CType(Member(form, "btnPlayerClear"), Button), "OnClick")
+        Assert.Equal("", player.Text)
+        Assert.Equal("", Member(form, "mLookupPlayerId"))
+    End Sub
+End Class

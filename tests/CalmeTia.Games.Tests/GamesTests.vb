@@ -1,0 +1,148 @@
+Imports System.IO
+Imports System.Net
+Imports CalmeTia
+Imports CalmeTia.CalmeTiaAnywhere
+Imports Xunit
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+' The API tests need the HTTP stand-in: bash stubs/HttpStandIn/start.sh
+Public Class GamesTests
+
+    Private Shared ReadOnly SampleMedia As String = Path.GetFullPath(Path.Combine(AppContext.BaseDirectory, "../../../../../014_CalmeTia/sample/Media"))
+
+    Sub New()
+        API.ServiceURL = "http://127.0.0.1:8089/CalmeTiaAnywhere/api/"
+        API.SeasonUrl = "http://127.0.0.1:8089/anywhere/currentweek.xml"
+    End Sub
+
+    <Fact>
+    Public Sub GameFilesOfBothVersionsGiveTheGameAndItsPlays()
+        Dim v3 = Models.GameHelpers.LoadGameFromFile(Path.Combine(SampleMedia, "NFL/2026/Reg/15/Hawks vs Bears/G58001_20261213_v3.xml"))
+        Assert.Equal("26-Reg-15 LKB@RVH", v3.GameDescription)
+        Assert.Equal(9, v3.Plays.Count)
+        Assert.Equal({36, 51}, v3.Plays.Take(2).Select(Function(p) CInt(p.PlayId)).ToArray())
+        Assert.StartsWith("(14:56) 22-T.Marsh", v3.Plays(1).PlayDescription)
+
+        Dim v2 = Models.GameHelpers.LoadGameFromFile(Path.Combine(SampleMedia, "NFL/2026/Reg/14/Gulls vs Hawks/G57990_20261206_v2.xml"))
+        Assert.Equal(57990, v2.GameKey)
+        Assert.NotEmpty(v2.Plays)
+    End Sub
+
+    <Fact>
+    Public Sub VideoFinderFindsEachAngleOfAPlayInItsGameFolder()
+        gArrVideoBasePath.Clear()
+        gArrVideoBasePath.Add(New [Global].VideoPath(SampleMedia, [Global].VideoPathState.Connected))
+        Dim play As New Play With {.League = "NFL", .Gamekey = 58001, .PlayId = 51, .Season = "2026", .SeasonType = "Reg", .Week = "15",
+                                   .HomeClubName = "Hawks", .VisitClubName = "Bears", .VideoClips = New VideoClips()}
+        Dim finder As New VideoFinder() With {.findVideoForSearch = True}
+        finder.FindVideoForPlay(play)
+        Assert.True(play.IsVideoFound)
+        Assert.Equal({"G58001_P00051_0003_000_04500.mpg", "G58001_P00051_0004_000_04500.mpg"},
+                     play.VideoClips.Cast(Of VideoClip).Where(Function(c) c.FullPath <> "").Select(Function(c) Path.GetFileName(c.FullPath)).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub ApiListRepliesParseIntoTheirModels()
+        Assert.Equal(4, API.GetClubs("NFL").Count)
+        Assert.Equal({58001}, API.GetGames("NFL", "2026", 2).Select(Function(g) g.Gamekey).ToArray())
+        Dim play = API.GetPlays("NFL", "58001", "51").Single()
+        Assert.Equal({"Reg", "1", "10", "RVH 25"}, {play.Season_Type, play.Down, play.YardsToGo, play.YardLine})
+        Assert.Equal(2, API.GetPlaysMultipleGames("NFL", "58001,57990", "51,44").Count)
+        Assert.Equal("00-0040002", API.GetPlayers("NFL", "", "Marsh").Single().gsisPlayer_id)
+        Dim roster = API.GetGameRoster("NFL", "58001", "51").Single()
+        Assert.Equal("LKB", roster.VisitClubCode)
+        Assert.Contains(roster.RosterPlayer, Function(p) p.Name = "T.Marsh")
+    End Sub
+
+    <Fact>
+    Public Sub ApiArrayRepliesAndTheCurrentWeekParse()
+        Assert.Equal({"2026", "2025"}, API.GetSeasons("NFL").ToArray())
+        Assert.Equal({"14", "15"}, API.GetWeeks("NFL", "2026", "Reg").ToArray())
+        Dim week = API.GetCurrentWeek()
+        Assert.Equal({"2026", "REG", "15"}, {week.Season.ToString(), week.SeasonType, week.Week})
+    End Sub
+
+    <Fact>
+    Public Sub ListenerHandsTheMessageXmlToItsProcessorAndAnswersWithItsReply()
+        Dim message = "<ContentType value=""GSIS Plays""><League value=""NFL""><Plays><Play Gamekey=""58001"" PlayId=""36"" /></Plays></League></ContentType>"
+        Dim received As String = Nothing
+        gHTTPListenerPort = 8347
+        Dim listener As New httpListener(Function(data)
+                                             received = data
+                                             Return "OK"
+                                         End Function)
+        Try
+            Dim reply As String = Nothing
+            For attempt = 1 To 50
+                Try
+                    ' Sent the way SplashScreen1 passes its command line on to a running instance.
+                    reply = New WebClient().DownloadString("http://127.0.0.1:8347/CalmeTia/MessageXML?" & System.Web.HttpUtility.UrlEncode(message))
+                    Exit For
+                Catch ex As WebException
+                    Threading.Thread.Sleep(100)
+                End Try
+            Next
+            Assert.Equal("OK", reply)
+            Assert.Equal(message, received)
+        Finally
+            listener.StopListener()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ExploreListsTheVideoPathFoldersAndAGameFoldersPlays()
+        gArrVideoBasePath.Clear()
+        gArrVideoBasePath.Add(New [Global].VideoPath(SampleMedia, [Global].VideoPathState.Connected))
+        Dim notifier As New Models.Notifier()
+        Using explore As New frmExplore(New SynchronizedCollection(Of CloudDownloadService.S3Request), Nothing, Nothing, notifier)
+            explore.Show()
+            Assert.Equal({"NFL", "Clips"}, explore.trvExplore.Nodes.Cast(Of Windows.Forms.TreeNode).Select(Function(n) n.Text.Split(" "c)(0)).ToArray())
+            Dim node = explore.trvExplore.Nodes(0)
+            For Each folder In {"2026", "Reg", "15", "Hawks vs Bears"}
+                node.Expand()
+                node = node.Nodes.Cast(Of Windows.Forms.TreeNode).Single(Function(n) n.Text.StartsWith(folder))
+            Next
+            explore.trvExplore.SelectedNode = node
+            Assert.Equal(9, explore.lvwPlays.Items.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SelectGameOffersTheWeeksGameFromTheFoldersAndATeamsGamesFromTheApi()
+        gArrVideoBasePath.Clear()
+        gArrVideoBasePath.Add(New [Global].VideoPath(SampleMedia, [Global].VideoPathState.Connected))
+        Dim selected As GameSelectedEventArgs = Nothing
+        Dim selectGame As New frmSelectGame(New Models.Notifier())
+        AddHandler selectGame.GameSelected, Sub(sender, e) selected = e
+        selectGame.Init(New List(Of String) From {"NFL"}, "", "", "")
+        selectGame.rcboLeague.SelectedIndex = 0
+        ' The current week (2026 REG 15) is chosen, and its game comes from its game file.
+        Assert.Equal("15", selectGame.rcboWeek.Text)
+        selectGame.rlvwGames.SelectedIndex = 0
+        GetType(frmSelectGame).GetMethod("btnApply_Click", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(selectGame, {Nothing, EventArgs.Empty})
+        Assert.EndsWith("G58001_20261213_v3.xml", selected.GameFile)
+
+        ' A team lists the season's games of that club from the API, the other week's too.
+        selectGame.rcboTeams.SelectedIndex = selectGame.rcboTeams.FindStringExact("Riverton Hawks")
+        Assert.Equal(2, selectGame.rlvwGames.Items.Count)
+    End Sub
+
+    <Fact>
+    Public Sub PickingAPlayInTheListMakesItTheCurrentPlay()
+        Dim plays As New List(Of Play)
+        For Each playId In {36, 51}
+            plays.Add(New Play With {.League = "NFL", .Gamekey = 58001, .PlayId = playId, .VideoClips = New VideoClips()})
+        Next
+        Using host As New Windows.Forms.Form()
+            Dim selector As New UserControls.PlaySelectorControl()
+            selector.Init(New SynchronizedCollection(Of CloudDownloadService.S3Request), Nothing, Nothing, New Models.Notifier())
+            host.Controls.Add(selector)
+            host.Show()
+            selector.LoadPlayList(plays, False)
+            selector.ucPlayList.GotoPlay(1)
+            Assert.Same(plays(1), selector._currentPlay)
+        End Using
+    End Sub
+
+End Class

@@ -1,0 +1,127 @@
+Imports System.IO
+Imports System.Reflection
+Imports CalmeTia
+Imports JalnoTra
+Imports Xunit
+
+' Needs the SQL Server and HTTP stand-ins: bash stubs/SqlServerStandIn/start.sh; bash stubs/HttpStandIn/start.sh
+' The playlists window is opened as frmMain opens it (rmnuOpenPlayLists), for the user the schema seeds ("root").
+Public Class PlaylistTests
+
+    Private Const Any As BindingFlags = BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Static
+    Private Shared ReadOnly CalmeTiaGlobal As Type = GetType(frmPlayLists).Assembly.GetType("CalmeTia.Global", True)
+    Private Shared main As frmMain
+    Private Shared form As frmPlayLists
+
+    Private Shared Function Member(target As Object, name As String) As Object
+        Dim t As Type = If(TypeOf target Is Type, target, target.GetType())
+        Dim field = t.GetField(name, Any)
+        Return If(field IsNot Nothing, field.GetValue(If(TypeOf target Is Type, Nothing, target)), t.GetProperty(name, Any).GetValue(target, Nothing))
+    End Function
+
+    Private Shared Function CallMember(target As Object, name As String, ParamArray args() As Object) As Object
+        Return target.GetType().InvokeMember(name, BindingFlags.InvokeMethod Or Any, Nothing, target, args)
+    End Function
+
+    ''' <summary>Runs action; each modal dialog it opens is closed with OK (a file dialog with fileName), after seen looked at it.</summary>
+    Private Shared Function WithDialogs(action As System.Action, Optional fileName As String = Nothing, Optional seen As System.Action(Of Form) = Nothing) As List(Of String)
+        Dim shown As New List(Of String)
+        Dim answer = Sub(dialog As Form)
+                         If dialog.IsDisposed OrElse Not dialog.Visible Then Return
+                         shown.Add(dialog.GetType().Name & ": " & dialog.Text)
+                         If seen IsNot Nothing Then seen(dialog)
+                         If dialog.GetType().FullName.Contains("FileDialog") Then
+                             ' Mono's file dialog: the name typed in and its Open/Save button pressed.
+                             Dim fileDialog = Member(form, If(dialog.Text.StartsWith("Save"), "SaveFileDialog1", "OpenFileDialog1"))
+                             CType(Member(fileDialog, "fileNameComboBox"), ComboBox).Text = fileName
+                             CType(Member(fileDialog, "openSaveButton"), Button).PerformClick()
+                         Else
+                             dialog.DialogResult = DialogResult.OK
+                         End If
+                     End Sub
+        ' The dialogs run modal on this thread; a timer thread hands each one to it.
+        Using timer As New Threading.Timer(
+            Sub()
+                For Each dialog As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal).ToList()
+                    dialog.BeginInvoke(answer, dialog)
+                Next
+            End Sub, Nothing, 300, 300)
+            action()
+        End Using
+        Return shown
+    End Function
+
+    ''' <summary>A new playlist under the user's root, selected in the tree, with the given plays of game 57990.</summary>
+    Private Shared Function NewPlaylist(name As String, ParamArray playIds() As Integer) As MediaPlayList
+        If form Is Nothing Then
+            CType(Member(CalmeTiaGlobal, "gSqlConnsAppConfig"), Hashtable)("GamevideoUser") = "Data Source=127.0.0.1,14330;User ID=sa;Password=StandIn1"
+            CalmeTiaGlobal.GetField("gLastLoadedPlaylist", Any).SetValue(Nothing, -1)
+            CalmeTiaAnywhere.API.ServiceURL = "http://127.0.0.1:8089/CalmeTiaAnywhere/api/"
+            main = Activator.CreateInstance(GetType(frmMain), True)
+            main.GetType().GetField("notifier", Any).SetValue(main, Activator.CreateInstance(GetType(frmMain).Assembly.GetType("CalmeTia.Models.Notifier"), True))
+            CallMember(main, "rmnuOpenPlayLists_Click", main, EventArgs.Empty)
+            form = Member(main, "playListsForm")
+        End If
+        Dim manager As MediaPlayListManager = Member(CalmeTiaGlobal, "gMPLManager")
+        Dim playlist As New MediaPlayList With {.Name = name}
+        manager.Root.MediaItems.Add(playlist)
+        For Each playId In playIds
+            playlist.MediaItems.Add(New JalnoTra.Play With {.Name = "Play " & playId, .GameKey = 57990, .PlayID = playId,
+                .League = GetType(frmMain).Assembly.GetType("CalmeTia.Helpers").GetMethod("GetLeague", Any).Invoke(Nothing, {"NFL"}), .VideoSource = VideoSource.Sideline,
+                .RelativePath = "NFL\2026\Reg\14\Gulls vs Hawks\G57990_Sideline.mpg", .MarkIn = playId, .MarkOut = playId + 100})
+        Next
+        Dim tree As Telerik.WinControls.UI.RadTreeView = Member(form, "trvPlayLists")
+        CallMember(form, "Initialize")
+        tree.SelectedNode = tree.Nodes.Cast(Of Telerik.WinControls.UI.RadTreeNode).First(Function(n) TypeOf n.Tag Is MediaPlayList AndAlso n.Tag.MediaItemID = playlist.MediaItemID)
+        Return playlist
+    End Function
+
+    Private Shared Function Items(playlist As MediaPlayList) As String()
+        Return playlist.MediaItems.Cast(Of MediaItem).Select(Function(m) m.Name & "|" & CType(m, JalnoTra.Play).PlayID).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub ExportedPlaylistImportsBackWithTheSameItems()
+        Dim source = NewPlaylist("Export " & Now.Ticks, 44, 68)
+        Dim file = Path.Combine(Path.GetTempPath(), "playlist" & Now.Ticks & ".xml")
+        Dim shown = WithDialogs(Sub() CallMember(form, "ExportPlaylist"), file)
+        Assert.True(IO.File.Exists(file), String.Join("; ", shown))
+
+        Dim target = NewPlaylist("Import " & Now.Ticks)
+        WithDialogs(Sub() CallMember(form, "ImportXmlPlaylist"), file)
+        target.MediaItems.Refresh()
+        Assert.Equal(Items(source), Items(target))
+    End Sub
+
+    <Fact>
+    Public Sub TabSeparatedImportAddsAClipPerAngleOfEachPlayWithItsComment()
+        Dim target = NewPlaylist("Text " & Now.Ticks)
+        Dim file = Path.Combine(Path.GetTempPath(), "plays" & Now.Ticks & ".txt")
+        IO.File.WriteAllLines(file, {"GameKey" & vbTab & "PlayId" & vbTab & "Name" & vbTab & "Comment", "57990" & vbTab & "44" & vbTab & """Opening drive""" & vbTab & "watch the guard"})
+        Dim shown = WithDialogs(Sub() CallMember(form, "ImportTxtPlaylist"), file)
+        target.MediaItems.Refresh()
+        Dim added = target.MediaItems.Cast(Of JalnoTra.Play).ToList()
+        Assert.True(added.Count = 2, String.Join("; ", shown))
+        Assert.Equal({VideoSource.Sideline, VideoSource.Endzone}, added.Select(Function(p) p.VideoSource).OrderBy(Function(s) s).ToArray())
+        Assert.All(added, Sub(p) Assert.Equal("Opening drive", p.Name))
+        Assert.Equal("watch the guard", added(0).UserAnnotations.Cast(Of UserAnnotation).First(Function(a) a.AnnotationName = "Comment").Value)
+    End Sub
+
+    <Fact>
+    Public Sub PlayingAPlaylistLoadsItsPlaysIntoTheMainWindowsPlaySelector()
+        Dim playlist = NewPlaylist("Play " & Now.Ticks, 44, 68)
+        CallMember(form, "PlayPlaylist", playlist, -1, VideoSource.Sideline, False)
+        Dim selector = Member(main, "ucPlaySelector")
+        Dim shownPlays = CType(Member(Member(selector, "ucPlayList"), "Plays"), IEnumerable(Of CalmeTia.Play))
+        Assert.Equal({"44", "68"}, shownPlays.Select(Function(p) CStr(p.PlayId)).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub PrintDataHoldsARowPerItemNumberedInListOrder()
+        NewPlaylist("Print " & Now.Ticks, 68, 44)
+        Dim data As dsMediaItems = Nothing
+        WithDialogs(Sub() CallMember(form, "PrintPlaylist"), seen:=Sub(dialog) If TypeOf dialog Is frmPrintPlaylist Then data = Member(dialog, "mODSMediaItems"))
+        Assert.Equal({"1|68|Play 68", "2|44|Play 44"}, data.MediaItems.Select(Function(r) r.Num & "|" & r.PlayID & "|" & r.Name).ToArray())
+    End Sub
+
+End Class

@@ -1,0 +1,44 @@
+Imports System.Reflection
+Imports Microsoft.Win32
+
+Public Class MainWindowTests
+
+    ''' <summary>
+    ''' As SplashScreen1's timer does: a frmMain that knows its splash, shown; its Load runs the
+    ''' start-up (defaults, player, presentation mode, leagues) and the window comes up with its
+    ''' play selector, status bar and menus.
+    ''' </summary>
+    <Fact>
+    Public Sub SplashScreenOpensMainWindowWithItsControls()
+        ' The player and remote-hub stand-ins, registered where GetDllVersions looks them up.
+        For Each stub In {({"CalroMex.CalroMexAx", "{5C1F7B52-6C0E-4E8B-9C55-2F4C6D1E0A01}", "CalroMexStandIn.dll"}),
+                          ({"LorleNia.LorleNiaAx", "{5C1F7B52-6C0E-4E8B-9C55-2F4C6D1E0A02}", "LorleNiaStandIn.dll"})}
+            Registry.SetValue("HKEY_CLASSES_ROOT\" & stub(0) & "\CLSID", "", stub(1))
+            Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Classes\CLSID\" & stub(1) & "\InprocServer32", "",
+                              IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, stub(2)))
+        Next
+
+        Dim splash As New CalmeTia.SplashScreen1()
+        Dim main As New CalmeTia.frmMain()
+        GetType(CalmeTia.frmMain).GetField("SplashScreen", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(main, splash)
+        main.Show()
+        ' The start-up warnings (network speed, monitor refresh rate) depend on the machine: answered
+        ' "don't show on startup", as a user would, so that their modal box does not stop the test.
+        GetType(CalmeTia.frmMain).Assembly.GetType("CalmeTia.Global").GetField("gShowWarningsOnStartup", BindingFlags.Static Or BindingFlags.NonPublic Or BindingFlags.Public).SetValue(Nothing, False)
+        Dim until As Date = Date.Now.AddSeconds(5)
+        While Date.Now < until
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        End While
+
+        Assert.True(main.Visible)
+        Dim selector As Control = main.Controls.Find("ucPlaySelector", True).Single()
+        Assert.True(selector.Visible)
+        Assert.NotEmpty(selector.Controls.Find("CalroMex", True))
+        Assert.NotEmpty(main.Controls.Find("ucStatusBar", True))
+        Dim fileMenu = CType(GetType(CalmeTia.frmMain).GetProperty("rmnuFile", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(main), Telerik.WinControls.UI.RadContextMenu)
+        Assert.Contains(fileMenu.Items, Function(item) item.Text = "Exit")
+        main.Close()
+    End Sub
+
+End Class
