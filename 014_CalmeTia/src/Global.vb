@@ -595,6 +595,11 @@ Module [Global]
                 writer.WriteStartElement("configuration")
                 writer.WriteString(vbNewLine) 'force carriage return
                 writer.WriteStartElement("appsettings")
+                If relXPath <> "" Then
+                    For Each relPath As String In relXPath.Split("/")
+                        writer.WriteStartElement(relPath)
+                    Next
+                End If
                 writer.WriteStartElement(Key)
                 writer.WriteAttributeString("value", Value)
                 writer.WriteEndElement()
@@ -673,7 +678,7 @@ Module [Global]
 
             'Load XML file
             Dim xmlDoc As New Xml.XmlDocument
-            xmlDoc.Load(sPath & "App.Config")
+            xmlDoc.Load(sPath & "App.config")
 
             'Get app.config node
             Dim oNodes As Xml.XmlNodeList = xmlDoc.SelectNodes("/configuration/appsettings/Connections")
@@ -704,7 +709,7 @@ Module [Global]
                 oChildNode.InsertAfter(oGamevideoUserNode, oChildNode.FirstChild)
 
                 'Save file before procedure ends
-                xmlDoc.Save(sPath & "App.Config")
+                xmlDoc.Save(sPath & "App.config")
 
             End If
 

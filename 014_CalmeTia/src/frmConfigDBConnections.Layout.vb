@@ -76,6 +76,11 @@ Partial Class frmConfigDBConnections
         'cboConnections
         Me.cboConnections.Name = "cboConnections"
         Me.cboConnections.Width = 380
+        ' The connections the code opens by ID (the league's is named after it), then any others saved in App.config.
+        Me.cboConnections.Items.AddRange("GamevideoUser", "OfficialDB")
+        For Each connectionID As String In New ArrayList(gSqlConnsAppConfig.Keys) From {gLeague}
+            If connectionID <> "" AndAlso Not Me.cboConnections.Items.Contains(connectionID) Then Me.cboConnections.Items.Add(connectionID)
+        Next
 
         Me.Controls.Add(flow)
         flow.Controls.Add(Me.lblConnection)

@@ -153,9 +153,8 @@ Public Class frmConfigDBConnections
             Dim xmlDoc As New XmlDocument
             ' The file sits one folder above UserAppDataPath, with the trailing version folder
             ' dropped, so every version reads the same file: ...\Company\Product\<version> becomes
-            ' ...\Company\Product\App.Config. Windows paths ignore case, so "App.config" and
-            ' "App.Config" name the same file.
-            xmlDoc.Load(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & "App.Config")
+            ' ...\Company\Product\App.config.
+            xmlDoc.Load(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & "App.config")
             ' XPath is case-sensitive, so this must match the lower-case "appsettings" element
             ' written above.
             Dim xConns As XmlNodeList = xmlDoc.SelectNodes("/configuration/appsettings/Connections/Connection")
@@ -189,7 +188,7 @@ Public Class frmConfigDBConnections
                 NewConn = Nothing
             End If
 
-            xmlDoc.Save(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & "App.Config")
+            xmlDoc.Save(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & "App.config")
             'Clean up our xml objects
             xmlDoc = Nothing
             xConns = Nothing
@@ -322,7 +321,7 @@ Public Class frmConfigDBConnections
             gSqlConnsAppConfig.Remove(cboConnections.Text)
             'Update the config file
             Dim xmlDoc As New XmlDocument
-            xmlDoc.Load(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & "App.Config")
+            xmlDoc.Load(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & "App.config")
             Dim xConns As XmlNodeList = xmlDoc.SelectNodes("/configuration/appsettings/Connections/Connection")
 
             'Check for a node
@@ -336,7 +335,7 @@ Public Class frmConfigDBConnections
             Next
 
             'Save the config file
-            xmlDoc.Save(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & "App.Config")
+            xmlDoc.Save(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & "App.config")
             'Clean up our xml objects
             xmlDoc = Nothing
             xConns = Nothing

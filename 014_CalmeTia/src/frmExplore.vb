@@ -712,28 +712,28 @@ Partial Public Class frmExplore : Inherits VisionDialogFormBase : Implements ISu
                     ' With cloud video enabled, the row keeps its normal colour even when no local
                     ' video is found.
                     If Not gCloudVideoEnabled Then lvwPlays.Items(0).ForeColor = gNotFoundColor
+                End If
 
-                    ' The progress notices and ExplorerGameSelected are raised only when the first
-                    ' play's video is missing and at least two plays are listed. The event passes
-                    ' every play in the game, including those with PlayId <= 0 that were not
-                    ' listed.
-                    If lvwPlays.Items.Count > 1 Then
+                ' The progress notices and ExplorerGameSelected, which puts the game's plays in
+                ' the play selector for Play, are raised when at least two plays are listed. The
+                ' event passes every play in the game, including those with PlayId <= 0 that were
+                ' not listed.
+                If lvwPlays.Items.Count > 1 Then
 
-                        notifier.Notify(Of Integer)(Me, MessageType.ProgressValue, 0)
-                        notifier.Notify(Of Integer)(Me, MessageType.ProgressMaximum, lvwPlays.Items.Count)
-                        notifier.Notify(Of String)(Me, MessageType.ProgressHeader, "Finding video")
+                    notifier.Notify(Of Integer)(Me, MessageType.ProgressValue, 0)
+                    notifier.Notify(Of Integer)(Me, MessageType.ProgressMaximum, lvwPlays.Items.Count)
+                    notifier.Notify(Of String)(Me, MessageType.ProgressHeader, "Finding video")
 
-                        Dim Plays As Collections.Generic.SynchronizedCollection(Of Play) = New Collections.Generic.SynchronizedCollection(Of Play)()
+                    Dim Plays As Collections.Generic.SynchronizedCollection(Of Play) = New Collections.Generic.SynchronizedCollection(Of Play)()
 
-                        Dim index As Integer = 0
+                    Dim index As Integer = 0
 
-                        For Each newPlay In gameInfo.Plays
-                            If newPlay.PlayId > 0 Then Plays.Add(newPlay)
-                            index = index + 1
-                        Next
+                    For Each newPlay In gameInfo.Plays
+                        If newPlay.PlayId > 0 Then Plays.Add(newPlay)
+                        index = index + 1
+                    Next
 
-                        RaiseEvent ExplorerGameSelected(Me, gameInfo.Plays)
-                    End If
+                    RaiseEvent ExplorerGameSelected(Me, gameInfo.Plays)
                 End If
 
             End If

@@ -102,13 +102,12 @@ Partial Public Class frmMain
             SplashScreen.Progress.Text = "Loading user preferences..."
             Application.DoEvents()
             ' There are three cases. If neither file exists, this is a first run: settings are
-            ' copied from the names passed and the video paths are seeded. If only App.Config
-            ' exists, its settings are migrated into User.Config. If User.Config already exists,
-            ' nothing is copied. File.Exists ignores case on Windows, so "App.Config" and
-            ' "App.config" name the same file.
-            If (Not File.Exists(sUserAppData & "App.Config")) And (Not File.Exists(sUserAppData & "User.Config")) Then
+            ' copied from the names passed and the video paths are seeded. If only App.config
+            ' exists, its settings are migrated into User.config. If User.config already exists,
+            ' nothing is copied.
+            If (Not File.Exists(sUserAppData & "App.config")) And (Not File.Exists(sUserAppData & "User.config")) Then
                 [Global].CopyUserConfigSettings("CalmeTia", "CalmeTia Cloud")
-                If File.Exists(sUserAppData & "App.Config") Then
+                If File.Exists(sUserAppData & "App.config") Then
                     'Copy video base path value
                     oConfigDoc = New XmlDocument
                     oConfigDoc.Load(sUserAppData & "App.config")
@@ -170,13 +169,13 @@ Partial Public Class frmMain
 
                 End If
 
-            ElseIf File.Exists(sUserAppData & "App.Config") And (Not File.Exists(sUserAppData & "User.Config")) Then
+            ElseIf File.Exists(sUserAppData & "App.config") And (Not File.Exists(sUserAppData & "User.config")) Then
                 [Global].MigrateUserConfigSettings()
 
             End If
             ' App.Config is read again even when the first-run branch just read it. Copying or
             ' migrating may have created or changed it, and this pass sets the final path list.
-            If File.Exists(sUserAppData & "App.Config") Then
+            If File.Exists(sUserAppData & "App.config") Then
                 'Copy video base path value
                 oConfigDoc = New XmlDocument
                 oConfigDoc.Load(sUserAppData & "App.config")

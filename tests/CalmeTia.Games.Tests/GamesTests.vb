@@ -96,6 +96,8 @@ Public Class GamesTests
         gArrVideoBasePath.Add(New [Global].VideoPath(SampleMedia, [Global].VideoPathState.Connected))
         Dim notifier As New Models.Notifier()
         Using explore As New frmExplore(New SynchronizedCollection(Of CloudDownloadService.S3Request), Nothing, Nothing, notifier)
+            Dim gamePlays As List(Of Play) = Nothing
+            AddHandler explore.ExplorerGameSelected, Sub(sender, plays) gamePlays = plays
             explore.Show()
             Assert.Equal({"NFL", "Clips"}, explore.trvExplore.Nodes.Cast(Of Windows.Forms.TreeNode).Select(Function(n) n.Text.Split(" "c)(0)).ToArray())
             Dim node = explore.trvExplore.Nodes(0)
@@ -105,6 +107,8 @@ Public Class GamesTests
             Next
             explore.trvExplore.SelectedNode = node
             Assert.Equal(9, explore.lvwPlays.Items.Count)
+            ' The game goes to the play selector, where Play finds the chosen play.
+            Assert.Equal(9, gamePlays.Count)
         End Using
     End Sub
 
@@ -115,6 +119,7 @@ Public Class GamesTests
         Dim selected As GameSelectedEventArgs = Nothing
         Dim selectGame As New frmSelectGame(New Models.Notifier())
         AddHandler selectGame.GameSelected, Sub(sender, e) selected = e
+        selectGame.Show()
         selectGame.Init(New List(Of String) From {"NFL"}, "", "", "")
         selectGame.rcboLeague.SelectedIndex = 0
         ' The current week (2026 REG 15) is chosen, and its game comes from its game file.
@@ -126,6 +131,7 @@ Public Class GamesTests
         ' A team lists the season's games of that club from the API, the other week's too.
         selectGame.rcboTeams.SelectedIndex = selectGame.rcboTeams.FindStringExact("Riverton Hawks")
         Assert.Equal(2, selectGame.rlvwGames.Items.Count)
+        selectGame.Dispose()
     End Sub
 
     <Fact>

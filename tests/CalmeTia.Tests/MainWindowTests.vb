@@ -18,13 +18,26 @@ Public Class MainWindowTests
                               IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, stub(2)))
         Next
 
+        ' A config folder of the test's own (other test hosts share the default one), holding the
+        ' User.config a user would have after answering the start-up warnings (network speed,
+        ' monitor refresh rate: they depend on the machine) "don't show on startup", so that their
+        ' modal box does not stop the test; the HTTP listener on a port free now, as tests run side by side.
+        Dim configHome As String = IO.Path.Combine(IO.Path.GetTempPath(), "CalmeTia.Tests", "config")
+        If IO.Directory.Exists(configHome) Then IO.Directory.Delete(configHome, True)
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", configHome)
+        Dim freePort As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        freePort.Start()
+        Dim port As Integer = CType(freePort.LocalEndpoint, Net.IPEndPoint).Port
+        freePort.Stop()
+        Dim configFolder As String = IO.Path.GetDirectoryName(Application.UserAppDataPath)
+        IO.File.WriteAllText(IO.Path.Combine(configFolder, "User.config"),
+            "<configuration><appsettings><ShowWarningsOnStartup value=""False"" />" &
+            "<Preferences><Messaging><HTTPListenerPort value=""" & port & """ /></Messaging></Preferences></appsettings></configuration>")
+
         Dim splash As New CalmeTia.SplashScreen1()
         Dim main As New CalmeTia.frmMain()
         GetType(CalmeTia.frmMain).GetField("SplashScreen", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(main, splash)
         main.Show()
-        ' The start-up warnings (network speed, monitor refresh rate) depend on the machine: answered
-        ' "don't show on startup", as a user would, so that their modal box does not stop the test.
-        GetType(CalmeTia.frmMain).Assembly.GetType("CalmeTia.Global").GetField("gShowWarningsOnStartup", BindingFlags.Static Or BindingFlags.NonPublic Or BindingFlags.Public).SetValue(Nothing, False)
         Dim until As Date = Date.Now.AddSeconds(5)
         While Date.Now < until
             Application.DoEvents()
