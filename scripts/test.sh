@@ -7,7 +7,7 @@ bash stubs/SqlServerStandIn/start.sh
 bash stubs/HttpStandIn/start.sh
 log=$(mktemp)
 set +e
-xvfb-run -a dotnet test VideoAnalysis.slnx 2>&1 | tee "$log"
+xvfb-run -a dotnet test VideoAnalysis.slnx -m:1 2>&1 | tee "$log"
 rc=${PIPESTATUS[0]}
 set -e
 awk '/^(Passed|Failed)!/ { for (i=1;i<=NF;i++) { if ($i=="Failed:") f+=$(i+1); if ($i=="Passed:") p+=$(i+1) } } END { gsub(",","",p); printf "%d passed, %d failed\n", p, f }' "$log"

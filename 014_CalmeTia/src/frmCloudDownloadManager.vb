@@ -6,6 +6,7 @@ Public Class frmCloudDownloadManager
     Inherits System.Windows.Forms.Form
 
     Friend WithEvents ListViewEx As ListViewExtended
+    Friend WithEvents btnPauseAll As Button
 
     Friend Event DownloadComplete(numQueued As Integer, tagObjects As Object())
 
@@ -16,6 +17,15 @@ Public Class frmCloudDownloadManager
         Me.StartPosition = FormStartPosition.CenterScreen
         Me.ShowInTaskbar = False
         Me.Controls.Add(ListViewEx)
+        btnPauseAll = New Button With {.Text = "Pause All", .Dock = DockStyle.Bottom}
+        Me.Controls.Add(btnPauseAll)
+    End Sub
+
+    ''' <summary>Cancels every download of the list; each row then shows "Paused".</summary>
+    Private Sub btnPauseAll_Click(sender As Object, e As EventArgs) Handles btnPauseAll.Click
+        For Each lvitm As ListViewItem In ListViewEx.Items
+            If lvitm.Tag IsNot Nothing Then CType(CType(lvitm.Tag, Object())(2), NFLDownloadFileAsync.DownloadFileAsyncExtended).CancelAsync()
+        Next
     End Sub
 
     Private Sub ListViewEx_DownloadComplete(numQueued As Integer, tagObjects As Object()) Handles ListViewEx.DownloadComplete

@@ -176,7 +176,7 @@ Partial Class frmPlayLists
     ' mod 20250517
     '   create member (private, module-level) variables for current GSISData for use 
     '   in other methods on the Playlist form.
-    Private gsisData As GSISData
+    Private gsisData As New GSISData
     ' end mod 20250517
 
     Private totalExtractedCount As Integer

@@ -14,6 +14,9 @@ namespace SYRITRAMessageBox
         public enum DialogResult { None = 0, OK = 1, Cancel = 2, Abort = 3, Retry = 4, Ignore = 5, Yes = 6, No = 7 }
         public enum MsgBoxStyle { Normal, Standard, OKOnly, DefaultButton1, DefaultIsOK, Modal, ApplicationModal, AllowSysModal, Error }
 
+        /// <summary>Set when the calling window switches to its classic colours; the boxes here use the system's look either way.</summary>
+        public static bool OldUI { get; set; }
+
         public static DialogResult Show(string text, string caption = "", MessageBoxButtons buttons = MessageBoxButtons.OK,
                                         MessageBoxIcon icon = MessageBoxIcon.None, Exception ex = null)
         {

@@ -203,7 +203,11 @@ namespace Telerik.WinControls.UI
     }
 
     public class SimpleListViewVisualItem : BaseListViewVisualItem { }
-    public class SimpleListViewGroupVisualItem : SimpleListViewVisualItem { }
+    public class SimpleListViewGroupVisualItem : SimpleListViewVisualItem
+    {
+        /// <summary>The line drawn beside the group's text; these plain items draw none.</summary>
+        public bool ShowHorizontalLine { get; set; } = true;
+    }
 
     public class DetailListViewVisualItem : BaseListViewVisualItem { }
 

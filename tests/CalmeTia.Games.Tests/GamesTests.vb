@@ -151,4 +151,40 @@ Public Class GamesTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub DvrRecordingsPlayByPlayLoadsIntoThePlaySelector()
+        ' A copy, since opening the catalogue rewrites it; the play-by-play's zone is found through TZDIR on Linux.
+        Dim dvr As String = Path.Combine(Path.GetTempPath(), "CalmeTia.Games.Tests", "DVR")
+        If Directory.Exists(dvr) Then Directory.Delete(dvr, True)
+        For Each file In Directory.GetFiles(Path.Combine(SampleMedia, "../DVR"), "*", SearchOption.AllDirectories)
+            Dim target = Path.Combine(dvr, file.Substring(file.IndexOf("DVR") + 4))
+            Directory.CreateDirectory(Path.GetDirectoryName(target))
+            IO.File.Copy(file, target)
+        Next
+        If Environment.OSVersion.Platform = PlatformID.Unix Then
+            IO.File.Copy("/usr/share/zoneinfo/America/New_York", Path.Combine(dvr, "Eastern Standard Time"))
+            Environment.SetEnvironmentVariable("TZDIR", dvr)
+        End If
+        Using wizard As New frmLoadVisionDVRWizard(), host As New Windows.Forms.Form()
+            wizard.Show()
+            wizard.txtRecordingsPath.Text = Path.Combine(dvr, "Recordings.xml")
+            For i = 1 To 3
+                wizard.btnNext.PerformClick()
+            Next
+            Assert.Equal(Windows.Forms.DialogResult.OK, wizard.DialogResult)
+            Assert.True(wizard.radPlayByPlay.Checked)
+            Dim selector As New UserControls.PlaySelectorControl()
+            selector.Init(New SynchronizedCollection(Of CloudDownloadService.S3Request), Nothing, Nothing, New Models.Notifier())
+            host.Controls.Add(selector)
+            host.Show()
+            selector.LoadDVRPlays(wizard.mSelectedRecording)
+            ' The GAME marker makes no play; each play's clip runs from its snap to the next one's.
+            Assert.Equal({36, 51, 75}, selector.ucPlayList.Plays.Select(Function(p) CInt(p.PlayId)).ToArray())
+            Dim clip As VideoClip = selector.ucPlayList.Plays(1).VideoClips(0)
+            Assert.EndsWith("130000_KRVH.mpg", clip.FullPath)
+            Assert.True(IO.File.Exists(clip.FullPath))
+            Assert.True(clip.MarkIn > 0 And clip.MarkOut = selector.ucPlayList.Plays(2).VideoClips(0).MarkIn - 1)
+        End Using
+    End Sub
+
 End Class

@@ -29,12 +29,14 @@ Public Class PlaylistTests
         Dim answer = Sub(dialog As Form)
                          If dialog.IsDisposed OrElse Not dialog.Visible Then Return
                          shown.Add(dialog.GetType().Name & ": " & dialog.Text)
+                         IO.File.AppendAllText("/tmp/pl014trace.txt", dialog.GetType().Name & ": " & dialog.Text & " " & String.Join("/", dialog.Controls.Cast(Of Control).Select(Function(c) c.Text)) & vbLf)
                          If seen IsNot Nothing Then seen(dialog)
-                         If dialog.GetType().FullName.Contains("FileDialog") Then
+                         If dialog.GetType().Name = "DialogForm" Then
                              ' Mono's file dialog: the name typed in and its Open/Save button pressed.
                              Dim fileDialog = Member(form, If(dialog.Text.StartsWith("Save"), "SaveFileDialog1", "OpenFileDialog1"))
-                             CType(Member(fileDialog, "fileNameComboBox"), ComboBox).Text = fileName
-                             CType(Member(fileDialog, "openSaveButton"), Button).PerformClick()
+                             CType(GetType(FileDialog).GetField("fileNameComboBox", Any).GetValue(fileDialog), ComboBox).Text = fileName
+                             CType(GetType(FileDialog).GetField("openSaveButton", Any).GetValue(fileDialog), Button).PerformClick()
+                             IO.File.AppendAllText("/tmp/pl014trace.txt", fileDialog.FileName & " " & dialog.DialogResult & " " & dialog.Visible & vbLf)
                          Else
                              dialog.DialogResult = DialogResult.OK
                          End If
@@ -43,7 +45,13 @@ Public Class PlaylistTests
         Using timer As New Threading.Timer(
             Sub()
                 For Each dialog As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal).ToList()
-                    dialog.BeginInvoke(answer, dialog)
+                    dialog.BeginInvoke(Sub()
+                                           Try
+                                               answer(dialog)
+                                           Catch ex As Exception
+                                               IO.File.AppendAllText("/tmp/pl014trace.txt", ex.ToString())
+                                           End Try
+                                       End Sub)
                 Next
             End Sub, Nothing, 300, 300)
             action()
@@ -56,9 +64,14 @@ Public Class PlaylistTests
         If form Is Nothing Then
             CType(Member(CalmeTiaGlobal, "gSqlConnsAppConfig"), Hashtable)("GamevideoUser") = "Data Source=127.0.0.1,14330;User ID=sa;Password=StandIn1"
             CalmeTiaGlobal.GetField("gLastLoadedPlaylist", Any).SetValue(Nothing, -1)
+            CType(Member(CalmeTiaGlobal, "gArrVideoBasePath"), ArrayList).Add(Activator.CreateInstance(CalmeTiaGlobal.GetNestedType("VideoPath", Any), Any, Nothing,
+                {Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../014_CalmeTia/sample/Media")), System.Enum.ToObject(CalmeTiaGlobal.GetNestedType("VideoPathState", Any), 0)}, Nothing))
             CalmeTiaAnywhere.API.ServiceURL = "http://127.0.0.1:8089/CalmeTiaAnywhere/api/"
             main = Activator.CreateInstance(GetType(frmMain), True)
             main.GetType().GetField("notifier", Any).SetValue(main, Activator.CreateInstance(GetType(frmMain).Assembly.GetType("CalmeTia.Models.Notifier"), True))
+            main.CreateControl()
+            CallMember(main, "SetupControls")
+            CallMember(Member(main, "ucPlaySelector"), "PlaySelectorControl_Load", main, EventArgs.Empty)
             CallMember(main, "rmnuOpenPlayLists_Click", main, EventArgs.Empty)
             form = Member(main, "playListsForm")
         End If
@@ -90,7 +103,10 @@ Public Class PlaylistTests
         Dim target = NewPlaylist("Import " & Now.Ticks)
         WithDialogs(Sub() CallMember(form, "ImportXmlPlaylist"), file)
         target.MediaItems.Refresh()
-        Assert.Equal(Items(source), Items(target))
+        ' The exported playlist comes back as a child of the selected one.
+        Dim imported As MediaPlayList = target.MediaItems.Cast(Of MediaItem).Single()
+        Assert.Equal(source.Name, imported.Name)
+        Assert.Equal(Items(source), Items(imported))
     End Sub
 
     <Fact>
@@ -110,10 +126,11 @@ Public Class PlaylistTests
     <Fact>
     Public Sub PlayingAPlaylistLoadsItsPlaysIntoTheMainWindowsPlaySelector()
         Dim playlist = NewPlaylist("Play " & Now.Ticks, 44, 68)
-        CallMember(form, "PlayPlaylist", playlist, -1, VideoSource.Sideline, False)
-        Dim selector = Member(main, "ucPlaySelector")
-        Dim shownPlays = CType(Member(Member(selector, "ucPlayList"), "Plays"), IEnumerable(Of CalmeTia.Play))
+        Dim shown = WithDialogs(Sub() CallMember(form, "PlayPlaylist", playlist, -1, VideoSource.Sideline, False))
+        Dim list = Member(Member(main, "ucPlaySelector"), "ucPlayList")
+        Dim shownPlays = CType(Member(list, "Plays"), IEnumerable(Of CalmeTia.Play))
         Assert.Equal({"44", "68"}, shownPlays.Select(Function(p) CStr(p.PlayId)).ToArray())
+        Assert.True(shown.Count = 0, String.Join("; ", shown) & " items " & Member(list, "rlvwPlayList").Items.Count)
     End Sub
 
     <Fact>

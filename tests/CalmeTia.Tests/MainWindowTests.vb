@@ -51,7 +51,8 @@ Public Class MainWindowTests
         Assert.NotEmpty(main.Controls.Find("ucStatusBar", True))
         Dim fileMenu = CType(GetType(CalmeTia.frmMain).GetProperty("rmnuFile", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(main), Telerik.WinControls.UI.RadContextMenu)
         Assert.Contains(fileMenu.Items, Function(item) item.Text = "Exit")
-        main.Close()
+        ' Closing asks "Are you sure you want to exit?" and then ends the process (End): disposed instead.
+        main.Dispose()
     End Sub
 
 End Class
