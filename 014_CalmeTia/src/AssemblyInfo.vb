@@ -17,6 +17,9 @@ Imports System.Runtime.InteropServices
 
 <Assembly: CLSCompliant(False)>
 
+' My.Application.Info.Title, read as gAppName (captions, the frame-capture folder): empty without it.
+<Assembly: AssemblyTitle("CalmeTia")>
+
 
 ' Version information for an assembly consists of the following four values:
 '

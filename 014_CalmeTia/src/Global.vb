@@ -1011,7 +1011,7 @@ Module [Global]
                             'To locate the playlist item be passing the complete file path to the update playlist items
                             temp = Replace(fullPath.ToLower, .Path.ToLower, "")
 
-                            If Left(temp, 1) = "\" Then
+                            If Left(temp, 1) = "\" Or Left(temp, 1) = "/" Then
                                 temp = temp.Substring(1, temp.Length - 1)
                             End If
 

@@ -634,7 +634,13 @@ Partial Public Class frmMain
 
     Private Sub CloudDownloadServiceAPI_ItemDownloadListChanged(sender As Object, e As CloudDownloadEventArgs)
 
-        Dim totalDownloads As Integer = 0
+        Dim totalDownloads As Integer = e.RemainingDownloads
+
+        ' A request not seen before joins the media-center list, its progress going to Item_ProgressUpdated.
+        If e.Request IsNot Nothing AndAlso Not mediaCenterRequestList.Contains(e.Request) Then
+            mediaCenterRequestList.Add(e.Request)
+            AddHandler e.Request.ProgressUpdated, AddressOf Item_ProgressUpdated
+        End If
 
 
         ' The event can arrive on a worker thread, so UI updates go through Invoke. Invoke blocks

@@ -153,6 +153,8 @@ Partial Public Class frmPlayLists
                 oNode.Tag = mpl
                 oNode.ToolTipText = mpl.Description
                 trvPlayLists.Nodes.Add(oNode)
+                ' The root's own children are the top nodes here, so the recycle bin is found among them.
+                If mpl.Name = "Recycle Bin" And mpl.IsSystemPlaylist Then recycleBinNode = oNode
                 If mpl.HasChildren Then
                     ' An empty child gives the node an expand glyph before its real children are
                     ' loaded.

@@ -87,6 +87,9 @@ namespace Telerik.WinControls.UI
             while (Splitters.Count > needed) Splitters.RemoveAt(Splitters.Count - 1);
         }
 
+        // Panels count as hidden until the window shows, so the layout runs again then.
+        protected override void OnVisibleChanged(EventArgs e) { base.OnVisibleChanged(e); PerformLayout(); }
+
         protected override void OnLayout(LayoutEventArgs e)
         {
             base.OnLayout(e);

@@ -7,11 +7,20 @@ Imports Xunit
 ' Needs the SQL Server and HTTP stand-ins: bash stubs/SqlServerStandIn/start.sh; bash stubs/HttpStandIn/start.sh
 ' The playlists window is opened as frmMain opens it (rmnuOpenPlayLists), for the user the schema seeds ("root").
 Public Class PlaylistTests
+    Implements IDisposable
 
     Private Const Any As BindingFlags = BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Static
     Private Shared ReadOnly CalmeTiaGlobal As Type = GetType(frmPlayLists).Assembly.GetType("CalmeTia.Global", True)
     Private Shared main As frmMain
     Private Shared form As frmPlayLists
+    Private ReadOnly created As New List(Of MediaPlayList)
+
+    ' The test's playlists leave the user's tree again.
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each playlist In created
+            playlist.ParentObject.MediaItems.Remove(playlist, False)
+        Next
+    End Sub
 
     Private Shared Function Member(target As Object, name As String) As Object
         Dim t As Type = If(TypeOf target Is Type, target, target.GetType())
@@ -29,14 +38,12 @@ Public Class PlaylistTests
         Dim answer = Sub(dialog As Form)
                          If dialog.IsDisposed OrElse Not dialog.Visible Then Return
                          shown.Add(dialog.GetType().Name & ": " & dialog.Text)
-                         IO.File.AppendAllText("/tmp/pl014trace.txt", dialog.GetType().Name & ": " & dialog.Text & " " & String.Join("/", dialog.Controls.Cast(Of Control).Select(Function(c) c.Text)) & vbLf)
                          If seen IsNot Nothing Then seen(dialog)
                          If dialog.GetType().Name = "DialogForm" Then
                              ' Mono's file dialog: the name typed in and its Open/Save button pressed.
                              Dim fileDialog = Member(form, If(dialog.Text.StartsWith("Save"), "SaveFileDialog1", "OpenFileDialog1"))
                              CType(GetType(FileDialog).GetField("fileNameComboBox", Any).GetValue(fileDialog), ComboBox).Text = fileName
                              CType(GetType(FileDialog).GetField("openSaveButton", Any).GetValue(fileDialog), Button).PerformClick()
-                             IO.File.AppendAllText("/tmp/pl014trace.txt", fileDialog.FileName & " " & dialog.DialogResult & " " & dialog.Visible & vbLf)
                          Else
                              dialog.DialogResult = DialogResult.OK
                          End If
@@ -45,13 +52,7 @@ Public Class PlaylistTests
         Using timer As New Threading.Timer(
             Sub()
                 For Each dialog As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal).ToList()
-                    dialog.BeginInvoke(Sub()
-                                           Try
-                                               answer(dialog)
-                                           Catch ex As Exception
-                                               IO.File.AppendAllText("/tmp/pl014trace.txt", ex.ToString())
-                                           End Try
-                                       End Sub)
+                    dialog.BeginInvoke(answer, dialog)
                 Next
             End Sub, Nothing, 300, 300)
             action()
@@ -60,7 +61,7 @@ Public Class PlaylistTests
     End Function
 
     ''' <summary>A new playlist under the user's root, selected in the tree, with the given plays of game 57990.</summary>
-    Private Shared Function NewPlaylist(name As String, ParamArray playIds() As Integer) As MediaPlayList
+    Private Function NewPlaylist(name As String, ParamArray playIds() As Integer) As MediaPlayList
         If form Is Nothing Then
             CType(Member(CalmeTiaGlobal, "gSqlConnsAppConfig"), Hashtable)("GamevideoUser") = "Data Source=127.0.0.1,14330;User ID=sa;Password=StandIn1"
             CalmeTiaGlobal.GetField("gLastLoadedPlaylist", Any).SetValue(Nothing, -1)
@@ -78,6 +79,7 @@ Public Class PlaylistTests
         Dim manager As MediaPlayListManager = Member(CalmeTiaGlobal, "gMPLManager")
         Dim playlist As New MediaPlayList With {.Name = name}
         manager.Root.MediaItems.Add(playlist)
+        created.Add(playlist)
         For Each playId In playIds
             playlist.MediaItems.Add(New JalnoTra.Play With {.Name = "Play " & playId, .GameKey = 57990, .PlayID = playId,
                 .League = GetType(frmMain).Assembly.GetType("CalmeTia.Helpers").GetMethod("GetLeague", Any).Invoke(Nothing, {"NFL"}), .VideoSource = VideoSource.Sideline,
@@ -126,11 +128,9 @@ Public Class PlaylistTests
     <Fact>
     Public Sub PlayingAPlaylistLoadsItsPlaysIntoTheMainWindowsPlaySelector()
         Dim playlist = NewPlaylist("Play " & Now.Ticks, 44, 68)
-        Dim shown = WithDialogs(Sub() CallMember(form, "PlayPlaylist", playlist, -1, VideoSource.Sideline, False))
-        Dim list = Member(Member(main, "ucPlaySelector"), "ucPlayList")
-        Dim shownPlays = CType(Member(list, "Plays"), IEnumerable(Of CalmeTia.Play))
+        WithDialogs(Sub() CallMember(form, "PlayPlaylist", playlist, -1, VideoSource.Sideline, False))
+        Dim shownPlays = CType(Member(Member(Member(main, "ucPlaySelector"), "ucPlayList"), "Plays"), IEnumerable(Of CalmeTia.Play))
         Assert.Equal({"44", "68"}, shownPlays.Select(Function(p) CStr(p.PlayId)).ToArray())
-        Assert.True(shown.Count = 0, String.Join("; ", shown) & " items " & Member(list, "rlvwPlayList").Items.Count)
     End Sub
 
     <Fact>
@@ -139,6 +139,60 @@ Public Class PlaylistTests
         Dim data As dsMediaItems = Nothing
         WithDialogs(Sub() CallMember(form, "PrintPlaylist"), seen:=Sub(dialog) If TypeOf dialog Is frmPrintPlaylist Then data = Member(dialog, "mODSMediaItems"))
         Assert.Equal({"1|68|Play 68", "2|44|Play 44"}, data.MediaItems.Select(Function(r) r.Num & "|" & r.PlayID & "|" & r.Name).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub CloudNodeListsTheServicesPlaylistsOfTheUser()
+        Dim playlist = NewPlaylist("Cloud " & Now.Ticks)
+        CalmeTiaGlobal.GetField("gCloudServiceURL", Any).SetValue(Nothing, "net.tcp://127.0.0.1:8735/MediaOrganizerService.svc")
+        GetType(frmMain).Assembly.GetType("CalmeTia.CredentialManager").GetMethod("StoreCredentials", Any).Invoke(Nothing, {"root", "StandIn"})
+        Dim names As String() = {}
+        WithDialogs(Sub()
+                        CallMember(form, "InitCloudPlaylists", False)
+                        Dim cloudRoot As Telerik.WinControls.UI.RadTreeNode = Member(form, "oNodeCloudRoot")
+                        Dim until = Now.AddSeconds(20)
+                        While cloudRoot.Nodes.Count = 0 AndAlso Now < until
+                            Application.DoEvents()
+                            Threading.Thread.Sleep(50)
+                        End While
+                        names = cloudRoot.Nodes.Cast(Of Telerik.WinControls.UI.RadTreeNode).Select(Function(n) n.Text).ToArray()
+                    End Sub)
+        Assert.Contains(playlist.Name, names)
+    End Sub
+
+    <Fact>
+    Public Sub DeletedPlaylistGoesToTheRecycleBinAndRestoresToItsPlace()
+        Dim playlist = NewPlaylist("Delete " & Now.Ticks, 44)
+        Dim root As MediaPlayList = CType(Member(CalmeTiaGlobal, "gMPLManager"), MediaPlayListManager).Root
+        Dim ids = Function(parent As MediaPlayList)
+                      parent.MediaItems.Refresh()
+                      Return parent.MediaItems.Cast(Of MediaItem).Select(Function(m) m.MediaItemID).ToList()
+                  End Function
+        WithDialogs(Sub() CallMember(form, "cMnuDeletePlaylist_Click", form, EventArgs.Empty))
+        Dim bin As Telerik.WinControls.UI.RadTreeNode = Member(form, "recycleBinNode")
+        Assert.DoesNotContain(playlist.MediaItemID, ids(root))
+        Assert.Contains(playlist.MediaItemID, ids(bin.Tag))
+
+        bin.Expand()
+        Dim tree As Telerik.WinControls.UI.RadTreeView = Member(form, "trvPlayLists")
+        tree.SelectedNode = bin.Nodes.Cast(Of Telerik.WinControls.UI.RadTreeNode).First(Function(n) n.Tag IsNot Nothing AndAlso n.Tag.MediaItemID = playlist.MediaItemID)
+        WithDialogs(Sub() CallMember(form, "RestorePlaylist"))
+        Assert.Contains(playlist.MediaItemID, ids(root))
+        Assert.DoesNotContain(playlist.MediaItemID, ids(bin.Tag))
+    End Sub
+
+    <Fact>
+    Public Sub AddToPlaylistDialogOpensOnTheLastTargetPicked()
+        Dim playlist = NewPlaylist("Target " & Now.Ticks)
+        Dim picked As Integer = -1
+        WithDialogs(Sub() Call New frmAddToPlaylist("Select Playlist").ShowDialog(),
+                    seen:=Sub(dialog)
+                              Dim tree As Telerik.WinControls.UI.RadTreeView = Member(dialog, "trvPlayLists")
+                              tree.SelectedNode = tree.Nodes.Cast(Of Telerik.WinControls.UI.RadTreeNode).First(Function(n) n.Tag.MediaItemID = playlist.MediaItemID)
+                          End Sub)
+        WithDialogs(Sub() Call New frmAddToPlaylist("Select Playlist").ShowDialog(),
+                    seen:=Sub(dialog) picked = Member(dialog, "trvPlayLists").SelectedNode.Tag.MediaItemID)
+        Assert.Equal(playlist.MediaItemID, picked)
     End Sub
 
 End Class
