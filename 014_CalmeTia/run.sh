@@ -55,4 +55,9 @@ set("User.config", "SoftwareUpdates/Enabled", "True");
 set("User.config", "SoftwareUpdates/VersionURL", "http://127.0.0.1:8089/calmetia/version.xml");
 set("User.config", "SoftwareUpdates/DownloadBaseURL", "http://127.0.0.1:8089/calmetia/");
 EOF
+# The play-by-play looks up the Windows zone "Eastern Standard Time", which Linux names America/New_York.
+tz=${TMPDIR:-/tmp}/calmetia-tz
+mkdir -p "$tz" && cp -rs /usr/share/zoneinfo/. "$tz/" 2>/dev/null || true
+ln -sf /usr/share/zoneinfo/America/New_York "$tz/Eastern Standard Time"
+export TZDIR=$tz
 MONO_IOMAP=all exec mono CalmeTia.exe "$@"
