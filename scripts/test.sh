@@ -5,6 +5,7 @@ cd "$(dirname "$0")/.."
 export MONO_IOMAP=all
 bash stubs/SqlServerStandIn/start.sh
 bash stubs/HttpStandIn/start.sh
+bash stubs/MediaOrganizerService/start.sh
 log=$(mktemp)
 set +e
 xvfb-run -a dotnet test VideoAnalysis.slnx -m:1 2>&1 | tee "$log"

@@ -32,31 +32,40 @@ Public Class PlaylistTests
         Return target.GetType().InvokeMember(name, BindingFlags.InvokeMethod Or Any, Nothing, target, args)
     End Function
 
-    ''' <summary>Runs action; each modal dialog it opens is closed with OK (a file dialog with fileName), after seen looked at it.</summary>
-    Private Shared Function WithDialogs(action As System.Action, Optional fileName As String = Nothing, Optional seen As System.Action(Of Form) = Nothing) As List(Of String)
-        Dim shown As New List(Of String)
-        Dim answer = Sub(dialog As Form)
-                         If dialog.IsDisposed OrElse Not dialog.Visible Then Return
-                         shown.Add(dialog.GetType().Name & ": " & dialog.Text)
-                         If seen IsNot Nothing Then seen(dialog)
-                         If dialog.GetType().Name = "DialogForm" Then
-                             ' Mono's file dialog: the name typed in and its Open/Save button pressed.
-                             Dim fileDialog = Member(form, If(dialog.Text.StartsWith("Save"), "SaveFileDialog1", "OpenFileDialog1"))
-                             CType(GetType(FileDialog).GetField("fileNameComboBox", Any).GetValue(fileDialog), ComboBox).Text = fileName
-                             CType(GetType(FileDialog).GetField("openSaveButton", Any).GetValue(fileDialog), Button).PerformClick()
-                         Else
-                             dialog.DialogResult = DialogResult.OK
-                         End If
-                     End Sub
-        ' The dialogs run modal on this thread; a timer thread hands each one to it.
-        Using timer As New Threading.Timer(
-            Sub()
-                For Each dialog As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal).ToList()
-                    dialog.BeginInvoke(answer, dialog)
-                Next
-            End Sub, Nothing, 300, 300)
+    ' The dialog answered now: what a file dialog gets, what looks at each dialog, what was shown.
+    Private Shared fileName As String, seen As System.Action(Of Form), shown As New List(Of String)
+    ' The dialogs run modal on the test's thread; this timer thread hands each one to it, also one
+    ' that the player raises after a test.
+    Private Shared ReadOnly answerer As New Threading.Timer(
+        Sub()
+            For Each dialog As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal).ToList()
+                dialog.BeginInvoke(New Action(Of Form)(AddressOf Answer), dialog)
+            Next
+        End Sub, Nothing, 300, 300)
+
+    ''' <summary>Closes dialog with OK (a file dialog with fileName), after seen looked at it.</summary>
+    Private Shared Sub Answer(dialog As Form)
+        If dialog.IsDisposed OrElse Not dialog.Visible Then Return
+        shown.Add(dialog.GetType().Name & ": " & dialog.Text)
+        If seen IsNot Nothing Then seen(dialog)
+        If dialog.GetType().Name = "DialogForm" Then
+            ' Mono's file dialog: the name typed in and its Open/Save button pressed.
+            Dim fileDialog = Member(form, If(dialog.Text.StartsWith("Save"), "SaveFileDialog1", "OpenFileDialog1"))
+            CType(GetType(FileDialog).GetField("fileNameComboBox", Any).GetValue(fileDialog), ComboBox).Text = fileName
+            CType(GetType(FileDialog).GetField("openSaveButton", Any).GetValue(fileDialog), Button).PerformClick()
+        Else
+            dialog.DialogResult = DialogResult.OK
+        End If
+    End Sub
+
+    ''' <summary>Runs action with its dialogs answered; returns the dialogs shown.</summary>
+    Private Shared Function WithDialogs(action As System.Action, Optional file As String = Nothing, Optional look As System.Action(Of Form) = Nothing) As List(Of String)
+        fileName = file : seen = look : shown = New List(Of String)
+        Try
             action()
-        End Using
+        Finally
+            seen = Nothing
+        End Try
         Return shown
     End Function
 
@@ -137,7 +146,7 @@ Public Class PlaylistTests
     Public Sub PrintDataHoldsARowPerItemNumberedInListOrder()
         NewPlaylist("Print " & Now.Ticks, 68, 44)
         Dim data As dsMediaItems = Nothing
-        WithDialogs(Sub() CallMember(form, "PrintPlaylist"), seen:=Sub(dialog) If TypeOf dialog Is frmPrintPlaylist Then data = Member(dialog, "mODSMediaItems"))
+        WithDialogs(Sub() CallMember(form, "PrintPlaylist"), look:=Sub(dialog) If TypeOf dialog Is frmPrintPlaylist Then data = Member(dialog, "mODSMediaItems"))
         Assert.Equal({"1|68|Play 68", "2|44|Play 44"}, data.MediaItems.Select(Function(r) r.Num & "|" & r.PlayID & "|" & r.Name).ToArray())
     End Sub
 
@@ -185,13 +194,14 @@ Public Class PlaylistTests
     Public Sub AddToPlaylistDialogOpensOnTheLastTargetPicked()
         Dim playlist = NewPlaylist("Target " & Now.Ticks)
         Dim picked As Integer = -1
+        Dim tree = Function(dialog As Form) If(TypeOf dialog Is frmAddToPlaylist, CType(Member(dialog, "trvPlayLists"), Telerik.WinControls.UI.RadTreeView), Nothing)
         WithDialogs(Sub() Call New frmAddToPlaylist("Select Playlist").ShowDialog(),
-                    seen:=Sub(dialog)
-                              Dim tree As Telerik.WinControls.UI.RadTreeView = Member(dialog, "trvPlayLists")
-                              tree.SelectedNode = tree.Nodes.Cast(Of Telerik.WinControls.UI.RadTreeNode).First(Function(n) n.Tag.MediaItemID = playlist.MediaItemID)
+                    look:=Sub(dialog)
+                              If tree(dialog) Is Nothing Then Return
+                              tree(dialog).SelectedNode = tree(dialog).Nodes.Cast(Of Telerik.WinControls.UI.RadTreeNode).First(Function(n) n.Tag.MediaItemID = playlist.MediaItemID)
                           End Sub)
         WithDialogs(Sub() Call New frmAddToPlaylist("Select Playlist").ShowDialog(),
-                    seen:=Sub(dialog) picked = Member(dialog, "trvPlayLists").SelectedNode.Tag.MediaItemID)
+                    look:=Sub(dialog) If tree(dialog)?.SelectedNode IsNot Nothing Then picked = tree(dialog).SelectedNode.Tag.MediaItemID)
         Assert.Equal(playlist.MediaItemID, picked)
     End Sub
 
