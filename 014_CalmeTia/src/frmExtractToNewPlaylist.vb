@@ -81,11 +81,11 @@ Public Class frmExtractToNewPlaylist
             InsertConfigValue("ExtractFilenamePattern", strExtractPattern, "User.config", "")
 
             mFullPath = txtPath.Text
-            ' Strips the matched base path, which is lowercase, from the lowercased full path. For
-            ' example, base "D:\Video" and path "D:\Video\Clips\Game1" give "clips\game1".
+            ' Strips the matched base path, which is lowercase, from the full path, ignoring case.
+            ' For example, base "D:\Video" and path "D:\Video\Clips\Game1" give "Clips\Game1".
             ' mVideoBasepath is only set when the new-playlist option is checked.
-            mRelPath = Replace(LCase(txtPath.Text), mVideoBasepath, "")
-            If Microsoft.VisualBasic.Left(mRelPath, 1) = "\" Then
+            mRelPath = Replace(txtPath.Text, mVideoBasepath, "", Compare:=CompareMethod.Text)
+            If Microsoft.VisualBasic.Left(mRelPath, 1) = Path.DirectorySeparatorChar Then
                 mRelPath = mRelPath.Remove(0, 1)
             End If
             mTargetPlaylistName = txtPlaylistName.Text

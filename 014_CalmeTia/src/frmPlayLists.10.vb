@@ -462,7 +462,7 @@ Partial Public Class frmPlayLists
 
   '''<summary>Right align Play button on right of Playlist Tools toolbar</summary>
   Private Sub RightAlignPlayButton()
-    If rcbrPlaylistTools.CommandBarElement.Rows.Count > 0 AndAlso rcbrPlaylistTools.CommandBarElement.Rows(0).Strips.Count > 0 Then
+    If rcbrPlaylistTools.CommandBarElement.Rows.Count > 0 AndAlso rcbrPlaylistTools.CommandBarElement.Rows(0).Strips.Count > 1 Then
       ' The second strip of the first row holds the play button. X is the bar width minus the
       ' strip width, so 800 - 120 = 680. Y is kept.
       Dim stripPlay As CommandBarStripElement = rcbrPlaylistTools.CommandBarElement.Rows(0).Strips(1)

@@ -383,11 +383,14 @@ Partial Class frmPlayLists
         'rcbrPlaylistTools
         Me.rcbrPlaylistTools.Name = "rcbrPlaylistTools"
         Me.rcbrPlaylistTools.Dock = DockStyle.Top
-        Me.rcbrPlaylistTools.Height = 32
+        Me.rcbrPlaylistTools.Height = 62
         Me.rcbrPlaylistTools.Rows.Add(Me.cbrowMain)
+        Me.rcbrPlaylistTools.Rows.Add(Me.CommandBarRowElement1)
         'cbrowMain
         Me.cbrowMain.Strips.Add(Me.CommandBarStripElement1)
-        Me.cbrowMain.Strips.Add(Me.CommandBarStripElement2)
+        Me.CommandBarRowElement1.Strips.Add(Me.CommandBarStripElement2)
+        Me.CommandBarStripElement1.DesiredLocation = New PointF(0, 0)
+        Me.CommandBarStripElement2.DesiredLocation = New PointF(0, 0)
         'CommandBarStripElement1
         Me.CommandBarStripElement1.Name = "CommandBarStripElement1"
         Me.CommandBarStripElement1.Items.AddRange(Me.cbtnPlaylistNew, Me.cbtnPlaylistRefresh, Me.CommandBarSeparator1, Me.cbtnPlaylistCut, Me.cbtnPlaylistCopy, Me.cbtnPlaylistPaste, Me.cbtnPlaylistDelete, Me.cbtnPlaylistTag, Me.cbtnPlaylistRestore, Me.CommandBarSeparator2, Me.cbtnPlaylistEmptyRecycleBin, Me.CommandBarSeparator3, Me.cbtnPlaylistSendTo, Me.CommandBarSeparator4, Me.cbtnPlaylistSortChildPlaylists, Me.CommandBarSeparator5, Me.cbtnPlaylistExport, Me.cbtnPlaylistExportToPP, Me.cbtnPlaylistExtractVideoClips, Me.cbtnPlaylistTakeOffline, Me.CommandBarSeparator6, Me.cbddPlaylistImport, Me.CommandBarSeparator7, Me.cbtnPlaylistPrint, Me.CommandBarSeparator8, Me.cbtnPlaylistProperties)

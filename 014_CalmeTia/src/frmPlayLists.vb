@@ -189,7 +189,7 @@ Partial Class frmPlayLists
     ' mod 20250512 A
     ' create an array of Char variables that used in the CleanFileName() function to replace
     ' invalid characters in generated file names.
-    Private invalidChars() As Char
+    Private invalidChars() As Char = System.IO.Path.GetInvalidFileNameChars
     ' end mod 20250512
 
     Private taggedMediaItems As ArrayList

@@ -40,6 +40,8 @@ Public Class frmUserSelection
         chkSendAnnotations.Visible = (mDialogType <> dialogType.Permissions)
         chkSendEmail.Visible = (mDialogType <> dialogType.Permissions)
         txtComment.Visible = (mDialogType = dialogType.SendToWithComment)
+        ' The collection is its own enumerator: reloading it starts the loop from the first user again.
+        gMPLManager.SecurityManager.Users.Refresh()
         For Each oUser As JalnoTra.UserGroup In gMPLManager.SecurityManager.Users
             lvwUsers.Items.Add(New ListViewItem(oUser.Name) With {.Tag = oUser})
         Next

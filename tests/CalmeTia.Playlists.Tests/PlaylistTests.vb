@@ -205,4 +205,40 @@ Public Class PlaylistTests
         Assert.Equal(playlist.MediaItemID, picked)
     End Sub
 
+<Fact>
+    Public Sub ExtractedClipsGoToANewPlaylistThatFindsThemUnderTheVideoPath()
+        Dim source = NewPlaylist("Extract " & Now.Ticks, 44, 68)
+        Dim media = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../014_CalmeTia/sample/Media"))
+        Dim root = source.ParentObject, folder = Path.Combine(media, "Extract" & Now.Ticks)
+        WithDialogs(Sub() CallMember(form, "ExtractVideoClipsNewPlaylist"),
+                    look:=Sub(dialog)
+                              If TypeOf dialog IsNot frmExtractToNewPlaylist Then Return
+                              CType(Member(dialog, "txtPath"), TextBox).Text = folder
+                              CType(Member(dialog, "chkCreateNewPlaylist"), CheckBox).Checked = True
+                              dialog.GetType().GetField("mMPLTarget", Any).SetValue(dialog, root)
+                              CType(Member(dialog, "txtPlaylistName"), TextBox).Text = source.Name & " clips"
+                              CType(Member(dialog, "OK_Button"), Button).PerformClick()
+                          End Sub)
+        root.MediaItems.Refresh()
+        Dim extracted As MediaPlayList = root.MediaItems.Cast(Of MediaItem).Single(Function(m) m.Name = source.Name & " clips")
+        created.Add(extracted)
+        Assert.Equal(2, extracted.MediaItems.Count)
+        Try
+            Assert.All(extracted.MediaItems.Cast(Of JalnoTra.VideoClip), Sub(clip) Assert.Single(Directory.GetFiles(Path.Combine(media, Path.GetDirectoryName(clip.RelativePath)), Path.GetFileName(clip.RelativePath) & ".*")))
+        Finally
+            Directory.Delete(folder, True)
+        End Try
+    End Sub
+
+<Fact>
+    Public Sub UserSelectionListsTheUsersEachTimeItOpens()
+        NewPlaylist("Users " & Now.Ticks)
+        Dim counts As New List(Of Integer)
+        For i = 1 To 2
+            WithDialogs(Sub() Call New frmUserSelection().ShowDialog(), look:=Sub(dialog) If TypeOf dialog Is frmUserSelection Then counts.Add(CType(Member(dialog, "lvwUsers"), ListView).Items.Count))
+        Next
+        Assert.True(counts(0) > 0)
+        Assert.Equal(counts(0), counts(1))
+    End Sub
+
 End Class
