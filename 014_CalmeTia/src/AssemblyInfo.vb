@@ -31,3 +31,8 @@ Imports System.Runtime.InteropServices
 
 <Assembly: AssemblyVersion("2024.3.28.1")>
 <Assembly: AssemblyFileVersion("2024.3.28.1")>
+
+' The test projects reach the program's Friend members.
+<Assembly: Runtime.CompilerServices.InternalsVisibleTo("CalmeTia.TrimVideo.Tests")>
+<Assembly: Runtime.CompilerServices.InternalsVisibleTo("CalmeTia.Search.Tests")>
+<Assembly: Runtime.CompilerServices.InternalsVisibleTo("CalmeTia.Games.Tests")>

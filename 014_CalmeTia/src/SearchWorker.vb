@@ -2,8 +2,6 @@ Imports System.ComponentModel
 Imports CalmeTia.CalmeTiaAnywhere
 Imports System.Windows.Forms
 
-<Assembly: Runtime.CompilerServices.InternalsVisibleTo("CalmeTia.Search.Tests")>
-
 ''' <summary>
 ''' A lightweight class that handles the simulation of a prowerful query
 ''' running in the background

@@ -4,8 +4,6 @@ Imports System.Security
 Imports System.Xml
 Imports System.Xml.Schema
 
-<Assembly: Runtime.CompilerServices.InternalsVisibleTo("CalmeTia.Games.Tests")>
-
 ''' <summary>
 ''' Finds clip files for plays under the configured video base paths. working keeps runs one at a
 ''' time, and abortFindVideo is checked between plays and base paths. Both, and findVideoForSearch,

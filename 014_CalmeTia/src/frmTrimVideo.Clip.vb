@@ -1,6 +1,3 @@
-' The trim dialog's tests reach its Friend members.
-<Assembly: Runtime.CompilerServices.InternalsVisibleTo("CalmeTia.TrimVideo.Tests")>
-
 Partial Public Class frmTrimVideo
 
     ''' <summary>
