@@ -17,6 +17,10 @@ Module Program
         Dim statsPivot As New NFLStatsPivot(table)
         statsPivot.pivotColumns = New PivotColumns
         For Each name In args.Skip(1)
+            If Not table.Columns.Contains(name) Then
+                Console.WriteLine("The file has no column " & name & ".")
+                Return
+            End If
             statsPivot.pivotColumns.Add(New PivotColumn With {.columnName = name})
         Next
         statsPivot.pivotData()

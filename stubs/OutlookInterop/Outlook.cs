@@ -7,7 +7,7 @@ using System.Windows.Forms;
 namespace Microsoft.Office.Interop.Outlook
 {
     public enum OlItemType { olMailItem = 0 }
-    public enum OlBodyFormat { olFormatUnspecified = 0, olFormatPlain = 1, olFormatHTML = 2 }
+    public enum OlBodyFormat { olFormatHTML = 2 }
 
     public class Application
     {

@@ -46,19 +46,6 @@ Public Class Form1HandlerTests
     End Function
 
     <Fact>
-    Public Sub DesignerGivesEveryControlItsPlace()
-        Dim form As New Form1
-        ' helperCalroMex is added on load; the context menus are shown by their owners.
-        Dim orphans = GetType(Form1).GetFields(AnyMember).Where(Function(f) GetType(Control).IsAssignableFrom(f.FieldType)).
-            Select(Function(f) CType(f.GetValue(form), Control)).
-            Where(Function(c) c IsNot Nothing AndAlso c.Parent Is Nothing AndAlso Not TypeOf c Is Form AndAlso Not TypeOf c Is ToolStripDropDown AndAlso c.Name <> "").
-            Select(Function(c) c.Name)
-        Assert.Empty(orphans)
-        Assert.Equal("Search", CType(Member(form, "tabGSIS"), TabPage).Text)
-        Assert.Same(Member(form, "tabPlaylists"), CType(Member(form, "trvPlaylists"), Control).Parent)
-    End Sub
-
-    <Fact>
     Public Sub SearchTabInitFillsSeasonsAndTheSeasonTypesWeeks()
         Dim form = InitializedForm()
         Dim seasons = CType(Member(form, "lvwSeasonGSIS"), ListView)

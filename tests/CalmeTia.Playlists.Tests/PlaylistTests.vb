@@ -205,7 +205,7 @@ Public Class PlaylistTests
         Assert.Equal(playlist.MediaItemID, picked)
     End Sub
 
-<Fact>
+    <Fact>
     Public Sub ExtractedClipsGoToANewPlaylistThatFindsThemUnderTheVideoPath()
         Dim source = NewPlaylist("Extract " & Now.Ticks, 44, 68)
         Dim media = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../014_CalmeTia/sample/Media"))
@@ -230,7 +230,7 @@ Public Class PlaylistTests
         End Try
     End Sub
 
-<Fact>
+    <Fact>
     Public Sub UserSelectionListsTheUsersEachTimeItOpens()
         NewPlaylist("Users " & Now.Ticks)
         Dim counts As New List(Of Integer)

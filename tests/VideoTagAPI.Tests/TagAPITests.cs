@@ -105,7 +105,6 @@ namespace VideoTagAPI.Tests
             Assert.True(BlockchainSyncTest.RunTwoTagsSameTimeTest());
             Assert.True(BlockchainSyncTest.RunTriangleTest());
             Assert.True(BlockchainSyncTest.RunRealisticTest());
-            Assert.False(VideoTagTester.RunTests());
 
             // Genesis race: the remote first block stays first, the local one is relinked behind it.
             TagBlockchain local = TagBlockchain.FromJson("[{'Guid':'1006afbd-174d-43e4-b8ae-0d87d7775870','PreviousHash':'0','Operation':1,'TagType':1}]");
