@@ -26,4 +26,5 @@ fi
 sed -i "s#key=\"MediaPathDVR\" value=\"[^\"]*\"#key=\"MediaPathDVR\" value=\"$dvr\"#" $bin/EldeTia.exe.config
 # The game filter looks up the Windows zone id "Eastern Standard Time"; Linux names it America/New_York.
 mkdir -p /tmp/eldetia-tz && cp /usr/share/zoneinfo/America/New_York "/tmp/eldetia-tz/Eastern Standard Time"
-TZDIR=/tmp/eldetia-tz MONO_IOMAP=all exec mono $bin/EldeTia.exe
+# Tools -> Format USB Drives runs cmd.exe /c format: the stand-in in stubs/Cmd comes first on PATH.
+TZDIR=/tmp/eldetia-tz PATH="$(cd ../stubs/Cmd && pwd):$PATH" MONO_IOMAP=all exec mono $bin/EldeTia.exe

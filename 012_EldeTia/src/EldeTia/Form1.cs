@@ -130,15 +130,15 @@ namespace EldeTia
             // for some reason when the copy is done some files have in file length of 0
             // check that all drives match the before/after list of drives
             var chkDriveList = "";
-            // arrDrives is the snapshot taken when the copy started. Drive names like "E:\" are
-            // cut to "E:" to match the list text. Any drive missing from the reloaded list is
-            // reported.
+            // arrDrives is the snapshot taken when the copy started. Drive names like "E:\" lose
+            // their trailing separator to match the list text ("E:"). Any drive missing from the
+            // reloaded list is reported.
             foreach (DriveInfo drive in arrDrives)
             {
                 var found = false;
                 foreach (ListViewItem li in lvwUSBDrives.Items)
                 {
-                    if (li.Text == drive.Name.Substring(0,2))
+                    if (li.Text == drive.Name.TrimEnd(Path.DirectorySeparatorChar))
                     {
                         found = true;
                         break;
@@ -146,7 +146,7 @@ namespace EldeTia
                 }
 
                 if (!found)
-                    chkDriveList += drive.Name.Substring(0, 2) + " ";
+                    chkDriveList += drive.Name.TrimEnd(Path.DirectorySeparatorChar) + " ";
             }
 
             if (chkDriveList != "")
