@@ -157,6 +157,7 @@ Partial Public Class Main
                 CalroMex.LoggingOutputDirectory = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
             End If
 
+            AddHandler Application.ApplicationExit, AddressOf Application_ApplicationExit
             If (util.gSendTags = True) Then
                 InitializeWebService()
             End If
@@ -303,7 +304,6 @@ Partial Public Class Main
         ' The context is captured here, on the thread running Main_Load, so UpdateDisplays can
         ' post work back to it.
         synchronizationContext = System.Threading.SynchronizationContext.Current
-        AddHandler Application.ApplicationExit, AddressOf Application_ApplicationExit
 
         AddHandler TagAPI.TagBlockchainUpdated, AddressOf Form1_InjuryTagUpdated
 

@@ -354,7 +354,7 @@ EndSub:
                         mFeedMonitorEnabled = False
                         ' The recording is removed and added again after its frame rate is set, so
                         ' the stored entry carries that rate.
-                        mRecordings.RemoveRecording(mCurrentRecording)
+                        DirectCast(mRecordings.Recordings, RecordingsClass.RecordingArray).Remove(mCurrentRecording)
 
                         Me.CalroMex.OverlayEnabled = False
                         UpdateCaption()

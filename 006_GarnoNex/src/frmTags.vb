@@ -304,7 +304,7 @@ Partial Class frmTags
                     End If
                     selTag.Name = tagString
                     mFrmTag.Dispose()
-                    lv.SelectedItems(0).Text = selTag.Name
+                    LoadTags()
                     RaiseEvent SaveXML()
 
                     Try
@@ -433,8 +433,8 @@ Partial Class frmTags
                 Dim tagTODUT As TagsClass.Tag = CType(Lv.SelectedItems(0).Tag, TagsClass.Tag)
                 ' delete tag from tag API
                 If gSendTags Then
-                    ' The service copy is removed first, then the local list entry by ID, then the
-                    ' row.
+                    ' The service copy is removed first, then the local list entry by ID, then all
+                    ' three lists are reloaded.
                     Dim t As VideoTagCore.InjuryTag = VideoTagAPI.TagAPI.GetTags(VideoTagCore.VideoTagType.Injury).FirstOrDefault(Function(x) x.TagBlockGuid = tagTODUT.TagBlockGuid)
                     If t IsNot Nothing Then VideoTagAPI.TagAPI.DeleteTag(t)
                 End If
@@ -443,7 +443,7 @@ Partial Class frmTags
                 If listTag IsNot Nothing Then
                     mTags.Remove(listTag)
                 End If
-                Lv.Items(Lv.SelectedItems(0).Index).Remove()
+                LoadTags()
                 If Lv.Items.Count > 0 Then
                     ' After a delete the selection moves to the first row, so the list keeps a
                     ' selection.

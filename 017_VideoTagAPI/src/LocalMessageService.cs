@@ -268,7 +268,6 @@ namespace VideoTagAPI
                 Stop();
                 if (UdpServer != null)
                 {
-                    UdpServer.Client.Shutdown(SocketShutdown.Both);
                     UdpServer.Client.Close();
                 }
 
