@@ -344,7 +344,8 @@ LANGUAGE plpgsql AS $$
 #variable_conflict use_variable
 BEGIN
 	errorcode := 0;
-	IF coalesce(userannotationid, 0) = 0 THEN
+	IF coalesce(userannotationid, 0) = 0
+		OR EXISTS (SELECT 1 FROM userannotations a WHERE a.userannotationid = userannotationid AND a.mediaitemid <> mediaitemid) THEN
 		INSERT INTO userannotations (mediaitemid, annotationname, value) VALUES (mediaitemid, name, value)
 			RETURNING userannotations.userannotationid INTO userannotationid;
 	ELSE
@@ -363,7 +364,8 @@ LANGUAGE plpgsql AS $$
 #variable_conflict use_variable
 BEGIN
 	errorcode := 0;
-	IF coalesce(overlayid, 0) = 0 THEN
+	IF coalesce(overlayid, 0) = 0
+		OR EXISTS (SELECT 1 FROM overlays o WHERE o.overlayid = overlayid AND o.mediaitemid <> mediaitemid) THEN
 		INSERT INTO overlays (mediaitemid, frame, duration, image) VALUES (mediaitemid, frame, duration, image) RETURNING overlays.overlayid INTO overlayid;
 	ELSE
 		UPDATE overlays o SET frame = frame, duration = duration, image = image WHERE o.overlayid = overlayid;

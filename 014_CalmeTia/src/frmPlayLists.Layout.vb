@@ -407,6 +407,7 @@ Partial Class frmPlayLists
         Me.bcrmbPlaylistTree.Name = "bcrmbPlaylistTree"
         Me.bcrmbPlaylistTree.Dock = DockStyle.Top
         Me.bcrmbPlaylistTree.Height = 24
+        Me.bcrmbPlaylistTree.DefaultTreeView = Me.trvPlayLists
         'CommandBarSeparator1
         Me.CommandBarSeparator1.Name = "CommandBarSeparator1"
         'cbtnPlaylistCut

@@ -226,25 +226,46 @@ namespace Telerik.WinControls.UI
 
     public class RadBreadCrumbElement : LightVisualElement
     {
-        internal RadBreadCrumbElement(RadTreeView tree) { InternalTreeViewElement = tree; }
-        public RadTreeView InternalTreeViewElement { get; }
+        private readonly RadBreadCrumb owner;
+        internal RadBreadCrumbElement(RadBreadCrumb owner) { this.owner = owner; }
+        /// <summary>The tree the breadcrumb walks: its DefaultTreeView, else its own.</summary>
+        public RadTreeView InternalTreeViewElement { get { return owner.Tree; } }
     }
 
     /// <summary>
-    /// Shows the path of the selected node of its own tree as a row of split buttons; a button selects its node,
-    /// its drop-down lists the node's children. Setting Path selects the node it names and raises PathParsed.
+    /// Shows the path of the selected node of its tree (the DefaultTreeView it follows, else its own) as a row of split
+    /// buttons; a button selects its node, its drop-down lists the node's children. Setting Path selects the node it
+    /// names and raises PathParsed.
     /// </summary>
     public class RadBreadCrumb : RadControl
     {
         private readonly ToolStrip strip = new ToolStrip { GripStyle = ToolStripGripStyle.Hidden };
-        private readonly RadTreeView tree = new RadTreeView();
+        private readonly RadTreeView own = new RadTreeView();
+        private RadTreeView tree;
 
         public RadBreadCrumb()
         {
-            BreadCrumbElement = new RadBreadCrumbElement(tree);
+            tree = own;
+            BreadCrumbElement = new RadBreadCrumbElement(this);
             RootElement.Children.Add(BreadCrumbElement);
             Host(strip);
         }
+
+        internal RadTreeView Tree { get { return tree; } }
+
+        /// <summary>The tree whose selected node the breadcrumb shows as it changes.</summary>
+        public RadTreeView DefaultTreeView
+        {
+            get { return tree == own ? null : tree; }
+            set
+            {
+                if (tree != own) tree.SelectedNodeChanged -= TreeSelectedNodeChanged;
+                tree = value ?? own;
+                if (tree != own) tree.SelectedNodeChanged += TreeSelectedNodeChanged;
+            }
+        }
+
+        private void TreeSelectedNodeChanged(object sender, RadTreeViewEventArgs e) { ShowPath(e.Node); }
 
         public RadBreadCrumbElement BreadCrumbElement { get; }
         public RadTreeNodeCollection Nodes { get { return tree.Nodes; } }

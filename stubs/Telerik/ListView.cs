@@ -80,18 +80,52 @@ namespace Telerik.WinControls.UI
         public Color BackColor2 { get; set; }
         public Size Size { get; set; }
         public Size ActualSize { get { return ListView == null ? Size.Empty : ListView.ItemBounds(this).Size; } }
-        /// <summary>The cell values, one a column; a change shows at once.</summary>
-        public Collection<object> SubItems { get; }
+        /// <summary>The cell values, one a column; a change shows at once. Read by index, a cell gives its text and its bounds.</summary>
+        public CellList SubItems { get; }
         public GradientStyles GradientStyle { get; set; }
 
-        private sealed class CellList : Collection<object>
+        public sealed class CellList : Collection<object>
         {
             private readonly ListViewDataItem owner;
-            public CellList(ListViewDataItem owner) { this.owner = owner; }
+            internal CellList(ListViewDataItem owner) { this.owner = owner; }
+            /// <summary>The cell of a column; set, the column's value.</summary>
+            public new object this[int index] { get { return new Cell(owner, index); } set { base[index] = value; } }
+            internal object ValueAt(int index) { return base[index]; }
             protected override void InsertItem(int index, object item) { base.InsertItem(index, item); owner.Refresh(); }
             protected override void SetItem(int index, object item) { base.SetItem(index, item); owner.Refresh(); }
             protected override void RemoveItem(int index) { base.RemoveItem(index); owner.Refresh(); }
             protected override void ClearItems() { base.ClearItems(); owner.Refresh(); }
+        }
+
+        /// <summary>
+        /// One cell: its text, and its bounds in the list's client area. VB reaches its text through IConvertible where
+        /// the code joins a cell with a string.
+        /// </summary>
+        public sealed class Cell : IConvertible
+        {
+            private readonly ListViewDataItem owner;
+            private readonly int column;
+            internal Cell(ListViewDataItem owner, int column) { this.owner = owner; this.column = column; }
+            public string Text { get { return Convert.ToString(owner[column]); } set { owner[column] = value; } }
+            public Rectangle Bounds { get { return owner.ListView == null ? Rectangle.Empty : owner.ListView.CellBounds(owner, column); } }
+            public override string ToString() { return Text; }
+            TypeCode IConvertible.GetTypeCode() { return TypeCode.String; }
+            string IConvertible.ToString(IFormatProvider provider) { return Text; }
+            bool IConvertible.ToBoolean(IFormatProvider provider) { return Convert.ToBoolean(Text, provider); }
+            char IConvertible.ToChar(IFormatProvider provider) { return Convert.ToChar(Text, provider); }
+            sbyte IConvertible.ToSByte(IFormatProvider provider) { return Convert.ToSByte(Text, provider); }
+            byte IConvertible.ToByte(IFormatProvider provider) { return Convert.ToByte(Text, provider); }
+            short IConvertible.ToInt16(IFormatProvider provider) { return Convert.ToInt16(Text, provider); }
+            ushort IConvertible.ToUInt16(IFormatProvider provider) { return Convert.ToUInt16(Text, provider); }
+            int IConvertible.ToInt32(IFormatProvider provider) { return Convert.ToInt32(Text, provider); }
+            uint IConvertible.ToUInt32(IFormatProvider provider) { return Convert.ToUInt32(Text, provider); }
+            long IConvertible.ToInt64(IFormatProvider provider) { return Convert.ToInt64(Text, provider); }
+            ulong IConvertible.ToUInt64(IFormatProvider provider) { return Convert.ToUInt64(Text, provider); }
+            float IConvertible.ToSingle(IFormatProvider provider) { return Convert.ToSingle(Text, provider); }
+            double IConvertible.ToDouble(IFormatProvider provider) { return Convert.ToDouble(Text, provider); }
+            decimal IConvertible.ToDecimal(IFormatProvider provider) { return Convert.ToDecimal(Text, provider); }
+            DateTime IConvertible.ToDateTime(IFormatProvider provider) { return Convert.ToDateTime(Text, provider); }
+            object IConvertible.ToType(Type conversionType, IFormatProvider provider) { return Convert.ChangeType(Text, conversionType, provider); }
         }
         public int Index { get { return ListView == null ? -1 : ListView.Items.IndexOf(this); } }
 
@@ -134,7 +168,7 @@ namespace Telerik.WinControls.UI
         {
             get
             {
-                if (columnIndex < SubItems.Count && SubItems[columnIndex] != null) return SubItems[columnIndex];
+                if (columnIndex < SubItems.Count && SubItems.ValueAt(columnIndex) != null) return SubItems.ValueAt(columnIndex);
                 var column = ListView != null && columnIndex >= 0 && columnIndex < ListView.Columns.Count ? ListView.Columns[columnIndex] : null;
                 return DataBoundItem != null && column != null ? ListView.Member(DataBoundItem, string.IsNullOrEmpty(column.FieldName) ? column.Name : column.FieldName) : null;
             }
@@ -258,7 +292,21 @@ namespace Telerik.WinControls.UI
 
     public class RadListView : RadControl
     {
-        private readonly ListView view = new ListView { View = View.Details, FullRowSelect = true, HideSelection = false, HeaderStyle = ColumnHeaderStyle.None };
+        private readonly ListView view = new HostedList { View = View.Details, FullRowSelect = true, HideSelection = false, HeaderStyle = ColumnHeaderStyle.None };
+
+        /// <summary>
+        /// Mono's list moves its selection on Up, Down and Space before the key reaches anyone (in PreProcessMessage);
+        /// under a form that previews keys, the list leaves them to the form.
+        /// </summary>
+        private sealed class HostedList : ListView
+        {
+            public override bool PreProcessMessage(ref Message msg)
+            {
+                var key = (Keys)msg.WParam.ToInt32();
+                if (msg.Msg == 0x100 && (key == Keys.Up || key == Keys.Down || key == Keys.Space) && FindForm()?.KeyPreview == true) return false;
+                return base.PreProcessMessage(ref msg);
+            }
+        }
         private readonly Dictionary<ListViewDataItem, BaseListViewVisualItem> visuals = new Dictionary<ListViewDataItem, BaseListViewVisualItem>();
         private ListViewType viewType = ListViewType.ListView;
         private object dataSource;
@@ -304,6 +352,16 @@ namespace Telerik.WinControls.UI
         public IList SortDescriptors { get; } = new ArrayList();
         public ListViewDetailColumn CurrentColumn { get; set; }
         internal Rectangle ItemBounds(ListViewDataItem item) { int i = Items.IndexOf(item); return i < 0 ? Rectangle.Empty : view.Items[i].Bounds; }
+        /// <summary>A cell's bounds in the list's client area: its row's band under its column.</summary>
+        internal Rectangle CellBounds(ListViewDataItem item, int column)
+        {
+            int i = Items.IndexOf(item);
+            if (i < 0 || column < 0 || column >= view.Columns.Count) return Rectangle.Empty;
+            var row = view.Items[i].Bounds;
+            int left = row.Left;
+            for (int c = 0; c < column; c++) left += view.Columns[c].Width;
+            return new Rectangle(left, row.Top, view.Columns[column].Width, row.Height);
+        }
         public bool ShowColumnHeaders { get; set; } = true;
 
         public event EventHandler SelectedItemChanged;
