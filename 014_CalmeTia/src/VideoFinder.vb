@@ -687,16 +687,18 @@ Friend Class VideoFinder
         '   it never looks for playview clips. This will look for playview clips if they dont exist for this play.
         ' in other cases when a play with static media and playviews is visible in the active list AND in playhistory
         '   it also does not expect to see static media in a playview query. so add them here.
+        ' A play that arrives with no clips (a v2 game's, a search's) takes them from the game XML below.
+        Dim bolNoClips As Boolean = oPlay.VideoClips.Count = 0
         AddDummyVideoClips(sComment, oPlay.VideoClips, oVideoClip)
 
         If abortFindVideo Or oPlay.IsVideoFound Then
             Exit Sub
         End If
 
-        If findVideoForSearch Or oPlay.VideoClips.Count = 0 Then
-            If gCloudVideoEnabled Then
-                ' With cloud video on, the whole list, placeholders included, is cleared so that
-                ' the XML clips replace it.
+        If findVideoForSearch Or bolNoClips Then
+            If gCloudVideoEnabled Or bolNoClips Then
+                ' With cloud video on, or for a play that came with no clips, the whole list,
+                ' placeholders included, is cleared so that the XML clips replace it.
                 oPlay.VideoClips.Clear()
             End If
             GetMediaSourcesForPlayFromXML(oPlay)
