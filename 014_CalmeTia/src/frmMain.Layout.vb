@@ -247,9 +247,11 @@ Partial Class frmMain
         'rmnuAutoPlay
         Me.rmnuAutoPlay.Name = "rmnuAutoPlay"
         Me.rmnuAutoPlay.Text = "Auto Play"
+        Me.rmnuAutoPlay.CheckOnClick = True
         'rmnuDualMonitorVideoClone
         Me.rmnuDualMonitorVideoClone.Name = "rmnuDualMonitorVideoClone"
         Me.rmnuDualMonitorVideoClone.Text = "Dual Monitor Video Clone"
+        Me.rmnuDualMonitorVideoClone.CheckOnClick = True
         'rmnuAdjustBrightness
         Me.rmnuAdjustBrightness.Name = "rmnuAdjustBrightness"
         Me.rmnuAdjustBrightness.Text = "Adjust Brightness..."
@@ -262,12 +264,15 @@ Partial Class frmMain
         'rmnuMaintainAspectRatio
         Me.rmnuMaintainAspectRatio.Name = "rmnuMaintainAspectRatio"
         Me.rmnuMaintainAspectRatio.Text = "Maintain Aspect Ratio"
+        Me.rmnuMaintainAspectRatio.CheckOnClick = True
         'rmnuDisplayTopText
         Me.rmnuDisplayTopText.Name = "rmnuDisplayTopText"
         Me.rmnuDisplayTopText.Text = "Display Top Text"
+        Me.rmnuDisplayTopText.CheckOnClick = True
         'rmnuDisplayBottomText
         Me.rmnuDisplayBottomText.Name = "rmnuDisplayBottomText"
         Me.rmnuDisplayBottomText.Text = "Display Bottom Text"
+        Me.rmnuDisplayBottomText.CheckOnClick = True
         'rmnuFullScreenMonitor
         Me.rmnuFullScreenMonitor.Name = "rmnuFullScreenMonitor"
         Me.rmnuFullScreenMonitor.Text = "Full Screen Monitor"
@@ -280,9 +285,11 @@ Partial Class frmMain
         'rmnuAccelerateH264Decoding
         Me.rmnuAccelerateH264Decoding.Name = "rmnuAccelerateH264Decoding"
         Me.rmnuAccelerateH264Decoding.Text = "Accelerate H.264 Decoding"
+        Me.rmnuAccelerateH264Decoding.CheckOnClick = True
         'rmnuAccelerateMPEG2Decoding
         Me.rmnuAccelerateMPEG2Decoding.Name = "rmnuAccelerateMPEG2Decoding"
         Me.rmnuAccelerateMPEG2Decoding.Text = "Accelerate MPEG-2 Decoding"
+        Me.rmnuAccelerateMPEG2Decoding.CheckOnClick = True
         'rmnuVideoSep1
         'rmnuJumpForward
         Me.rmnuJumpForward.Name = "rmnuJumpForward"
@@ -297,6 +304,7 @@ Partial Class frmMain
         'rmnuRemoteEnabled
         Me.rmnuRemoteEnabled.Name = "rmnuRemoteEnabled"
         Me.rmnuRemoteEnabled.Text = "Remote Enabled"
+        Me.rmnuRemoteEnabled.CheckOnClick = True
         'rmnuTimeCodeDisplay
         Me.rmnuTimeCodeDisplay.Name = "rmnuTimeCodeDisplay"
         Me.rmnuTimeCodeDisplay.Text = "Time Code Display"
@@ -335,6 +343,7 @@ Partial Class frmMain
         'rmnuCopyToClipboard
         Me.rmnuCopyToClipboard.Name = "rmnuCopyToClipboard"
         Me.rmnuCopyToClipboard.Text = "Copy To Clipboard"
+        Me.rmnuCopyToClipboard.CheckOnClick = True
         'rmnuSetCapturePath
         Me.rmnuSetCapturePath.Name = "rmnuSetCapturePath"
         Me.rmnuSetCapturePath.Text = "Set Capture Path..."
@@ -364,6 +373,7 @@ Partial Class frmMain
         'rmnuTelestration
         Me.rmnuTelestration.Name = "rmnuTelestration"
         Me.rmnuTelestration.Text = "Telestration"
+        Me.rmnuTelestration.CheckOnClick = True
         'rmnuToolsSep1
         'rmnuTaggingShortcuts
         Me.rmnuTaggingShortcuts.Name = "rmnuTaggingShortcuts"
@@ -387,7 +397,10 @@ Partial Class frmMain
         'rmnuRegainControl
         Me.rmnuRegainControl.Name = "rmnuRegainControl"
         Me.rmnuRegainControl.Text = "Regain Control"
+        ' Shown by the code only while presenting.
+        Me.rmnuRegainControl.Visibility = Telerik.WinControls.ElementVisibility.Collapsed
         'rmnuCollaborationModeSep1
+        Me.rmnuCollaborationModeSep1.Visibility = Telerik.WinControls.ElementVisibility.Collapsed
         'rmnuOpenPlayLists
         Me.rmnuOpenPlayLists.Name = "rmnuOpenPlayLists"
         Me.rmnuOpenPlayLists.Text = "Playlists..."
@@ -422,6 +435,7 @@ Partial Class frmMain
         'rmnuAutoUpdate
         Me.rmnuAutoUpdate.Name = "rmnuAutoUpdate"
         Me.rmnuAutoUpdate.Text = "Automatic Updates"
+        Me.rmnuAutoUpdate.CheckOnClick = True
         'rmnuHelpSep3
         'tblLayoutPnl
         Me.tblLayoutPnl.Name = "tblLayoutPnl"

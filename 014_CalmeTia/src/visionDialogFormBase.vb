@@ -165,8 +165,9 @@ Public Class VisionDialogFormBase
         If _applyThemes Then SetControlThemes()
     End Sub
 
-    Private Sub VisionDialogFormBase_Resize(sender As Object, e As EventArgs) Handles MyBase.Resize
+    Private Sub VisionDialogFormBase_Resize(sender As Object, e As EventArgs) Handles MyBase.Resize, MyBase.Layout
         ' Keeps the close button 5 pixels from the right edge and the rule across the full width.
+        ' Auto-scaling resizes the form before it scales the controls, so the layout after it places them anew.
         rbtnClose.Location = New Point(ClientSize.Width - rbtnClose.Size.Width - 5, rbtnClose.Location.Y)
         rlblLine1.Size = New Size(ClientSize.Width, rlblLine1.Size.Height)
     End Sub

@@ -88,6 +88,8 @@ namespace Telerik.WinControls.UI
             check.CheckStateChanged += (s, e) => CheckStateChanged?.Invoke(this, EventArgs.Empty);
             Host(check);
         }
+        /// <summary>The real control's size where a layout gives none (a width only leaves this height).</summary>
+        protected override Size DefaultSize { get { return new Size(100, 18); } }
         public event EventHandler CheckStateChanged;
         public bool Checked { get { return check.Checked; } set { check.Checked = value; } }
         public ToggleState ToggleState { get { return (ToggleState)(int)check.CheckState; } set { check.CheckState = (CheckState)(int)value; } }
@@ -129,6 +131,8 @@ namespace Telerik.WinControls.UI
             Host(box);
         }
         public RadTextBoxElement TextBoxElement { get; } = new RadTextBoxElement();
+        /// <summary>The real control's size where a layout gives none (a width only leaves this height).</summary>
+        protected override Size DefaultSize { get { return new Size(100, 20); } }
         public bool Multiline { get { return box.Multiline; } set { box.Multiline = value; } }
         public bool ReadOnly { get { return box.ReadOnly; } set { box.ReadOnly = value; } }
         public char PasswordChar { get { return box.PasswordChar; } set { box.PasswordChar = value; } }

@@ -29,6 +29,8 @@ namespace Telerik.WinControls
         protected virtual void OnClick(EventArgs e) { Click?.Invoke(this, e); }
         internal void RaiseMouseEnter() { IsMouseOver = true; MouseEnter?.Invoke(this, EventArgs.Empty); }
         internal void RaiseMouseLeave() { IsMouseOver = false; MouseLeave?.Invoke(this, EventArgs.Empty); }
+        /// <summary>Whether the Click handlers are code of this form or of a control on it.</summary>
+        internal bool OnForm(Form form) { return form != null && Click != null && Click.GetInvocationList().Any(d => (d.Target as Control)?.FindForm() == form); }
 
         /// <summary>The menu or tool-strip entry that shows this item, made on first use.</summary>
         internal ToolStripItem Strip
@@ -181,8 +183,11 @@ namespace Telerik.WinControls.UI
             if (shown is ToolStripMenuItem m)
                 m.ShortcutKeyDisplayString = string.Join(", ", Shortcuts.Where(k => k.Keys != Keys.None).Select(k => new KeysConverter().ConvertToString(k.Keys)));
         }
+        /// <summary>A click turns IsChecked over before the Click handlers run.</summary>
+        public bool CheckOnClick { get; set; }
         protected override void OnClick(EventArgs e)
         {
+            if (CheckOnClick) IsChecked = !IsChecked;
             base.OnClick(e);
         }
     }
@@ -214,8 +219,8 @@ namespace Telerik.WinControls.UI
 
 
     /// <summary>
-    /// The shortcuts of a menu item. Pressing one in any window of the program clicks the item while it is
-    /// enabled, whether or not its menu is open.
+    /// The shortcuts of a menu item. Pressing one while the item's own form (the form whose code handles its
+    /// Click) is the active window clicks the item while it is enabled, whether or not its menu is open.
     /// </summary>
     public class ShortcutList : Collection<RadShortcut>
     {
@@ -242,7 +247,7 @@ namespace Telerik.WinControls.UI
                 if (m.Msg != 0x100 && m.Msg != 0x104) return false;
                 var pressed = (Keys)(int)m.WParam & Keys.KeyCode | Control.ModifierKeys;
                 RadMenuItem hit;
-                lock (withShortcuts) hit = withShortcuts.FirstOrDefault(i => i.Enabled && i.Shortcuts.Any(k => k.Keys == pressed));
+                lock (withShortcuts) hit = withShortcuts.FirstOrDefault(i => i.Enabled && i.Shortcuts.Any(k => k.Keys == pressed) && i.OnForm(Form.ActiveForm));
                 if (hit == null) return false;
                 hit.PerformClick();
                 return true;

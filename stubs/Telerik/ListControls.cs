@@ -184,6 +184,8 @@ namespace Telerik.WinControls.UI
             Host(combo);
         }
         public RadDropDownListElement DropDownListElement { get; } = new RadDropDownListElement();
+        /// <summary>The real control's size where a layout gives none (a width only leaves this height).</summary>
+        protected override Size DefaultSize { get { return new Size(125, 20); } }
         public event CancelEventHandler PopupOpening;
         protected override int ShownIndex { get { return combo.SelectedIndex; } set { combo.SelectedIndex = value; } }
         public RadDropDownStyle DropDownStyle
@@ -293,7 +295,10 @@ namespace Telerik.WinControls.UI
             list.ItemCheck += (s, e) =>
             {
                 if (syncing) return;
-                if (base.Items[e.Index] is RadCheckedListDataItem item) item.Checked = e.NewValue == CheckState.Checked;
+                if (!(base.Items[e.Index] is RadCheckedListDataItem item)) return;
+                item.Checked = e.NewValue == CheckState.Checked;
+                // The list applies NewValue after this: it shows what the handlers left, also an uncheck made by them.
+                e.NewValue = item.Checked ? CheckState.Checked : CheckState.Unchecked;
             };
             list.SelectedIndexChanged += (s, e) => OnShownSelectionChanged();
             element.Owner = this;
