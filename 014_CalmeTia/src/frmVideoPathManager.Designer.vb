@@ -120,7 +120,7 @@ Partial Class frmVideoPathManager
         Me.llAddVideoPath.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.llAddVideoPath.Font = New System.Drawing.Font("Lato", 11.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.llAddVideoPath.Image = CType(resources.GetObject("llAddVideoPath.Image"), System.Drawing.Image)
-        Me.llAddVideoPath.ImageAlign = System.Drawing.ContentAlignment.MiddleLeft
+        Me.llAddVideoPath.ImageAlign = System.Drawing.ContentAlignment.MiddleRight
         Me.llAddVideoPath.LinkBehavior = System.Windows.Forms.LinkBehavior.HoverUnderline
         Me.llAddVideoPath.LinkColor = System.Drawing.Color.Black
         Me.llAddVideoPath.Location = New System.Drawing.Point(240, 56)
@@ -129,7 +129,7 @@ Partial Class frmVideoPathManager
         Me.llAddVideoPath.TabIndex = 3
         Me.llAddVideoPath.TabStop = True
         Me.llAddVideoPath.Text = "Add"
-        Me.llAddVideoPath.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        Me.llAddVideoPath.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
         '
         'lstVideoPaths
         '
@@ -159,7 +159,7 @@ Partial Class frmVideoPathManager
         Me.llRemoveVideoPath.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.llRemoveVideoPath.Font = New System.Drawing.Font("Lato", 11.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.llRemoveVideoPath.Image = CType(resources.GetObject("llRemoveVideoPath.Image"), System.Drawing.Image)
-        Me.llRemoveVideoPath.ImageAlign = System.Drawing.ContentAlignment.MiddleLeft
+        Me.llRemoveVideoPath.ImageAlign = System.Drawing.ContentAlignment.MiddleRight
         Me.llRemoveVideoPath.LinkBehavior = System.Windows.Forms.LinkBehavior.HoverUnderline
         Me.llRemoveVideoPath.LinkColor = System.Drawing.Color.Black
         Me.llRemoveVideoPath.Location = New System.Drawing.Point(368, 56)
@@ -168,14 +168,14 @@ Partial Class frmVideoPathManager
         Me.llRemoveVideoPath.TabIndex = 5
         Me.llRemoveVideoPath.TabStop = True
         Me.llRemoveVideoPath.Text = "Remove"
-        Me.llRemoveVideoPath.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        Me.llRemoveVideoPath.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
         '
         'llEditVideoPath
         '
         Me.llEditVideoPath.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.llEditVideoPath.Font = New System.Drawing.Font("Lato", 11.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.llEditVideoPath.Image = CType(resources.GetObject("llEditVideoPath.Image"), System.Drawing.Image)
-        Me.llEditVideoPath.ImageAlign = System.Drawing.ContentAlignment.MiddleLeft
+        Me.llEditVideoPath.ImageAlign = System.Drawing.ContentAlignment.MiddleRight
         Me.llEditVideoPath.LinkBehavior = System.Windows.Forms.LinkBehavior.HoverUnderline
         Me.llEditVideoPath.LinkColor = System.Drawing.Color.Black
         Me.llEditVideoPath.Location = New System.Drawing.Point(306, 56)
@@ -184,7 +184,7 @@ Partial Class frmVideoPathManager
         Me.llEditVideoPath.TabIndex = 4
         Me.llEditVideoPath.TabStop = True
         Me.llEditVideoPath.Text = "Edit"
-        Me.llEditVideoPath.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        Me.llEditVideoPath.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
         '
         'lblSearchStatus
         '
