@@ -100,6 +100,8 @@ namespace Telerik.WinControls.UI
         public RadTextBoxElement EditorElement { get; } = new RadTextBoxElement();
         public RadListElement ListElement { get; } = new RadListElement();
         public RadDropDownListPopup Popup { get; } = new RadDropDownListPopup();
+        /// <summary>Unset, the font of the drop-down it belongs to.</summary>
+        public override Font Font { get { return base.Font ?? Owner?.Font; } set { base.Font = value; } }
         public RadListDataItemCollection Items { get { return Owner?.Items; } }
         public int SelectedIndex { get { return Owner?.SelectedIndex ?? -1; } set { if (Owner != null) Owner.SelectedIndex = value; } }
         public RadListDataItem SelectedItem { get { return Owner?.SelectedItem; } set { if (Owner != null) Owner.SelectedItem = value; } }
