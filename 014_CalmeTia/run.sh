@@ -24,8 +24,9 @@ register CalroMex.CalroMexAx "{5C1F7B52-6C0E-4E8B-9C55-2F4C6D1E0A01}" CalroMexSt
 register LorleNia.LorleNiaAx "{5C1F7B52-6C0E-4E8B-9C55-2F4C6D1E0A02}" LorleNiaStandIn.dll
 # The settings the stand-ins need, in CalmeTia's own App.config and User.config (the folder above
 # Application.UserAppDataPath), written only where absent: the sample media as the video path, the
-# database connections (encrypted as Global reads them) at the SQL Server stand-in, the cloud and
-# CalmeTiaAnywhere services and the software-update files at the local stand-ins.
+# database connections (in the form frmConfigDBConnections builds, encrypted as Global reads them) at
+# the SQL Server stand-in, the cloud and CalmeTiaAnywhere services and the software-update files at the
+# local stand-ins.
 # (AssemblyInfo names no company or product: Mono takes the main namespace and the assembly name.)
 CONFIG="${XDG_CONFIG_HOME:-$HOME/.config}/CalmeTia/CalmeTia" MEDIA="$here/sample/Media" csharp -r:System.Xml.dll -r:"$PWD/SYRITRA.dll" >/dev/null <<'EOF'
 using System.IO; using System.Xml;
@@ -47,7 +48,7 @@ Action<string, string, string> set = (file, path, value) => {
 };
 set("App.config", "videoBasePath", Environment.GetEnvironmentVariable("MEDIA") + "|1");
 foreach (var id in new[] { "GamevideoUser", "OfficialDB", "NFL", "SYRITRA" })
-    set("App.config", "Connections/Connection=" + id, new SYRITRA.PritaRex("PLACEHLD").Encrypt("Data Source=127.0.0.1,14330;User ID=sa;Password=StandIn1"));
+    set("App.config", "Connections/Connection=" + id, new SYRITRA.PritaRex("PLACEHLD").Encrypt("Persist Security Info=False;User ID=sa;Password=StandIn1;Initial Catalog=videoanalysis;Server=127.0.0.1,14330;Connect Timeout=10;Packet Size=4096"));
 set("User.config", "Preferences/Cloud/CloudServiceURL", "net.tcp://127.0.0.1:8735/MediaOrganizerService.svc");
 set("User.config", "Preferences/Cloud/CloudDataAPIServiceURL", "http://127.0.0.1:8089/CalmeTiaAnywhere/api/");
 set("User.config", "Preferences/Cloud/CloudDataAPISeasonURL", "http://127.0.0.1:8089/anywhere/currentweek.xml");

@@ -715,11 +715,10 @@ Partial Public Class frmMain
             e.SuppressKeyPress = True
         End If
 
-        ' And binds tighter than Or, so this reads as (Escape in a control whose name starts with
-        ' rtxtSearch) Or (any key in MediaItemName) Or (any key in MediaItemDescription). In those
-        ' two editors every key skips the shortcut handling below, so typing there never triggers
-        ' player actions.
-        If e.KeyCode = Keys.Escape And Strings.Left(Me.ActiveControl.Name, HTLEFT) = "rtxtSearch" Or Me.ActiveControl.Name = "MediaItemName" Or Me.ActiveControl.Name = "MediaItemDescription" Then
+        ' While the search box (a control whose name starts with rtxtSearch), MediaItemName or
+        ' MediaItemDescription has focus, every key skips the shortcut handling below (the search
+        ' keys Ctrl+F, Ctrl+N and Ctrl+B too), so typing there never triggers player actions.
+        If Strings.Left(Me.ActiveControl.Name, HTLEFT) = "rtxtSearch" Or Me.ActiveControl.Name = "MediaItemName" Or Me.ActiveControl.Name = "MediaItemDescription" Then
 
 
         Else

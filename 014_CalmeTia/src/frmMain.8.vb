@@ -450,6 +450,8 @@ Partial Public Class frmMain
 
     Private Sub ShowSearch()
         If Not rtxtSearch.Visible Then
+            ' The panel comes back too: an empty search status (a new play list) or the Else below hid it.
+            rpnlSearch.Visible = True
             rtxtSearch.Visible = True
             btnSearchNext.Visible = True
             btnSearchPrev.Visible = True

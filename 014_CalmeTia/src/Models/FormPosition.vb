@@ -20,14 +20,14 @@ Public Class FormPositions
                 For Each formPositionNode As System.Xml.XmlNode In formPositionNodes
                     Try
                         Dim formPosition As New FormPosition
-                        formPosition.Name = formPositionNode.Attributes.Item("name").Value
-                        formPosition.Left = Convert.ToInt32(formPositionNode.Attributes.Item("left").Value)
-                        formPosition.Top = Convert.ToInt32(formPositionNode.Attributes.Item("top").Value)
-                        formPosition.Width = Convert.ToInt32(formPositionNode.Attributes.Item("width").Value)
-                        formPosition.Height = Convert.ToInt32(formPositionNode.Attributes.Item("height").Value)
+                        formPosition.Name = formPositionNode.Attributes.GetNamedItem("name").Value
+                        formPosition.Left = Convert.ToInt32(formPositionNode.Attributes.GetNamedItem("left").Value)
+                        formPosition.Top = Convert.ToInt32(formPositionNode.Attributes.GetNamedItem("top").Value)
+                        formPosition.Width = Convert.ToInt32(formPositionNode.Attributes.GetNamedItem("width").Value)
+                        formPosition.Height = Convert.ToInt32(formPositionNode.Attributes.GetNamedItem("height").Value)
                         ' Enum.Parse accepts either the name or the number, and the file holds the
                         ' number, e.g. Maximized is stored as "2".
-                        formPosition.WindowState = CType(System.Enum.Parse(GetType(FormWindowState), formPositionNode.Attributes.Item("windowState").Value.ToString()), FormWindowState)
+                        formPosition.WindowState = CType(System.Enum.Parse(GetType(FormWindowState), formPositionNode.Attributes.GetNamedItem("windowState").Value.ToString()), FormWindowState)
                         Dim splittersXmlNode = formPositionNode.SelectNodes("./Splitter")
                         If splittersXmlNode IsNot Nothing Then
                             ParseSplitterPositions(splittersXmlNode, formPosition)
@@ -49,9 +49,9 @@ Public Class FormPositions
         For Each splitterXmlNode As System.Xml.XmlNode In splittersXmlNode
             Try
                 Dim splitterPosition As New SplitterPosition
-                splitterPosition.Name = splitterXmlNode.Attributes.Item("name").Value
-                splitterPosition.Width = Convert.ToInt32(splitterXmlNode.Attributes.Item("width").Value)
-                splitterPosition.Height = Convert.ToInt32(splitterXmlNode.Attributes.Item("height").Value)
+                splitterPosition.Name = splitterXmlNode.Attributes.GetNamedItem("name").Value
+                splitterPosition.Width = Convert.ToInt32(splitterXmlNode.Attributes.GetNamedItem("width").Value)
+                splitterPosition.Height = Convert.ToInt32(splitterXmlNode.Attributes.GetNamedItem("height").Value)
                 formPosition.Splitters.Add(splitterPosition)
             Catch ex As Exception
                 SYRITRALogging.Debug(String.Format("Error parsing form position for {0}", splitterXmlNode.ToString), ex)
@@ -168,6 +168,9 @@ Public Class FormPositions
                 SaveFormPosition(pos)
             Else
                 Dim windowBounds = Screen.FromControl(form).Bounds
+                ' Manual keeps the saved location: Mono centres a form after its Load handlers (where
+                ' this runs) when StartPosition says so.
+                form.StartPosition = FormStartPosition.Manual
                 form.Left = pos.Left
                 form.Top = pos.Top
                 form.Width = pos.Width
