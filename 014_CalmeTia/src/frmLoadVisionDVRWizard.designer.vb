@@ -48,6 +48,7 @@ Partial Class frmLoadVisionDVRWizard
         Me.btnCancel = New System.Windows.Forms.Button()
         Me.btnNext = New System.Windows.Forms.Button()
         Me.btnBack = New System.Windows.Forms.Button()
+        Me.CalroMex = New AxCalroMex.AxCalroMexAx()
         CType(Me.rlblLine1, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.rlblDialogTitle, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.rbtnClose, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -62,6 +63,7 @@ Partial Class frmLoadVisionDVRWizard
         CType(Me.Panel1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.Panel1.SuspendLayout()
         CType(Me.txtRecordingsPath, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.CalroMex, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
         'rlblLine1
@@ -304,6 +306,14 @@ Partial Class frmLoadVisionDVRWizard
         Me.btnBack.Text = "Back"
         Me.btnBack.UseVisualStyleBackColor = False
         '
+        'CalroMex
+        '
+        Me.CalroMex.Location = New System.Drawing.Point(12, 57)
+        Me.CalroMex.Name = "CalroMex"
+        Me.CalroMex.Size = New System.Drawing.Size(516, 327)
+        Me.CalroMex.TabIndex = 27
+        Me.CalroMex.TabStop = False
+        '
         'frmLoadVisionDVRWizard
         '
         Me.AcceptButton = Me.btnNext
@@ -317,6 +327,7 @@ Partial Class frmLoadVisionDVRWizard
         Me.Controls.Add(Me.Panel3)
         Me.Controls.Add(Me.Panel2)
         Me.Controls.Add(Me.Panel1)
+        Me.Controls.Add(Me.CalroMex)
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.Name = "frmLoadVisionDVRWizard"
         Me.ShowInTaskbar = False
@@ -348,6 +359,7 @@ Partial Class frmLoadVisionDVRWizard
         Me.Panel1.ResumeLayout(False)
         Me.Panel1.PerformLayout()
         CType(Me.txtRecordingsPath, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.CalroMex, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
         Me.PerformLayout()
 

@@ -2,7 +2,10 @@
 // It decodes and renders nothing: it keeps the player's state (media list, current media, position,
 // play rate, overlay, captions and settings), moves the position while playing, raises MediaAtEnd /
 // MediaAtStart at the ends and Initialized once its window exists, and draws a blank frame with the
-// media name and position. Every media has the same nominal length and frame rate.
+// media name and position. Every media has the same nominal length and frame rate. Full screen shows
+// the frame, with the top and bottom texts, in a borderless window over the FullScreenMonitor screen;
+// keys pressed there go to the player's own form. It reports colour-level adjustment and hardware
+// acceleration as available and keeps the ColorLevel and Accelerate flags it is given.
 #pragma warning disable 67 // Pulse, Message, Metadata and MediaPausedInternally have no source here
 
 namespace CalroMexStandIn
@@ -33,7 +36,7 @@ namespace CalroMexStandIn
         private int duration;
         private double position;
         private double playRate;
-        private bool fullScreen;
+        private Form fullScreenWindow;
         private bool initialized;
         private Bitmap overlay;
         private Font topFont = new Font(FontFamily.GenericSansSerif, 14);
@@ -337,12 +340,56 @@ namespace CalroMexStandIn
 
         public bool FullScreen
         {
-            get { return fullScreen; }
+            get { return fullScreenWindow != null; }
             set
             {
-                if (fullScreen == value) return;
-                fullScreen = value;
+                if (FullScreen == value) return;
+                if (value)
+                {
+                    fullScreenWindow = new FullScreenWindow(this);
+                    fullScreenWindow.Show();
+                }
+                else
+                {
+                    fullScreenWindow.Dispose();
+                    fullScreenWindow = null;
+                    if (FindForm() != null) FindForm().Activate();
+                }
                 if (FullScreenVisibilityChanged != null) FullScreenVisibilityChanged(value);
+            }
+        }
+
+        /// <summary>
+        /// The frame over the whole FullScreenMonitor screen, with the top and bottom texts. Its keys
+        /// go through the player, so the form that holds the player sees them as its own.
+        /// </summary>
+        private sealed class FullScreenWindow : Form
+        {
+            private readonly CalroMexAxStandIn player;
+            private readonly Timer repaint = new Timer { Interval = 33 };
+
+            public FullScreenWindow(CalroMexAxStandIn player)
+            {
+                this.player = player;
+                FormBorderStyle = FormBorderStyle.None;
+                StartPosition = FormStartPosition.Manual;
+                Bounds = Screen.AllScreens[player.FullScreenMonitor].Bounds;
+                ShowInTaskbar = false;
+                TopMost = true;
+                BackColor = Color.Black;
+                DoubleBuffered = true;
+                repaint.Tick += (sender, e) => Invalidate();
+                repaint.Start();
+            }
+
+            protected override void OnPaint(PaintEventArgs e) { player.Draw(e.Graphics, ClientRectangle, true); }
+
+            protected override bool ProcessKeyMessage(ref Message m) { return player.ProcessKeyMessage(ref m); }
+
+            protected override void Dispose(bool disposing)
+            {
+                if (disposing) repaint.Dispose();
+                base.Dispose(disposing);
             }
         }
 
@@ -356,9 +403,9 @@ namespace CalroMexStandIn
         public int VideoPreferredDisplayHeight { get { return VideoNativeHeight; } }
         public int VideoAspectRatioWidth { get { return 16; } }
         public int VideoAspectRatioHeight { get { return 9; } }
-        public bool VideoHardwareAccelerationAvailable { get { return false; } }
+        public bool VideoHardwareAccelerationAvailable { get { return true; } }
         public bool CPUSupportsVideoAcceleration { get { return false; } }
-        public bool CanAdjustColorLevel { get { return false; } }
+        public bool CanAdjustColorLevel { get { return true; } }
         public VideoRenderer VideoRenderer { get { return VideoRenderer.GDI; } }
         public AudioRenderer AudioRenderer { get { return AudioRenderer.UnknownAudioRenderer; } }
         public VideoType CurrentVideoType { get { return VideoType.UNKNOWN_VIDEO; } }
@@ -435,7 +482,7 @@ namespace CalroMexStandIn
         private Bitmap Frame()
         {
             Bitmap frame = new Bitmap(VideoNativeWidth, VideoNativeHeight);
-            using (Graphics g = Graphics.FromImage(frame)) Draw(g, new Rectangle(Point.Empty, frame.Size));
+            using (Graphics g = Graphics.FromImage(frame)) Draw(g, new Rectangle(Point.Empty, frame.Size), false);
             return frame;
         }
 
@@ -448,17 +495,20 @@ namespace CalroMexStandIn
             }
         }
 
-        private void Draw(Graphics g, Rectangle area)
+        /// <summary>
+        /// The top and bottom texts are drawn only in full screen.
+        /// </summary>
+        private void Draw(Graphics g, Rectangle area, bool texts)
         {
             g.FillRectangle(Brushes.Black, area);
             if (OverlayEnabled && overlay != null) g.DrawImage(overlay, area);
             StringFormat centre = new StringFormat { Alignment = StringAlignment.Center, LineAlignment = StringAlignment.Center };
             if (currentMedia.Length != 0)
                 g.DrawString(Path.GetFileName(currentMedia) + "\n" + PositionSMPTE + "  (frame " + Position + " of " + duration + ")", Font, Brushes.Gray, area, centre);
-            if (TopVisible && !string.IsNullOrEmpty(TopText))
+            if (texts && TopVisible && !string.IsNullOrEmpty(TopText))
                 using (Brush brush = new SolidBrush(ColorTranslator.FromOle((int)TopForeColor)))
                     g.DrawString(TopText, topFont, brush, new RectangleF(area.X, area.Y, area.Width, Math.Max(TopSize, topFont.Height)), new StringFormat { Alignment = StringAlignment.Center });
-            if (!string.IsNullOrEmpty(BottomText))
+            if (texts && !string.IsNullOrEmpty(BottomText))
                 using (Brush brush = new SolidBrush(ColorTranslator.FromOle((int)BottomForeColor)))
                     g.DrawString(BottomText, bottomFont, brush, new RectangleF(area.X, area.Bottom - Math.Max(BottomSize, bottomFont.Height), area.Width, Math.Max(BottomSize, bottomFont.Height)),
                         new StringFormat { Alignment = (StringAlignment)BottomTextAlignment });
@@ -466,7 +516,7 @@ namespace CalroMexStandIn
 
         protected override void OnPaint(PaintEventArgs e)
         {
-            Draw(e.Graphics, ClientRectangle);
+            Draw(e.Graphics, ClientRectangle, false);
         }
 
         protected override void OnHandleCreated(EventArgs e)
