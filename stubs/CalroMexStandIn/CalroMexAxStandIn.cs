@@ -353,7 +353,6 @@ namespace CalroMexStandIn
                 {
                     fullScreenWindow.Dispose();
                     fullScreenWindow = null;
-                    if (FindForm() != null) FindForm().Activate();
                 }
                 if (FullScreenVisibilityChanged != null) FullScreenVisibilityChanged(value);
             }
