@@ -141,7 +141,14 @@ namespace Telerik.WinControls.UI
         public void SelectAll() { box.SelectAll(); }
     }
 
-    public class RadTextBoxControl : RadTextBox { }
+    /// <summary>
+    /// The real control is itself the focused control; here its inner box takes its name, so the form's ActiveControl
+    /// answers to that name while the user types in it.
+    /// </summary>
+    public class RadTextBoxControl : RadTextBox
+    {
+        protected override void OnParentChanged(EventArgs e) { box.Name = Name; base.OnParentChanged(e); }
+    }
 
     /// <summary>A plain container.</summary>
     public class RadPanel : RadControl

@@ -1,7 +1,7 @@
 Imports System.Reflection
 Imports Microsoft.Win32
 
-' frmMain is a window of the one UI thread: the tests that open it run one after another.
+' frmMain is a window of the one UI thread, and the tests set the process-wide XDG_CONFIG_HOME: one at a time.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 Public Class MenuCheckTests

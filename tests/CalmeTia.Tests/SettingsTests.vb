@@ -1,9 +1,6 @@
 Imports System.Reflection
 Imports Microsoft.Win32
 
-' Both tests set the process-wide XDG_CONFIG_HOME, as MainWindowTests does: one at a time.
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
-
 Public Class SettingsTests
 
     Private Const Hidden As BindingFlags = BindingFlags.Static Or BindingFlags.Instance Or BindingFlags.NonPublic
@@ -44,10 +41,9 @@ Public Class SettingsTests
 
     ''' <summary>
     ''' Keys typed in the title-bar search box go into the search term: none runs its player shortcut
-    ''' ('S' is slow motion). Skipped while the Telerik stand-in's RadTextBoxControl passes its focus to
-    ''' an unnamed hosted TextBox, which the form then reports as its ActiveControl instead of rtxtSearch.
+    ''' ('S' is slow motion).
     ''' </summary>
-    <Fact(Skip:="The Telerik stand-in reports its hosted TextBox, not rtxtSearch, as the form's ActiveControl")>
+    <Fact>
     Public Sub KeysTypedInSearchBoxRunNoShortcut()
         ' The start of the main window as MainWindowTests makes it: player and hub stand-ins registered,
         ' no start-up warnings, the HTTP listener on a free port.
