@@ -114,8 +114,8 @@ Partial Class frmMain
 
         'rpbxSearch
         Me.rpbxSearch.Name = "rpbxSearch"
-        Me.rpbxSearch.Dock = DockStyle.Right
-        Me.rpbxSearch.Width = 24
+        Me.rpbxSearch.Size = New Size(24, 24)
+        Me.rpbxSearch.Margin = New Padding(3, 10, 3, 0)
         'lblTitle
         Me.lblTitle.Name = "lblTitle"
         Me.lblTitle.Text = "CalmeTia"
@@ -487,12 +487,12 @@ Partial Class frmMain
         Me.flPnlMenu.Controls.Add(Me.llCapture)
         Me.flPnlMenu.Controls.Add(Me.llTools)
         Me.flPnlMenu.Controls.Add(Me.llHelp)
+        Me.flPnlSearch.Controls.Add(Me.rpbxSearch)
         Me.flPnlSearch.Controls.Add(Me.rpnlSearch)
         Me.flPnlSearch.Controls.Add(Me.btnSearchPrev)
         Me.flPnlSearch.Controls.Add(Me.btnSearchNext)
         Me.flPnlSearch.Controls.Add(Me.lblSearchStatus)
         Me.rpnlSearch.Controls.Add(Me.rtxtSearch)
-        Me.rpnlSearch.Controls.Add(Me.rpbxSearch)
         Me.pnlControlButtons.Controls.Add(Me.btnMinimize)
         Me.pnlControlButtons.Controls.Add(Me.btnMaximize)
         Me.pnlControlButtons.Controls.Add(Me.rbtnClose)
