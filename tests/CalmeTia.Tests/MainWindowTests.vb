@@ -4,45 +4,55 @@ Imports Microsoft.Win32
 Public Class MainWindowTests
 
     ''' <summary>
-    ''' As SplashScreen1's timer does: a frmMain that knows its splash, shown; its Load runs the
-    ''' start-up (defaults, player, presentation mode, leagues) and the window comes up with its
-    ''' play selector, status bar and menus.
+    ''' As SplashScreen1's timer starts it: a frmMain that knows its splash, shown, after its Load has run.
+    ''' The player and remote-hub stand-ins are registered where GetDllVersions looks them up. The config
+    ''' folder is the test's own (other test hosts share the default one), holding the User.config a user
+    ''' would have after answering the start-up warnings (network speed, monitor refresh rate: they depend
+    ''' on the machine) "don't show on startup", so that their modal box does not stop the test; the HTTP
+    ''' listener is on a port free now, as tests run side by side.
     ''' </summary>
-    <Fact>
-    Public Sub SplashScreenOpensMainWindowWithItsControls()
-        ' The player and remote-hub stand-ins, registered where GetDllVersions looks them up.
+    Friend Shared Function StartMainWindow(configName As String) As CalmeTia.frmMain
         For Each stub In {({"CalroMex.CalroMexAx", "{5C1F7B52-6C0E-4E8B-9C55-2F4C6D1E0A01}", "CalroMexStandIn.dll"}),
                           ({"LorleNia.LorleNiaAx", "{5C1F7B52-6C0E-4E8B-9C55-2F4C6D1E0A02}", "LorleNiaStandIn.dll"})}
             Registry.SetValue("HKEY_CLASSES_ROOT\" & stub(0) & "\CLSID", "", stub(1))
             Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Classes\CLSID\" & stub(1) & "\InprocServer32", "",
                               IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, stub(2)))
         Next
-
-        ' A config folder of the test's own (other test hosts share the default one), holding the
-        ' User.config a user would have after answering the start-up warnings (network speed,
-        ' monitor refresh rate: they depend on the machine) "don't show on startup", so that their
-        ' modal box does not stop the test; the HTTP listener on a port free now, as tests run side by side.
-        Dim configHome As String = IO.Path.Combine(IO.Path.GetTempPath(), "CalmeTia.Tests", "config")
+        Dim configHome As String = IO.Path.Combine(IO.Path.GetTempPath(), "CalmeTia.Tests", configName)
         If IO.Directory.Exists(configHome) Then IO.Directory.Delete(configHome, True)
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", configHome)
         Dim freePort As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
         freePort.Start()
         Dim port As Integer = CType(freePort.LocalEndpoint, Net.IPEndPoint).Port
         freePort.Stop()
-        Dim configFolder As String = IO.Path.GetDirectoryName(Application.UserAppDataPath)
-        IO.File.WriteAllText(IO.Path.Combine(configFolder, "User.config"),
+        IO.File.WriteAllText(UserConfig(),
             "<configuration><appsettings><ShowWarningsOnStartup value=""False"" />" &
             "<Preferences><Messaging><HTTPListenerPort value=""" & port & """ /></Messaging></Preferences></appsettings></configuration>")
 
-        Dim splash As New CalmeTia.SplashScreen1()
         Dim main As New CalmeTia.frmMain()
-        GetType(CalmeTia.frmMain).GetField("SplashScreen", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(main, splash)
+        GetType(CalmeTia.frmMain).GetField("SplashScreen", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(main, New CalmeTia.SplashScreen1())
         main.Show()
         Dim until As Date = Date.Now.AddSeconds(5)
         While Date.Now < until
             Application.DoEvents()
             Threading.Thread.Sleep(20)
         End While
+        Return main
+    End Function
+
+    ''' <summary>The User.config of the current config folder.</summary>
+    Friend Shared Function UserConfig() As String
+        Return IO.Path.Combine(IO.Path.GetDirectoryName(Application.UserAppDataPath), "User.config")
+    End Function
+
+    ''' <summary>
+    ''' As SplashScreen1's timer does: a frmMain that knows its splash, shown; its Load runs the
+    ''' start-up (defaults, player, presentation mode, leagues) and the window comes up with its
+    ''' play selector, status bar and menus.
+    ''' </summary>
+    <Fact>
+    Public Sub SplashScreenOpensMainWindowWithItsControls()
+        Dim main = StartMainWindow("config")
 
         Assert.True(main.Visible)
         Dim selector As Control = main.Controls.Find("ucPlaySelector", True).Single()

@@ -1,5 +1,4 @@
 Imports System.Reflection
-Imports Microsoft.Win32
 
 Public Class SettingsTests
 
@@ -45,29 +44,7 @@ Public Class SettingsTests
     ''' </summary>
     <Fact>
     Public Sub KeysTypedInSearchBoxRunNoShortcut()
-        ' The start of the main window as MainWindowTests makes it: player and hub stand-ins registered,
-        ' no start-up warnings, the HTTP listener on a free port.
-        For Each stub In {({"CalroMex.CalroMexAx", "{5C1F7B52-6C0E-4E8B-9C55-2F4C6D1E0A01}", "CalroMexStandIn.dll"}),
-                          ({"LorleNia.LorleNiaAx", "{5C1F7B52-6C0E-4E8B-9C55-2F4C6D1E0A02}", "LorleNiaStandIn.dll"})}
-            Registry.SetValue("HKEY_CLASSES_ROOT\" & stub(0) & "\CLSID", "", stub(1))
-            Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Classes\CLSID\" & stub(1) & "\InprocServer32", "",
-                              IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, stub(2)))
-        Next
-        Dim freePort As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        freePort.Start()
-        Dim port As Integer = CType(freePort.LocalEndpoint, Net.IPEndPoint).Port
-        freePort.Stop()
-        IO.File.WriteAllText(FreshConfig("search"),
-            "<configuration><appsettings><ShowWarningsOnStartup value=""False"" />" &
-            "<Preferences><Messaging><HTTPListenerPort value=""" & port & """ /></Messaging></Preferences></appsettings></configuration>")
-        Dim main As New CalmeTia.frmMain()
-        GetType(CalmeTia.frmMain).GetField("SplashScreen", Hidden).SetValue(main, New CalmeTia.SplashScreen1())
-        main.Show()
-        Dim until As Date = Date.Now.AddSeconds(5)
-        While Date.Now < until
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        End While
+        Dim main = MainWindowTests.StartMainWindow("search")
 
         main.ActiveControl = main.Controls.Find("rtxtSearch", True)(0)
         GetType(CalmeTia.frmMain).GetMethod("HandleKeyDown", Hidden).Invoke(main, {New KeyEventArgs(Keys.S)})
