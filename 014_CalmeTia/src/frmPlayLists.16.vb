@@ -68,9 +68,9 @@ Partial Public Class frmPlayLists
                 End Try
             Next
 
-            ' When no drive is labelled "NFL MEDIA", files go under C:\Media\.
+            ' When no drive is labelled "NFL MEDIA", files go under the cloud download path (C:\Media by default).
             If strDestFolder = "" Then
-                strDestFolder = "C:\Media\"
+                strDestFolder = gCloudVideoDownloadPath
             End If
 
             Dim iItemCount As Integer = 0
@@ -415,7 +415,7 @@ Partial Public Class frmPlayLists
             Next
 
             If strDestFolder = "" Then
-                strDestFolder = "C:\Media\"
+                strDestFolder = gCloudVideoDownloadPath
             End If
 
             Dim iItemCount As Integer = 0

@@ -264,7 +264,7 @@ Partial Class frmPlayLists
     ''' <summary>
     ''' Reassigning this field moves its Handles subscriptions to the new download manager form.
     ''' </summary>
-    Private WithEvents mFrmDownloadManager As frmCloudDownloadManager
+    Private WithEvents mFrmDownloadManager As New frmCloudDownloadManager
 
     Private mQueueingCloudDownloads As Boolean
 

@@ -121,7 +121,9 @@ namespace MediaOrganizerServiceStandIn
             }
             var clip = (VideoClip)item;
             ws.MediaTypeID = (int)(item is Play ? MediaType.Play : MediaType.VideoClip);
-            ws.RelativePath = clip.RelativePath;
+            // The cloud keeps a clip's file under its relative path without the extension; the client adds the
+            // extension it finds in the store (.mp4, .mpg, ...) to fetch it.
+            ws.RelativePath = System.IO.Path.ChangeExtension(clip.RelativePath, null);
             ws.MarkIn = clip.MarkIn;
             ws.MarkOut = clip.MarkOut;
             ws.Duration = clip.Duration;

@@ -20,7 +20,7 @@ Namespace UserControls
         ''' Media items created by the last add of a single play; cleared only when exactly one play
         ''' is added.
         ''' </summary>
-        Private taggedMediaItems As ArrayList
+        Private taggedMediaItems As New ArrayList
 
 #End Region
 

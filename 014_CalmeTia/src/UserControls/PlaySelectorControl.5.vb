@@ -216,7 +216,7 @@ Namespace UserControls
                 For Each play As Play In ucPlayList.SelectedPlays
                     For Each vidClip As VideoClip In play.VideoClips
                         ' skip if videoclip is not a video clip object or its camera angle is not selected
-                        If vidClip.RelativePath = "" Or Not IsVideoClipSelected(vidClip) Then
+                        If vidClip.RelativePath = "" OrElse Not IsVideoClipSelected(vidClip) Then
                             Continue For
                         End If
                         mediafilefullpath = ""
