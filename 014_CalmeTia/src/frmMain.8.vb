@@ -400,8 +400,9 @@ Partial Public Class frmMain
                 mouseDownTime = DateTime.Now
                 ' Releasing capture and sending WM_NCLBUTTONDOWN with HTCAPTION makes Windows
                 ' treat the press as a title-bar drag, so the native move loop moves the form.
-                ReleaseCapture()
-                SendMessage(Handle, WM_NCLBUTTONDOWN, HT_CAPTION, New IntPtr(0))
+                Capture = False
+                Dim captionPress As Message = Message.Create(Handle, WM_NCLBUTTONDOWN, New IntPtr(HT_CAPTION), IntPtr.Zero)
+                WndProc(captionPress)
             End If
         End If
     End Sub

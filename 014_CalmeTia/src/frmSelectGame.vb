@@ -1249,8 +1249,9 @@ Partial Class frmSelectGame
     ''' </summary>
     Private Sub StartWindowMove(mouseEvent As MouseEventArgs)
         If mouseEvent.Y <= PseudoTitleHeight Then
-            ReleaseCapture()
-            SendMessage(Me.Handle, WM_NCLBUTTONDOWN, HT_CAPTION, 0)
+            Capture = False
+            Dim captionPress As Message = Message.Create(Me.Handle, WM_NCLBUTTONDOWN, New IntPtr(HT_CAPTION), IntPtr.Zero)
+            WndProc(captionPress)
         End If
     End Sub
 

@@ -217,8 +217,9 @@ Public Class VisionDialogFormBase
         If mouseEvent.Y <= PseudoTitleHeight Then
             ' Mouse capture is released first so Windows handles the faked caption press and runs
             ' its own move loop.
-            ReleaseCapture()
-            SendMessage(Me.Handle, WM_NCLBUTTONDOWN, HT_CAPTION, 0)
+            Capture = False
+            Dim captionPress As Message = Message.Create(Me.Handle, WM_NCLBUTTONDOWN, New IntPtr(HT_CAPTION), IntPtr.Zero)
+            WndProc(captionPress)
         End If
 
         ' Double-click toggles maximize only inside the top 54 pixels and only when sizable.
