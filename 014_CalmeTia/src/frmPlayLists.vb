@@ -192,7 +192,7 @@ Partial Class frmPlayLists
     Private invalidChars() As Char = System.IO.Path.GetInvalidFileNameChars
     ' end mod 20250512
 
-    Private taggedMediaItems As ArrayList
+    Private taggedMediaItems As New ArrayList
 
     ''' <summary>
     ''' This is typed as the interface so any INotifier implementation fits. It stays Nothing until
