@@ -94,8 +94,9 @@ BEGIN
 		u.isgroup, coalesce(u.rootmediaitemid, 0) AS rootmediaitemid FROM usergroups u WHERE u.usergroupid = userid OR u.name = username;
 END $$;
 
--- A new user gets its Root playlist, with every right allowed to itself, and a Recycle Bin and a
--- My Clipboard (where CalmeTia takes playlists offline and receives what is sent) in it.
+-- A new user gets its Root playlist, with every right allowed to itself, and a Recycle Bin, a
+-- My Clipboard (where CalmeTia takes playlists offline and receives what is sent) and a My Playlists
+-- (where cloud playlists are downloaded to) in it.
 CREATE FUNCTION p_saveuser(INOUT userid int, name text, description text, isgroup boolean, isactive boolean, changeduserid int, INOUT errorcode int)
 LANGUAGE plpgsql AS $$
 #variable_conflict use_variable
@@ -118,6 +119,7 @@ BEGIN
 			VALUES (root, userid, 1, 1, 1, 1, 1);
 		INSERT INTO mediaitems (mediatypeid, name, parentid, createdby, issystem) VALUES (1, 'Recycle Bin', root, userid, true);
 		INSERT INTO mediaitems (mediatypeid, name, parentid, createdby, issystem) VALUES (1, 'My Clipboard', root, userid, true);
+		INSERT INTO mediaitems (mediatypeid, name, parentid, createdby) VALUES (1, 'My Playlists', root, userid);
 		UPDATE usergroups u SET rootmediaitemid = root WHERE u.usergroupid = userid;
 	END IF;
 END $$;
