@@ -48,6 +48,7 @@ Partial Class frmAddToPlaylist
         Me.cMnuPlaylist.Items.Add(Me.cMnuNewPlaylist)
         Me.cMnuPlaylist.Items.Add(Me.cMnuRefreshPlaylist)
         Me.ClientSize = New Size(324, 420)
+        Me.Name = "frmAddToPlaylist"
         Me.StartPosition = FormStartPosition.CenterParent
         Me.ShowInTaskbar = False
         Me.AcceptButton = Me.btnOK

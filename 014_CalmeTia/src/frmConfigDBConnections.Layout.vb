@@ -99,6 +99,8 @@ Partial Class frmConfigDBConnections
         flow.Controls.Add(Me.btnSave)
         flow.Controls.Add(Me.btnClose)
         Me.ClientSize = New Size(420, 520)
+        Me.rlblDialogTitle.Text = "Configure DB Connections"
+        Me.Name = "frmConfigDBConnections"
         Me.Text = "Configure DB Connections"
         Me.ShowInTaskbar = False
     End Sub

@@ -567,6 +567,7 @@ Partial Class frmMain
         Me.ClientSize = New Size(1280, 800)
         Me.FormBorderStyle = FormBorderStyle.None
         Me.StartPosition = FormStartPosition.CenterScreen
+        Me.Name = "frmMain"
         Me.Text = "CalmeTia"
         Me.BackColor = Color.FromArgb(37, 37, 38)
         Me.KeyPreview = True

@@ -663,6 +663,8 @@ Partial Class frmPlayLists
         Me.cbddPlaylistImport.Items.Add(Me.rmnuPlaylistImportXml)
         Me.cbddPlaylistImport.Items.Add(Me.rmnuPlaylistImportTxt)
         Me.ClientSize = New Size(1000, 640)
+        Me.rlblDialogTitle.Text = "Playlists"
+        Me.Name = "frmPlayLists"
         Me.Text = "Playlists"
         Me.ShowInTaskbar = False
     End Sub

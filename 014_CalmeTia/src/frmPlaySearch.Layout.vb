@@ -384,6 +384,7 @@ Partial Class frmPlaySearch
         ' The docked command bar, pages and Apply sit below the dialog's title line.
         Me.Padding = New Padding(0, 42, 0, 0)
         Me.ClientSize = New Size(720, 640)
+        Me.Name = "frmPlaySearch"
         Me.Text = "Play Search"
         Me.ShowInTaskbar = False
     End Sub

@@ -106,6 +106,7 @@ Partial Class frmSelectGame
         Me.Controls.Add(pnlBottom)
         Me.ClientSize = New Size(648, 480)
         Me.StartPosition = FormStartPosition.CenterParent
+        Me.Name = "frmSelectGame"
         Me.Text = "Select Game"
         Me.ShowInTaskbar = False
     End Sub
