@@ -61,8 +61,11 @@ namespace Telerik.WinControls.UI
         protected override void InsertItem(int index, RadListDataItem item)
         {
             item.Owner = this;
+            var selected = (Control as RadDropDownList)?.SelectedItem;
             base.InsertItem(index, item);
             Target?.Insert(index, item);
+            // A drop-down keeps its selected item; Mono's ComboBox keeps the selected index on an insert.
+            if (selected != null && Control.SelectedItem != selected) Control.SelectedItem = selected;
             Added?.Invoke(item);
         }
         protected override void SetItem(int index, RadListDataItem item)
@@ -74,9 +77,12 @@ namespace Telerik.WinControls.UI
         }
         protected override void RemoveItem(int index)
         {
+            var selected = (Control as RadDropDownList)?.SelectedItem;
             this[index].Owner = null;
             base.RemoveItem(index);
             Target?.RemoveAt(index);
+            // On a removal before it, Mono's ComboBox keeps the item but shows the text of the one before.
+            if (selected != null && Control.SelectedItem == selected) Control.Text = selected.Text;
         }
         protected override void ClearItems()
         {
