@@ -5,7 +5,8 @@
 // media name and position. Every media has the same nominal length and frame rate. Full screen shows
 // the frame, with the top and bottom texts, in a borderless window over the FullScreenMonitor screen;
 // keys pressed there go to the player's own form. It reports colour-level adjustment and hardware
-// acceleration as available and keeps the ColorLevel and Accelerate flags it is given.
+// acceleration as available and keeps the ColorLevel and Accelerate flags it is given. As the control
+// did through COM, it logs and drops an exception that a handler of its events throws.
 #pragma warning disable 67 // Pulse, Message, Metadata and MediaPausedInternally have no source here
 
 namespace CalroMexStandIn
@@ -73,6 +74,12 @@ namespace CalroMexStandIn
         event _ICalroMexAxEvents_MouseMoveEventHandler _ICalroMexAxEvents_Event.MouseMove { add { mouseMove += value; } remove { mouseMove -= value; } }
         event _ICalroMexAxEvents_MouseEnterEventHandler _ICalroMexAxEvents_Event.MouseEnter { add { mouseEnter += value; } remove { mouseEnter -= value; } }
         event _ICalroMexAxEvents_MouseLeaveEventHandler _ICalroMexAxEvents_Event.MouseLeave { add { mouseLeave += value; } remove { mouseLeave -= value; } }
+
+        private static void Raise(Delegate handler, params object[] args)
+        {
+            try { if (handler != null) handler.DynamicInvoke(args); }
+            catch (System.Reflection.TargetInvocationException ex) { Console.Error.WriteLine("CalroMexAx: event handler failed: " + ex.InnerException); }
+        }
 
         // Media list and current media
 
@@ -175,13 +182,13 @@ namespace CalroMexStandIn
             {
                 position = duration - 1;
                 Play(0);
-                if (MediaAtEnd != null) MediaAtEnd();
+                Raise(MediaAtEnd);
             }
             else if (next <= 0)
             {
                 position = 0;
                 Play(0);
-                if (MediaAtStart != null) MediaAtStart();
+                Raise(MediaAtStart);
             }
             else
             {
@@ -354,7 +361,7 @@ namespace CalroMexStandIn
                     fullScreenWindow.Dispose();
                     fullScreenWindow = null;
                 }
-                if (FullScreenVisibilityChanged != null) FullScreenVisibilityChanged(value);
+                Raise(FullScreenVisibilityChanged, value);
             }
         }
 
@@ -523,7 +530,7 @@ namespace CalroMexStandIn
             base.OnHandleCreated(e);
             if (initialized) return;
             initialized = true;
-            BeginInvoke(new MethodInvoker(() => { if (Initialized != null) Initialized(); }));
+            BeginInvoke(new MethodInvoker(() => Raise(Initialized)));
         }
 
         // Mouse events as the player reports them: buttons, position and the size of the picture.
@@ -542,37 +549,37 @@ namespace CalroMexStandIn
         protected override void OnMouseDown(MouseEventArgs e)
         {
             base.OnMouseDown(e);
-            if (MouseButtonDown != null) MouseButtonDown(MouseKeysOf(e.Button), e.X, e.Y, Width, Height);
+            Raise(MouseButtonDown, MouseKeysOf(e.Button), e.X, e.Y, Width, Height);
         }
 
         protected override void OnMouseUp(MouseEventArgs e)
         {
             base.OnMouseUp(e);
-            if (MouseButtonUp != null) MouseButtonUp(MouseKeysOf(e.Button), e.X, e.Y, Width, Height);
+            Raise(MouseButtonUp, MouseKeysOf(e.Button), e.X, e.Y, Width, Height);
         }
 
         protected override void OnMouseDoubleClick(MouseEventArgs e)
         {
             base.OnMouseDoubleClick(e);
-            if (MouseDblClk != null) MouseDblClk(MouseKeysOf(e.Button), e.X, e.Y, Width, Height);
+            Raise(MouseDblClk, MouseKeysOf(e.Button), e.X, e.Y, Width, Height);
         }
 
         protected override void OnMouseMove(MouseEventArgs e)
         {
             base.OnMouseMove(e);
-            if (mouseMove != null) mouseMove(MouseKeysOf(e.Button), e.X, e.Y, Width, Height);
+            Raise(mouseMove, MouseKeysOf(e.Button), e.X, e.Y, Width, Height);
         }
 
         protected override void OnMouseEnter(EventArgs e)
         {
             base.OnMouseEnter(e);
-            if (mouseEnter != null) mouseEnter();
+            Raise(mouseEnter);
         }
 
         protected override void OnMouseLeave(EventArgs e)
         {
             base.OnMouseLeave(e);
-            if (mouseLeave != null) mouseLeave();
+            Raise(mouseLeave);
         }
 
         protected override void Dispose(bool disposing)
