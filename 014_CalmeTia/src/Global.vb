@@ -1009,7 +1009,7 @@ Module [Global]
                             'Removed delimeted presented by @ to allow DB comparison with the path
                             'Pass the complete file path without the @ for file existance check and Substring it in the file playing area
                             'To locate the playlist item be passing the complete file path to the update playlist items
-                            temp = Replace(fullPath.ToLower, .Path.ToLower, "")
+                            temp = Replace(fullPath, .Path, "", , , CompareMethod.Text)
 
                             If Left(temp, 1) = "\" Or Left(temp, 1) = "/" Then
                                 temp = temp.Substring(1, temp.Length - 1)

@@ -114,14 +114,15 @@ Public Class PresentationTests
 
     ''' <summary>
     ''' An attendee on 127.0.0.2 registers with a presenter on 127.0.0.1 (each takes its address
-    ''' from the CollaborationIPAddress setting), then follows the presenter's clip, found under
-    ''' its own video path by the relative path, and its play rate and position.
+    ''' from the CollaborationIPAddress setting) while the presenter plays, gets the presenter's clip,
+    ''' found under its own video path by the relative path in its own case, then follows its play
+    ''' rate and position.
     ''' </summary>
     <Fact>
     Public Sub AttendeeFollowsThePresenter()
         Dim videos As String = IO.Path.Combine(IO.Path.GetTempPath(), "CalmeTia.Tools.Tests")
-        IO.Directory.CreateDirectory(IO.Path.Combine(videos, "game"))
-        Dim clip As String = IO.Path.Combine(videos, "game", "play1.mp4")
+        IO.Directory.CreateDirectory(IO.Path.Combine(videos, "Game"))
+        Dim clip As String = IO.Path.Combine(videos, "Game", "Play1.mp4")
         IO.File.WriteAllText(clip, "")
         Dim basePaths As Collections.ArrayList = GetFriend(CalmeTiaGlobal, "gArrVideoBasePath")
         basePaths.Clear()
@@ -131,6 +132,14 @@ Public Class PresentationTests
         Dim presenter As PresentationMode = NewPresentationMode(presenterPlayer, "127.0.0.1")
         Dim attendee As PresentationMode = NewPresentationMode(attendeePlayer, "127.0.0.2")
         SetFriend(attendee, "mTelestration", New SYRITRA.Telestration.Telestration)
+        Dim videoClip As New VideoClip
+        SetFriend(videoClip, "RelativePath", "Game/Play1.mp4")
+        SetFriend(videoClip, "FullPath", clip)
+        SetFriend(videoClip, "MarkIn", 30)
+        SetFriend(videoClip, "MarkOut", 330)
+        CallFriend(presenter, "SetCurrentMedia", videoClip)
+        presenterPlayer.Position = 100
+        CallFriend(presenter, "Play", 1.0)
         Try
             Assert.Empty(MessageBoxesShownBy(Sub()
                                                  SetFriend(presenter, "IsPresenter", True)
@@ -138,14 +147,8 @@ Public Class PresentationTests
                                              End Sub))
             Assert.True(WaitFor(Function() CType(GetFriend(presenter, "PresentationAttendees"), Collections.ArrayList).Count = 1))
             Assert.True(GetFriend(attendee, "IsAttendee"))
+            Assert.True(WaitFor(Function() attendeePlayer.CurrentMedia = clip))
 
-            Dim videoClip As New VideoClip
-            SetFriend(videoClip, "RelativePath", "game/play1.mp4")
-            SetFriend(videoClip, "FullPath", clip)
-            SetFriend(videoClip, "MarkIn", 30)
-            SetFriend(videoClip, "MarkOut", 330)
-            CallFriend(presenter, "SetCurrentMedia", videoClip)
-            presenterPlayer.Position = 100
             CallFriend(presenter, "Play", 2.0)
 
             Assert.True(WaitFor(Function() attendeePlayer.PlayRate = 2.0))
