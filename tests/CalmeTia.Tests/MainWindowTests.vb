@@ -65,4 +65,23 @@ Public Class MainWindowTests
         main.Dispose()
     End Sub
 
+    ''' <summary>
+    ''' A game loaded as Select Game loads it; Down in its focused play list, delivered as Mono's message loop
+    ''' delivers a key (the control's pre-processing, then its window procedure), moves one play on.
+    ''' </summary>
+    <Fact>
+    Public Sub OneDownPressMovesOnePlay()
+        Dim main = StartMainWindow("keys")
+        Dim gameFile As String = IO.Path.Combine(AppContext.BaseDirectory, "../../../../../014_CalmeTia/sample/Media/NFL/2026/Reg/15/Hawks vs Bears/G58001_20261213_v3.xml")
+        GetType(CalmeTia.frmMain).GetMethod("LoadGameFile", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(main, {gameFile, CalmeTia.Models.GameHelpers.LoadGameFromFile(gameFile), "Home", False})
+        Dim list As ListView = main.Controls.Find("rlvwPlayList", True).Single().Controls.OfType(Of ListView).Single()
+        main.ActiveControl = list
+        Dim msg = Message.Create(list.Handle, &H100, New IntPtr(Keys.Down), IntPtr.Zero)
+        If list.PreProcessControlMessage(msg) <> PreProcessControlState.MessageProcessed Then
+            GetType(Control).GetMethod("WndProc", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(list, {msg})
+        End If
+        Assert.Equal({1}, list.SelectedIndices.Cast(Of Integer)())
+        main.Dispose()
+    End Sub
+
 End Class
