@@ -257,7 +257,7 @@ Partial Class frmPlayLists
 
 #Region "Cloud Fields"
 
-    Private mCloudColumns As List(Of ColumnHeader)
+    Private mCloudColumns As New List(Of ColumnHeader)
 
     Private mWMILatest As WSMediaItems
 
