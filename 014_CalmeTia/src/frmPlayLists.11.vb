@@ -90,7 +90,7 @@ Partial Public Class frmPlayLists
                     nodes = trvPlayLists.Nodes
                     For Each item As MediaPlayList In myMPLList
                         For Each item2 As RadTreeNode In nodes
-                            If DirectCast(item2.Tag, MediaPlayList).MediaItemID = item.MediaItemID Then
+                            If TypeOf item2.Tag Is MediaPlayList AndAlso DirectCast(item2.Tag, MediaPlayList).MediaItemID = item.MediaItemID Then
                                 item2.Expand()
                                 nodes = item2.Nodes
                                 Exit For

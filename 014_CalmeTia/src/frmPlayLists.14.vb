@@ -60,8 +60,8 @@ Partial Public Class frmPlayLists
             ' tChildNodes stays at the previous level.
             For Each mPlaylist As MediaPlayList In mPlaylists
                 For Each rtnTemp As Telerik.WinControls.UI.RadTreeNode In tChildNodes
-                    newMediaPlaylist = CType(rtnTemp.Tag, MediaPlayList)
-                    If newMediaPlaylist.MediaItemID = mPlaylist.MediaItemID Then
+                    newMediaPlaylist = TryCast(rtnTemp.Tag, MediaPlayList)
+                    If newMediaPlaylist IsNot Nothing AndAlso newMediaPlaylist.MediaItemID = mPlaylist.MediaItemID Then
                         ' Items are refreshed and child nodes loaded before Expand, so the
                         ' expanded level reflects current data.
                         newMediaPlaylist.MediaItems.Refresh()
