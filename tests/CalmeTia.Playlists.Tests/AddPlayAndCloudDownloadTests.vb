@@ -1,11 +1,10 @@
 Imports System.IO
 Imports System.Reflection
 Imports CalmeTia
-Imports CalmeTia.MediaOrganizerService
 Imports JalnoTra
 Imports Xunit
 
-' Needs the SQL Server and HTTP stand-ins: bash stubs/SqlServerStandIn/start.sh; bash stubs/HttpStandIn/start.sh
+' Needs the SQL Server, HTTP and MediaOrganizerService stand-ins: bash stubs/SqlServerStandIn/start.sh; bash stubs/HttpStandIn/start.sh; bash stubs/MediaOrganizerService/start.sh
 ' More of PlaylistTests (its main window, playlists window and dialog answerer): adding plays, downloading cloud playlists.
 Partial Public Class PlaylistTests
 
@@ -38,42 +37,54 @@ Partial Public Class PlaylistTests
 
     <Fact>
     Public Sub DownloadingACloudPlaylistQueuesItsClipsAndFetchesThemFromTheStore()
-        NewPlaylist("Cloud target " & Now.Ticks)
-        ' Downloads are filed under the user's "My Playlists".
-        Dim root = CType(Member(CalmeTiaGlobal, "gMPLManager"), MediaPlayListManager).Root
-        If Not root.MediaItems.Cast(Of MediaItem).Any(Function(m) m.Name = "My Playlists") Then NewPlaylist("My Playlists")
+        ' Preferences: cloud playlists on, at the service stand-in, with a working path of the test's own.
+        CalmeTiaGlobal.GetField("gCloudEnabled", Any).SetValue(Nothing, True)
+        CalmeTiaGlobal.GetField("gCloudServiceURL", Any).SetValue(Nothing, "net.tcp://127.0.0.1:8735/MediaOrganizerService.svc")
         Dim cloudPath = Path.Combine(Path.GetTempPath(), "CalmeTia.Playlists.Tests", "Cloud" & Now.Ticks)
         CalmeTiaGlobal.GetField("gCloudVideoDownloadPath", Any).SetValue(Nothing, cloudPath)
-        CType(Member(CalmeTiaGlobal, "gCloudMediaBaseURLCollection"), ArrayList).Add("http://127.0.0.1:8089/cloud/media/")
-
-        ' A cloud playlist as the service lists it, with one play; the client is connected.
-        form.GetType().GetField("client", Any).SetValue(form, Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(MediaOrganizerServiceClient)))
+        ' The service serves the user's playlists from the database: this one is in the cloud too.
+        Dim source = NewPlaylist("Cloud " & Now.Ticks, 44)
         Dim tree As Telerik.WinControls.UI.RadTreeView = Member(form, "trvPlayLists")
-        If Member(form, "oNodeCloudRoot") Is Nothing Then form.GetType().GetField("oNodeCloudRoot", Any).SetValue(form, tree.Nodes.Add("Cloud Playlists"))
-        Dim cloudRoot As Telerik.WinControls.UI.RadTreeNode = Member(form, "oNodeCloudRoot")
-        Dim node As New Telerik.WinControls.UI.RadTreeNode With {.Text = "Cloud " & Now.Ticks,
-            .Tag = New WSMediaItem With {.Name = "Cloud", .MediaTypeID = 1, .MediaItems = New WSMediaItems With {.MediaItems = {}}}}
-        cloudRoot.Nodes.Add(node)
-        tree.SelectedNode = node
-        Dim item As New ListViewItem
-        item.SubItems.Add("1")
-        item.Tag = New WSMediaItem With {.Name = "Play 51", .MediaTypeID = 3, .GameKey = 58001, .PlayID = 51, .VideoSource = MediaOrganizerService.VideoSource.Sideline, .MarkOut = 300,
-            .League = New WSLeague With {.LeagueName = "NFL"}, .UserAnnotations = New WSUserAnnotations With {.Annotations = {}},
-            .RelativePath = "NFL/2026/Reg/15/Hawks vs Bears/G58001_P00051_0003_000_04500"}
-        CType(Member(form, "lvwCloudMediaItems"), ListView).Items.Add(item)
+        Dim waitFor = Sub(done As Func(Of Boolean))
+                          Dim until = Now.AddSeconds(20)
+                          While Not done() AndAlso Now < until
+                              Application.DoEvents()
+                              Threading.Thread.Sleep(50)
+                          End While
+                      End Sub
+        Dim connected = Function() Not CType(Member(form, "oNodeCloudRoot"), Telerik.WinControls.UI.RadTreeNode).Text.EndsWith("(Connecting...)")
+        Dim node As Telerik.WinControls.UI.RadTreeNode = Nothing
+        ' Signed in as root (any password), with no error, once the window's own connection, if any, has ended.
+        Dim dialogs = WithDialogs(Sub()
+                                      waitFor(connected)
+                                      CallMember(form, "InitCloudPlaylists", True)
+                                      waitFor(connected)
+                                      node = CType(Member(form, "oNodeCloudRoot"), Telerik.WinControls.UI.RadTreeNode).Nodes.Cast(Of Telerik.WinControls.UI.RadTreeNode).LastOrDefault(Function(n) n.Text = source.Name)
+                                  End Sub,
+                                  look:=Sub(dialog)
+                                            If TypeOf dialog IsNot frmCloudCredentialDiscovery Then Return
+                                            CType(Member(dialog, "txtUsername"), Control).Text = "root"
+                                            CType(Member(dialog, "txtPassword"), Control).Text = "any"
+                                            CType(Member(dialog, "btnOK"), Button).PerformClick()
+                                        End Sub)
+        Assert.True(node IsNot Nothing AndAlso dialogs.All(Function(d) d.StartsWith("frmCloudCredentialDiscovery")), String.Join("; ", dialogs))
 
-        Dim shown = WithDialogs(Sub() CallMember(form, "btnCloudDownloadPlaylist_Click", form, EventArgs.Empty))
-
-        Dim queued As ListView = Member(Member(form, "mFrmDownloadManager"), "ListViewEx")
-        Assert.True(queued.Items.Count = 1, String.Join("; ", shown))
-        Dim file = Path.Combine(cloudPath, "NFL/2026/Reg/15/Hawks vs Bears/G58001_P00051_0003_000_04500.mpg")
-        Dim until = Now.AddSeconds(20)
-        While Not IO.File.Exists(file) AndAlso Now < until
-            Application.DoEvents()
-            Threading.Thread.Sleep(50)
-        End While
-        Dim sample = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../014_CalmeTia/sample/Media/NFL/2026/Reg/15/Hawks vs Bears/G58001_P00051_0003_000_04500.mpg"))
+        Dim file = Path.Combine(cloudPath, "NFL/2026/Reg/14/Gulls vs Hawks/G57990_Sideline.mpg")
+        dialogs = WithDialogs(Sub()
+                                  tree.SelectedNode = node
+                                  CallMember(form, "btnCloudDownloadPlaylist_Click", form, EventArgs.Empty)
+                                  waitFor(Function() IO.File.Exists(file) AndAlso shown.Any(Function(s) s.EndsWith("Cloud Download Manager")))
+                                  ' Yes on "Would you like to load the downloaded Playlist?"
+                                  CallMember(form, "LoadPlaylistInUIAndPlay", Member(form, "mCloudDownloadedPlaylistID"))
+                              End Sub)
+        Dim downloaded = TryCast(tree.SelectedNode.Tag, MediaPlayList)
+        Assert.True(downloaded IsNot Nothing, String.Join("; ", dialogs))
+        created.Add(downloaded)
+        Assert.Equal({"My Playlists", source.Name}, {downloaded.ParentObject.Name, downloaded.Name})
+        Dim sample = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../014_CalmeTia/sample/Media/NFL/2026/Reg/14/Gulls vs Hawks/G57990_Sideline.mpg"))
         Assert.Equal(IO.File.ReadAllBytes(sample), IO.File.ReadAllBytes(file))
+        Dim plays = CType(Member(Member(Member(main, "ucPlaySelector"), "ucPlayList"), "Plays"), IEnumerable(Of CalmeTia.Play))
+        Assert.Equal({"44"}, plays.Select(Function(p) CStr(p.PlayId)).ToArray())
     End Sub
 
 End Class
