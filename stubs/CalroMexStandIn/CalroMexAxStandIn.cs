@@ -32,6 +32,7 @@ namespace CalroMexStandIn
         private readonly Timer playTimer = new Timer();
         private readonly Stopwatch playClock = new Stopwatch();
         private string currentMedia = "";
+        // position and duration count from start; Position and Duration from the media's first frame
         private int start;
         private int duration;
         private double position;
@@ -104,8 +105,8 @@ namespace CalroMexStandIn
         public string CurrentMedia { get { return currentMedia; } }
 
         /// <summary>
-        /// start and stop are frames of the media; a negative stop means its end. Position then
-        /// counts from start.
+        /// start and stop are frames of the media; a negative stop means its end. Position is a
+        /// frame of the media, from start to the frame before stop, and Duration is stop.
         /// </summary>
         public bool SetCurrentMedia(string media, int start, int stop)
         {
@@ -194,10 +195,10 @@ namespace CalroMexStandIn
 
         public int Position
         {
-            get { return (int)position; }
+            get { return start + (int)position; }
             set
             {
-                position = Math.Max(0, Math.Min(value, duration - 1));
+                position = Math.Max(0, Math.Min(value - start, duration - 1));
                 Invalidate();
             }
         }
@@ -208,11 +209,11 @@ namespace CalroMexStandIn
 
         public string PositionSMPTEDrop { get { return Smpte(Position, "."); } }
 
-        public int Duration { get { return duration; } }
+        public int Duration { get { return start + duration; } }
 
-        public double DurationSeconds { get { return duration / Rate; } }
+        public double DurationSeconds { get { return Duration / Rate; } }
 
-        public string DurationSMPTEDrop { get { return Smpte(duration, "."); } }
+        public string DurationSMPTEDrop { get { return Smpte(Duration, "."); } }
 
         public double FrameRate { get { return Rate; } }
 
@@ -236,14 +237,14 @@ namespace CalroMexStandIn
 
         public FrameType CurrentFrameType
         {
-            get { return currentMedia.Length == 0 ? FrameType.NONE_PICTURE : (start + Position) % KeyFrameInterval == 0 ? FrameType.I_PICTURE : FrameType.P_PICTURE; }
+            get { return currentMedia.Length == 0 ? FrameType.NONE_PICTURE : Position % KeyFrameInterval == 0 ? FrameType.I_PICTURE : FrameType.P_PICTURE; }
         }
 
         public VideoFrameInformation CurrentVideoFrameInformation
         {
             get
             {
-                return new VideoFrameInformation { presentation_time_stamp = (start + Position) / Rate, frame_number = (uint)(start + Position), frame_type = CurrentFrameType, timecode = Timecode(start + Position) };
+                return new VideoFrameInformation { presentation_time_stamp = Position / Rate, frame_number = (uint)Position, frame_type = CurrentFrameType, timecode = Timecode(Position) };
             }
         }
 
@@ -503,7 +504,7 @@ namespace CalroMexStandIn
             if (OverlayEnabled && overlay != null) g.DrawImage(overlay, area);
             StringFormat centre = new StringFormat { Alignment = StringAlignment.Center, LineAlignment = StringAlignment.Center };
             if (currentMedia.Length != 0)
-                g.DrawString(Path.GetFileName(currentMedia) + "\n" + PositionSMPTE + "  (frame " + Position + " of " + duration + ")", Font, Brushes.Gray, area, centre);
+                g.DrawString(Path.GetFileName(currentMedia) + "\n" + PositionSMPTE + "  (frame " + Position + " of " + Duration + ")", Font, Brushes.Gray, area, centre);
             if (texts && TopVisible && !string.IsNullOrEmpty(TopText))
                 using (Brush brush = new SolidBrush(ColorTranslator.FromOle((int)TopForeColor)))
                     g.DrawString(TopText, topFont, brush, new RectangleF(area.X, area.Y, area.Width, Math.Max(TopSize, topFont.Height)), new StringFormat { Alignment = StringAlignment.Center });

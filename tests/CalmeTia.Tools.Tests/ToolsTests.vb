@@ -150,7 +150,7 @@ Public Class PresentationTests
 
             Assert.True(WaitFor(Function() attendeePlayer.PlayRate = 2.0))
             Assert.Equal(clip, attendeePlayer.CurrentMedia)
-            Assert.Equal(300, attendeePlayer.Duration)
+            Assert.Equal(330, attendeePlayer.Duration)
             Assert.True(attendeePlayer.Position >= 100)
         Finally
             SetFriend(presenter, "IsPresenter", False)

@@ -46,16 +46,16 @@ Public Class TrimVideoTests
 
     <Fact>
     Public Sub SplitClipTakesTheRestAndTheFirstClipEndsBeforeIt()
-        Dim form = TrimForm(0, 600)
-        form.CalroMex.Position = 200
+        Dim form = TrimForm(300, 900)
+        form.CalroMex.Position = 750
         Raise(form, "btnAddClip_Click", form, EventArgs.Empty)
 
         Raise(form, "ClickFrame", CType(form.arrClips(0), frmTrimVideo.Clip).mPicBox, EventArgs.Empty)
-        form.oVideoTrimTrackBar.TrackBar1.Value = 199
+        form.oVideoTrimTrackBar.TrackBar1.Value = 449
         Raise(form, "btnSetMarkOut_Click", form, EventArgs.Empty)
 
         Dim first As frmTrimVideo.Clip = form.arrClips(0), second As frmTrimVideo.Clip = form.arrClips(1)
-        Assert.Equal({0, 199, 200, 600}, {first.mMarkIn, first.mMarkOut, second.mMarkIn, second.mMarkOut})
+        Assert.Equal({300, 749, 750, 900}, {first.mMarkIn, first.mMarkOut, second.mMarkIn, second.mMarkOut})
         Assert.Equal(1, second.mPicBox.Tag)
     End Sub
 
