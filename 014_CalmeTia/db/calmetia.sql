@@ -202,3 +202,11 @@ INSERT INTO graded_plays VALUES (57001, 51, 2, 'HOL', 1, 'BRO123456', 'IC', 'Hol
 -- its Root and Recycle Bin playlists, and the leagues its plays name.
 DO $$ BEGIN PERFORM p_saveuser(NULL, 'root', 'CalmeTia user', false, true, NULL, NULL); END $$;
 INSERT INTO leagues VALUES (1, 'NFL'), (2, 'SYRITRA');
+-- A playlist of root's with two plays of the week-15 sample game: the cloud service stand-in serves the
+-- user's playlists, so it is the cloud playlist a fresh database offers to download.
+WITH playlist AS (INSERT INTO mediaitems (mediatypeid, name, parentid, createdby)
+	SELECT 1, 'Hawks vs Bears', u.rootmediaitemid, u.usergroupid FROM usergroups u WHERE u.name = 'root' RETURNING mediaitemid, createdby)
+INSERT INTO mediaitems (mediatypeid, name, sequenceid, parentid, createdby, relativepath, markin, markout, framerate, videosourceid, leagueid, gamekey, playid)
+	SELECT 3, 'Play ' || p.playid, p.sequenceid, playlist.mediaitemid, playlist.createdby,
+		'NFL\2026\Reg\15\Hawks vs Bears\G58001_P' || lpad(p.playid::text, 5, '0') || '_0003_000_04500.mpg', 0, 300, 29.97, 2, 1, 58001, p.playid
+	FROM playlist, (VALUES (51, 1), (75, 2)) p (playid, sequenceid);

@@ -42,8 +42,7 @@ Partial Public Class PlaylistTests
         CalmeTiaGlobal.GetField("gCloudServiceURL", Any).SetValue(Nothing, "net.tcp://127.0.0.1:8735/MediaOrganizerService.svc")
         Dim cloudPath = Path.Combine(Path.GetTempPath(), "CalmeTia.Playlists.Tests", "Cloud" & Now.Ticks)
         CalmeTiaGlobal.GetField("gCloudVideoDownloadPath", Any).SetValue(Nothing, cloudPath)
-        ' The service serves the user's playlists from the database: this one is in the cloud too.
-        Dim source = NewPlaylist("Cloud " & Now.Ticks, 44)
+        OpenWindows()
         Dim tree As Telerik.WinControls.UI.RadTreeView = Member(form, "trvPlayLists")
         Dim waitFor = Sub(done As Func(Of Boolean))
                           Dim until = Now.AddSeconds(20)
@@ -59,7 +58,7 @@ Partial Public Class PlaylistTests
                                       waitFor(connected)
                                       CallMember(form, "InitCloudPlaylists", True)
                                       waitFor(connected)
-                                      node = CType(Member(form, "oNodeCloudRoot"), Telerik.WinControls.UI.RadTreeNode).Nodes.Cast(Of Telerik.WinControls.UI.RadTreeNode).LastOrDefault(Function(n) n.Text = source.Name)
+                                      node = CType(Member(form, "oNodeCloudRoot"), Telerik.WinControls.UI.RadTreeNode).Nodes.Cast(Of Telerik.WinControls.UI.RadTreeNode).LastOrDefault(Function(n) n.Text = "Hawks vs Bears")
                                   End Sub,
                                   look:=Sub(dialog)
                                             If TypeOf dialog IsNot frmCloudCredentialDiscovery Then Return
@@ -69,22 +68,26 @@ Partial Public Class PlaylistTests
                                         End Sub)
         Assert.True(node IsNot Nothing AndAlso dialogs.All(Function(d) d.StartsWith("frmCloudCredentialDiscovery")), String.Join("; ", dialogs))
 
-        Dim file = Path.Combine(cloudPath, "NFL/2026/Reg/14/Gulls vs Hawks/G57990_Sideline.mpg")
+        Dim file = Path.Combine(cloudPath, "NFL/2026/Reg/15/Hawks vs Bears/G58001_P00075_0003_000_04500.mpg")
+        ' Yes on "Would you like to load the downloaded Playlist?"
         dialogs = WithDialogs(Sub()
                                   tree.SelectedNode = node
                                   CallMember(form, "btnCloudDownloadPlaylist_Click", form, EventArgs.Empty)
-                                  waitFor(Function() IO.File.Exists(file) AndAlso shown.Any(Function(s) s.EndsWith("Cloud Download Manager")))
-                                  ' Yes on "Would you like to load the downloaded Playlist?"
-                                  CallMember(form, "LoadPlaylistInUIAndPlay", Member(form, "mCloudDownloadedPlaylistID"))
-                              End Sub)
+                                  waitFor(Function() IO.File.Exists(file) AndAlso TypeOf tree.SelectedNode.Tag Is MediaPlayList)
+                              End Sub,
+                              look:=Sub(dialog) If dialog.Text = "Cloud Download Manager" Then dialog.DialogResult = DialogResult.Yes)
         Dim downloaded = TryCast(tree.SelectedNode.Tag, MediaPlayList)
         Assert.True(downloaded IsNot Nothing, String.Join("; ", dialogs))
         created.Add(downloaded)
-        Assert.Equal({"My Playlists", source.Name}, {downloaded.ParentObject.Name, downloaded.Name})
-        Dim sample = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../014_CalmeTia/sample/Media/NFL/2026/Reg/14/Gulls vs Hawks/G57990_Sideline.mpg"))
+        Assert.Equal({"My Playlists", "Hawks vs Bears"}, {downloaded.ParentObject.Name, downloaded.Name})
+        Dim sample = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../014_CalmeTia/sample/Media/NFL/2026/Reg/15/Hawks vs Bears/G58001_P00075_0003_000_04500.mpg"))
         Assert.Equal(IO.File.ReadAllBytes(sample), IO.File.ReadAllBytes(file))
         Dim plays = CType(Member(Member(Member(main, "ucPlaySelector"), "ucPlayList"), "Plays"), IEnumerable(Of CalmeTia.Play))
-        Assert.Equal({"44"}, plays.Select(Function(p) CStr(p.PlayId)).ToArray())
+        ' Both plays are filed in it; the prompt can come before the last is (the files are small), so the
+        ' main window holds at least the first.
+        downloaded.MediaItems.Refresh()
+        Assert.Equal({"Play 51|51", "Play 75|75"}, Items(downloaded))
+        Assert.Equal(51, plays.First().PlayId)
     End Sub
 
 End Class

@@ -43,7 +43,7 @@ Public Class PlaylistTests
             Next
         End Sub, Nothing, 300, 300)
 
-    ''' <summary>Closes dialog with OK (a file dialog with fileName), after seen looked at it.</summary>
+    ''' <summary>Closes dialog with OK (a file dialog with fileName), after seen looked at it and gave it no other answer.</summary>
     Private Shared Sub Answer(dialog As Form)
         If dialog.IsDisposed OrElse Not dialog.Visible Then Return
         shown.Add(dialog.GetType().Name & ": " & dialog.Text)
@@ -53,7 +53,7 @@ Public Class PlaylistTests
             Dim fileDialog = Member(form, If(dialog.Text.StartsWith("Save"), "SaveFileDialog1", "OpenFileDialog1"))
             CType(GetType(FileDialog).GetField("fileNameComboBox", Any).GetValue(fileDialog), ComboBox).Text = fileName
             CType(GetType(FileDialog).GetField("openSaveButton", Any).GetValue(fileDialog), Button).PerformClick()
-        Else
+        ElseIf dialog.DialogResult = DialogResult.None Then
             dialog.DialogResult = DialogResult.OK
         End If
     End Sub
@@ -69,8 +69,8 @@ Public Class PlaylistTests
         Return shown
     End Function
 
-    ''' <summary>A new playlist under the user's root, selected in the tree, with the given plays of game 57990.</summary>
-    Private Function NewPlaylist(name As String, ParamArray playIds() As Integer) As MediaPlayList
+    ''' <summary>The main window and its playlists window, opened once.</summary>
+    Private Shared Sub OpenWindows()
         If form Is Nothing Then
             CType(Member(CalmeTiaGlobal, "gSqlConnsAppConfig"), Hashtable)("GamevideoUser") = "Data Source=127.0.0.1,14330;User ID=sa;Password=StandIn1"
             CalmeTiaGlobal.GetField("gLastLoadedPlaylist", Any).SetValue(Nothing, -1)
@@ -85,6 +85,11 @@ Public Class PlaylistTests
             CallMember(main, "rmnuOpenPlayLists_Click", main, EventArgs.Empty)
             form = Member(main, "playListsForm")
         End If
+    End Sub
+
+    ''' <summary>A new playlist under the user's root, selected in the tree, with the given plays of game 57990.</summary>
+    Private Function NewPlaylist(name As String, ParamArray playIds() As Integer) As MediaPlayList
+        OpenWindows()
         Dim manager As MediaPlayListManager = Member(CalmeTiaGlobal, "gMPLManager")
         Dim playlist As New MediaPlayList With {.Name = name}
         manager.Root.MediaItems.Add(playlist)
