@@ -44,20 +44,13 @@ Partial Public Class PlaylistTests
         CalmeTiaGlobal.GetField("gCloudVideoDownloadPath", Any).SetValue(Nothing, cloudPath)
         OpenWindows()
         Dim tree As Telerik.WinControls.UI.RadTreeView = Member(form, "trvPlayLists")
-        Dim waitFor = Sub(done As Func(Of Boolean))
-                          Dim until = Now.AddSeconds(20)
-                          While Not done() AndAlso Now < until
-                              Application.DoEvents()
-                              Threading.Thread.Sleep(50)
-                          End While
-                      End Sub
         Dim connected = Function() Not CType(Member(form, "oNodeCloudRoot"), Telerik.WinControls.UI.RadTreeNode).Text.EndsWith("(Connecting...)")
         Dim node As Telerik.WinControls.UI.RadTreeNode = Nothing
         ' Signed in as root (any password), with no error, once the window's own connection, if any, has ended.
         Dim dialogs = WithDialogs(Sub()
-                                      waitFor(connected)
+                                      WaitFor(connected)
                                       CallMember(form, "InitCloudPlaylists", True)
-                                      waitFor(connected)
+                                      WaitFor(connected)
                                       node = CType(Member(form, "oNodeCloudRoot"), Telerik.WinControls.UI.RadTreeNode).Nodes.Cast(Of Telerik.WinControls.UI.RadTreeNode).LastOrDefault(Function(n) n.Text = "Hawks vs Bears")
                                   End Sub,
                                   look:=Sub(dialog)
@@ -73,7 +66,7 @@ Partial Public Class PlaylistTests
         dialogs = WithDialogs(Sub()
                                   tree.SelectedNode = node
                                   CallMember(form, "btnCloudDownloadPlaylist_Click", form, EventArgs.Empty)
-                                  waitFor(Function() IO.File.Exists(file) AndAlso TypeOf tree.SelectedNode.Tag Is MediaPlayList)
+                                  WaitFor(Function() IO.File.Exists(file) AndAlso TypeOf tree.SelectedNode.Tag Is MediaPlayList)
                               End Sub,
                               look:=Sub(dialog) If dialog.Text = "Cloud Download Manager" Then dialog.DialogResult = DialogResult.Yes)
         Dim downloaded = TryCast(tree.SelectedNode.Tag, MediaPlayList)

@@ -58,6 +58,15 @@ Public Class PlaylistTests
         End If
     End Sub
 
+    ''' <summary>Lets the window work until done holds, for 20 seconds at most.</summary>
+    Private Shared Sub WaitFor(done As Func(Of Boolean))
+        Dim until = Now.AddSeconds(20)
+        While Not done() AndAlso Now < until
+            Application.DoEvents()
+            Threading.Thread.Sleep(50)
+        End While
+    End Sub
+
     ''' <summary>Runs action with its dialogs answered; returns the dialogs shown.</summary>
     Private Shared Function WithDialogs(action As System.Action, Optional file As String = Nothing, Optional look As System.Action(Of Form) = Nothing) As List(Of String)
         fileName = file : seen = look : shown = New List(Of String)
@@ -164,11 +173,7 @@ Public Class PlaylistTests
         WithDialogs(Sub()
                         CallMember(form, "InitCloudPlaylists", False)
                         Dim cloudRoot As Telerik.WinControls.UI.RadTreeNode = Member(form, "oNodeCloudRoot")
-                        Dim until = Now.AddSeconds(20)
-                        While cloudRoot.Nodes.Count = 0 AndAlso Now < until
-                            Application.DoEvents()
-                            Threading.Thread.Sleep(50)
-                        End While
+                        WaitFor(Function() cloudRoot.Nodes.Count > 0)
                         names = cloudRoot.Nodes.Cast(Of Telerik.WinControls.UI.RadTreeNode).Select(Function(n) n.Text).ToArray()
                     End Sub)
         Assert.Contains(playlist.Name, names)
