@@ -224,7 +224,7 @@ Partial Public Class frmMain
                         bError = CreateErrorXML(bError)
 
                     'Load the video clips from the actual playlist
-                    LoadPlaysFromCollection(videoPlays.Where(Function(x) x.IsValid))
+                    LoadPlaysFromCollection(videoPlays.Where(Function(x) x.IsValid).ToList)
                 Next
 
                 ' VideoFull toggles the state, so the current state is checked first. This makes
@@ -450,7 +450,7 @@ Partial Public Class frmMain
                 ElseIf nodeContentType.Attributes("value").Value = "Search" Then
 
                     LoadSearchParameters(xmlDoc)
-                    PerformSearch(True)
+                    PerformSearch(True, xmlDoc)
 
                     Dim fullScreen As XmlNode = nodeContentType.SelectSingleNode("FullScreen")
                     If fullScreen IsNot Nothing Then

@@ -580,13 +580,19 @@ Partial Public Class frmMain
 
 #End Region
 
-    Private Sub PerformSearch(Optional bMessageReceived As Boolean = False)
+    Private Sub PerformSearch(Optional bMessageReceived As Boolean = False, Optional searchParameters As XmlDocument = Nothing)
         AbortFindVideo()
 
         Me.Cursor = Cursors.WaitCursor
 
         Try
             Dim searchBegTime As DateTime = DateTime.Now
+            ' The Play Search window runs the search; its PlaySearchCompleted loads the plays here.
+            Me.InvokeFormAction(Sub()
+                                    rmnuPlaySearch_Click(Nothing, Nothing)
+                                    playSearchForm.LoadSearchParameters(searchParameters)
+                                    playSearchForm.Search()
+                                End Sub)
 
         Catch ex As SqlClient.SqlException
             ' SqlException number -2 is the client-side command timeout.

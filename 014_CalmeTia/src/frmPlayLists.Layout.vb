@@ -543,19 +543,25 @@ Partial Class frmPlayLists
         Me.lvwCloudMediaItems.Size = New Size(500, 300)
         Me.lvwCloudMediaItems.View = View.Details
         Me.lvwCloudMediaItems.CheckBoxes = True
-        Me.lvwCloudMediaItems.Columns.AddRange(New ColumnHeader() {Me.ColumnHeader1, Me.ColumnHeader2, Me.ColumnHeader3, Me.ColumnHeader4, Me.ColumnHeader5, Me.ColumnHeader6})
+        Me.lvwCloudMediaItems.Columns.AddRange(New ColumnHeader() {Me.ColumnHeader6, Me.ColumnHeader1, Me.ColumnHeader2, Me.ColumnHeader3, Me.ColumnHeader4, Me.ColumnHeader5})
         'ColumnHeader6
-        Me.ColumnHeader6.Text = "Column Header6"
+        Me.ColumnHeader6.Text = ""
+        Me.ColumnHeader6.Width = 22
         'ColumnHeader1
-        Me.ColumnHeader1.Text = "Column Header1"
+        Me.ColumnHeader1.Text = "#"
+        Me.ColumnHeader1.Width = 40
         'ColumnHeader2
-        Me.ColumnHeader2.Text = "Column Header2"
+        Me.ColumnHeader2.Text = "ID"
+        Me.ColumnHeader2.Width = 40
         'ColumnHeader3
-        Me.ColumnHeader3.Text = "Column Header3"
+        Me.ColumnHeader3.Text = "Source"
+        Me.ColumnHeader3.Width = 77
         'ColumnHeader4
-        Me.ColumnHeader4.Text = "Column Header4"
+        Me.ColumnHeader4.Text = "Name"
+        Me.ColumnHeader4.Width = 110
         'ColumnHeader5
-        Me.ColumnHeader5.Text = "Column Header5"
+        Me.ColumnHeader5.Text = "Description"
+        Me.ColumnHeader5.Width = 280
         'lblCloudStatusMediaItems
         Me.lblCloudStatusMediaItems.Name = "lblCloudStatusMediaItems"
         Me.lblCloudStatusMediaItems.Text = ""

@@ -75,7 +75,7 @@ Partial Public Class frmPlaySearch
 
     ' Defect 4469, this is based on LoadPlaysFromList from DirectorForm.vb
 
-    Private Sub LoadSearchParameters(ByVal oDoc As Xml.XmlDocument)
+    Friend Sub LoadSearchParameters(ByVal oDoc As Xml.XmlDocument)
 
 
         Try

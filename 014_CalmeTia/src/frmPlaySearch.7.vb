@@ -16,7 +16,7 @@ Partial Public Class frmPlaySearch
     ''' timer window shows, then raises PlaySearchCompleted or shows a message. Returns early, with
     ''' nothing raised, on any missing or invalid selection.
     ''' </summary>
-    Private Sub Search()
+    Friend Sub Search()
 
         ' Lets pending window messages run before the checks read control state.
         Application.DoEvents()

@@ -6,7 +6,8 @@
 // the frame, with the top and bottom texts, in a borderless window over the FullScreenMonitor screen;
 // keys pressed there go to the player's own form. It reports colour-level adjustment and hardware
 // acceleration as available and keeps the ColorLevel and Accelerate flags it is given. As the control
-// did through COM, it logs and drops an exception that a handler of its events throws.
+// did through COM, it logs and drops an exception that a handler of its events throws, and it runs
+// Play and FullScreen, which start its timers and windows, on its own thread when called from another.
 #pragma warning disable 67 // Pulse, Message, Metadata and MediaPausedInternally have no source here
 
 namespace CalroMexStandIn
@@ -169,6 +170,7 @@ namespace CalroMexStandIn
 
         public bool Play(double rate)
         {
+            if (InvokeRequired) return (bool)Invoke(new Func<bool>(() => Play(rate)));
             playRate = currentMedia.Length == 0 ? 0 : rate;
             playTimer.Enabled = playRate != 0;
             playClock.Restart();
@@ -351,6 +353,7 @@ namespace CalroMexStandIn
             get { return fullScreenWindow != null; }
             set
             {
+                if (InvokeRequired) { Invoke(new MethodInvoker(() => FullScreen = value)); return; }
                 if (FullScreen == value) return;
                 if (value)
                 {

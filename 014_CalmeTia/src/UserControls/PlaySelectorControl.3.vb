@@ -219,7 +219,7 @@ Namespace UserControls
         Private Sub ucPlayList_PlayChanged(sender As Object, e As PlayChangedEventArgs) Handles ucPlayList.PlayChanged
             _currentPlay = e.SelectedPlay
             currentPlayIndex = e.PlayIndex
-            mTimerSelectPlay.Start()
+            Me.InvokeControlActionAsync(Sub(c) mTimerSelectPlay.Start())
         End Sub
 
 
