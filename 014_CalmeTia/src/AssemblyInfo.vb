@@ -36,3 +36,4 @@ Imports System.Runtime.InteropServices
 <Assembly: Runtime.CompilerServices.InternalsVisibleTo("CalmeTia.TrimVideo.Tests")>
 <Assembly: Runtime.CompilerServices.InternalsVisibleTo("CalmeTia.Search.Tests")>
 <Assembly: Runtime.CompilerServices.InternalsVisibleTo("CalmeTia.Games.Tests")>
+<Assembly: Runtime.CompilerServices.InternalsVisibleTo("CalmeTia.Tests")>

@@ -443,7 +443,7 @@ Partial Public Class frmPlaySearch
             'sClubId
             Dim blClubIdSet As Boolean = False
             For Each club As RadListDataItem In rddlClub.Items
-                If club.Value = sClubId Then
+                If CStr(club.Value) = sClubId Then
                     rddlClub.SelectedItem = club
                     blClubIdSet = True
                     Exit For
