@@ -105,7 +105,7 @@ Partial Class frmPlaySearch
         Me.rlblStatisticYards.Text = "Statistic Yards"
         'rlblStatYardsTo
         Me.rlblStatYardsTo.Name = "rlblStatYardsTo"
-        Me.rlblStatYardsTo.Text = "Stat Yards To"
+        Me.rlblStatYardsTo.Text = "to"
         'rspnStatsYardsMax
         Me.rspnStatsYardsMax.Name = "rspnStatsYardsMax"
         'rlblPlaySituation
@@ -128,7 +128,7 @@ Partial Class frmPlaySearch
         Me.rlblQuarter.Text = "Quarter"
         'rlblYardsToGoTo
         Me.rlblYardsToGoTo.Name = "rlblYardsToGoTo"
-        Me.rlblYardsToGoTo.Text = "Yards To Go To"
+        Me.rlblYardsToGoTo.Text = "to"
         'rspnYardsToGoMax
         Me.rspnYardsToGoMax.Name = "rspnYardsToGoMax"
         'rspnYardsToGoMin
@@ -152,7 +152,7 @@ Partial Class frmPlaySearch
         Me.rtbStartingYardLineOwn.Text = "Own"
         'rlblStartingYardLineTo
         Me.rlblStartingYardLineTo.Name = "rlblStartingYardLineTo"
-        Me.rlblStartingYardLineTo.Text = "Starting Yard Line To"
+        Me.rlblStartingYardLineTo.Text = "to"
         'rspnStartingYardLineMax
         Me.rspnStartingYardLineMax.Name = "rspnStartingYardLineMax"
         'rspnStartingYardLineMin
@@ -161,7 +161,7 @@ Partial Class frmPlaySearch
         Me.rtxtClockTime.Name = "rtxtClockTime"
         'rlblClockTimeLTorEQ
         Me.rlblClockTimeLTorEQ.Name = "rlblClockTimeLTorEQ"
-        Me.rlblClockTimeLTorEQ.Text = "Clock Time L Tor EQ"
+        Me.rlblClockTimeLTorEQ.Text = "<="
         'rlblClockTime
         Me.rlblClockTime.Name = "rlblClockTime"
         Me.rlblClockTime.Text = "Clock Time"
@@ -173,10 +173,10 @@ Partial Class frmPlaySearch
         Me.rtbEndingYardLineOwn.Text = "Own"
         'rlblPlayerParticipationAndPlayDescr
         Me.rlblPlayerParticipationAndPlayDescr.Name = "rlblPlayerParticipationAndPlayDescr"
-        Me.rlblPlayerParticipationAndPlayDescr.Text = "Player Participation And Play Descr"
+        Me.rlblPlayerParticipationAndPlayDescr.Text = "Player Participation and Play Description"
         'rlblSepLine2
         Me.rlblSepLine2.Name = "rlblSepLine2"
-        Me.rlblSepLine2.Text = "Sep Line2"
+        Me.rlblSepLine2.Text = ""
         'rlblPlayers
         Me.rlblPlayers.Name = "rlblPlayers"
         Me.rlblPlayers.Text = "Players"
@@ -207,7 +207,7 @@ Partial Class frmPlaySearch
         Me.rddlDivisionNCAA.Name = "rddlDivisionNCAA"
         'rlblSepLine1
         Me.rlblSepLine1.Name = "rlblSepLine1"
-        Me.rlblSepLine1.Text = "Sep Line1"
+        Me.rlblSepLine1.Text = ""
         'rcblblSearchName
         Me.rcblblSearchName.Name = "rcblblSearchName"
         Me.rcblblSearchName.Text = ""
@@ -313,73 +313,94 @@ Partial Class frmPlaySearch
         Me.Controls.Add(Me.rbtnApply)
         Me.rpgvwGamesPlayStats.Controls.Add(flowGames)
         Me.rpgvwAdvanced.Controls.Add(flowAdvanced)
+        ' Each label stands before the field it names, in reading order; a flow break ends each line.
         flowGames.Controls.Add(Me.rlblGames)
+        flowGames.SetFlowBreak(Me.rlblGames, True)
         flowGames.Controls.Add(Me.rlblLeague)
         flowGames.Controls.Add(Me.rddlLeague)
-        flowGames.Controls.Add(Me.rddlDivision)
+        flowGames.SetFlowBreak(Me.rddlLeague, True)
         flowGames.Controls.Add(Me.rlblDivision)
         flowGames.Controls.Add(Me.rddlConference)
+        flowGames.Controls.Add(Me.rddlDivisionNCAA)
         flowGames.Controls.Add(Me.rlblConference)
-        flowGames.Controls.Add(Me.rddlClub)
+        flowGames.Controls.Add(Me.rddlDivision)
+        flowGames.Controls.Add(Me.rddlConferenceNCAA)
         flowGames.Controls.Add(Me.rlblClub)
+        flowGames.Controls.Add(Me.rddlClub)
+        flowGames.SetFlowBreak(Me.rddlClub, True)
         flowGames.Controls.Add(Me.rlblSeason)
-        flowGames.Controls.Add(Me.rddlSeasonType)
-        flowGames.Controls.Add(Me.rlblSeasonType)
         flowGames.Controls.Add(Me.rckddlSeason)
-        flowGames.Controls.Add(Me.rckddlWeek)
+        flowGames.Controls.Add(Me.rlblSeasonType)
+        flowGames.Controls.Add(Me.rddlSeasonType)
         flowGames.Controls.Add(Me.rlblWeek)
+        flowGames.Controls.Add(Me.rckddlWeek)
+        flowGames.SetFlowBreak(Me.rckddlWeek, True)
         flowGames.Controls.Add(Me.rlblPlayStats)
+        flowGames.SetFlowBreak(Me.rlblPlayStats, True)
         flowGames.Controls.Add(Me.rlblPlayer)
         flowGames.Controls.Add(Me.rtxtPlayer)
+        flowGames.SetFlowBreak(Me.rtxtPlayer, True)
         flowGames.Controls.Add(Me.btnClose)
         flowGames.Controls.Add(Me.btnApply)
-        flowAdvanced.Controls.Add(Me.rddchkStatistics)
         flowAdvanced.Controls.Add(Me.rddlStatsCategory)
-        flowAdvanced.Controls.Add(Me.rspnStatsYardsMin)
+        flowAdvanced.Controls.Add(Me.rddchkStatistics)
+        flowAdvanced.SetFlowBreak(Me.rddchkStatistics, True)
         flowAdvanced.Controls.Add(Me.rlblStatisticYards)
+        flowAdvanced.Controls.Add(Me.rspnStatsYardsMin)
         flowAdvanced.Controls.Add(Me.rlblStatYardsTo)
         flowAdvanced.Controls.Add(Me.rspnStatsYardsMax)
+        flowAdvanced.SetFlowBreak(Me.rspnStatsYardsMax, True)
+        flowAdvanced.Controls.Add(Me.rlblSepLine1)
+        flowAdvanced.SetFlowBreak(Me.rlblSepLine1, True)
         flowAdvanced.Controls.Add(Me.rlblPlaySituation)
+        flowAdvanced.SetFlowBreak(Me.rlblPlaySituation, True)
         flowAdvanced.Controls.Add(Me.rlblPlayType)
         flowAdvanced.Controls.Add(Me.rddlPlaySituationPlayType)
-        flowAdvanced.Controls.Add(Me.rckddlDown)
+        flowAdvanced.SetFlowBreak(Me.rddlPlaySituationPlayType, True)
         flowAdvanced.Controls.Add(Me.rlblDown)
-        flowAdvanced.Controls.Add(Me.rckddlQuarter)
+        flowAdvanced.Controls.Add(Me.rckddlDown)
         flowAdvanced.Controls.Add(Me.rlblQuarter)
+        flowAdvanced.Controls.Add(Me.rckddlQuarter)
+        flowAdvanced.SetFlowBreak(Me.rckddlQuarter, True)
+        flowAdvanced.Controls.Add(Me.rlblYardsToGo)
+        flowAdvanced.Controls.Add(Me.rspnYardsToGoMin)
         flowAdvanced.Controls.Add(Me.rlblYardsToGoTo)
         flowAdvanced.Controls.Add(Me.rspnYardsToGoMax)
-        flowAdvanced.Controls.Add(Me.rspnYardsToGoMin)
-        flowAdvanced.Controls.Add(Me.rlblYardsToGo)
-        flowAdvanced.Controls.Add(Me.rddlSituation)
+        flowAdvanced.SetFlowBreak(Me.rspnYardsToGoMax, True)
         flowAdvanced.Controls.Add(Me.rlblSituation)
+        flowAdvanced.Controls.Add(Me.rddlSituation)
+        flowAdvanced.SetFlowBreak(Me.rddlSituation, True)
         flowAdvanced.Controls.Add(Me.rlblStartingYardLine)
         flowAdvanced.Controls.Add(Me.rtbStartingYardLineOpp)
         flowAdvanced.Controls.Add(Me.rtbStartingYardLineOwn)
-        flowAdvanced.Controls.Add(Me.rlblStartingYardLineTo)
-        flowAdvanced.Controls.Add(Me.rspnStartingYardLineMax)
         flowAdvanced.Controls.Add(Me.rspnStartingYardLineMin)
-        flowAdvanced.Controls.Add(Me.rtxtClockTime)
-        flowAdvanced.Controls.Add(Me.rlblClockTimeLTorEQ)
-        flowAdvanced.Controls.Add(Me.rlblClockTime)
+        flowAdvanced.Controls.Add(Me.rlblStartingYardLineTo)
         flowAdvanced.Controls.Add(Me.rtbEndingYardLineOpp)
         flowAdvanced.Controls.Add(Me.rtbEndingYardLineOwn)
-        flowAdvanced.Controls.Add(Me.rlblPlayerParticipationAndPlayDescr)
+        flowAdvanced.Controls.Add(Me.rspnStartingYardLineMax)
+        flowAdvanced.SetFlowBreak(Me.rspnStartingYardLineMax, True)
+        flowAdvanced.Controls.Add(Me.rlblClockTime)
+        flowAdvanced.Controls.Add(Me.rlblClockTimeLTorEQ)
+        flowAdvanced.Controls.Add(Me.rtxtClockTime)
+        flowAdvanced.SetFlowBreak(Me.rtxtClockTime, True)
         flowAdvanced.Controls.Add(Me.rlblSepLine2)
+        flowAdvanced.SetFlowBreak(Me.rlblSepLine2, True)
+        flowAdvanced.Controls.Add(Me.rlblPlayerParticipationAndPlayDescr)
+        flowAdvanced.SetFlowBreak(Me.rlblPlayerParticipationAndPlayDescr, True)
         flowAdvanced.Controls.Add(Me.rlblPlayers)
         flowAdvanced.Controls.Add(Me.rlstPlayers)
-        flowAdvanced.Controls.Add(Me.rtbPlayersNot)
-        flowAdvanced.Controls.Add(Me.rtbPlayersOr)
-        flowAdvanced.Controls.Add(Me.rtbPlayersAnd)
-        flowAdvanced.Controls.Add(Me.rlblPlayDescription)
-        flowAdvanced.Controls.Add(Me.rtxtPlayDescription)
         flowAdvanced.Controls.Add(Me.rbtnAddPlayer)
         flowAdvanced.Controls.Add(Me.rbtnRemovePlayer)
-        flowAdvanced.Controls.Add(Me.rddlConferenceNCAA)
-        flowAdvanced.Controls.Add(Me.rddlDivisionNCAA)
-        flowAdvanced.Controls.Add(Me.rlblSepLine1)
-        ' The list, spin and text controls have no size of their own: each gets one to show in the flow.
+        flowAdvanced.Controls.Add(Me.rtbPlayersAnd)
+        flowAdvanced.Controls.Add(Me.rtbPlayersOr)
+        flowAdvanced.Controls.Add(Me.rtbPlayersNot)
+        flowAdvanced.SetFlowBreak(Me.rtbPlayersNot, True)
+        flowAdvanced.Controls.Add(Me.rlblPlayDescription)
+        flowAdvanced.Controls.Add(Me.rtxtPlayDescription)
+        ' The list, spin and text controls have no size of their own: each gets one to show in the flow,
+        ' buttons and numbers a narrower one so that a line holds its label and all its fields.
         For Each c As Control In flowGames.Controls.Cast(Of Control).Concat(flowAdvanced.Controls.Cast(Of Control))
-            If c.Width = 0 Then c.Size = New Size(150, If(c Is Me.rlstPlayers, 80, 24))
+            If c.Width = 0 Then c.Size = New Size(If(TypeOf c Is RadButton OrElse TypeOf c Is RadSpinEditor, 70, 150), If(c Is Me.rlstPlayers, 80, 24))
         Next
         ' The docked command bar, pages and Apply sit below the dialog's title line.
         Me.Padding = New Padding(0, 42, 0, 0)
