@@ -6,6 +6,19 @@ Partial Class PlaySelectorControl
     Private components As System.ComponentModel.IContainer
 
     ''' <summary>
+    ''' The timers belong to components, so they stop with the control.
+    ''' </summary>
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' The play list and its filter on the left, the camera sources below it, the player on the right and the play description and bottom text under both.
     ''' </summary>
     <System.Diagnostics.DebuggerStepThrough()>
@@ -52,14 +65,14 @@ Partial Class PlaySelectorControl
         Me.ToolStripSeparator22 = New ToolStripSeparator()
         Me.mnuVideoProperties = New ToolStripMenuItem()
         Me.SaveFileDialog1 = New SaveFileDialog()
-        Me.mTimerXMLDownloadedDownloadGame = New Timer()
-        Me.xbox360BatteryCheckTimer = New Timer()
-        Me.timerCheckMouse = New Timer()
-        Me.timerFrame = New Timer()
-        Me.timerAttendee = New Timer()
-        Me.timerOverlays = New Timer()
-        Me.timerTelestration = New Timer()
-        Me.mTimerSelectPlay = New Timer()
+        Me.mTimerXMLDownloadedDownloadGame = New Timer(Me.components)
+        Me.xbox360BatteryCheckTimer = New Timer(Me.components)
+        Me.timerCheckMouse = New Timer(Me.components)
+        Me.timerFrame = New Timer(Me.components)
+        Me.timerAttendee = New Timer(Me.components)
+        Me.timerOverlays = New Timer(Me.components)
+        Me.timerTelestration = New Timer(Me.components)
+        Me.mTimerSelectPlay = New Timer(Me.components)
         Me.rspltHorizontalSplit = New RadSplitContainer()
         Me.rspltVerticalSplit = New RadSplitContainer()
         Me.LorleNia = New AxLorleNia.AxLorleNiaAx()
