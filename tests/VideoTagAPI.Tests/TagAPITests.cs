@@ -145,6 +145,12 @@ namespace VideoTagAPI.Tests
             await TagAPI.SyncBlockchain();
 
             DatabaseTagBlockchain served = await WebServiceUtil.GetBlockchain(90004);
+            // SyncToServer is one-way, so the service may answer before it has merged the chain sent.
+            for (int i = 0; i < 50 && !served.Any(x => x.TagBlockGuid == tag.TagBlockGuid); i++)
+            {
+                Thread.Sleep(100);
+                served = await WebServiceUtil.GetBlockchain(90004);
+            }
             Assert.Contains(served, x => x.TagBlockGuid == tag.TagBlockGuid && x.JerseyNumber == "34");
         }
     }
