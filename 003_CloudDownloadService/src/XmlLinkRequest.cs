@@ -29,10 +29,11 @@ namespace CloudDownloadService
             var tParts = objectKey.Split('/');
             var tFileName = tParts[tParts.Length - 1];
             var tGameFolder = tParts[tParts.Length - 2];
+            var tWeekFolder = !string.IsNullOrEmpty(Week) || tParts.Length < 3 ? Week : tParts[tParts.Length - 3];
 
-            // Only the last two key segments are used; the other folders come from this request's
-            // fields.
-            return $"{DestinationBasePath}/{League}/{Season}/{SeasonType}/{Week}/{tGameFolder}/{tFileName}";
+            // The last two key segments are used, plus the week segment before them when Week is
+            // empty; the other folders come from this request's fields.
+            return $"{DestinationBasePath}/{League}/{Season}/{SeasonType}/{tWeekFolder}/{tGameFolder}/{tFileName}";
         }
     }
 }
