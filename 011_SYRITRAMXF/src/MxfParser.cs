@@ -310,9 +310,9 @@ namespace SYRITRA.MXF
         }
 
         /// <summary>
-        /// Reads a BER long-form length: the low 7 bits of the first byte give the count of
-        /// big-endian bytes that follow. For example, 0x83 00 01 00 has 3 bytes, i runs 5..7 with
-        /// shifts 16, 8, 0, and the result is 256.
+        /// Reads a BER length. A first byte under 0x80 is the length itself (short form);
+        /// otherwise its low 7 bits give the count of big-endian bytes that follow. For example,
+        /// 0x83 00 01 00 has 3 bytes, i runs 5..7 with shifts 16, 8, 0, and the result is 256.
         /// </summary>
         protected long GetKeyLength(BinaryReader reader)
         {
@@ -335,6 +335,10 @@ namespace SYRITRA.MXF
                             len += (long)(reader.ReadByte()) << (((7 - i) * 8));
                         }
                     }
+                }
+                else
+                {
+                    len = first;
                 }
             }
             return len;
@@ -584,7 +588,7 @@ namespace SYRITRA.MXF
                 0x01 == key[13] &&
 
                 ((0x43 == key[5] && ((0x02 <= key[15] && key[15] <= 0x05) || 0x00 == key[15])) || 
-                (0x63 == key[5] && 0x06 == key[15] && 0x00 == key[15])));
+                (0x63 == key[5] && 0x06 == key[14])));
         }
         /// <summary>
         /// Returns true if the key is a GameInfo Set
