@@ -211,14 +211,13 @@ namespace SYRITRA.MXF
         protected string GetString(BinaryReader reader, ushort len)
         {
             string utf16_string = "";
-            // The len argument counts stored bytes. ReadChars returns up to len characters from
-            // the reader's decoding, so this relies on one char per byte.
-            char[] utf16_chars = reader.ReadChars(len);
-            // Only odd indexes are kept, which takes the low byte of each big-endian UTF-16 unit.
-            // For example, 00 41 00 42 gives "AB", and any character above 0xFF loses its high
-            // byte.
-            for (int i = 1; i < len; i += 2)
-                utf16_string += utf16_chars[i];
+            // The len argument counts stored bytes. ReadBytes returns up to len bytes, fewer at
+            // the end of the stream.
+            byte[] utf16_bytes = reader.ReadBytes(len);
+            // The bytes are decoded as big-endian UTF-16, and a trailing odd byte is ignored.
+            // For example, 00 41 00 42 gives "AB".
+            utf16_string = System.Text.Encoding.BigEndianUnicode.GetString(
+                utf16_bytes, 0, utf16_bytes.Length & ~1);
             // NUL padding becomes spaces and is then trimmed, so a fully padded field yields an
             // empty string.
             return utf16_string.Replace('\0', ' ').Trim();
