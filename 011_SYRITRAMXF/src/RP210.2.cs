@@ -268,6 +268,9 @@ namespace SYRITRA.MXF
                 { _labels_list.Keys[22].Low, _labels_list.Keys[22] },
                 { _labels_list.Keys[23].Low, _labels_list.Keys[23] },
                 { _labels_list.Keys[24].Low, _labels_list.Keys[24] },
+                { _labels_list.Keys[25].Low, _labels_list.Keys[25] },
+                { _labels_list.Keys[26].Low, _labels_list.Keys[26] },
+                { _labels_list.Keys[27].Low, _labels_list.Keys[27] },
             };
 
         #endregion // Private Members
