@@ -241,7 +241,7 @@ namespace SYRITRA.MXF {
                 count++;
                 long position = reader.BaseStream.Position;
                 byte metadata_item_tag = reader.ReadByte( );
-                UInt32 length = ( MetadataElementIDEnum.Control == MetadataElementID ? reader.ReadUInt32( ) : Utilities.Swap16( reader.ReadUInt16( ) ) );
+                UInt32 length = ( MetadataElementIDEnum.Control == MetadataElementID ? Utilities.Swap32( reader.ReadUInt32( ) ) : Utilities.Swap16( reader.ReadUInt16( ) ) );
                 switch( metadata_item_tag ) {
                     case 0x83:
                         // System Metadata
@@ -282,6 +282,7 @@ namespace SYRITRA.MXF {
             byte[] half = new byte[16];
             Array.Copy( key, 0, half, 0, 16 );
             this._highkey = new SingleKey( half );
+            half = new byte[16];
             Array.Copy( key, 16, half, 0, 16 );
             this._lowkey = new SingleKey( half );
         }
