@@ -346,7 +346,7 @@ namespace EldeTia
 
         /// <summary>
         /// Formats through format.exe instead of WMI, as NTFS with a quick format and 64K clusters,
-        /// keeping the current label. The exit code is not checked, so a failed format raises no
+        /// keeping the current label. A nonzero exit code from format raises an
         /// error here.
         /// </summary>
         private static void FormatDriveNoAccess(string driveLetter)
@@ -373,7 +373,7 @@ namespace EldeTia
                 process.StartInfo = new ProcessStartInfo()
                 {
                     FileName = "cmd.exe",
-                    Arguments = string.Format("/c format {0} /FS:NTFS/Q/A:64K/V:{1}/Y", StripShellChars(driveLetter), StripShellChars(Convert.ToString(vi["Label"]))),
+                    Arguments = string.Format("/c format {0} /FS:NTFS /Q /A:64K /V:\"{1}\" /Y", StripShellChars(driveLetter), StripShellChars(Convert.ToString(vi["Label"]))),
                     UseShellExecute = false,
                     CreateNoWindow = true
 
@@ -383,6 +383,8 @@ namespace EldeTia
                 // Waits for each format to finish before the next volume, so drives are formatted
                 // one after another.
                 process.WaitForExit();
+                if (process.ExitCode != 0)
+                    throw new Exception("Format failed with exit code " + process.ExitCode);
             }
         }
 
