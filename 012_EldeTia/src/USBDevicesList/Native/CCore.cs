@@ -78,7 +78,7 @@ namespace USBDevicesList.Native
 
             // The detail struct's Size field must hold the size of the fixed header as the native
             // API defines it, not the size of the whole managed struct set a few lines above.
-            zFuncResult.Size = 5;
+            zFuncResult.Size = (IntPtr.Size == 8) ? 8 : 4 + Marshal.SystemDefaultCharSize;
 
             zCheck = SetupDiGetDeviceInterfaceDetail(hDevInfoSet, ref oInterface, ref zFuncResult, zRequiredSize, ref zRequiredSize, ref dData);
             if (!zCheck)
@@ -218,7 +218,7 @@ namespace USBDevicesList.Native
                                 ((CDevice)(zFuncResult)).IsHub = mConnectionInfo.DeviceIsHub;
                                 ((CDevice)(zFuncResult)).SerialNumber = GetDeviceDescriptor(mHandle, PortIndex, mConnectionInfo.DeviceDescriptor.iSerialNumber);
                                 ((CDevice)(zFuncResult)).Manufacture = GetDeviceDescriptor(mHandle, PortIndex, mConnectionInfo.DeviceDescriptor.iManufacturer);
-                                ((CDevice)(zFuncResult)).Vendor = GetDeviceDescriptor(mHandle, PortIndex, (byte)mConnectionInfo.DeviceDescriptor.idVendor);
+                                ((CDevice)(zFuncResult)).Vendor = (mConnectionInfo.DeviceDescriptor.idVendor).ToString();
                                 ((CDevice)(zFuncResult)).Product = GetDeviceDescriptor(mHandle, PortIndex, mConnectionInfo.DeviceDescriptor.iProduct);
                             }
                         }
@@ -290,7 +290,7 @@ namespace USBDevicesList.Native
             if (zCheck == true)
             {
                 /* SEE: Microsoft Knowledge Base Article Q263886 */
-                mDescBuffer = new IntPtr(mRequestBuffer.ToInt32() + Marshal.SizeOf(mRequest));
+                mDescBuffer = new IntPtr(mRequestBuffer.ToInt64() + Marshal.SizeOf(mRequest));
                 mStringDesc = (USB_STRING_DESCRIPTOR)Marshal.PtrToStructure(mDescBuffer, typeof(USB_STRING_DESCRIPTOR));
 
                 zFuncResult = mStringDesc.bString;
