@@ -509,7 +509,7 @@ namespace JalnoTra
 		}
 		internal static void InsertMediaItemUserAnnotationDefinitionOrdered(MediaItemUserAnnotationDefinition mediaItemUserAnnotationDefinition, int UserID)
 		{
-			SqlConnection cn;
+			SqlConnection cn = null;
 			SqlCommand cmd;
 			try
 			{
@@ -536,6 +536,8 @@ namespace JalnoTra
 			}
 			catch (SqlException sqlex)
 			{
+				if (cn != null)
+					cn.Close();
 				// SQL Server error 8144 means the procedure got more arguments than it declares.
 				// The call is retried through the older method, which sends the same values
 				// without AnnotationOrder.
@@ -706,6 +708,10 @@ namespace JalnoTra
 				AddParameter(cmd, "ErrorCode", ParameterDirection.Output);
 
 				cmd.ExecuteNonQuery();
+				if(GetErrorCodeValue(cmd,0) != 0)
+				{
+					throw new Exception(GetErrorMessage((int)cmd.Parameters["@ErrorCode"].Value, "p_SavePermission"));
+				}
 				permission.ID = Convert.ToInt32(cmd.Parameters["@PermissionID"].Value);
 				cn.Close();
 			}
@@ -773,6 +779,10 @@ namespace JalnoTra
 				cmd.Parameters.Add("@PlayRateID", SqlDbType.Int).Direction = ParameterDirection.Output;
 				AddParameter(cmd, "ErrorCode", ParameterDirection.Output);
 				cmd.ExecuteNonQuery();
+				if(GetErrorCodeValue(cmd,0) != 0)
+				{
+					throw new Exception(GetErrorMessage((int)cmd.Parameters["@ErrorCode"].Value, "p_InsertPlayRate"));
+				}
 				id = (int)cmd.Parameters["@PlayRateID"].Value;
 				cn.Close();
 			}
