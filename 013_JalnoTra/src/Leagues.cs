@@ -18,10 +18,9 @@ namespace JalnoTra{
         private static Hashtable m_Leagues;    
         private IDictionaryEnumerator de;
         /// <summary>
-        /// The cursor starts at 0, not -1, and the enumerator is only created by Item, so looping
-        /// before Reset and Item fails or skips the first league.
+        /// The cursor starts at -1, and the enumerator is created again when the cursor reaches 0.
         /// </summary>
-        private int position;
+        private int position = -1;
 
         public Leagues() {
         }
@@ -32,6 +31,7 @@ namespace JalnoTra{
         public bool MoveNext() {
             position++;
             if (position < Cache.Count) {
+                if (position == 0) de = Cache.GetEnumerator();
                 de.MoveNext();
                 return true;
             }
@@ -39,7 +39,7 @@ namespace JalnoTra{
         }
 
         /// <summary>
-        /// This leaves the enumerator as it is, so a second loop after Reset starts past the end.
+        /// The enumerator is created again on the next MoveNext, so a second loop starts at the beginning.
         /// </summary>
         public void Reset() {
             position = -1;
@@ -98,22 +98,22 @@ namespace JalnoTra{
             }
         }
         /// <summary>
-        /// The table is set before it is filled, so if the read fails later callers see a partial
-        /// list and Load is never retried.
+        /// The table is set only after it is filled, so if the read fails Load is tried again later.
         /// </summary>
         private void Load()
         {
 
             if (m_Leagues == null)
             {
-                m_Leagues = new Hashtable();
+                Hashtable leagues = new Hashtable();
 
                 SqlDataReader rdr = Data.GetLeagues();
                 while(rdr.Read())
                 {
-                    m_Leagues.Add((int)rdr["LeagueID"], new League((int)rdr["LeagueID"], (string)rdr["LeagueName"] ));
+                    leagues.Add((int)rdr["LeagueID"], new League((int)rdr["LeagueID"], (string)rdr["LeagueName"] ));
                 }
                 rdr.Close();
+                m_Leagues = leagues;
             }
 
         }
