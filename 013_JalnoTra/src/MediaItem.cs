@@ -322,8 +322,8 @@ namespace JalnoTra
                     if (rdr.Read()) {
                         string itemName = (string)rdr["Name"];
                         object itemOriginalId = rdr["OriginalParentID"];
-                        // This cast fails on a NULL ParentID.
-                        Nullable<int> currentParentId = (Nullable<int>)rdr["ParentID"];
+                        // A NULL ParentID reads as no value.
+                        Nullable<int> currentParentId = rdr["ParentID"] as Nullable<int>;
                         if (path == "") {
                             path = itemName;
                         } else {
@@ -543,10 +543,17 @@ namespace JalnoTra
         #endregion
         // overrides for the dictionary so that object comparison works for dictionary content
         public override int GetHashCode() {
-            return id.GetValueOrDefault();
+            return id.HasValue ? id.Value : base.GetHashCode();
         }
         public override bool Equals(object obj) {
-            // Comparing to null throws here.
+            // Unsaved items are equal only to themselves.
+            if (obj == null) {
+                return false;
+            }
+            MediaItem other = obj as MediaItem;
+            if (IsNew || (other != null && other.IsNew)) {
+                return ReferenceEquals(obj, this);
+            }
             return (obj.GetHashCode() == this.GetHashCode());
         }
     }
