@@ -499,9 +499,17 @@ namespace JalnoTra
 
         public override bool Equals(object obj)
         {
-            // Equality compares hash codes only, so all new items count as equal; obj must not be
-            // null.
-            return obj.GetHashCode() == GetHashCode() ? true : false;
+            // Saved items are equal when their ids match; a new item is equal only to itself.
+            MediaItemMemory other = obj as MediaItemMemory;
+            if (other == null)
+            {
+                return false;
+            }
+            if (!id.HasValue || !other.id.HasValue)
+            {
+                return ReferenceEquals(this, other);
+            }
+            return id.Value == other.id.Value;
         }
         #endregion
     }
