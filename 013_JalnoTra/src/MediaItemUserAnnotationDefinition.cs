@@ -72,12 +72,12 @@ namespace JalnoTra
         }
 
         /// <summary>
-        /// The ID attribute is not read back, so ID stays 0. MediaItemID is read as a child
-        /// element, but WriteXml writes it as an attribute, so node["MediaItemID"] is null there.
+        /// The ID attribute is not read back, so ID stays 0. MediaItemID is read from its
+        /// attribute, as WriteXml writes it.
         /// </summary>
         internal void ReadXmlNode(XmlNode node)
         {
-            MediaItemID = int.Parse(node["MediaItemID"].InnerText);
+            MediaItemID = int.Parse(node.Attributes["MediaItemID"].Value);
             m_UserAnnotationDefinition = new UserAnnotationDefinition(int.Parse(node["UserAnnotationDefinitionID"].InnerText), node["AnnotationName"].InnerText, int.Parse(node["AnnotationSize"].InnerText));
             // A missing or bad AnnotationOrder is ignored, leaving -1.
             try {
@@ -99,13 +99,12 @@ namespace JalnoTra
     {
         int m_MediaItemID;
         /// <summary>
-        /// Keyed by the decimal "definitionId.rowId", so entries sort by definition id first; for
-        /// example 12 and 7 become 12.7. Row ids 5 and 50 give keys 3.5 and 3.50, which are equal
-        /// as decimals, so Add would throw on a duplicate key.
+        /// Keyed by the decimal definitionId + rowId / 10^10, so entries sort by definition id
+        /// first; for example 12 and 7 become 12.0000000007. Each pair gives a distinct key.
         /// </summary>
         SortedDictionary<decimal, MediaItemUserAnnotationDefinition> m_MediaItemUserAnnotationDefinitions;
         /// <summary>
-        /// The collection is its own enumerator, so two nested foreach loops share one position.
+        /// Used when the collection itself is driven as an enumerator; foreach gets its own.
         /// </summary>
         private int position = -1;
 
@@ -131,7 +130,11 @@ namespace JalnoTra
         #region Enumerator Implimentation
         public IEnumerator GetEnumerator()
         {
-            return (IEnumerator)this;
+            return ((IEnumerable)m_MediaItemUserAnnotationDefinitions.Values).GetEnumerator();
+        }
+        private static decimal MakeKey(int userAnnotationDefinitionID, int id)
+        {
+            return userAnnotationDefinitionID + id / 10000000000m;
         }
         /// <summary>
         /// de is only set by Add, Remove or Load; enumerating before any of them throws
@@ -198,9 +201,8 @@ namespace JalnoTra
                 {
                     Data.InsertMediaItemUserAnnotationDefinitionOrdered(mediaItemUserAnnotationDefinition, MediaPlayListManager.ThisUser.ID);                    
                 }
-                // decimal.Parse follows the current culture; with a comma decimal separator the
-                // "." key may parse wrongly or fail.
-                m_MediaItemUserAnnotationDefinitions.Add(decimal.Parse(mediaItemUserAnnotationDefinition.UserAnnotationDefinition.ID.ToString() + "." + mediaItemUserAnnotationDefinition.ID.ToString()), mediaItemUserAnnotationDefinition);
+                // The key is computed numerically, independent of the current culture.
+                m_MediaItemUserAnnotationDefinitions.Add(MakeKey(mediaItemUserAnnotationDefinition.UserAnnotationDefinition.ID, mediaItemUserAnnotationDefinition.ID), mediaItemUserAnnotationDefinition);
                 // Any change invalidates the old enumerator, so a new one is taken. position is
                 // not reset here, unlike in Remove.
                 de = m_MediaItemUserAnnotationDefinitions.GetEnumerator();
@@ -215,7 +217,7 @@ namespace JalnoTra
             try
             {
                 Data.DeleteMediaItemUserAnnotationDefinition(mediaItemUserAnnotationDefinition.ID, MediaPlayListManager.ThisUser.ID);
-                m_MediaItemUserAnnotationDefinitions.Remove(decimal.Parse(mediaItemUserAnnotationDefinition.UserAnnotationDefinition.ID.ToString() + "." + mediaItemUserAnnotationDefinition.ID.ToString()));
+                m_MediaItemUserAnnotationDefinitions.Remove(MakeKey(mediaItemUserAnnotationDefinition.UserAnnotationDefinition.ID, mediaItemUserAnnotationDefinition.ID));
                 de = m_MediaItemUserAnnotationDefinitions.GetEnumerator();
                 position = -1;
             }
@@ -257,7 +259,7 @@ namespace JalnoTra
                     {
                         tmp = index++;
                     }
-                    m_MediaItemUserAnnotationDefinitions.Add(decimal.Parse(rdr["UserAnnotationDefinitionID"].ToString() + "." + rdr["ID"].ToString()), new MediaItemUserAnnotationDefinition((int)rdr["ID"], (int)rdr["MediaItemID"], (int)rdr["UserAnnotationDefinitionID"], (string)rdr["Annotationname"], (int)rdr["Size"], tmp));
+                    m_MediaItemUserAnnotationDefinitions.Add(MakeKey((int)rdr["UserAnnotationDefinitionID"], (int)rdr["ID"]), new MediaItemUserAnnotationDefinition((int)rdr["ID"], (int)rdr["MediaItemID"], (int)rdr["UserAnnotationDefinitionID"], (string)rdr["Annotationname"], (int)rdr["Size"], tmp));
 
                 }
                 rdr.Close();
@@ -329,6 +331,7 @@ namespace JalnoTra
             {
                 MediaItemUserAnnotationDefinition mediaItemUserAnnotationDefinition = new MediaItemUserAnnotationDefinition();
                 mediaItemUserAnnotationDefinition.ReadXmlNode(childNode);
+                mediaItemUserAnnotationDefinition.MediaItemID = m_MediaItemID;
                 Add(mediaItemUserAnnotationDefinition);
             }
         }
