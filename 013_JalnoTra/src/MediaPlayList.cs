@@ -514,7 +514,10 @@ namespace JalnoTra
                     
                         try
                         {
-                           Data.DeleteMediaItem(items[0].MediaItemID, MediaPlayListManager.ThisUser.ID, targetDir.MediaItemID);
+                           foreach (MediaItem m in items)
+                           {
+                               Data.DeleteMediaItem(m.MediaItemID, MediaPlayListManager.ThisUser.ID, targetDir.MediaItemID);
+                           }
                         }
                         catch (Exception ex)
                         {
