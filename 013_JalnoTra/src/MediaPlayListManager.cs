@@ -168,6 +168,7 @@ namespace JalnoTra
 
             if ((MediaType)sdr["MediaTypeID"] != MediaType.PlayList)
             {
+                sdr.Close();
                 return null;
             }
 
