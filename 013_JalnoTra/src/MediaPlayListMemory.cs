@@ -639,8 +639,8 @@ namespace JalnoTra
 					/*
 					 * Restore it normally
 					 */					
-					Data.RestoreMediaItem(MediaItemID, ParentObject.MediaItemID, (int)OriginalParentID, MediaPlayListManager.ThisUser.ID);
-					iRestoreToID = (int)OriginalParentID;
+					Data.RestoreMediaItem(MediaItemID, ParentObject.MediaItemID, OriginalParentID ?? ParentObject.MediaItemID, MediaPlayListManager.ThisUser.ID);
+					iRestoreToID = OriginalParentID ?? ParentObject.MediaItemID;
                 }
 				else
 				{
