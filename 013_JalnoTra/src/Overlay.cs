@@ -83,7 +83,7 @@ namespace JalnoTra {
             xml.WriteAttributeString( "ID", m_ID.ToString() );
             xml.WriteElementString( "Frame", m_Frame.ToString() );
             xml.WriteElementString( "Duration", m_Duration.ToString() );
-            xml.WriteElementString( "Image", Convert.ToBase64String( m_Image ) );
+            xml.WriteElementString( "Image", Convert.ToBase64String( m_Image ?? new byte[0] ) );
             xml.WriteEndElement();
         }
         /// <summary>
