@@ -18,6 +18,7 @@ namespace JalnoTra {
         /// cursor.
         /// </summary>
         public IEnumerator GetEnumerator() {
+            Reset();
             return this;
         }
 
