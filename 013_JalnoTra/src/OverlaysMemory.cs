@@ -22,6 +22,8 @@ namespace JalnoTra {
         /// disturb each other.
         /// </summary>
         public IEnumerator GetEnumerator() {
+            de = m_Overlays.GetEnumerator();
+            position = -1;
             return this;
         }
 
@@ -39,8 +41,8 @@ namespace JalnoTra {
         }
 
         /// <summary>
-        /// The dictionary enumerator is only created by Add, Load or Remove, so calling Reset on a
-        /// fresh, empty collection throws on the null enumerator.
+        /// The dictionary enumerator is only created by Add, Load, Remove or GetEnumerator, so calling
+        /// Reset on a fresh, empty collection throws on the null enumerator.
         /// </summary>
         public void Reset() {
             position = -1;
