@@ -39,6 +39,8 @@ namespace JalnoTra
 		private System.Collections.IDictionaryEnumerator de;
 		public System.Collections.IEnumerator GetEnumerator()
 		{
+			de = m_Permissions.GetEnumerator();
+			position = -1;
 			return this;
 		}
 		
@@ -93,13 +95,20 @@ namespace JalnoTra
 		private bool canCurrentUserModifyPermissions()
 		{
 			SqlDataReader rdr = Data.LoadMediaItem(m_MediaItemID, -1);
-			if (rdr.Read())
+			try
 			{
-				MediaPlayList item = new MediaPlayList();
-				item.Load(rdr);
-				return item.doesUserHavePermission(MediaPlayListManager.ThisUser, Enum.RightTypes.ModifyPermissions);
+				if (rdr.Read())
+				{
+					MediaPlayList item = new MediaPlayList();
+					item.Load(rdr);
+					return item.doesUserHavePermission(MediaPlayListManager.ThisUser, Enum.RightTypes.ModifyPermissions);
+				}
+				return false;
 			}
-			return false;
+			finally
+			{
+				rdr.Close();
+			}
 		}
 
 		public void Add(Permission Permission)
