@@ -101,8 +101,7 @@ namespace JalnoTra
 		}
 
 		/// <summary>
-		/// Duration and the ID attribute are not read back, so after an XML round trip Duration is
-		/// 0 until the item is re-added.
+		/// The ID attribute is not read back.
 		/// </summary>
 		internal void ReadXmlNode(System.Xml.XmlNode node)
 		{
@@ -111,6 +110,7 @@ namespace JalnoTra
 			rate = decimal.Parse(node["Rate"].InnerText);
 			markIn = Int32.Parse( node["MarkIn"].InnerText );
 			markOut = Int32.Parse( node["MarkOut"].InnerText );
+			duration = Int32.Parse( node["Duration"].InnerText );
 		}
 		#endregion
 
