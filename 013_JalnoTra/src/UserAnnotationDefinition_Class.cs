@@ -112,8 +112,7 @@ namespace JalnoTra
 		/// <param name="node">An Xml node containing properties.</param>
 		internal void ReadXmlNode(System.Xml.XmlNode node)
 		{
-			// The ID attribute is not read, so every definition read from XML keys as 0 when it is
-			// added.
+			m_ID = Int32.Parse(node.Attributes["ID"].Value);
 			m_AnnotationName = node["AnnotationName"].InnerText;
 			m_Size = Int32.Parse(node["Size"].InnerText);
 		}
@@ -158,6 +157,8 @@ namespace JalnoTra
 		/// </remarks>
 		public System.Collections.IEnumerator GetEnumerator()
 		{
+			de = (IDictionaryEnumerator)m_UserAnnotationDefinitions.GetEnumerator();
+			position = -1;
 			return this;
 		}
 
@@ -394,8 +395,7 @@ namespace JalnoTra
 			{
 				UserAnnotationDefinition a = new UserAnnotationDefinition();
 				a.ReadXmlNode(childnode);
-				// Each child is added with ID 0 because ReadXmlNode does not read the ID, so a
-				// second child throws on the duplicate key.
+				// Each child is added with the ID read from its ID attribute.
 				this.Add(a);
 			}
 		}
