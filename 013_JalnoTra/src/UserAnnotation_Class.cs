@@ -126,9 +126,10 @@ namespace JalnoTra
 		public UserAnnotation(int userAnnotationID, string annotationName, string annotationValue, int mediaItemID)
 		{
 			m_ID = userAnnotationID;
-			// m_OrigName is not set here, so the first AnnotationName assignment always counts as
-			// a change and triggers a save.
+			// m_OrigName is set here too, so assigning the same name again does not trigger a
+			// save.
 			m_AnnotationName = annotationName;
+			m_OrigName = annotationName;
 			m_Value = annotationValue;
 			m_OrigValue = annotationValue;
 			m_MediaItemID = mediaItemID;
@@ -348,6 +349,9 @@ namespace JalnoTra
 		/// </remarks>
 		public System.Collections.IEnumerator GetEnumerator()
 		{
+			position = -1;
+			if (de != null)
+				de.Reset();
 			return this;
 		}
 
