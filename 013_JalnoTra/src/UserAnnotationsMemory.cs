@@ -25,9 +25,9 @@ namespace JalnoTra
     //Implement IEnumerable interface
     public System.Collections.IEnumerator GetEnumerator()
     {
-      // Returns this same object as its own enumerator, so two loops over one collection share one
-      // cursor.
-      return (System.Collections.IEnumerator) this;
+      // Returns a fresh enumerator over the stored values, so each loop over the collection has its
+      // own cursor.
+      return m_UserAnnotations.Values.GetEnumerator();
     }
 
     //Implement IEnumerator interface
