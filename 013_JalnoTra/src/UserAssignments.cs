@@ -50,8 +50,9 @@ namespace JalnoTra
 		//Implement IEnumerable interface
 		public IEnumerator GetEnumerator()
 		{
-			// Returns this same object as its own enumerator, so nested or repeated loops share
-			// one position.
+			// Returns this same object as its own enumerator, reset to the start, so nested loops
+			// share one position.
+			Reset();
 			return (IEnumerator) this;
 		}
 
