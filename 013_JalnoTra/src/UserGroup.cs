@@ -167,7 +167,7 @@ namespace JalnoTra
 				{
 					m_ID = (int)oReader["UserGroupID"];
 					m_Name = (string)oReader["Name"];
-					m_Description = (string)oReader["Description"];
+					m_Description = (oReader["Description"] == System.DBNull.Value ? "" : (string)oReader["Description"]);
 					m_IsActive = (bool)oReader["IsActive"];
 					m_IsAdministrator = (bool)oReader["IsAdministrator"];
 					m_IsGroup = (bool)oReader["IsGroup"];
