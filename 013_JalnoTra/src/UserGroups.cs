@@ -66,6 +66,7 @@ namespace JalnoTra
 		//Implement IEnumerable interface
 		public IEnumerator GetEnumerator()
 		{
+			Reset();
 			return (IEnumerator) this;
 		}
 		//Implement IEnumerator interface
@@ -86,8 +87,9 @@ namespace JalnoTra
 
 		public void Reset() 
 		{
-			// Unlike the other collections, this leaves de where it is, so iterating again after a
-			// finished loop finds de already at its end.
+			// This also restarts de, so iterating again after a finished loop starts from the
+			// first item.
+			de = m_UserGroups.GetEnumerator();
 			position = -1;
 		}
 
