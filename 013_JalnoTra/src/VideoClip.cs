@@ -204,8 +204,8 @@ namespace JalnoTra
       xml.WriteElementString("MarkOut", MarkOut.ToString());
       xml.WriteElementString("VideoSource", ((int)videoSource).ToString());
       xml.WriteElementString("Orientation", ((int)orientation).ToString());
-      // The frame rate is cut to a whole number, so 29.97 is written as 29 and reads back as 29.0.
-      xml.WriteElementString("FrameRate", ((int)frameRate).ToString());
+      // The frame rate is written in full, so 29.97 is written as 29.97 and reads back as 29.97.
+      xml.WriteElementString("FrameRate", XmlConvert.ToString(frameRate));
       PlayRates.WriteXml(xml);
     }
     internal override void ReadXmlNode(XmlNode node)
@@ -220,7 +220,7 @@ namespace JalnoTra
       videoSource = (VideoSource)int.Parse(node["VideoSource"].InnerText);
 			orientation = (Orientation)int.Parse(node["Orientation"].InnerText);
       if (node["FrameRate"] != null)
-        frameRate = double.Parse(node["FrameRate"].InnerText);
+        frameRate = XmlConvert.ToDouble(node["FrameRate"].InnerText);
     }
 
     internal override void SaveChildren(XmlNode node) 
