@@ -173,8 +173,8 @@ namespace JalnoTra
       xml.WriteElementString("MarkOut", MarkOut.ToString());
       xml.WriteElementString("VideoSource", ((int)videoSource).ToString());
       xml.WriteElementString("Orientation", ((int)orientation).ToString());
-      // The frame rate is cut to a whole number, so 29.97 is written as 29.
-      xml.WriteElementString("FrameRate", ((int)frameRate).ToString());
+      // The frame rate is written in full, so 29.97 is written as 29.97.
+      xml.WriteElementString("FrameRate", XmlConvert.ToString(frameRate));
       PlayRates.WriteXml(xml);
     }
     internal override void ReadXmlNode(XmlNode node)
@@ -225,7 +225,7 @@ namespace JalnoTra
 				(Orientation)int.Parse(node["Orientation"].InnerText) :
 				Orientation.South);
 			if (node["FrameRate"] != null)
-        frameRate = double.Parse(node["FrameRate"].InnerText);
+        frameRate = XmlConvert.ToDouble(node["FrameRate"].InnerText);
     }
 
     internal override void SaveChildren(XmlNode node) 
@@ -241,9 +241,8 @@ namespace JalnoTra
     }
 		public override MediaItemMemory Clone()
 		{
-			// Returns this same instance, so a change made to the "clone" also changes the
-			// original.
-			return this;
+			// Returns a shallow copy of this instance.
+			return (VideoClipMemory)MemberwiseClone();
 		}
     
     public int Duration 
