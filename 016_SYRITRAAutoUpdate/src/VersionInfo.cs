@@ -451,7 +451,7 @@ namespace SYRITRA.AutoUpdate
                                     int val2 = Convert.ToInt32(vfve2[i]);
                                     if (val1 > val2)
                                     {
-                                        FileUpdateInfo info = new FileUpdateInfo(fve.FileName, Convert.ToString(dr["version"]), (Action)("" != Convert.ToString(dr["action"]) ? Enum.Parse(Action.NONE.GetType(), Convert.ToString(dr["action"])) : Action.NONE), Convert.ToString(dr["desc"]));
+                                        FileUpdateInfo info = new FileUpdateInfo(fve.FileName, Convert.ToString(dr["version"]), (Action)(dr.Table.Columns.Contains("action") && "" != Convert.ToString(dr["action"]) ? Enum.Parse(Action.NONE.GetType(), Convert.ToString(dr["action"])) : Action.NONE), dr.Table.Columns.Contains("desc") ? Convert.ToString(dr["desc"]) : "");
                                         if (!listRet.Contains(info))
                                         {
                                             listRet.Add(info);
@@ -469,7 +469,7 @@ namespace SYRITRA.AutoUpdate
                         }
                         if (false == bFound)
                         {
-                            FileUpdateInfo info = new FileUpdateInfo(Convert.ToString(dr["file"]), Convert.ToString(dr["version"]), (Action)("" != Convert.ToString(dr["action"]) ? Enum.Parse(Action.NONE.GetType(), Convert.ToString(dr["action"])) : Action.NONE), Convert.ToString(dr["desc"]));
+                            FileUpdateInfo info = new FileUpdateInfo(Convert.ToString(dr["file"]), Convert.ToString(dr["version"]), (Action)(dr.Table.Columns.Contains("action") && "" != Convert.ToString(dr["action"]) ? Enum.Parse(Action.NONE.GetType(), Convert.ToString(dr["action"])) : Action.NONE), dr.Table.Columns.Contains("desc") ? Convert.ToString(dr["desc"]) : "");
                             if (!listRet.Contains(info))
                             {
                                 listRet.Add(info);
@@ -501,7 +501,7 @@ namespace SYRITRA.AutoUpdate
                                             {
                                                 if (Convert.ToString(drDependent["file"]).ToLower() == strDependencies[idx].Trim())
                                                 {
-                                                    FileUpdateInfo info = new FileUpdateInfo(Convert.ToString(drDependent["file"]), Convert.ToString(drDependent["version"]), (Action)("" != Convert.ToString(drDependent["action"]) ? Enum.Parse(Action.NONE.GetType(), Convert.ToString(drDependent["action"])) : Action.NONE), Convert.ToString(drDependent["desc"]));
+                                                    FileUpdateInfo info = new FileUpdateInfo(Convert.ToString(drDependent["file"]), Convert.ToString(drDependent["version"]), (Action)(drDependent.Table.Columns.Contains("action") && "" != Convert.ToString(drDependent["action"]) ? Enum.Parse(Action.NONE.GetType(), Convert.ToString(drDependent["action"])) : Action.NONE), drDependent.Table.Columns.Contains("desc") ? Convert.ToString(drDependent["desc"]) : "");
                                                     if (!listRet.Contains(info))
                                                     {
                                                         listRet.Add(info);
@@ -525,6 +525,7 @@ namespace SYRITRA.AutoUpdate
             catch (Exception ex)
             {
                 Console.WriteLine(ex.Message);
+                listRet.Clear();
             }
             return listRet;
         }
