@@ -40,6 +40,7 @@ namespace VideoTagAPI
 		/// </summary>
 		static Queue<TaskCompletionSource<DatabaseTagBlockchain>> databaseReturnedQueue = new Queue<TaskCompletionSource<DatabaseTagBlockchain>>();
 		static object databaseReturnedQueueLock = new object();
+		static object serviceCheckLock = new object();
 
 		static WebServiceUtil()
 		{
@@ -160,6 +161,7 @@ namespace VideoTagAPI
 			}
 
 			// Check the Connection State
+			lock (serviceCheckLock)
 			if (GetServiceState() != CommunicationState.Opened && GetServiceState() != CommunicationState.Opening)
 			{
 				// Try to reconnect to the WCF Service...
