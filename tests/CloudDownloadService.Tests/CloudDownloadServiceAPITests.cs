@@ -79,6 +79,16 @@ namespace CloudDownloadService.Tests
         }
 
         [Fact]
+        public void SeasonXml_IsFiledUnderItsWeek()
+        {
+            CloudDownloadServiceAPI.QueueXmlDownload("NFL", "2023", "REG", "", mDestination);
+            CloudDownloadServiceAPI.StartService();
+            WaitUntilQueueEmpty();
+
+            Assert.True(File.Exists(LocalFile("G58001_20231008_v3.xml")));
+        }
+
+        [Fact]
         public void Cancel_RemovesOnePlayOrEverything()
         {
             CloudDownloadServiceAPI.QueueDownload("NFL", "2023", "REG", "05", 58001, 1234, mDestination, new[] { "_0003_000_04500" });
