@@ -2095,11 +2095,22 @@ namespace LorleNia
         
         public void Dispose() 
         {
-           // Calls the finalizer's body directly, so disposing does its work now rather than
-           // whenever the garbage collector gets to it.
-           Finalize();
-           // Stops the runtime from running the finalizer again later for this object, since its
-           // body has just run.
+           lock (this)
+           {
+               if (m_ConnectionPoint != null)
+               {
+                   if (m_aEventSinkHelpers != null)
+                   {
+                       foreach (_ILorleNiaAxEvents_SinkHelper sinkHelper in m_aEventSinkHelpers)
+                       {
+                           m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
+                       }
+                   }
+                   Marshal.ReleaseComObject(m_ConnectionPoint);
+                   m_ConnectionPoint = null;
+                   m_aEventSinkHelpers = null;
+               }
+           }
            GC.SuppressFinalize(this);
         }
     }
