@@ -21,13 +21,17 @@ namespace SYRITRA.MXF.Tests
         static readonly ulong[] Labels = { 0x0E13010101020000, 0x0E13010102030000, 0x0E13010103060000, 0x0E13010102010000,
             0x0E13010103040000, 0x0E13010103110100, 0x0E13010103110300, 0x0E130101030B0000 };
 
-        static string WriteMxf(byte[] childKey)
+        // shortLengths writes values under 128 bytes with a one-byte BER length and adds a system item
+        // control data set (one block, its item lengths in 4 big-endian bytes) after the partition.
+        static string WriteMxf(byte[] childKey, bool shortLengths = false)
         {
             string path = Path.GetTempFileName();
             using (var f = File.Create(path))
             {
-                Action<byte[], byte[]> klv = (k, v) => { f.Write(k, 0, 16); f.WriteByte(0x83); f.Write(BigEndian((ulong)v.Length, 3), 0, 3); f.Write(v, 0, v.Length); };
+                Action<byte[], byte[]> klv = (k, v) => { f.Write(k, 0, 16); var l = shortLengths && v.Length < 0x80 ? new[] { (byte)v.Length } : new byte[] { 0x83 }.Concat(BigEndian((ulong)v.Length, 3)).ToArray(); f.Write(l, 0, l.Length); f.Write(v, 0, v.Length); };
                 klv(Key(0x02, 0x05, 0x01, 0x01, 0x0D, 0x01, 0x02, 0x01, 0x01, 0x02, 0x04, 0x00), new byte[80].Concat(BigEndian(16, 8)).ToArray());
+                if (shortLengths)
+                    klv(Key(0x02, 0x63, 0x01, 0x01, 0x0D, 0x01, 0x03, 0x01, 0x04, 0x01, 0x06, 0x01), new byte[] { 0x01 }.Concat(BigEndian(2, 4)).Concat(new byte[2]).ToArray());
                 klv(Key(0x02, 0x05, 0x01, 0x01, 0x0D, 0x01, 0x02, 0x01, 0x01, 0x05, 0x01, 0x00), BigEndian((ulong)Labels.Length, 4).Concat(BigEndian(18, 4))
                     .Concat(Labels.SelectMany((l, i) => BigEndian(0x8001 + (ulong)i, 2).Concat(BigEndian(0x060E2B3401010101, 8)).Concat(BigEndian(l, 8)))).ToArray());
                 klv(Sports(0x04), Set(Item(0x3C0A, Uid(1)), Item(0x8008, Text("PHI"))));
@@ -52,6 +56,17 @@ namespace SYRITRA.MXF.Tests
             Assert.Equal("Sideline", angle.View);
             Assert.Equal(1000UL, angle.MarkIn);
             Assert.Equal(1250UL, angle.MarkOut);
+        }
+
+        [Fact]
+        public void ShortFormLengthsAndAControlDataSetParseAsWell()
+        {
+            var parsed = MxfParser.Parse(WriteMxf(Sports(0x07), true));
+
+            var play = Assert.Single(Football.Parse(parsed));
+            Assert.Equal("DAL Down 3 YTG 0 YardLine 35", play.ToString());
+            Assert.Equal(1250UL, Assert.Single(play.Angles).MarkOut);
+            Assert.Equal(SystemItemSet.MetadataElementIDEnum.Control, parsed.Packs.OfType<SystemItemSet>().Single().MetadataElementID);
         }
 
         [Fact]
