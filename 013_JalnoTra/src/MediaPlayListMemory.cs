@@ -690,7 +690,7 @@ namespace JalnoTra
 					/*
 					 * Restore it normally
 					 */
-                    int iRestoreTo = (int)colMediaItems[0].OriginalParentID;
+                    int iRestoreTo = colMediaItems[0].OriginalParentID ?? colMediaItems[0].ParentObject.MediaItemID;
                     foreach (MediaItem item in colMediaItems)
                     {
                         Data.RestoreMediaItem(item.MediaItemID, MediaItemID, iRestoreTo, MediaPlayListManager.ThisUser.ID);
