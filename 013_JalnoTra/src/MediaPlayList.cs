@@ -863,8 +863,8 @@ namespace JalnoTra
                 {
                     // If the item in the recycle bin parent, does not have an original parent (thus is not a playlist in the recycle bin) 
                     // Then just restore as is
-                    Data.RestoreMediaItem(MediaItemID, ParentObject.MediaItemID, OriginalParentID.Value, MediaPlayListManager.ThisUser.ID);
-                    newParent = OriginalParentID.Value;
+                    Data.RestoreMediaItem(MediaItemID, ParentObject.MediaItemID, OriginalParentID ?? ParentObject.MediaItemID, MediaPlayListManager.ThisUser.ID);
+                    newParent = OriginalParentID ?? ParentObject.MediaItemID;
                 }
                 else
                 {
@@ -920,7 +920,7 @@ namespace JalnoTra
                 OriginalParent.Load(OriginalItemInfo);
                 if (OriginalParent.OriginalParentID == null)
                 {
-                    int intOriginalParentID = colMediaItems[0].OriginalParentID.Value;
+                    int intOriginalParentID = colMediaItems[0].OriginalParentID ?? colMediaItems[0].ParentObject.MediaItemID;
 
                     // If the item in the recycle bin parent, does not have an original parent (thus is not a playlist in the recycle bin) 
                     // Then just restore as is
