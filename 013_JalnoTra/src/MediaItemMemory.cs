@@ -303,9 +303,8 @@ namespace JalnoTra
                         string name = (string)rdr["Name"];
 
                         object originalParentID = rdr["OriginalParentID"];
-                        // This direct cast throws if ParentID is null in the row; the loop relies
-                        // on the top folder having ParentID 0.
-                        int? parentID = (int?)rdr["ParentID"];
+                        // A NULL ParentID reads as no value.
+                        int? parentID = rdr["ParentID"] as int?;
 
                         if (folder == "")
                         {
