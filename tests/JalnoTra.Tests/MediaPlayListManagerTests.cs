@@ -106,6 +106,18 @@ public class MediaPlayListManagerTests
 	}
 
 	[Fact]
+	public void PlaylistsSentToTheRecycleBinTogetherAllMoveThere()
+	{
+		var manager = LoggedInUser();
+		var week = AddPlaylist(manager.Root, "Week");
+		var drive = AddPlaylist(manager.Root, "Drive");
+		manager.Root.MediaItems.RemoveItems(new MediaItem[] { week, drive }, true);
+		var bin = Find(manager.Root, "Recycle Bin");
+		Assert.NotNull(Find(bin, "Week"));
+		Assert.NotNull(Find(bin, "Drive"));
+	}
+
+	[Fact]
 	public void PermissionSetForAnotherUserIsCheckedAndOwnerInheritsRootRights()
 	{
 		var manager = LoggedInUser();
