@@ -25,6 +25,7 @@ namespace JalnoTra{
         public Leagues() {
         }
         public IEnumerator GetEnumerator() {
+            Reset();
             return this;
         }
 
