@@ -245,14 +245,12 @@ namespace JalnoTra
 		#region Public Overridden instance methods
 
 		/// <summary>
-		/// Returns the current <see cref="PlayMemory">PlayMemory</see> object.
+		/// Returns a shallow copy of the current <see cref="PlayMemory">PlayMemory</see> object.
 		/// </summary>
 		/// <returns>A MediaItemMemory object.</returns>
 		public override MediaItemMemory Clone()
 		{
-            // This returns the same instance rather than a copy, so changes through the "clone"
-            // also change the original.
-            return this;
+            return (PlayMemory)MemberwiseClone();
 		}
 		#endregion
 
