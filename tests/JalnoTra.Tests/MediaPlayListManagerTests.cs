@@ -1,5 +1,9 @@
 using System;
+using System.Collections;
+using System.Globalization;
+using System.IO;
 using System.Linq;
+using System.Threading;
 using JalnoTra;
 using Xunit;
 
@@ -148,5 +152,60 @@ public class MediaPlayListManagerTests
 		var readClip = (VideoClipMemory)offline.MediaItemsMemory["Blitz"];
 		Assert.Equal(9, readClip.MarkOut);
 		Assert.Equal("2", readClip.UserAnnotationsMemory.Item(0).Value);
+	}
+
+	[Fact]
+	public void EveryForeachOverACollectionSeesAllItsItems()
+	{
+		var manager = LoggedInUser();
+		var shared = new MediaPlayList { Name = "Shared", Description = "", InheritPermissions = true };
+		manager.Root.MediaItems.Add(shared);
+		shared.Permissions.Add(new Permission(JalnoTra.Enum.Rights.Allow, JalnoTra.Enum.Rights.NotSet, JalnoTra.Enum.Rights.NotSet,
+			JalnoTra.Enum.Rights.NotSet, JalnoTra.Enum.Rights.NotSet, manager.CurrentUser));
+		var assignments = new UserAssignments();
+		assignments.Add(new UserAssignment { User = manager.CurrentUser, Group = manager.CurrentUser });
+		var overlays = new Overlays(0);
+		overlays.Load(new Overlay(1, 0, 1, new byte[0], 0));
+		var overlaysMemory = new OverlaysMemory(0);
+		overlaysMemory.Load(new OverlayMemory(1, 0, 1, new byte[0], 0));
+		var annotations = new UserAnnotations(0);
+		annotations.Load(new UserAnnotation(1, "Down", "3", 0));
+		var annotationsMemory = new UserAnnotationsMemory(0);
+		annotationsMemory.Add(new UserAnnotationMemory(1, "Down", "3", 0));
+		var definitions = new UserAnnotationDefinitions();
+		definitions.Load(new UserAnnotationDefinition(1, "Down", 80));
+
+		foreach (IEnumerable collection in new IEnumerable[] { shared.Permissions, assignments, new UserGroups(),
+			overlays, overlaysMemory, annotations, annotationsMemory, definitions })
+		{
+			int first = collection.Cast<object>().Count();
+			Assert.True(first > 0, collection.GetType().Name);
+			Assert.Equal(first, collection.Cast<object>().Count());
+		}
+	}
+
+	[Fact]
+	public void ExportedClipKeepsFrameRateAndPlayRateDurationOnImport()
+	{
+		var manager = LoggedInUser();
+		var week = AddPlaylist(manager.Root, "Week 3");
+		var clip = new VideoClip { Name = "Option", Description = "", RelativePath = "o.mxf", MarkIn = 5, MarkOut = 90, FrameRate = 29.97 };
+		week.MediaItems.Add(clip);
+		clip.PlayRates.Add(0.5m, 5, 90, 170);
+		var file = Path.GetTempFileName();
+		week.ExportToXML(file);
+
+		AddPlaylist(manager.Root, "Imported").CreateFromXML(file);
+		var imported = (VideoClip)Find(Find(manager.Root, "Imported"), "Week 3").MediaItems["Option"];
+		Assert.Equal(29.97, imported.FrameRate);
+		Assert.Equal(170, imported.PlayRates[0].Duration);
+
+		// The same file read into memory where the decimal separator is a comma.
+		var offline = new MediaPlayListMemory();
+		var culture = Thread.CurrentThread.CurrentCulture;
+		Thread.CurrentThread.CurrentCulture = new CultureInfo("de-DE");
+		try { offline.CreateFromXML(file); }
+		finally { Thread.CurrentThread.CurrentCulture = culture; File.Delete(file); }
+		Assert.Equal(29.97, ((VideoClipMemory)offline.MediaItemsMemory["Option"]).FrameRate);
 	}
 }
