@@ -1,7 +1,7 @@
 Namespace My
 
     ''' <summary>
-    ''' The program's settings: the address of the IVRS data service proxy (Main.8.vb).
+    ''' The program's settings: the address of the IVRS data service proxy (Main.IVRSDataService.vb).
     ''' </summary>
     Partial Friend NotInheritable Class MySettings
         Inherits Global.System.Configuration.ApplicationSettingsBase
