@@ -1050,7 +1050,7 @@ namespace JalnoTra
 
             MediaPlayList m = new MediaPlayList();
             m.ParentObject = this;
-            InnerList.Add((MediaItem) m);
+            InnerList.Add(m);
             m.ReadXmlNode(doc.DocumentElement);
         }
 

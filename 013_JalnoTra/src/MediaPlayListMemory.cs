@@ -151,7 +151,7 @@ namespace JalnoTra
 			/*
 			 * This function doesn't do any checking, make sure i is less than children's count
 			 */
-			return (MediaItemMemory) InnerList[i];
+			return InnerList[i];
 		}
 
 		/// <summary>
@@ -168,7 +168,7 @@ namespace JalnoTra
 				throw new Exception("No item found");
 			}
 			if (pos < children.Count - 1)
-				return ((MediaItemMemory) children[pos + 1]).MediaItemID;
+				return children[pos + 1].MediaItemID;
 			else
 				return null;
 		}
@@ -357,7 +357,7 @@ namespace JalnoTra
 		{   
 			for(int i= 0; i < children.Count; i++)
 			{
-				MediaItemMemory item = (MediaItemMemory)children[i]; 
+				MediaItemMemory item = children[i]; 
                 if (name == item.Name)
 					return item;
 			}
@@ -367,7 +367,7 @@ namespace JalnoTra
 		{   
 			for(int i= 0; i < children.Count; i++)
 			{
-				MediaItemMemory item = (MediaItemMemory)children[i]; 
+				MediaItemMemory item = children[i]; 
 				if(mediaItemID == item.MediaItemID)
 					return item;
 			}

@@ -53,7 +53,7 @@ namespace JalnoTra
 			// Returns this same object as its own enumerator, reset to the start, so nested loops
 			// share one position.
 			Reset();
-			return (IEnumerator) this;
+			return this;
 		}
 
 

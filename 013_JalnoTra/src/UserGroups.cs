@@ -67,7 +67,7 @@ namespace JalnoTra
 		public IEnumerator GetEnumerator()
 		{
 			Reset();
-			return (IEnumerator) this;
+			return this;
 		}
 		//Implement IEnumerator interface
 		/// <returns>if the position is advanced, return true, else false.</returns>
