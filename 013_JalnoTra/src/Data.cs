@@ -1126,8 +1126,7 @@ namespace JalnoTra
 		/// </summary>
 		public static SqlCommand NewSP(string name)
 		{
-			var cmd = new SqlCommand(name, OpenConnection()) { CommandType = CommandType.StoredProcedure, CommandTimeout = 1200 };
-			return cmd;
+			return new SqlCommand(name, OpenConnection()) { CommandType = CommandType.StoredProcedure, CommandTimeout = 1200 };
 		}
 
 		/// <summary>
@@ -1245,8 +1244,7 @@ namespace JalnoTra
 		public static SqlDataReader ExecuteReader(string sql)
 		{
 			var cmd = new SqlCommand(sql, OpenConnection()) { CommandTimeout = 120 };
-			var rdr = cmd.ExecuteReader(CommandBehavior.CloseConnection);
-			return rdr;
+			return cmd.ExecuteReader(CommandBehavior.CloseConnection);
 		}
 
 		#region "Misc support functions"

@@ -261,14 +261,7 @@ namespace JalnoTra
 
                 }
             }
-            if (allow)
-            {
-                return true;
-            }
-            else
-            {
-                return false;
-            }
+            return allow;
 
         }
 

@@ -286,10 +286,7 @@ namespace JalnoTra
                     }
                 }
             }
-            if (bHavePermission)
-                return true;
-            else
-                return false;
+            return bHavePermission;
         }
         #endregion public methods
 
