@@ -1047,11 +1047,11 @@ namespace JalnoTra
 		/// Returns a reader on its own connection. The caller must close it to release that
 		/// connection.
 		/// </summary>
-		internal static SqlDataReader CopyInheritedPermissions(int MediaAItemID)
+		internal static SqlDataReader CopyInheritedPermissions(int MediaItemID)
 		{
 			SqlCommand cmd;
 			cmd = NewSP("p_CopyInheritedPermissions");
-			AddParameter(cmd, "MediaItemID", MediaAItemID);
+			AddParameter(cmd, "MediaItemID", MediaItemID);
 			return cmd.ExecuteReader(CommandBehavior.CloseConnection);
 		}
 
