@@ -237,7 +237,7 @@ namespace SYRITRA.MXF {
 
         protected override bool Create( BinaryReader reader ) {
             UInt32 count = 0;
-            while( reader.BaseStream.Position < (long) _SYRITRA_StopPosition ) {
+            while( reader.BaseStream.Position < _SYRITRA_StopPosition ) {
                 count++;
                 long position = reader.BaseStream.Position;
                 byte metadata_item_tag = reader.ReadByte( );
