@@ -29,7 +29,7 @@ namespace VideoTagAPI
         /// <summary>
         /// Gets the path for the local application data.
         /// </summary>
-        static string appDataPath = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData).ToString(), "Contoso Media", "SYRITRA Vision DVR");
+        static string appDataPath = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Contoso Media", "SYRITRA Vision DVR");
 
         /// <summary>
         /// The game key of the current game.
@@ -145,7 +145,7 @@ namespace VideoTagAPI
                     IsConfirmed = false,
                     OriginatingIP = ipAddress != null ? ipAddress.ToString() : null,
                     TagType = videoTagType,
-                    PlayID = (videoTag as PlayTag).PlayId
+                    PlayID = videoTag.PlayId
                 };
 
 
