@@ -213,8 +213,6 @@ namespace VideoTagAPI
 		/// <returns>Always false.</returns>
 		internal static bool SyncToServer(string dbChainJson, string dbChainGameKey)
 		{
-			bool returnValue = false;
-
 			// Run a check to ensure the service is connected to the server.
 			try
 			{
@@ -237,7 +235,7 @@ namespace VideoTagAPI
 			{
 				Console.WriteLine(ex.Message);
 			}
-			return returnValue;
+			return false;
 		}
 
 		/// <summary>
