@@ -366,18 +366,18 @@ namespace SYRITRA.AutoUpdate
                             {
                                 bFound = true;
                                 string[] stringSeparators = new string[] { "." };
-                                string[] vfve = Convert.ToString(dr["version"]).Split(stringSeparators, StringSplitOptions.None);
-                                string[] vfve2 = fve.Version.Split(stringSeparators, StringSplitOptions.None);
-                                for (int i = 0; i < vfve.Length; i++)
+                                string[] availableParts = Convert.ToString(dr["version"]).Split(stringSeparators, StringSplitOptions.None);
+                                string[] installedParts = fve.Version.Split(stringSeparators, StringSplitOptions.None);
+                                for (int i = 0; i < availableParts.Length; i++)
                                 {
-                                    int val1 = Convert.ToInt32(vfve[i]);
-                                    int val2 = Convert.ToInt32(vfve2[i]);
-                                    if (val1 > val2)
+                                    int availablePart = Convert.ToInt32(availableParts[i]);
+                                    int installedPart = Convert.ToInt32(installedParts[i]);
+                                    if (availablePart > installedPart)
                                     {
                                         bRet = true;
                                         break;
                                     }
-                                    else if (val1 < val2)
+                                    else if (availablePart < installedPart)
                                     {
                                         break;
                                     }
@@ -443,13 +443,13 @@ namespace SYRITRA.AutoUpdate
                             {
                                 bFound = true;
                                 string[] stringSeparators = new string[] { "." };
-                                string[] vfve = Convert.ToString(dr["version"]).Split(stringSeparators, StringSplitOptions.None);
-                                string[] vfve2 = fve.Version.Split(stringSeparators, StringSplitOptions.None);
-                                for (int i = 0; i < vfve.Length; i++)
+                                string[] availableParts = Convert.ToString(dr["version"]).Split(stringSeparators, StringSplitOptions.None);
+                                string[] installedParts = fve.Version.Split(stringSeparators, StringSplitOptions.None);
+                                for (int i = 0; i < availableParts.Length; i++)
                                 {
-                                    int val1 = Convert.ToInt32(vfve[i]);
-                                    int val2 = Convert.ToInt32(vfve2[i]);
-                                    if (val1 > val2)
+                                    int availablePart = Convert.ToInt32(availableParts[i]);
+                                    int installedPart = Convert.ToInt32(installedParts[i]);
+                                    if (availablePart > installedPart)
                                     {
                                         FileUpdateInfo info = new FileUpdateInfo(fve.FileName, Convert.ToString(dr["version"]), (Action)(dr.Table.Columns.Contains("action") && "" != Convert.ToString(dr["action"]) ? Enum.Parse(Action.NONE.GetType(), Convert.ToString(dr["action"])) : Action.NONE), dr.Table.Columns.Contains("desc") ? Convert.ToString(dr["desc"]) : "");
                                         if (!listRet.Contains(info))
@@ -459,7 +459,7 @@ namespace SYRITRA.AutoUpdate
                                         bMismatch = true;
                                         break;
                                     }
-                                    else if (val1 < val2)
+                                    else if (availablePart < installedPart)
                                     {
                                         break;
                                     }
