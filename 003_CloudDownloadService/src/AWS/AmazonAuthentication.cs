@@ -35,7 +35,7 @@ namespace CloudDownloadService.AWS
         /// </summary>
         internal static Amazon.Runtime.AWSCredentials AssumeRole(string identityToken)
         {            
-            AmazonSecurityTokenServiceClient lsbe;
+            AmazonSecurityTokenServiceClient stsClient;
 
             string roleArn;
 
@@ -50,7 +50,7 @@ namespace CloudDownloadService.AWS
                 // The login key names the token issuer for this environment; the same token is
                 // also sent to STS below.
                 credProd.AddLogin("sso.example/oauth2/<PROD_AUTH_SERVER_ID>", identityToken);
-                lsbe = new AmazonSecurityTokenServiceClient(credProd);                
+                stsClient = new AmazonSecurityTokenServiceClient(credProd);                
             }
             else
             {
@@ -61,7 +61,7 @@ namespace CloudDownloadService.AWS
                     Amazon.RegionEndpoint.USEast1); 
 
                 credSbox.AddLogin("sso-preview.example/oauth2/<SANDBOX_AUTH_SERVER_ID>", identityToken); 
-                lsbe = new AmazonSecurityTokenServiceClient(credSbox);                
+                stsClient = new AmazonSecurityTokenServiceClient(credSbox);                
             }             
 
             AssumeRoleWithWebIdentityRequest assumeRoleWithWebIdentityRequest = new AssumeRoleWithWebIdentityRequest
@@ -72,7 +72,7 @@ namespace CloudDownloadService.AWS
                 DurationSeconds = 7200
             }; 
             
-            return lsbe.AssumeRoleWithWebIdentity(assumeRoleWithWebIdentityRequest).Credentials;             
+            return stsClient.AssumeRoleWithWebIdentity(assumeRoleWithWebIdentityRequest).Credentials;             
         }
     }
 }
