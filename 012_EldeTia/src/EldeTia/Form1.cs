@@ -593,7 +593,7 @@ namespace EldeTia
                 var duration = "";
 
                 // first get yesterday's recordings
-                dir = Path.Combine(mMediaPathDVR, Convert.ToDateTime(DateTime.Now.AddDays(-1)).ToString("yyyyMMdd"));
+                dir = Path.Combine(mMediaPathDVR, DateTime.Now.AddDays(-1).ToString("yyyyMMdd"));
 
                 if (Directory.Exists(dir))
                 {
@@ -661,7 +661,7 @@ namespace EldeTia
                 }
 
                 // repeat for today's recordings
-                dir = Path.Combine(mMediaPathDVR, Convert.ToDateTime(DateTime.Now).ToString("yyyyMMdd"));
+                dir = Path.Combine(mMediaPathDVR, DateTime.Now.ToString("yyyyMMdd"));
 
                 if (Directory.Exists(dir))
                 {
@@ -852,7 +852,7 @@ namespace EldeTia
                     {
                         // Only drives listed by loadUSBDrives have an entry; any drive whose
                         // format differs from the stored one triggers a reload.
-                        if ((driveFormats[oInfo.Name] != null) && (driveFormats[oInfo.Name].ToString() != oInfo.DriveFormat.ToString()))
+                        if ((driveFormats[oInfo.Name] != null) && (driveFormats[oInfo.Name].ToString() != oInfo.DriveFormat))
                         {
                             driveChangeDetected();
                         }
