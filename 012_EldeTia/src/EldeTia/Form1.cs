@@ -383,11 +383,9 @@ namespace EldeTia
                 // First we sum the size of the current directory children
                 foreach (string file in Directory.GetFiles(directory))
                 { 
-                    var f2 = file;
+                    if (file.EndsWith("Thumbs.db")) continue;
 
-                    if (f2.EndsWith("Thumbs.db")) continue;
-
-                    FileInfo fi = new FileInfo(f2);
+                    FileInfo fi = new FileInfo(file);
                     total += fi.Length;
                     _nfiles++;
                 }

@@ -275,8 +275,7 @@ namespace EldeTia
                 // The argument order must match the Format method's parameter order. The existing
                 // volume label is reused.
                 var args = new object[] { fileSystem, quickFormat, clusterSize, vi["Label"], enableCompression };
-                var resultRaw = vi.InvokeMethod("Format", args);
-                var result = resultRaw.ToString();
+                var result = vi.InvokeMethod("Format", args).ToString();
                 if (result != "0")
                 {
                     string message;
