@@ -16,7 +16,7 @@ public class RecordingsClass
     string MediaPathDVR = @"C:\Media\NFLDVR";
 
     private RecordingArray mRecordings;
-    private XmlSerializer x;
+    private XmlSerializer serializer;
     private string mXmlPath;
 
     /// <summary>
@@ -31,7 +31,7 @@ public class RecordingsClass
         if (File.Exists(mXmlPath))
         {
             fi = new FileInfo(mXmlPath);
-            mRecordings = (RecordingArray)x.Deserialize(fi.OpenRead());
+            mRecordings = (RecordingArray)serializer.Deserialize(fi.OpenRead());
             foreach (Recording rec in mRecordings)
             {
                 // The recording folder is not stored in the XML; it is taken from the folder
@@ -208,11 +208,11 @@ public class RecordingsClass
 
         public int CompareTo(object obj)
         {
-            Recording temp = obj as Recording;
-            if (temp != null)
+            Recording other = obj as Recording;
+            if (other != null)
             {
                 // Negating the result sorts the newest start time first.
-                return (Convert.ToDateTime(this.StartDateTime).CompareTo(Convert.ToDateTime(temp.StartDateTime)) * -1);
+                return (Convert.ToDateTime(this.StartDateTime).CompareTo(Convert.ToDateTime(other.StartDateTime)) * -1);
             }
             throw new ArgumentException("Object is not a recording");
         }
@@ -305,7 +305,7 @@ public class RecordingsClass
     public RecordingsClass(string path="")
     {
         mRecordings = new RecordingArray();
-        x = new XmlSerializer(typeof(RecordingArray));
+        serializer = new XmlSerializer(typeof(RecordingArray));
 
         if (!string.IsNullOrEmpty(path))
         {            

@@ -34,7 +34,7 @@ namespace EldeTia
        
                 string filename = System.IO.Path.GetFileName(file);
                 List<System.IO.BinaryWriter> destWriters = new List<System.IO.BinaryWriter>();
-                System.IO.FileInfo _strXmlFileInfo = new System.IO.FileInfo(file);
+                System.IO.FileInfo srcFileInfo = new System.IO.FileInfo(file);
 
                 // The loop starts at 1, so args[0] is never a destination. Each later entry is a
                 // root path joined directly with relativepath, so it must not end in a separator.
@@ -45,7 +45,7 @@ namespace EldeTia
                         System.IO.FileInfo dstFileInfo = new System.IO.FileInfo(args[j] + relativepath + filename);
                         // A destination file with the same length as the source is treated as
                         // already copied and is skipped. The contents are not compared.
-                        if (_strXmlFileInfo.Length == dstFileInfo.Length) continue;
+                        if (srcFileInfo.Length == dstFileInfo.Length) continue;
                     }
 
                     System.IO.FileStream dstStream = System.IO.File.Create(args[j] + relativepath + filename, 1024 * 1024,System.IO.FileOptions.SequentialScan);
@@ -56,7 +56,7 @@ namespace EldeTia
                 // progress, so the percentage keeps moving on a rerun.
                 if (destWriters.Count == 0)
                 {
-                    _currentSize += _strXmlFileInfo.Length;
+                    _currentSize += srcFileInfo.Length;
                     // _size must be set before copying. With _size 0, the division gives Infinity,
                     // which is capped at 100, or NaN when _currentSize is also 0.
                     double percentage = ((double)_currentSize/ (double)_size) * 100;
@@ -155,9 +155,9 @@ namespace EldeTia
                     {
                         if (abortCopy) return;
                         //Check attributes
-                        System.IO.FileInfo _strXmlFileInfo = new System.IO.FileInfo(file);
+                        System.IO.FileInfo fileInfo = new System.IO.FileInfo(file);
                         // Hidden and system files are skipped.
-                        if ((_strXmlFileInfo.Attributes & System.IO.FileAttributes.Hidden) == 0 && (_strXmlFileInfo.Attributes & System.IO.FileAttributes.System) == 0)
+                        if ((fileInfo.Attributes & System.IO.FileAttributes.Hidden) == 0 && (fileInfo.Attributes & System.IO.FileAttributes.System) == 0)
                         {
                             // The trailing backslash lets CopyFiles append the file name directly.
                             CopyFiles(file,relativepath +"\\",args);
@@ -165,10 +165,10 @@ namespace EldeTia
                     
                     }
                     if (abortCopy) return;
-                    System.IO.DirectoryInfo _strDirectoryInfo = new System.IO.DirectoryInfo(sSubDir[i]);
+                    System.IO.DirectoryInfo subDirInfo = new System.IO.DirectoryInfo(sSubDir[i]);
                     // Hidden and system folders are not descended into. Their folder is still
                     // created on each destination, because creation happens before this check.
-                    if ((_strDirectoryInfo.Attributes & System.IO.FileAttributes.Hidden) == 0 && (_strDirectoryInfo.Attributes & System.IO.FileAttributes.System) == 0)
+                    if ((subDirInfo.Attributes & System.IO.FileAttributes.Hidden) == 0 && (subDirInfo.Attributes & System.IO.FileAttributes.System) == 0)
                     {
                         CopySubDirs(root, sSubDir[i],args);
                     }
