@@ -301,7 +301,7 @@ namespace SYRITRA.Telestration
                         int iii = 0;
                         foreach (PointF p in startingPoints)
                         {
-                            secondaryStartingPoints[iii] = new PointF(p.X + (float)(_pen.Width * 0.75f), p.Y + (float)(_pen.Width * 0.75f));
+                            secondaryStartingPoints[iii] = new PointF(p.X + _pen.Width * 0.75f, p.Y + _pen.Width * 0.75f);
                             iii++;
                         }
 
