@@ -32,8 +32,8 @@ namespace SYRITRA.Telestration
 
     public class Telestration
     {
-        Bitmap _bmp1 = new Bitmap(1280, 720);
-        Bitmap _bmp2 = new Bitmap(1280, 720); //Bitmap that is rendered when drawing temp item
+        Bitmap _committedImage = new Bitmap(1280, 720);
+        Bitmap _previewImage = new Bitmap(1280, 720); //Bitmap that is rendered when drawing temp item
 
         Pen _pen = new Pen(Color.Transparent, 3);
         bool _bLBtnDown = false;
@@ -43,7 +43,7 @@ namespace SYRITRA.Telestration
         List<Squiggle> squiggles = new List<Squiggle>();
         int lastX;
         int lastY;
-        Squiggle S;
+        Squiggle _squiggle;
 
         /// <summary>
         /// While the left button is down this returns the preview layer, otherwise the committed
@@ -54,16 +54,16 @@ namespace SYRITRA.Telestration
             get
             {
                 if (_bLBtnDown)
-                    return _bmp2;
+                    return _previewImage;
                 else
-                    return _bmp1;
+                    return _committedImage;
             }
             set
             {
                 if (_bLBtnDown)
-                    _bmp2 = value;
+                    _previewImage = value;
                 else
-                    _bmp1 = value;
+                    _committedImage = value;
             }
         }
 
@@ -114,16 +114,16 @@ namespace SYRITRA.Telestration
         }
 
         /// <summary>
-        /// Both layers must be cleared: _bmp2 holds the preview and would still show old shapes
+        /// Both layers must be cleared: _previewImage holds the preview and would still show old shapes
         /// until the next redraw.
         /// </summary>
         public void Clear()
         {
-            Graphics g = Graphics.FromImage(_bmp1);
+            Graphics g = Graphics.FromImage(_committedImage);
             g.Clear(Color.Transparent);
             g.Dispose();
 
-            Graphics g2 = Graphics.FromImage(_bmp2);
+            Graphics g2 = Graphics.FromImage(_previewImage);
             g2.Clear(Color.Transparent);
             g2.Dispose();
         }
@@ -149,34 +149,34 @@ namespace SYRITRA.Telestration
             if ((int)MouseFlags.MK_LBUTTON == wParam)
             {
                 _bLBtnDown = true;
-                _ptStart = ConvertFromScreenToImageCoordinates(x, y, w, h, _bmp2);
+                _ptStart = ConvertFromScreenToImageCoordinates(x, y, w, h, _previewImage);
                 lastX = _ptStart.X;
                 lastY = _ptStart.Y;
                 // A new freehand path starts at each press, so strokes are not joined to earlier
                 // ones.
-                S = new Squiggle(PenWidth);
+                _squiggle = new Squiggle(PenWidth);
             }
             else
             {
                 _bLBtnDown = false;
-                Graphics g2 = Graphics.FromImage(_bmp2);
+                Graphics g2 = Graphics.FromImage(_previewImage);
                 g2.Clear(Color.Transparent);
-                g2.DrawImage(_bmp1, new Point(0, 0));
+                g2.DrawImage(_committedImage, new Point(0, 0));
                 g2.Dispose();
             }
         }
 
         /// <summary>
-        /// The shape is drawn once more onto _bmp1 at release, which makes it permanent; previews
-        /// went only to _bmp2.
+        /// The shape is drawn once more onto _committedImage at release, which makes it permanent; previews
+        /// went only to _previewImage.
         /// </summary>
         public void MouseButtonUp(int wParam, int x, int y, int w, int h)
         {
             if(_bLBtnDown)
             {
                 _bLBtnDown = false;
-                Graphics g1 = Graphics.FromImage(_bmp1);
-                Draw(ConvertFromScreenToImageCoordinates(x, y, w, h, _bmp1), _bmp1, g1);
+                Graphics g1 = Graphics.FromImage(_committedImage);
+                Draw(ConvertFromScreenToImageCoordinates(x, y, w, h, _committedImage), _committedImage, g1);
                 g1.Dispose();
             }
 
@@ -190,20 +190,20 @@ namespace SYRITRA.Telestration
         {
             if (_bLBtnDown)
             {
-                Graphics g2 = Graphics.FromImage(_bmp2);
+                Graphics g2 = Graphics.FromImage(_previewImage);
                 g2.Clear(Color.Transparent);
-                g2.DrawImage(_bmp1, new Point(0, 0));
+                g2.DrawImage(_committedImage, new Point(0, 0));
 
-                Point newPoint = ConvertFromScreenToImageCoordinates(x, y, w, h, _bmp2);
+                Point newPoint = ConvertFromScreenToImageCoordinates(x, y, w, h, _previewImage);
                 // The path gets every segment, even one ending at a negative coordinate, but the
                 // last point is only moved forward for non-negative values.
-                S.GP.AddLine(lastX, lastY, newPoint.X, newPoint.Y);
+                _squiggle.GP.AddLine(lastX, lastY, newPoint.X, newPoint.Y);
                 if (newPoint.X >= 0)
                     lastX = newPoint.X;
                 if (newPoint.Y >= 0)
                     lastY = newPoint.Y;
 
-                Draw(newPoint, _bmp2, g2);
+                Draw(newPoint, _previewImage, g2);
                 
                 g2.Dispose();
             }
@@ -298,11 +298,11 @@ namespace SYRITRA.Telestration
                         // overlap.
                         g.DrawLine(new Pen(new SolidBrush(Color.FromArgb(100, Color.Black)), _pen.Width * 1.2f), offSetStartPoint, offSetEndPoint);
                         PointF[] secondaryStartingPoints = (PointF[])startingPoints.Clone();
-                        int iii = 0;
+                        int i = 0;
                         foreach (PointF p in startingPoints)
                         {
-                            secondaryStartingPoints[iii] = new PointF(p.X + _pen.Width * 0.75f, p.Y + _pen.Width * 0.75f);
-                            iii++;
+                            secondaryStartingPoints[i] = new PointF(p.X + _pen.Width * 0.75f, p.Y + _pen.Width * 0.75f);
+                            i++;
                         }
 
                         // The head fill uses the pen's brush, so the triangle takes the current
@@ -372,17 +372,17 @@ namespace SYRITRA.Telestration
                     {
                         // A wider black path under the stroke gives it an outline, and the shifted
                         // copy below gives the drop shadow.
-                        g.DrawPath(new Pen(new SolidBrush(Color.FromArgb(100, Color.Black)), _pen.Width + 1), S.GP);
+                        g.DrawPath(new Pen(new SolidBrush(Color.FromArgb(100, Color.Black)), _pen.Width + 1), _squiggle.GP);
                         Matrix m = new Matrix();
                         m.Translate(_pen.Width * 0.75f, _pen.Width * 0.75f);
-                        // The shadow transform goes on a clone so S.GP keeps its screen position
+                        // The shadow transform goes on a clone so _squiggle.GP keeps its screen position
                         // for the final stroke and later moves.
-                        GraphicsPath GP = (GraphicsPath)S.GP.Clone();
+                        GraphicsPath GP = (GraphicsPath)_squiggle.GP.Clone();
                         GP.Transform(m);
                         g.DrawPath(new Pen(new SolidBrush(Color.FromArgb(100, Color.Black)), _pen.Width * 1.2f), GP);
                         GP.Dispose();
 
-                        g.DrawPath(_pen, S.GP);
+                        g.DrawPath(_pen, _squiggle.GP);
                     }
                     break;
                 case DrawFlags.SPOTLIGHT:
@@ -402,7 +402,7 @@ namespace SYRITRA.Telestration
                         Region r = new Region();
                         r.MakeEmpty();
 
-                        r.Union(new Rectangle(0, 0, _bmp2.Width, _bmp2.Height));
+                        r.Union(new Rectangle(0, 0, _previewImage.Width, _previewImage.Height));
 
                         GraphicsPath gp = new GraphicsPath();
                         gp.AddEllipse(_ptStart.X, _ptStart.Y, ptEnd.X - _ptStart.X, ptEnd.Y - _ptStart.Y);
@@ -414,7 +414,7 @@ namespace SYRITRA.Telestration
                         // the whole frame is filled.
                         g.SetClip(r, CombineMode.Replace);
                         
-                        g.FillRectangle(new SolidBrush(Color.FromArgb(150, Color.Black)), new Rectangle(0, 0, _bmp2.Width, _bmp2.Height));
+                        g.FillRectangle(new SolidBrush(Color.FromArgb(150, Color.Black)), new Rectangle(0, 0, _previewImage.Width, _previewImage.Height));
                     }
                     break;
                 case DrawFlags.X:
