@@ -262,8 +262,8 @@ Public Class NFLStatsPivot
 	''' avgYards 1.5.
 	''' </summary>
 	Private Sub update(ByVal leaf As PivotField, ByVal parent As PivotField)
-		parent.sumOfYards = CInt(parent.sumOfYards) + leaf.sumOfYards
-		parent.playCount = CInt(parent.playCount) + leaf.playCount
+		parent.sumOfYards = parent.sumOfYards + leaf.sumOfYards
+		parent.playCount = parent.playCount + leaf.playCount
 		' playCount is at least 1 here because the leaf count of 1 is added first, so this never
 		' divides by zero.
 		parent.avgYards = parent.sumOfYards / parent.playCount
