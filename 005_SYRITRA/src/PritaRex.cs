@@ -82,12 +82,12 @@ namespace SYRITRA
 			byte[] keyByte = objUnicode.GetBytes(this.mKey);
 
 			//Initialize RijndaelManaged class
-			System.Security.Cryptography.RijndaelManaged objRijnadael = new System.Security.Cryptography.RijndaelManaged();
+			System.Security.Cryptography.RijndaelManaged objRijndael = new System.Security.Cryptography.RijndaelManaged();
 
 			//Initialize streams for decryption
 			System.IO.MemoryStream msDecrypt = new System.IO.MemoryStream(cipherTextBytes);
 
-			csDecrypt = new System.Security.Cryptography.CryptoStream(msDecrypt, objRijnadael.CreateDecryptor(keyByte, keyByte), System.Security.Cryptography.CryptoStreamMode.Read);
+			csDecrypt = new System.Security.Cryptography.CryptoStream(msDecrypt, objRijndael.CreateDecryptor(keyByte, keyByte), System.Security.Cryptography.CryptoStreamMode.Read);
 
 			//Assign a buffer one byte larger than the ciphertext
 			byte[] plainTextBytes = new byte[cipherTextBytes.Length + 1];
