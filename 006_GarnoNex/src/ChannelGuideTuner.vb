@@ -63,7 +63,7 @@ Public Class ChannelGuideTuner
             ' The key is built as "k" plus network plus "Major.Minor", for example network ABC on
             ' 7.1 gives "kABC7.1". The lookup of the last viewed channel below must build the key
             ' the same way to find the item.
-            item = lvChannels.Items.Add(String.Format("k{0}{1}", ch.Network, (ch.Major & "." & ch.Minor)), CStr(ch.Major & "." & ch.Minor), "")
+            item = lvChannels.Items.Add(String.Format("k{0}{1}", ch.Network, (ch.Major & "." & ch.Minor)), ch.Major & "." & ch.Minor, "")
             item.SubItems.Add(ch.Network)
             item.SubItems.Add(ch.Physical.ToString)
             item.Tag = ch

@@ -64,7 +64,7 @@ Partial Public Class Main
                 mSelveTec = CType(CreateObject("SelveTec.SelveTecAx"), SelveTec.SelveTecAx)
             End If
             If mSelveTec IsNot Nothing Then
-                For Each ar As SelveTec.ActiveRecording In DirectCast(mSelveTec, SelveTec.ISelveTecAx).ActiveRecordings
+                For Each ar As SelveTec.ActiveRecording In mSelveTec.ActiveRecordings
                     If ar.FileName.EndsWith("_" & callLetters & ".mpg") Then
                         HandleAlreadyRecording(ar)
                         Return

@@ -153,7 +153,7 @@ Partial Public Class Main
         ' skipped; a finished one that lacks a duration or end time gets both from the file
         ' itself.
         Try
-            Dim activeRecordings() As ActiveRecording = DirectCast(mSelveTec, ISelveTecAx).ActiveRecordings
+            Dim activeRecordings() As ActiveRecording = mSelveTec.ActiveRecordings
             Dim bFound As Boolean = False
 
             For Each oRecording As RecordingsClass.Recording In mRecordings.Recordings
@@ -202,7 +202,7 @@ Partial Public Class Main
         Try
             ' With a recorder present but nothing recording, an IPTV source drops the recorder
             ' reference.
-            If Not mSelveTec Is Nothing AndAlso DirectCast(mSelveTec, ISelveTecAx).ActiveRecordings.Length = 0 Then
+            If Not mSelveTec Is Nothing AndAlso mSelveTec.ActiveRecordings.Length = 0 Then
                 If gConfiguration.InputSource.ToLower = InputSource.IPTV.ToString.ToLower Then
                     Debug.Print("gConfiguration.FeedMonitorEnabled=" & CStr(gConfiguration.FeedMonitorEnabled) & "---mFeedMonitorEnabled=" & CStr(mFeedMonitorEnabled) & "---gConfiguration.LastRefreshTime=" & gConfiguration.LastRefreshTime.ToString & "---mLastChannelChangeTime=" & mLastChannelChangeTime.ToString)
                     mSelveTec = Nothing
@@ -316,7 +316,7 @@ Partial Public Class Main
             ' A capture is restarted when the channel differs from the last one viewed, when not
             ' in live mode, or when no capture is running. Picking the channel already live only
             ' resets the cursor.
-            If ((mChannels.LastChannelViewed Is Nothing OrElse mChannels.LastChannelViewed.Position <> ch.Position) Or Not mLiveMode) Or (mSelveTec Is Nothing OrElse DirectCast(mSelveTec, ISelveTecAx).ActiveRecordings.Length = 0) Then
+            If ((mChannels.LastChannelViewed Is Nothing OrElse mChannels.LastChannelViewed.Position <> ch.Position) Or Not mLiveMode) Or (mSelveTec Is Nothing OrElse mSelveTec.ActiveRecordings.Length = 0) Then
                 'If changing the channel or not tuned to live feed in live mode
                 mFeedMonitorEnabled = False
                 PlayMedia(0)
@@ -343,7 +343,7 @@ Partial Public Class Main
             Refresh()
 
             ' A tuner channel counts as different when any of physical, major or minor differs.
-            If ((mChannelsTuner.LastChannelViewed Is Nothing OrElse (Not mChannelsTuner.LastChannelViewed.Physical = ch.Physical Or Not mChannelsTuner.LastChannelViewed.Major = ch.Major Or Not mChannelsTuner.LastChannelViewed.Minor = ch.Minor)) Or Not mLiveMode) Or (mSelveTec Is Nothing OrElse DirectCast(mSelveTec, ISelveTecAx).ActiveRecordings.Length = 0) Then
+            If ((mChannelsTuner.LastChannelViewed Is Nothing OrElse (Not mChannelsTuner.LastChannelViewed.Physical = ch.Physical Or Not mChannelsTuner.LastChannelViewed.Major = ch.Major Or Not mChannelsTuner.LastChannelViewed.Minor = ch.Minor)) Or Not mLiveMode) Or (mSelveTec Is Nothing OrElse mSelveTec.ActiveRecordings.Length = 0) Then
                 'If changing the channel or not tuned to live feed in live mode
                 mFeedMonitorEnabled = False
                 PlayMedia(0)

@@ -690,7 +690,7 @@ Partial Public Class Main
         ' right of it, it is not. For example, at width 208 and Maximum 1000, x = 56 gives 48 /
         ' 200 = 0.24, or 240, and x = 150 gives 150 / 200 = 0.75, or 750.
         Dim percentWidth = TrackBar1.Width / 2.0
-        Dim adjustedWidth = CInt(TrackBar1.Width - 8)
+        Dim adjustedWidth = TrackBar1.Width - 8
 
         If x < 8 Then
             percent = 0

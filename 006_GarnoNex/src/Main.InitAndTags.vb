@@ -43,13 +43,13 @@ Partial Public Class Main
         Dim lastKeyFrameTimestamp As Double = -1
         Dim thisKeyFrameTimestamp As Double
 
-        Dim smpteTimecodes As Global.CalroMex.SmpteTimecode() = CType(Me.CalroMex.KeyFrameSmpteTimecode, Global.CalroMex.SmpteTimecode())
+        Dim smpteTimecodes As Global.CalroMex.SmpteTimecode() = Me.CalroMex.KeyFrameSmpteTimecode
 
         Dim interval As Integer = smpteTimecodes.Count() - 1
         If Me.CalroMex.KeyFrameNumbersEncoded.Length <> 0 And interval <= Me.CalroMex.KeyFrameNumbersEncoded.Length Then
-            thisKeyFrameTimestamp = CType(Me.CalroMex.KeyFrameNumbersEncoded, UInteger())(interval)
+            thisKeyFrameTimestamp = Me.CalroMex.KeyFrameNumbersEncoded(interval)
         ElseIf Me.CalroMex.KeyFrameNumbersDisplay.Length <> 0 And interval <= Me.CalroMex.KeyFrameNumbersDisplay.Length Then
-            thisKeyFrameTimestamp = CType(Me.CalroMex.KeyFrameNumbersDisplay, UInteger())(interval)
+            thisKeyFrameTimestamp = Me.CalroMex.KeyFrameNumbersDisplay(interval)
         End If
 
         Dim keyFrameIndex As Integer = -1
@@ -85,10 +85,10 @@ Partial Public Class Main
             ' encoded ones exist.
             If Me.CalroMex.KeyFrameNumbersEncoded.Length <> 0 And keyFrameIndex <= Me.CalroMex.KeyFrameNumbersEncoded.Length Then
                 'use this if it's available:
-                lastKeyFrameTimestamp = CType(Me.CalroMex.KeyFrameNumbersEncoded, UInteger())(keyFrameIndex)
+                lastKeyFrameTimestamp = Me.CalroMex.KeyFrameNumbersEncoded(keyFrameIndex)
             ElseIf Me.CalroMex.KeyFrameNumbersDisplay.Length <> 0 And keyFrameIndex <= Me.CalroMex.KeyFrameNumbersDisplay.Length Then
                 'use this if it's available:
-                lastKeyFrameTimestamp = CType(Me.CalroMex.KeyFrameNumbersDisplay, UInteger())(keyFrameIndex)
+                lastKeyFrameTimestamp = Me.CalroMex.KeyFrameNumbersDisplay(keyFrameIndex)
             End If
         Else
             lastKeyFrameTimestamp = -1

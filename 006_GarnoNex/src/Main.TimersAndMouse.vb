@@ -150,7 +150,7 @@ Partial Public Class Main
                 If DateDiff(DateInterval.Second, mLastChannelChangeTime, Now) >= 10 Then
                     ' Stalled means within 1 second of the end with no active recording, or the
                     ' blank video already loaded.
-                    If (MediaNearEnd(1) AndAlso DirectCast(mSelveTec, ISelveTecAx).ActiveRecordings.Length = 0) Or ReachedEndOfMedia Then
+                    If (MediaNearEnd(1) AndAlso mSelveTec.ActiveRecordings.Length = 0) Or ReachedEndOfMedia Then
                         If gConfiguration.InputSource.ToLower = InputSource.IPTV.ToString.ToLower And
                             Not timerOverlay.Enabled And mFeedMonitorEnabled Then
                             SetBlankVideo()
@@ -202,7 +202,7 @@ EndSub:
     Private Sub MonitorFeed()
         If mFeedMonitorEnabled Then
             Try
-                If mSelveTec Is Nothing OrElse DirectCast(mSelveTec, ISelveTecAx).ActiveRecordings.Length = 0 Then
+                If mSelveTec Is Nothing OrElse mSelveTec.ActiveRecordings.Length = 0 Then
                     ' Capture restarts at most once per 30 seconds, and only when playback has
                     ' caught up with the end or the blank video shows.
                     If (MediaNearEnd(1) Or Me.CalroMex.CurrentMedia.Contains(mBlankVideoFileName)) AndAlso DateDiff(DateInterval.Second, lastCaptureAttempt, Now) > 30 Then
@@ -332,7 +332,7 @@ EndSub:
             ' throwing, which ends in the Catch below.
             Try
                 If gConfiguration.InputSource.ToLower = InputSource.IPTV.ToString.ToLower And
-                    (Not mFeedMonitorEnabled Or (mSelveTec Is Nothing OrElse DirectCast(mSelveTec, ISelveTecAx).ActiveRecordings.Length = 0)) Then
+                    (Not mFeedMonitorEnabled Or (mSelveTec Is Nothing OrElse mSelveTec.ActiveRecordings.Length = 0)) Then
                     Throw New Exception("Capture attempt aborted")
                 Else
                     Dim fi As New FileInfo(TagFilePath)

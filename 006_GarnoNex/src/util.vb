@@ -182,7 +182,7 @@ Module util
             If TimeoutSeconds > 0 Then
                 wRequestObject.Timeout = TimeoutSeconds * 1000
             End If
-            wResponseObject = CType(wRequestObject.GetResponse, System.Net.WebResponse)
+            wResponseObject = wRequestObject.GetResponse
             ' The body is decoded with the caller's encoding, whatever charset the response
             ' declares.
             Dim sr As System.IO.StreamReader = New System.IO.StreamReader(wResponseObject.GetResponseStream(), Encoding)
