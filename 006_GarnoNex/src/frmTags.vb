@@ -430,16 +430,16 @@ Partial Class frmTags
             If MsgBox("Are you sure you want to delete the selected Tag?", MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2, "SYRITRA Vision DVR") = MsgBoxResult.Yes Then
                 ' Forget the remembered index if it points at the row being deleted.
                 If mCurrentTagIndex = Lv.SelectedItems(0).Index Then mCurrentTagIndex = -1
-                Dim tagTODUT As TagsClass.Tag = CType(Lv.SelectedItems(0).Tag, TagsClass.Tag)
+                Dim tagToDelete As TagsClass.Tag = CType(Lv.SelectedItems(0).Tag, TagsClass.Tag)
                 ' delete tag from tag API
                 If gSendTags Then
                     ' The service copy is removed first, then the local list entry by ID, then all
                     ' three lists are reloaded.
-                    Dim t As VideoTagCore.InjuryTag = VideoTagAPI.TagAPI.GetTags(VideoTagCore.VideoTagType.Injury).FirstOrDefault(Function(x) x.TagBlockGuid = tagTODUT.TagBlockGuid)
+                    Dim t As VideoTagCore.InjuryTag = VideoTagAPI.TagAPI.GetTags(VideoTagCore.VideoTagType.Injury).FirstOrDefault(Function(x) x.TagBlockGuid = tagToDelete.TagBlockGuid)
                     If t IsNot Nothing Then VideoTagAPI.TagAPI.DeleteTag(t)
                 End If
                 ' delete tag from list
-                Dim listTag As TagsClass.Tag = mTags.FirstOrDefault(Function(x) x.ID = tagTODUT.ID)
+                Dim listTag As TagsClass.Tag = mTags.FirstOrDefault(Function(x) x.ID = tagToDelete.ID)
                 If listTag IsNot Nothing Then
                     mTags.Remove(listTag)
                 End If
