@@ -226,7 +226,7 @@ Partial Public Class Form1
                             objColumnHeaderKey = lvwPlaylistItems.Columns.Item("col" & objUAC.AnnotationName)
 
                             If Not objColumnHeaderKey Is Nothing Then
-                                oLVI.SubItems.Item(DirectCast(objColumnHeaderKey, ColumnHeader).Index).Text = objUAC.Value
+                                oLVI.SubItems.Item(objColumnHeaderKey.Index).Text = objUAC.Value
                             Else
 
                                 objColumnHeader = New ColumnHeader
@@ -373,7 +373,7 @@ Partial Public Class Form1
                             objColumnHeaderKey = lvwPlaylistItems.Columns.Item("col" & objUAC.AnnotationName)
 
                             If Not objColumnHeaderKey Is Nothing Then
-                                oLVI.SubItems.Item(DirectCast(objColumnHeaderKey, ColumnHeader).Index).Text = objUAC.Value
+                                oLVI.SubItems.Item(objColumnHeaderKey.Index).Text = objUAC.Value
                             Else
 
                                 objColumnHeader = New ColumnHeader

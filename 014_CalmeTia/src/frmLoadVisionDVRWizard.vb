@@ -415,10 +415,10 @@ Public Class frmLoadVisionDVRWizard
                     tLItem = New Telerik.WinControls.UI.ListViewDataItem
                     tLItem.SubItems.Add("")
                     tItems.Add(tLItem)
-                    If CType(tDay, Date) = Now.Date Then
+                    If tDay = Now.Date Then
                         tLItem.SubItems.Add("-- Today --")
                     Else
-                        tLItem.SubItems.Add(String.Format("-- {0} --", (CType(tDay, Date).ToString("ddd, MMM dd, yyyy"))))
+                        tLItem.SubItems.Add(String.Format("-- {0} --", (tDay.ToString("ddd, MMM dd, yyyy"))))
                     End If
 
                     tLItem.ForeColor = Color.Gray

@@ -1028,7 +1028,7 @@ Partial Public Class frmMain
 
         ' MaximumSize is set to the working area of this form's screen before maximizing, so the
         ' maximized window stays inside that area.
-        Dim wa As Rectangle = System.Windows.Forms.Screen.FromControl(CType(Me, Control)).WorkingArea
+        Dim wa As Rectangle = System.Windows.Forms.Screen.FromControl(Me).WorkingArea
         MaximumSize = New System.Drawing.Size(wa.Width, wa.Height)
         WindowState = FormWindowState.Maximized
 

@@ -162,7 +162,7 @@ Partial Public Class frmPlayLists
                             ' the user's root playlist.
                             If CType(oSelectedNode.Tag, MediaItem).MediaItemID = gMPLManager.CurrentUser.RootMediaItemID Then
                                 If oMediaItem.Name = "Recycle Bin" And CType(oMediaItem, JalnoTra.MediaPlayList).IsSystemPlaylist Then
-                                    recycleBinNode = CType(oNode, Telerik.WinControls.UI.RadTreeNode)
+                                    recycleBinNode = oNode
                                 End If
                             End If
 
