@@ -75,8 +75,7 @@ Partial Public Class Form1
         For i As Integer = 0 To gMPLManager.Leagues.Count - 1
             Dim oFoundLeague As League = gMPLManager.Leagues.Item(i)
             If oFoundLeague.LeagueName = LeagueName Then
-                Dim oLeague As League = oFoundLeague
-                Return oLeague
+                Return oFoundLeague
             End If
         Next
         Return Nothing

@@ -417,7 +417,7 @@ Partial Public Class frmPlayLists
             If oCurrentMediaItem.GetType.ToString = "JalnoTra.Play" And oAdjacentMediaItem.GetType.ToString = "JalnoTra.Play" Then
                 Dim tmpCPlay As JalnoTra.Play = CType(oCurrentMediaItem, JalnoTra.Play)
                 Dim tmpAPlay As JalnoTra.Play = CType(oAdjacentMediaItem, JalnoTra.Play)
-                bUpdateNext = If(tmpCPlay.GameKey = tmpAPlay.GameKey And tmpCPlay.PlayID = tmpAPlay.PlayID, True, False)
+                bUpdateNext = (tmpCPlay.GameKey = tmpAPlay.GameKey And tmpCPlay.PlayID = tmpAPlay.PlayID)
             ElseIf oCurrentMediaItem.GetType.ToString = "JalnoTra.VideoClip" And oAdjacentMediaItem.GetType.ToString = "JalnoTra.Play" Then
                 Dim tmpCVClip As JalnoTra.VideoClip = CType(oCurrentMediaItem, JalnoTra.VideoClip)
                 Dim tmpAPlay As JalnoTra.Play = CType(oAdjacentMediaItem, JalnoTra.Play)
@@ -431,7 +431,7 @@ Partial Public Class frmPlayLists
                     sPlayID = CInt(System.IO.Path.GetFileName(tmpCVClip.RelativePath).Split("_"c)(1)).ToString
                 End If
 
-                bUpdateNext = If(sGameKey = tmpAPlay.GameKey And sPlayID = tmpAPlay.PlayID, True, False)
+                bUpdateNext = (sGameKey = tmpAPlay.GameKey And sPlayID = tmpAPlay.PlayID)
             ElseIf oCurrentMediaItem.GetType.ToString = "JalnoTra.Play" And oAdjacentMediaItem.GetType.ToString = "JalnoTra.VideoClip" Then
                 Dim tmpCPlay As JalnoTra.Play = CType(oCurrentMediaItem, JalnoTra.Play)
                 Dim tmpAVClip As JalnoTra.VideoClip = CType(oAdjacentMediaItem, JalnoTra.VideoClip)
@@ -441,7 +441,7 @@ Partial Public Class frmPlayLists
                     sGameKey = CInt(System.IO.Path.GetFileName(tmpAVClip.RelativePath).Split("_"c)(0)).ToString
                     sPlayID = CInt(System.IO.Path.GetFileName(tmpAVClip.RelativePath).Split("_"c)(1)).ToString
                 End If
-                bUpdateNext = If(tmpCPlay.GameKey = sGameKey And tmpCPlay.PlayID = sPlayID, True, False)
+                bUpdateNext = (tmpCPlay.GameKey = sGameKey And tmpCPlay.PlayID = sPlayID)
             Else
                 bUpdateNext = True
             End If
@@ -453,7 +453,7 @@ Partial Public Class frmPlayLists
             If oCurrentMediaItem.GetType.ToString = "JalnoTra.Play" And oAdjacentMediaItem.GetType.ToString = "JalnoTra.Play" Then
                 Dim tmpCPlay As JalnoTra.Play = CType(oCurrentMediaItem, JalnoTra.Play)
                 Dim tmpAPlay As JalnoTra.Play = CType(oAdjacentMediaItem, JalnoTra.Play)
-                bUpdatePrev = If(tmpCPlay.GameKey = tmpAPlay.GameKey And tmpCPlay.PlayID = tmpAPlay.PlayID, True, False)
+                bUpdatePrev = (tmpCPlay.GameKey = tmpAPlay.GameKey And tmpCPlay.PlayID = tmpAPlay.PlayID)
             ElseIf oCurrentMediaItem.GetType.ToString = "JalnoTra.VideoClip" And oAdjacentMediaItem.GetType.ToString = "JalnoTra.Play" Then
                 Dim tmpCVClip As JalnoTra.VideoClip = CType(oCurrentMediaItem, JalnoTra.VideoClip)
                 Dim tmpAPlay As JalnoTra.Play = CType(oAdjacentMediaItem, JalnoTra.Play)
@@ -464,7 +464,7 @@ Partial Public Class frmPlayLists
                     sPlayID = CInt(System.IO.Path.GetFileName(tmpCVClip.RelativePath).Split("_"c)(1)).ToString
                 End If
 
-                bUpdatePrev = If(sGameKey = tmpAPlay.GameKey And sPlayID = tmpAPlay.PlayID, True, False)
+                bUpdatePrev = (sGameKey = tmpAPlay.GameKey And sPlayID = tmpAPlay.PlayID)
             ElseIf oCurrentMediaItem.GetType.ToString = "JalnoTra.Play" And oAdjacentMediaItem.GetType.ToString = "JalnoTra.VideoClip" Then
                 Dim tmpCPlay As JalnoTra.Play = CType(oCurrentMediaItem, JalnoTra.Play)
                 Dim tmpAVClip As JalnoTra.VideoClip = CType(oAdjacentMediaItem, JalnoTra.VideoClip)
@@ -473,7 +473,7 @@ Partial Public Class frmPlayLists
                     sGameKey = CInt(System.IO.Path.GetFileName(tmpAVClip.RelativePath).Split("_"c)(0)).ToString
                     sPlayID = CInt(System.IO.Path.GetFileName(tmpAVClip.RelativePath).Split("_"c)(1)).ToString
                 End If
-                bUpdatePrev = If(tmpCPlay.GameKey = sGameKey And tmpCPlay.PlayID = sPlayID, True, False)
+                bUpdatePrev = (tmpCPlay.GameKey = sGameKey And tmpCPlay.PlayID = sPlayID)
             Else
                 bUpdatePrev = True
             End If
