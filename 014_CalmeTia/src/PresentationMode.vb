@@ -338,7 +338,7 @@ Public Class PresentationMode
         Dim sMessage As String = Format(fc, "00000000") & DELIMITER & "SYRITRAVideoControl" & DELIMITER & Message
         RaiseEvent MessageReceived(sMessage)
         For Each oAttendee In mPresentationAttendees
-            oUDPSocket.SendMessage(sMessage, 49900, oAttendee.IPAddress)
+            oUDPSocket.SendMessage(sMessage, PRESENTER_PORTNUMBER, oAttendee.IPAddress)
         Next
     End Sub
 

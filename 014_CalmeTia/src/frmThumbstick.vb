@@ -37,7 +37,7 @@ Public Class frmThumbstick
     End Sub
     Private Sub picY_Paint(sender As System.Object, e As System.Windows.Forms.PaintEventArgs) Handles picY.Paint
         ' The arrow points right only when the controller position is 0.
-        If gTabletModeControllerPosition = 0 Then
+        If gTabletModeControllerPosition = eTabletModeControllerPositions.Left Then
             e.Graphics.DrawImage(Image.FromStream(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream("CalmeTia.RightArrowWhite.png")), 12, 10, 33, 33)
         Else
             e.Graphics.DrawImage(Image.FromStream(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream("CalmeTia.LeftArrowWhite.png")), 12, 10, 33, 33)
