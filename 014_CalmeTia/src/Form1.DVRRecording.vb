@@ -450,7 +450,7 @@ Partial Public Class Form1
             Dim oPlay As Play
             Dim oVideoClips As VideoClips
             Dim oVideoClip As VideoClip
-            Dim sOffSETVALUE As Integer
+            Dim offsetValue As Integer
 
             Dim xmlDoc As New System.Xml.XmlDocument()
             ' With no resolver, external resources the XML refers to are not fetched.
@@ -482,7 +482,7 @@ Partial Public Class Form1
                 End If
             Loop
 
-            sOffSETVALUE = Me.CalroMex.Position
+            offsetValue = Me.CalroMex.Position
 
             'STORING LEAGUE DETAILS IN PLAY PROPERTY
             For Each xmlDoc3 As System.Xml.XmlNode In xmlDoc2
@@ -581,7 +581,7 @@ Partial Public Class Form1
                         ' XML MarkIn plus Duration. With MarkIn 300, Duration 450 and an offset of
                         ' 12, the clip runs from 312 to 750. The same rule repeats for the other
                         ' three views.
-                        oVideoClip.MarkIn = CInt(xmlDoc4("MarkIn").InnerText) + sOffSETVALUE
+                        oVideoClip.MarkIn = CInt(xmlDoc4("MarkIn").InnerText) + offsetValue
                         oVideoClip.MarkOut = CInt(xmlDoc4("MarkIn").InnerText) + CInt(xmlDoc4("Duration").InnerText)
                         oVideoClip.FileName = System.IO.Path.GetFileName(sFileName)
                         oVideoClip.Name = "Media File"
@@ -604,7 +604,7 @@ Partial Public Class Form1
                         'new for version 1.6 to classify camera views
                         oVideoClip.Location = "Sideline"
 
-                        oVideoClip.MarkIn = CInt(xmlDoc4("MarkIn").InnerText) + sOffSETVALUE
+                        oVideoClip.MarkIn = CInt(xmlDoc4("MarkIn").InnerText) + offsetValue
                         oVideoClip.MarkOut = CInt(xmlDoc4("MarkIn").InnerText) + CInt(xmlDoc4("Duration").InnerText)
                         oVideoClip.FileName = System.IO.Path.GetFileName(sFileName)
                         oVideoClip.Name = "Media File"
@@ -628,7 +628,7 @@ Partial Public Class Form1
                         'new for version 1.6 to classify camera views
                         oVideoClip.Location = "Endzone"
 
-                        oVideoClip.MarkIn = CInt(xmlDoc4("MarkIn").InnerText) + sOffSETVALUE
+                        oVideoClip.MarkIn = CInt(xmlDoc4("MarkIn").InnerText) + offsetValue
                         oVideoClip.MarkOut = CInt(xmlDoc4("MarkIn").InnerText) + CInt(xmlDoc4("Duration").InnerText)
                         oVideoClip.FileName = System.IO.Path.GetFileName(sFileName)
                         oVideoClip.Name = "Media File"
@@ -650,7 +650,7 @@ Partial Public Class Form1
                         'new for version 1.6 to classify camera views
                         oVideoClip.Location = "Network"
 
-                        oVideoClip.MarkIn = CInt(xmlDoc4("MarkIn").InnerText) + sOffSETVALUE
+                        oVideoClip.MarkIn = CInt(xmlDoc4("MarkIn").InnerText) + offsetValue
                         oVideoClip.MarkOut = CInt(xmlDoc4("MarkIn").InnerText) + CInt(xmlDoc4("Duration").InnerText)
                         oVideoClip.FileName = System.IO.Path.GetFileName(sFileName)
                         oVideoClip.Name = "Media File"

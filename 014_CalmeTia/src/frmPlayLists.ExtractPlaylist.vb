@@ -208,7 +208,7 @@ Partial Public Class frmPlayLists
                 Else
                     ' Rows are indexed by the count of clips only, so nested playlists take no
                     ' row. This assumes the list view shows this playlist's items.
-                    Dim MediaOVLVELItem As ListViewDataItem = rlvwPlaylistItems.Items(iCountExtract - 1)
+                    Dim lvItem As ListViewDataItem = rlvwPlaylistItems.Items(iCountExtract - 1)
                     System.Windows.Forms.Application.DoEvents()
                     CurrentVideoClip = c
                     FileNamewithoutExt = ""
@@ -258,7 +258,7 @@ Partial Public Class frmPlayLists
                     Next
 
                     If FileNamewithoutExt <> "" Then
-                        strOutputFilename = GenerateOutputFilename(arrFilenamePatternFields, oMPL, MediaOVLVELItem, iCountExtract) & Path.GetExtension(FileNamewithoutExt)
+                        strOutputFilename = GenerateOutputFilename(arrFilenamePatternFields, oMPL, lvItem, iCountExtract) & Path.GetExtension(FileNamewithoutExt)
                         Dim NewFilePath As String = Path.Combine(extractPath, strOutputFilename)
                         ' The name is recorded before anything is copied, and also when the target
                         ' already exists or the source is missing. This keeps one entry per clip
@@ -272,13 +272,13 @@ Partial Public Class frmPlayLists
                             ' is. Any other range is cut with SplitMedia in Exact mode.
                             If CurrentVideoClip.MarkIn = 0 And CurrentVideoClip.MarkOut = -1 Then
                                 Try
-                                    File.Copy(FileNamewithoutExt, Path.Combine(extractPath, GenerateOutputFilename(arrFilenamePatternFields, oMPL, MediaOVLVELItem, iCountExtract)) & Path.GetExtension(FileNamewithoutExt))
+                                    File.Copy(FileNamewithoutExt, Path.Combine(extractPath, GenerateOutputFilename(arrFilenamePatternFields, oMPL, lvItem, iCountExtract)) & Path.GetExtension(FileNamewithoutExt))
                                     successExtract = True
                                 Catch ex As Exception
                                     successExtract = False
                                 End Try
                             Else
-                                successExtract = mediaPlayer.SplitMedia(FileNamewithoutExt, CInt(CurrentVideoClip.MarkIn), CInt(CurrentVideoClip.MarkOut), Path.Combine(extractPath, GenerateOutputFilename(arrFilenamePatternFields, oMPL, MediaOVLVELItem, iCountExtract)) & Path.GetExtension(FileNamewithoutExt), CalroMex.SplitMediaMode.Exact, outMarkIn, outMarkOut, err)
+                                successExtract = mediaPlayer.SplitMedia(FileNamewithoutExt, CInt(CurrentVideoClip.MarkIn), CInt(CurrentVideoClip.MarkOut), Path.Combine(extractPath, GenerateOutputFilename(arrFilenamePatternFields, oMPL, lvItem, iCountExtract)) & Path.GetExtension(FileNamewithoutExt), CalroMex.SplitMediaMode.Exact, outMarkIn, outMarkOut, err)
                             End If
 
                             If Not successExtract Then
@@ -299,7 +299,7 @@ Partial Public Class frmPlayLists
                             End If
                         End If
                     Else
-                        strOutputFilename = GenerateOutputFilename(arrFilenamePatternFields, oMPL, MediaOVLVELItem, iCountExtract) & Path.GetExtension(relPathinVBP)
+                        strOutputFilename = GenerateOutputFilename(arrFilenamePatternFields, oMPL, lvItem, iCountExtract) & Path.GetExtension(relPathinVBP)
                         Dim output As String = Path.Combine(extractPath, strOutputFilename)
                         arrExtractedFilenames.Add(strOutputFilename)
                         ' Missing sources still produce a name, and the playlist is reported as

@@ -40,13 +40,13 @@ Partial Public Class frmPlayLists
             Dim vCoachScoreboardExists As Boolean = False
             Dim vCoachSidelineExists As Boolean = False
             Dim vCoachENDZONEExists As Boolean = False
-            Dim vCoachE2NDZONEExists As Boolean = False
+            Dim vCoach2ENDZONEExists As Boolean = False
             Dim vTvBroadcastExists As Boolean = False
             Dim vAllTwentynineExists As Boolean = False
 
             Dim vCoachSidelineMediaItem As JalnoTra.MediaItem = Nothing
             Dim vCoachENDZONEMediaItem As JalnoTra.MediaItem = Nothing
-            Dim vCoachE2NDZONEMediaItem As JalnoTra.MediaItem = Nothing
+            Dim vCoach2ENDZONEMediaItem As JalnoTra.MediaItem = Nothing
             Dim vTvBroadcastMediaItem As JalnoTra.MediaItem = Nothing
             Dim vAllTwentynineMediaItem As JalnoTra.MediaItem = Nothing
 
@@ -90,13 +90,13 @@ Partial Public Class frmPlayLists
                     vCoachScoreboardExists = False
                     vCoachSidelineExists = False
                     vCoachENDZONEExists = False
-                    vCoachE2NDZONEExists = False
+                    vCoach2ENDZONEExists = False
                     vTvBroadcastExists = False
                     vAllTwentynineExists = False
 
                     vCoachSidelineMediaItem = Nothing
                     vCoachENDZONEMediaItem = Nothing
-                    vCoachE2NDZONEMediaItem = Nothing
+                    vCoach2ENDZONEMediaItem = Nothing
                     vTvBroadcastMediaItem = Nothing
                     vAllTwentynineMediaItem = Nothing
 
@@ -131,8 +131,8 @@ Partial Public Class frmPlayLists
                             vCoachENDZONEMediaItem = FirstNewAngle
                             vCoachENDZONEMediaItemIndex = playListIndex
                         ElseIf FirstNewAngle.VideoSource = JalnoTra.VideoSource.Endzone2 And Strings.Left(FirstNewAngle.Name, 5) <> "Chunk" Then
-                            vCoachE2NDZONEExists = True
-                            vCoachE2NDZONEMediaItem = FirstNewAngle
+                            vCoach2ENDZONEExists = True
+                            vCoach2ENDZONEMediaItem = FirstNewAngle
                             vCoach2ENDZONEMediaItemIndex = playListIndex
                         ElseIf FirstNewAngle.VideoSource = JalnoTra.VideoSource.Network And Strings.Left(FirstNewAngle.Name, 5) <> "Chunk" Then
                             vTvBroadcastExists = True
@@ -167,8 +167,8 @@ Partial Public Class frmPlayLists
                                         vCoachENDZONEMediaItem = s
                                         vCoachENDZONEMediaItemIndex = index
                                     ElseIf s.VideoSource = JalnoTra.VideoSource.Endzone2 And Strings.Left(s.Name, 5) <> "Chunk" Then
-                                        vCoachE2NDZONEExists = True
-                                        vCoachE2NDZONEMediaItem = s
+                                        vCoach2ENDZONEExists = True
+                                        vCoach2ENDZONEMediaItem = s
                                         vCoach2ENDZONEMediaItemIndex = index
                                     ElseIf s.VideoSource = JalnoTra.VideoSource.Network And Strings.Left(s.Name, 5) <> "Chunk" Then
                                         vTvBroadcastExists = True
@@ -207,8 +207,8 @@ Partial Public Class frmPlayLists
                                         vCoachENDZONEMediaItem = s
                                         vCoachENDZONEMediaItemIndex = index
                                     ElseIf s.VideoSource = JalnoTra.VideoSource.Endzone2 And Strings.Left(s.Name, 5) <> "Chunk" Then
-                                        vCoachE2NDZONEExists = True
-                                        vCoachE2NDZONEMediaItem = s
+                                        vCoach2ENDZONEExists = True
+                                        vCoach2ENDZONEMediaItem = s
                                         vCoach2ENDZONEMediaItemIndex = index
                                     ElseIf s.VideoSource = JalnoTra.VideoSource.Network And Strings.Left(s.Name, 5) <> "Chunk" Then
                                         vTvBroadcastExists = True
@@ -228,7 +228,7 @@ Partial Public Class frmPlayLists
 
                         ' The external lookup and the XML read happen only when at least one of
                         ' the six angles is absent.
-                        If Not vCoachScoreboardExists Or Not vCoachSidelineExists Or Not vCoachENDZONEExists Or Not vCoachE2NDZONEExists Or Not vTvBroadcastExists Or Not vAllTwentynineExists Then
+                        If Not vCoachScoreboardExists Or Not vCoachSidelineExists Or Not vCoachENDZONEExists Or Not vCoach2ENDZONEExists Or Not vTvBroadcastExists Or Not vAllTwentynineExists Then
                             Dim eLeague As String = ""
                             Dim ePlayID As String = ""
                             Me.Cursor = Cursors.WaitCursor
@@ -356,8 +356,8 @@ Partial Public Class frmPlayLists
                                                             myPlayList.MediaItems.Insert(newAngle, vCoachSidelineMediaItem, JalnoTra.NewItemLocation.Before)
                                                         ElseIf vCoachENDZONEExists Then
                                                             myPlayList.MediaItems.Insert(newAngle, vCoachENDZONEMediaItem, JalnoTra.NewItemLocation.Before)
-                                                        ElseIf vCoachE2NDZONEExists Then
-                                                            myPlayList.MediaItems.Insert(newAngle, vCoachE2NDZONEMediaItem, JalnoTra.NewItemLocation.Before)
+                                                        ElseIf vCoach2ENDZONEExists Then
+                                                            myPlayList.MediaItems.Insert(newAngle, vCoach2ENDZONEMediaItem, JalnoTra.NewItemLocation.Before)
                                                         ElseIf vTvBroadcastExists Then
                                                             myPlayList.MediaItems.Insert(newAngle, vTvBroadcastMediaItem, JalnoTra.NewItemLocation.Before)
                                                         ElseIf vAllTwentynineExists Then
@@ -408,8 +408,8 @@ Partial Public Class frmPlayLists
                                                         newAngle.RelativePath = p.RelativePath
                                                         If vCoachENDZONEExists Then
                                                             myPlayList.MediaItems.Insert(newAngle, vCoachENDZONEMediaItem, JalnoTra.NewItemLocation.Before)
-                                                        ElseIf vCoachE2NDZONEExists Then
-                                                            myPlayList.MediaItems.Insert(newAngle, vCoachE2NDZONEMediaItem, JalnoTra.NewItemLocation.Before)
+                                                        ElseIf vCoach2ENDZONEExists Then
+                                                            myPlayList.MediaItems.Insert(newAngle, vCoach2ENDZONEMediaItem, JalnoTra.NewItemLocation.Before)
                                                         ElseIf vTvBroadcastExists Then
                                                             myPlayList.MediaItems.Insert(newAngle, vTvBroadcastMediaItem, JalnoTra.NewItemLocation.Before)
                                                         ElseIf vAllTwentynineExists Then
@@ -461,8 +461,8 @@ Partial Public Class frmPlayLists
                                                         ' that exists.
                                                         If vCoachSidelineExists Then
                                                             myPlayList.MediaItems.Insert(newAngle, vCoachSidelineMediaItem, JalnoTra.NewItemLocation.After)
-                                                        ElseIf vCoachE2NDZONEExists Then
-                                                            myPlayList.MediaItems.Insert(newAngle, vCoachE2NDZONEMediaItem, JalnoTra.NewItemLocation.Before)
+                                                        ElseIf vCoach2ENDZONEExists Then
+                                                            myPlayList.MediaItems.Insert(newAngle, vCoach2ENDZONEMediaItem, JalnoTra.NewItemLocation.Before)
                                                         ElseIf vTvBroadcastExists Then
                                                             myPlayList.MediaItems.Insert(newAngle, vTvBroadcastMediaItem, JalnoTra.NewItemLocation.Before)
                                                         ElseIf vAllTwentynineExists Then
@@ -519,8 +519,8 @@ Partial Public Class frmPlayLists
                                                         ' none of the coach angles exist.
                                                         If vCoachENDZONEExists Then
                                                             myPlayList.MediaItems.Insert(newAngle, vCoachENDZONEMediaItem, JalnoTra.NewItemLocation.After)
-                                                        ElseIf vCoachE2NDZONEExists Then
-                                                            myPlayList.MediaItems.Insert(newAngle, vCoachE2NDZONEMediaItem, JalnoTra.NewItemLocation.After)
+                                                        ElseIf vCoach2ENDZONEExists Then
+                                                            myPlayList.MediaItems.Insert(newAngle, vCoach2ENDZONEMediaItem, JalnoTra.NewItemLocation.After)
                                                         ElseIf vCoachSidelineExists Then
                                                             myPlayList.MediaItems.Insert(newAngle, vCoachSidelineMediaItem, JalnoTra.NewItemLocation.After)
                                                         ElseIf vAllTwentynineExists Then
@@ -571,8 +571,8 @@ Partial Public Class frmPlayLists
                                                             myPlayList.MediaItems.Insert(newAngle, vTvBroadcastMediaItem, JalnoTra.NewItemLocation.After)
                                                         ElseIf vCoachENDZONEExists Then
                                                             myPlayList.MediaItems.Insert(newAngle, vCoachENDZONEMediaItem, JalnoTra.NewItemLocation.After)
-                                                        ElseIf vCoachE2NDZONEExists Then
-                                                            myPlayList.MediaItems.Insert(newAngle, vCoachE2NDZONEMediaItem, JalnoTra.NewItemLocation.After)
+                                                        ElseIf vCoach2ENDZONEExists Then
+                                                            myPlayList.MediaItems.Insert(newAngle, vCoach2ENDZONEMediaItem, JalnoTra.NewItemLocation.After)
                                                         ElseIf vCoachSidelineExists Then
                                                             myPlayList.MediaItems.Insert(newAngle, vCoachSidelineMediaItem, JalnoTra.NewItemLocation.After)
                                                         Else
@@ -699,8 +699,8 @@ Partial Public Class frmPlayLists
                                                         If vCoachENDZONEExists Then
                                                             myPlayList.MediaItems.Insert(newAngle, vCoachENDZONEMediaItem, JalnoTra.NewItemLocation.Before)
                                                             vCoachSidelineMediaItemIndex = vCoachENDZONEMediaItemIndex - 1
-                                                        ElseIf vCoachE2NDZONEExists Then
-                                                            myPlayList.MediaItems.Insert(newAngle, vCoachE2NDZONEMediaItem, JalnoTra.NewItemLocation.Before)
+                                                        ElseIf vCoach2ENDZONEExists Then
+                                                            myPlayList.MediaItems.Insert(newAngle, vCoach2ENDZONEMediaItem, JalnoTra.NewItemLocation.Before)
                                                             vCoachSidelineMediaItemIndex = vCoach2ENDZONEMediaItemIndex - 1
                                                         ElseIf vTvBroadcastExists Then
                                                             myPlayList.MediaItems.Insert(newAngle, vTvBroadcastMediaItem, JalnoTra.NewItemLocation.Before)
@@ -800,8 +800,8 @@ Partial Public Class frmPlayLists
                                                                         vCoachENDZONEMediaItem = s
                                                                         vCoachENDZONEMediaItemIndex = index
                                                                     ElseIf s.VideoSource = JalnoTra.VideoSource.Endzone2 Then
-                                                                        vCoachE2NDZONEExists = True
-                                                                        vCoachE2NDZONEMediaItem = s
+                                                                        vCoach2ENDZONEExists = True
+                                                                        vCoach2ENDZONEMediaItem = s
                                                                         vCoach2ENDZONEMediaItemIndex = index
                                                                     ElseIf s.VideoSource = JalnoTra.VideoSource.Network Then
                                                                         vTvBroadcastExists = True
@@ -899,8 +899,8 @@ Partial Public Class frmPlayLists
                                                             Loop
                                                             myPlayList.MediaItems.Insert(newAngle, vCoachSidelineMediaItem, JalnoTra.NewItemLocation.After)
                                                             vCoachENDZONEMediaItemIndex = index
-                                                        ElseIf vCoachE2NDZONEExists Then
-                                                            myPlayList.MediaItems.Insert(newAngle, vCoachE2NDZONEMediaItem, JalnoTra.NewItemLocation.Before)
+                                                        ElseIf vCoach2ENDZONEExists Then
+                                                            myPlayList.MediaItems.Insert(newAngle, vCoach2ENDZONEMediaItem, JalnoTra.NewItemLocation.Before)
                                                             vCoachENDZONEMediaItemIndex = vCoach2ENDZONEMediaItemIndex - 1
                                                         ElseIf vTvBroadcastExists Then
                                                             myPlayList.MediaItems.Insert(newAngle, vTvBroadcastMediaItem, JalnoTra.NewItemLocation.Before)
@@ -979,8 +979,8 @@ Partial Public Class frmPlayLists
                                                                         vCoachENDZONEMediaItem = s
                                                                         vCoachENDZONEMediaItemIndex = index
                                                                     ElseIf s.VideoSource = JalnoTra.VideoSource.Endzone2 Then
-                                                                        vCoachE2NDZONEExists = True
-                                                                        vCoachE2NDZONEMediaItem = s
+                                                                        vCoach2ENDZONEExists = True
+                                                                        vCoach2ENDZONEMediaItem = s
                                                                         vCoach2ENDZONEMediaItemIndex = index
                                                                     ElseIf s.VideoSource = JalnoTra.VideoSource.Network Then
                                                                         vTvBroadcastExists = True
@@ -1008,7 +1008,7 @@ Partial Public Class frmPlayLists
 
 
                                         ' Camera source "6" becomes the CoachEndzone2 item.
-                                        If Not vCoachE2NDZONEExists And chilnode.Attributes("ID").Value = "6" Then
+                                        If Not vCoach2ENDZONEExists And chilnode.Attributes("ID").Value = "6" Then
                                             angles.Clear()
                                             For Each c As XmlNode In chilnode.ChildNodes(0).ChildNodes
                                                 If c.Attributes("ID").Value = "000" Then
@@ -1126,8 +1126,8 @@ Partial Public Class frmPlayLists
                                                         End If
 
 
-                                                        vCoachE2NDZONEMediaItem = newAngle
-                                                        vCoachE2NDZONEExists = True
+                                                        vCoach2ENDZONEMediaItem = newAngle
+                                                        vCoach2ENDZONEExists = True
                                                         lMissingCount = lMissingCount + 1
 
                                                         myPlayList.MediaItems.Refresh()
@@ -1158,8 +1158,8 @@ Partial Public Class frmPlayLists
                                                                         vCoachENDZONEMediaItem = s
                                                                         vCoachENDZONEMediaItemIndex = index
                                                                     ElseIf s.VideoSource = JalnoTra.VideoSource.Endzone2 Then
-                                                                        vCoachE2NDZONEExists = True
-                                                                        vCoachE2NDZONEMediaItem = s
+                                                                        vCoach2ENDZONEExists = True
+                                                                        vCoach2ENDZONEMediaItem = s
                                                                         vCoach2ENDZONEMediaItemIndex = index
                                                                     ElseIf s.VideoSource = JalnoTra.VideoSource.Network Then
                                                                         vTvBroadcastExists = True
@@ -1232,7 +1232,7 @@ Partial Public Class frmPlayLists
                                                 If UCase(p.Source) = "NETWORK" Then
                                                     If p.RelativePath <> "" Then
                                                         newAngle.RelativePath = p.RelativePath
-                                                        If vCoachE2NDZONEExists Then
+                                                        If vCoach2ENDZONEExists Then
                                                             index = vCoach2ENDZONEMediaItemIndex + 1
                                                             Do While index < Me.rlvwPlaylistItems.Items.Count
                                                                 lItem = Me.rlvwPlaylistItems.Items(index).Tag
@@ -1240,9 +1240,9 @@ Partial Public Class frmPlayLists
                                                                     Exit Do
                                                                 End If
                                                                 index = index + 1
-                                                                vCoachE2NDZONEMediaItem = lItem
+                                                                vCoach2ENDZONEMediaItem = lItem
                                                             Loop
-                                                            myPlayList.MediaItems.Insert(newAngle, vCoachE2NDZONEMediaItem, JalnoTra.NewItemLocation.After)
+                                                            myPlayList.MediaItems.Insert(newAngle, vCoach2ENDZONEMediaItem, JalnoTra.NewItemLocation.After)
                                                             vTvBroadcastMediaItemIndex = index
 
                                                         ElseIf vCoachENDZONEExists Then
@@ -1342,8 +1342,8 @@ Partial Public Class frmPlayLists
                                                                         vCoachENDZONEMediaItem = s
                                                                         vCoachENDZONEMediaItemIndex = index
                                                                     ElseIf s.VideoSource = JalnoTra.VideoSource.Endzone2 Then
-                                                                        vCoachE2NDZONEExists = True
-                                                                        vCoachE2NDZONEMediaItem = s
+                                                                        vCoach2ENDZONEExists = True
+                                                                        vCoach2ENDZONEMediaItem = s
                                                                         vCoach2ENDZONEMediaItemIndex = index
                                                                     ElseIf s.VideoSource = JalnoTra.VideoSource.Network Then
                                                                         vTvBroadcastExists = True
@@ -1432,7 +1432,7 @@ Partial Public Class frmPlayLists
                                                                 vTvBroadcastMediaItem = lItem
                                                             Loop
                                                             myPlayList.MediaItems.Insert(newAngle, vTvBroadcastMediaItem, JalnoTra.NewItemLocation.After)
-                                                        ElseIf vCoachE2NDZONEExists Then
+                                                        ElseIf vCoach2ENDZONEExists Then
                                                             index = vCoach2ENDZONEMediaItemIndex + 1
                                                             Do While index < Me.rlvwPlaylistItems.Items.Count
                                                                 lItem = Me.rlvwPlaylistItems.Items(index).Tag
@@ -1440,9 +1440,9 @@ Partial Public Class frmPlayLists
                                                                     Exit Do
                                                                 End If
                                                                 index = index + 1
-                                                                vCoachE2NDZONEMediaItem = lItem
+                                                                vCoach2ENDZONEMediaItem = lItem
                                                             Loop
-                                                            myPlayList.MediaItems.Insert(newAngle, vCoachE2NDZONEMediaItem, JalnoTra.NewItemLocation.After)
+                                                            myPlayList.MediaItems.Insert(newAngle, vCoach2ENDZONEMediaItem, JalnoTra.NewItemLocation.After)
                                                         ElseIf vCoachENDZONEExists Then
                                                             index = vCoachENDZONEMediaItemIndex + 1
                                                             Do While index < Me.rlvwPlaylistItems.Items.Count
