@@ -1,4 +1,4 @@
-// Stands in for the CalmeTiaAnywhere REST API that 014_CalmeTia reads (CalmeTiaAnywhere/API.vb):
+// Stands in for the CalmeTiaAnywhere REST API that CalmeTia reads (CalmeTiaAnywhere/API.vb):
 // GET /CalmeTiaAnywhere/api/GameVideo/<method>?league=...&..., answered in the XML that API.vb parses (data contract
 // namespaces, arrays of string/int for GetSeasons and GetWeeks), from the tab-separated tables under
 // data/anywhere/<league>/: clubs, games, plays (with the players on the field), stats (one row per statistic of a

@@ -1,5 +1,5 @@
 // Stand-in for the cloud MediaOrganizerService's contract: the operations, data contracts and enums that
-// 014_CalmeTia's client (MediaOrganizerService/Reference*.vb) calls and reads, with the same names,
+// CalmeTia's client (MediaOrganizerService/Reference*.vb) calls and reads, with the same names,
 // namespaces, actions and SessionMode. Data members the client never reads are left out (all are optional).
 using System;
 using System.Runtime.Serialization;

@@ -1,6 +1,7 @@
 #!/bin/bash
-# Starts PostgreSQL 15 on 127.0.0.1:54329 (database videoanalysis, login sa / StandIn1) with every
-# part's db/*.sql loaded in name order, then the SQL Server stand-in on 127.0.0.1:14330 in the background.
+# Starts PostgreSQL 15 on 127.0.0.1:54329 (database videoanalysis, login sa / StandIn1) with JalnoTra's
+# and then CalmeTia's db/*.sql loaded (CalmeTia's sample rows go into JalnoTra's tables), then the SQL
+# Server stand-in on 127.0.0.1:14330 in the background.
 # Safe to run again: what already runs is kept; the database is made anew (and the stand-in
 # restarted) only when the .sql files changed.
 # Usage: bash stubs/SqlServerStandIn/start.sh [data dir, default /tmp/videoanalysis-pg]
@@ -20,7 +21,7 @@ if ! $bin/pg_isready -h 127.0.0.1 -p 54329 -q; then
 	as_pg $bin/pg_ctl -D "$data" -l "$data/postgres.log" -w -o "-p 54329 -k /tmp -c listen_addresses=127.0.0.1" start >/dev/null
 fi
 
-files=$(ls -1 [0-9]*/db/*.sql 2>/dev/null | sort)
+files=$(ls -1 JalnoTra/db/*.sql 2>/dev/null; ls -1 CalmeTia/db/*.sql 2>/dev/null)
 sum=$(cat $files /dev/null | md5sum | cut -c1-32)
 if [ "$(cat "$data/schema.md5" 2>/dev/null)" != "$sum" ]; then
 	PGOPTIONS=-cclient_min_messages=warning sql postgres -d postgres <<'SQL'

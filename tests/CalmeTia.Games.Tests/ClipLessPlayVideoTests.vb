@@ -7,7 +7,7 @@ Imports Xunit
 ' Run as the start script and scripts/test.sh run them, with MONO_IOMAP=all; the search play needs the HTTP stand-in.
 Public Class ClipLessPlayVideoTests
 
-    Private Shared ReadOnly SampleMedia As String = Path.GetFullPath(Path.Combine(AppContext.BaseDirectory, "../../../../../014_CalmeTia/sample/Media"))
+    Private Shared ReadOnly SampleMedia As String = Path.GetFullPath(Path.Combine(AppContext.BaseDirectory, "../../../../../CalmeTia/sample/Media"))
 
     Sub New()
         API.ServiceURL = "http://127.0.0.1:8089/CalmeTiaAnywhere/api/"

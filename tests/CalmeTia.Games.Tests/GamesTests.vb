@@ -9,7 +9,7 @@ Imports Xunit
 ' The API tests need the HTTP stand-in: bash stubs/HttpStandIn/start.sh
 Public Class GamesTests
 
-    Private Shared ReadOnly SampleMedia As String = Path.GetFullPath(Path.Combine(AppContext.BaseDirectory, "../../../../../014_CalmeTia/sample/Media"))
+    Private Shared ReadOnly SampleMedia As String = Path.GetFullPath(Path.Combine(AppContext.BaseDirectory, "../../../../../CalmeTia/sample/Media"))
 
     Sub New()
         API.ServiceURL = "http://127.0.0.1:8089/CalmeTiaAnywhere/api/"

@@ -73,7 +73,7 @@ Partial Public Class PlaylistTests
         Assert.True(downloaded IsNot Nothing, String.Join("; ", dialogs))
         created.Add(downloaded)
         Assert.Equal({"My Playlists", "Hawks vs Bears"}, {downloaded.ParentObject.Name, downloaded.Name})
-        Dim sample = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../014_CalmeTia/sample/Media/NFL/2026/Reg/15/Hawks vs Bears/G58001_P00075_0003_000_04500.mpg"))
+        Dim sample = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../CalmeTia/sample/Media/NFL/2026/Reg/15/Hawks vs Bears/G58001_P00075_0003_000_04500.mpg"))
         Assert.Equal(IO.File.ReadAllBytes(sample), IO.File.ReadAllBytes(file))
         Dim plays = CType(Member(Member(Member(main, "ucPlaySelector"), "ucPlayList"), "Plays"), IEnumerable(Of CalmeTia.Play))
         ' Both plays are filed in it; the prompt can come before the last is (the files are small), so the

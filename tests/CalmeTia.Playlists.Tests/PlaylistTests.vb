@@ -84,7 +84,7 @@ Public Class PlaylistTests
             CType(Member(CalmeTiaGlobal, "gSqlConnsAppConfig"), Hashtable)("GamevideoUser") = "Data Source=127.0.0.1,14330;User ID=sa;Password=StandIn1"
             CalmeTiaGlobal.GetField("gLastLoadedPlaylist", Any).SetValue(Nothing, -1)
             CType(Member(CalmeTiaGlobal, "gArrVideoBasePath"), ArrayList).Add(Activator.CreateInstance(CalmeTiaGlobal.GetNestedType("VideoPath", Any), Any, Nothing,
-                {Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../014_CalmeTia/sample/Media")), System.Enum.ToObject(CalmeTiaGlobal.GetNestedType("VideoPathState", Any), 0)}, Nothing))
+                {Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../CalmeTia/sample/Media")), System.Enum.ToObject(CalmeTiaGlobal.GetNestedType("VideoPathState", Any), 0)}, Nothing))
             CalmeTiaAnywhere.API.ServiceURL = "http://127.0.0.1:8089/CalmeTiaAnywhere/api/"
             main = Activator.CreateInstance(GetType(frmMain), True)
             main.GetType().GetField("notifier", Any).SetValue(main, Activator.CreateInstance(GetType(frmMain).Assembly.GetType("CalmeTia.Models.Notifier"), True))
@@ -218,7 +218,7 @@ Public Class PlaylistTests
     <Fact>
     Public Sub ExtractedClipsGoToANewPlaylistThatFindsThemUnderTheVideoPath()
         Dim source = NewPlaylist("Extract " & Now.Ticks, 44, 68)
-        Dim media = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../014_CalmeTia/sample/Media"))
+        Dim media = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../CalmeTia/sample/Media"))
         Dim root = source.ParentObject, folder = Path.Combine(media, "Extract" & Now.Ticks)
         WithDialogs(Sub() CallMember(form, "ExtractVideoClipsNewPlaylist"),
                     look:=Sub(dialog)

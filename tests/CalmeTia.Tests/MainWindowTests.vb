@@ -72,7 +72,7 @@ Public Class MainWindowTests
     <Fact>
     Public Sub OneDownPressMovesOnePlay()
         Dim main = StartMainWindow("keys")
-        Dim gameFile As String = IO.Path.Combine(AppContext.BaseDirectory, "../../../../../014_CalmeTia/sample/Media/NFL/2026/Reg/15/Hawks vs Bears/G58001_20261213_v3.xml")
+        Dim gameFile As String = IO.Path.Combine(AppContext.BaseDirectory, "../../../../../CalmeTia/sample/Media/NFL/2026/Reg/15/Hawks vs Bears/G58001_20261213_v3.xml")
         GetType(CalmeTia.frmMain).GetMethod("LoadGameFile", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(main, {gameFile, CalmeTia.Models.GameHelpers.LoadGameFromFile(gameFile), "Home", False})
         Dim list As ListView = main.Controls.Find("rlvwPlayList", True).Single().Controls.OfType(Of ListView).Single()
         main.ActiveControl = list

@@ -5,7 +5,7 @@ Imports CalmeTia
 ' Each command goes to the main window's listener as another program sends it, and is handled on the listener's thread.
 Public Class MessageXmlTests
 
-    Private Shared ReadOnly SampleMedia As String = Path.GetFullPath(Path.Combine(AppContext.BaseDirectory, "../../../../../014_CalmeTia/sample/Media"))
+    Private Shared ReadOnly SampleMedia As String = Path.GetFullPath(Path.Combine(AppContext.BaseDirectory, "../../../../../CalmeTia/sample/Media"))
 
     ''' <summary>The main window as MainWindowTests starts it, with the sample video path and the API stand-in.</summary>
     Private Shared Function StartMainWindow(configName As String) As frmMain

@@ -1,5 +1,5 @@
 -- JalnoTra's media organizer database for PostgreSQL: the tables and the procedures that
--- 013_JalnoTra/src/Data.cs calls, each a function of the same name. Served to SqlClient by
+-- JalnoTra/src/Data.cs calls, each a function of the same name. Served to SqlClient by
 -- stubs/SqlServerStandIn: OUTPUT parameters are INOUT parameters, result sets are refcursors
 -- or the rows of a table function. A root playlist has ParentID 0.
 

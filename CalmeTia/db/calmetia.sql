@@ -1,8 +1,8 @@
 -- CalmeTia's own databases for PostgreSQL: the league database (connections named after the
 -- league, "NFL" or "SYRITRA") and the officiating database ("OfficialDB"), with the procedures
--- that 014_CalmeTia calls (Form1's Team, Search and Officiating tabs, frmRoster), each a function
+-- that CalmeTia calls (Form1's Team, Search and Officiating tabs, frmRoster), each a function
 -- of the same name. Served to SqlClient by stubs/SqlServerStandIn: result sets are the rows of a
--- table function. Loaded after 013_JalnoTra/db/jalnotra.sql, whose users and leagues it extends.
+-- table function. Loaded after JalnoTra/db/jalnotra.sql, whose users and leagues it extends.
 -- List parameters are comma lists as the lists send them; "0" is the list's ALL entry.
 
 CREATE TABLE clubs (club_id int PRIMARY KEY, club_code text NOT NULL, club_name text NOT NULL, club_city_name text NOT NULL);
