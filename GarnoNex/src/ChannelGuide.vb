@@ -61,6 +61,7 @@ Public Class ChannelGuide
                 ' This must build the key exactly as the loop above does, or the last channel
                 ' viewed will not be found.
                 lvi = lvChannels.Items.Item(String.Format("k{0}{1}", mChannels.LastChannelViewed.CallLetters, mChannels.LastChannelViewed.Position))
+                If lvi Is Nothing Then lvi = lvChannels.Items.Item(0)
             Else
                 lvi = lvChannels.Items.Item(0)
             End If
@@ -100,13 +101,32 @@ Public Class ChannelGuide
 
     Private Sub llSelect_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles llSelect.Click
 
-        SelectChannel()
+        QueueSelectChannel()
 
     End Sub
 
     Private Sub llSelect_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles llSelect.LinkClicked
 
 
+        QueueSelectChannel()
+
+    End Sub
+
+    ' Click and LinkClicked can both arrive for one mouse click; the posted call selects once.
+    Private mSelectPending As Boolean = False
+
+    Private Sub QueueSelectChannel()
+
+        If Not mSelectPending Then
+            mSelectPending = True
+            Me.BeginInvoke(New MethodInvoker(AddressOf RunQueuedSelectChannel))
+        End If
+
+    End Sub
+
+    Private Sub RunQueuedSelectChannel()
+
+        mSelectPending = False
         SelectChannel()
 
     End Sub
@@ -171,6 +191,11 @@ Public Class ChannelGuide
 
     End Sub
 
+
+    Private Sub ChannelGuide_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+        RemoveHandler gLorleNia.Detected, AddressOf Detected
+        RemoveHandler gLorleNia.Removed, AddressOf Removed
+    End Sub
 
     Private Sub ChannelGuide_Resize(sender As Object, e As EventArgs) Handles Me.Resize
 
