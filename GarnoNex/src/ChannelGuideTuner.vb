@@ -75,6 +75,7 @@ Public Class ChannelGuideTuner
         If lvChannels.Items.Count > 0 Then
             If mChannels.LastChannelViewed IsNot Nothing Then
                 item = lvChannels.Items(String.Format("k{0}{1}", mChannels.LastChannelViewed.Network, (mChannels.LastChannelViewed.Major & "." & mChannels.LastChannelViewed.Minor)))
+                If item Is Nothing Then item = lvChannels.Items(0)
             Else
                 item = lvChannels.Items(0)
             End If
@@ -117,7 +118,7 @@ Public Class ChannelGuideTuner
     ''' <param name="e"></param>
     ''' <remarks></remarks>
     Private Sub llSelect_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles llSelect.Click
-        SelectChannel()
+        QueueSelectChannel()
     End Sub
     ''' <summary>
     ''' Handle the select link label
@@ -126,6 +127,21 @@ Public Class ChannelGuideTuner
     ''' <param name="e"></param>
     ''' <remarks></remarks>
     Private Sub llSelect_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles llSelect.LinkClicked
+        QueueSelectChannel()
+    End Sub
+    ''' <summary>
+    ''' Click and LinkClicked can both arrive for one mouse click; the posted call selects once.
+    ''' </summary>
+    ''' <remarks></remarks>
+    Private mSelectPending As Boolean = False
+    Private Sub QueueSelectChannel()
+        If Not mSelectPending Then
+            mSelectPending = True
+            Me.BeginInvoke(New MethodInvoker(AddressOf RunQueuedSelectChannel))
+        End If
+    End Sub
+    Private Sub RunQueuedSelectChannel()
+        mSelectPending = False
         SelectChannel()
     End Sub
     ''' <summary>
@@ -190,6 +206,10 @@ Public Class ChannelGuideTuner
         ' The state is queried again instead of assumed, so the images follow whatever the primary
         ' controller reports.
         SetButtons()
+    End Sub
+    Private Sub ChannelGuide_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        RemoveHandler gLorleNia.Detected, AddressOf Detected
+        RemoveHandler gLorleNia.Removed, AddressOf Removed
     End Sub
 #Region "Initialize"
     ''' <summary>
@@ -264,18 +284,19 @@ Public Class ChannelGuideTuner
                 Y2 = itemY.SubItems(SortColumn).ToString
             End If
 
-            ' CDbl throws unless both texts parse as numbers, so column 0 must hold only
-            ' "Major.Minor" text. Equal values return 0, and descending order flips the sign of
-            ' the other results.
-            If CDbl(X2) = CDbl(Y2) Then
+            ' The parse throws unless each dot-separated part of both texts is a number, so column 0
+            ' must hold only "Major.Minor" text. Equal values return 0, and descending order flips
+            ' the sign of the other results.
+            Dim cmp As Integer = CompareChannelText(X2, Y2)
+            If cmp = 0 Then
                 result = 0
-            ElseIf CDbl(X2) > CDbl(Y2) Then
+            ElseIf cmp > 0 Then
                 If SortOrder = EnumSortOrder.Ascending Then
                     result = 1
                 Else
                     result = -1
                 End If
-            ElseIf CDbl(X2) < CDbl(Y2) Then
+            ElseIf cmp < 0 Then
                 If SortOrder = EnumSortOrder.Ascending Then
                     result = -1
                 Else
@@ -283,6 +304,18 @@ Public Class ChannelGuideTuner
                 End If
             End If
             Return (result)
+        End Function
+        Private Shared Function CompareChannelText(ByVal a As String, ByVal b As String) As Integer
+            Dim pa() As String = a.Split("."c)
+            Dim pb() As String = b.Split("."c)
+            For i As Integer = 0 To Math.Max(pa.Length, pb.Length) - 1
+                Dim va As Double = 0
+                Dim vb As Double = 0
+                If i < pa.Length Then va = Double.Parse(pa(i), System.Globalization.CultureInfo.InvariantCulture)
+                If i < pb.Length Then vb = Double.Parse(pb(i), System.Globalization.CultureInfo.InvariantCulture)
+                If va <> vb Then Return va.CompareTo(vb)
+            Next
+            Return 0
         End Function
         Public SortOrder As EnumSortOrder
         Public SortColumn As Integer
