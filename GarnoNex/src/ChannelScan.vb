@@ -48,6 +48,7 @@ Public Class ChannelScan
 
         ProgressBar1.Value = 0
         lvChannels.Items.Clear()
+        mChannels.Channels.Clear()
 
         Dim ret As SelveTec.ReturnCode
         ' Enum.Parse works for both kinds of combo item: strings from LoadAllModulations and enum
@@ -72,10 +73,11 @@ Public Class ChannelScan
     End Sub
 
     Private Sub cmbTuningSpace_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbTuningSpace.SelectedIndexChanged
-        ' With the box checked, the full enum list is shown for any source, and the enabled states
-        ' are left as they are.
+        ' With the box checked, the full enum list is shown for any source, and Start is enabled
+        ' only while a source is chosen.
         If chkShowAllModulations.Checked Then
             LoadAllModulations()
+            llStartScan.Enabled = (cmbTuningSpace.SelectedIndex > 0)
             Exit Sub
         End If
 
@@ -343,6 +345,11 @@ Public Class ChannelScan
 
         End If
     End Sub
+    Private Sub ChannelScan_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+        RemoveHandler gLorleNia.Detected, AddressOf Detected
+        RemoveHandler gLorleNia.Removed, AddressOf Removed
+    End Sub
+
     Private Sub Detected(ByVal sender As System.Object, ByVal e As AxLorleNia._ILorleNiaAxEvents_DetectedEvent)
         SetButtons(True)
     End Sub
