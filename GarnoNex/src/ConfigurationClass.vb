@@ -131,9 +131,10 @@ Public Class ConfigurationClass
                 mSettings.SetValue(Name, Value)
             End If
 
-            Dim textWriter As New System.IO.StreamWriter(mXmlPath)
-            x.Serialize(textWriter, mSettings)
-            textWriter.Close()
+            Using textWriter As New System.IO.StreamWriter(mXmlPath)
+                x.Serialize(textWriter, mSettings)
+                textWriter.Close()
+            End Using
         Catch ex As Exception
             util.MessageBox(ex.Message, MsgBoxStyle.Critical, Nothing, True)
         End Try
@@ -147,9 +148,10 @@ Public Class ConfigurationClass
         If System.IO.File.Exists(mXmlPath) Then
             ' Opened without a sharing mode, so another process holding the file open makes this
             ' throw.
-            Dim fs As New System.IO.FileStream(mXmlPath, System.IO.FileMode.Open)
-            mSettings = CType(x.Deserialize(fs), SettingsCollection)
-            fs.Close()
+            Using fs As New System.IO.FileStream(mXmlPath, System.IO.FileMode.Open)
+                mSettings = CType(x.Deserialize(fs), SettingsCollection)
+                fs.Close()
+            End Using
         Else
             Dim writer As System.IO.TextWriter
 
@@ -494,13 +496,14 @@ Public Class ConfigurationClass
         mXmlPath = String.Format("{0}\Configuration.xml", System.IO.Directory.GetParent(Application.UserAppDataPath).ToString())
 
         ' Load errors are only shown and not rethrown. Getters then read whatever mSettings holds,
-        ' which can be the empty collection.
+        ' with any missing keys filled by the defaults.
         Try
             mSettings = New SettingsCollection
             x = New XmlSerializer(GetType(SettingsCollection))
 
             Load()
         Catch ex As Exception
+            SetValues()
             util.MessageBox(String.Format("Error loading configuration.{0}{0}{1}", _
                                           vbNewLine, _
                                           ex.Message), _
