@@ -67,7 +67,7 @@ Public Class GSISClass
         Try
             ' If the download fails, the saved copy is used. If there is no saved copy, LoadXml on
             ' the empty string throws, and the caller catches it.
-            sXml = util.HttpGetString(String.Format("{0}/currentweek.xml", ConfigurationManager.AppSettings("GSIS_URL").ToString), Encoding.UTF7, 0)
+            sXml = util.HttpGetString(String.Format("{0}/currentweek.xml", ConfigurationManager.AppSettings("GSIS_URL").ToString), Encoding.UTF8, 0)
             util.SaveLocalXML(sXml, mXmlPathCurrentWeek)
         Catch ex As Exception
             If File.Exists(mXmlPathCurrentWeek) Then
@@ -91,11 +91,10 @@ Public Class GSISClass
                     LoadCurrentWeek()
                 End If
 
-                util.SaveLocalXML(util.HttpGetString(String.Format("{0}/{1}/{2}/{3}/scores.xml", ConfigurationManager.AppSettings("GSIS_URL").ToString, mSeason, mSeasonType, mWeek), Encoding.UTF7, 0), mXmlPathGames)
-                ' This flag is only ever set to True here, so after one success a later failed
-                ' download still reports success.
+                util.SaveLocalXML(util.HttpGetString(String.Format("{0}/{1}/{2}/{3}/scores.xml", ConfigurationManager.AppSettings("GSIS_URL").ToString, mSeason, mSeasonType, mWeek), Encoding.UTF8, 0), mXmlPathGames)
                 mLastGamesUpdateSuccessful = True
             Catch ex As Exception
+                mLastGamesUpdateSuccessful = False
 
             End Try
 
@@ -112,13 +111,13 @@ Public Class GSISClass
         Dim oGame As Game = Nothing
         ' mXmlDoc is shared with LoadCurrentWeek and is replaced by each load.
         mXmlDoc.Load(mXmlPathGames)
+        mGames.Clear()
         For Each xNode As XmlNode In mXmlDoc.SelectSingleNode("Scoreboard").ChildNodes
             oGame = New Game
             oGame.Season = mSeason
             oGame.SeasonType = mSeasonType
             oGame.Week = mWeek
             SetGameProperties(oGame, xNode)
-            ' mGames is never cleared, so each Load call appends the week's games again.
             mGames.Add(oGame)
         Next
 
@@ -192,7 +191,7 @@ Public Class GSISClass
 
 
         Try
-            sXml = util.HttpGetString(String.Format("{0}/IVRS/bodyparts.xml", ConfigurationManager.AppSettings("GSIS_URL").ToString), Encoding.UTF7, 0)
+            sXml = util.HttpGetString(String.Format("{0}/IVRS/bodyparts.xml", ConfigurationManager.AppSettings("GSIS_URL").ToString), Encoding.UTF8, 0)
             util.SaveLocalXML(sXml, mXmlPathBodyParts)
         Catch ex As Exception
 
