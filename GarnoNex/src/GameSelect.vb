@@ -12,6 +12,8 @@ Public Class GameSelect
     End Sub
 
     Private Sub frmGameSelect_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+        RemoveHandler util.gLorleNia.Detected, AddressOf Detected
+        RemoveHandler util.gLorleNia.Removed, AddressOf Removed
     End Sub
 
     Private Sub lvGames_DoubleClick(sender As Object, e As EventArgs) Handles lvGames.DoubleClick
