@@ -101,7 +101,9 @@ Public Class GuidedTextBox
             Case LorleNia.XBox360Button.A
                 If DropDown.Visible Then
                     DropDown.Hide()
+                    RemoveHandler UserTextBox.TextChanged, AddressOf TextBoxChangedHandler
                     UserTextBox.Text = DropDown.GetSelectedValue
+                    AddHandler UserTextBox.TextChanged, AddressOf TextBoxChangedHandler
                     ' This puts the caret at the end of the accepted text.
                     UserTextBox.SelectionStart = UserTextBox.Text.Length
                     UserTextBox.SelectionLength = 0
@@ -133,7 +135,9 @@ Public Class GuidedTextBox
                 DropDown.PressKey(e.KeyCode)
                 If e.KeyCode = Keys.Enter Then
                     DropDown.Hide()
+                    RemoveHandler UserTextBox.TextChanged, AddressOf TextBoxChangedHandler
                     UserTextBox.Text = DropDown.GetSelectedValue
+                    AddHandler UserTextBox.TextChanged, AddressOf TextBoxChangedHandler
                     UserTextBox.SelectionStart = UserTextBox.Text.Length
                     UserTextBox.SelectionLength = 0
                     OnTextChanged(e)
@@ -215,7 +219,9 @@ Public Class GuidedTextBox
             DropDown.Visible = False
             If e.KeyCode = Keys.Enter Then
                 DropDown.Hide()
+                RemoveHandler UserTextBox.TextChanged, AddressOf TextBoxChangedHandler
                 UserTextBox.Text = DropDown.GetSelectedValue
+                AddHandler UserTextBox.TextChanged, AddressOf TextBoxChangedHandler
                 UserTextBox.SelectionStart = UserTextBox.Text.Length
                 UserTextBox.SelectionLength = 0
                 OnTextChanged(e)
@@ -228,7 +234,9 @@ Public Class GuidedTextBox
     ''' </summary>
     Private Sub ListBoxMouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         DropDown.Hide()
+        RemoveHandler UserTextBox.TextChanged, AddressOf TextBoxChangedHandler
         UserTextBox.Text = DropDown.GetSelectedValue
+        AddHandler UserTextBox.TextChanged, AddressOf TextBoxChangedHandler
         UserTextBox.SelectionStart = UserTextBox.Text.Length
         UserTextBox.SelectionLength = 0
         OnTextChanged(e)
