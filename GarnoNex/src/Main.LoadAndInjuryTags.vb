@@ -122,6 +122,7 @@ Partial Public Class Main
                 End
             End If
         Catch ex As Exception
+            MsgBox("Error starting the software update." & vbCrLf & vbCrLf & ex.Message, MsgBoxStyle.Exclamation, "SYRITRA Vision DVR")
         Finally
             mSoftwareUpdateDialogUp = False
         End Try
@@ -431,6 +432,9 @@ Partial Public Class Main
 
                             iTagID += 1
                         Else
+                            If tagHasBeenUsed Then
+                                newtag = New TagsClass.Tag With {.ID = newtag.ID, .Name = newtag.Name, .TimeOfDay = newtag.TimeOfDay}
+                            End If
                             newtag.PresentationTimestamp = injuryTag.PresentationTimeStamp
                             newtag.SmpteTimecodeTicks = injuryTag.SmpteTimecode.Ticks
                             If mCurrentRecording IsNot Nothing AndAlso mCurrentRecording.ID = tagRecording.ID Then
