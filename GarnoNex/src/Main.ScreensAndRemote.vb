@@ -316,10 +316,10 @@ Partial Public Class Main
                         g.DrawString(text, font, sBrush, x, y)
                     End If
 
-                    g.Dispose()
-
                     sBrush.Dispose()
                 End If
+
+                g.Dispose()
 
                 Dim rectSource As Rectangle = Rectangle.Round(bmp.GetBounds(units))
 
@@ -331,6 +331,8 @@ Partial Public Class Main
 
                 bmp.UnlockBits(bmpData)
 
+                bmp.Dispose()
+            Else
                 bmp.Dispose()
             End If
 
