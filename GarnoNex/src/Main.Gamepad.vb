@@ -359,10 +359,10 @@ Partial Public Class Main
             Case TopMostWindow() Is mFrmPrefs
                 '// Do Nothing
 
-            Case lvSYRITRASubMenu.Visible
+            Case lvSYRITRASubMenu.Visible AndAlso TopMostWindow() Is Me
                 ListView_MoveUp(lvSYRITRASubMenu)
 
-            Case lvHelpSubMenu.Visible
+            Case lvHelpSubMenu.Visible AndAlso TopMostWindow() Is Me
                 ListView_MoveUp(lvHelpSubMenu)
 
             Case TopMostWindow() Is mFrmTag
@@ -405,10 +405,10 @@ Partial Public Class Main
             Case TopMostWindow() Is mFrmPrefs
                 '// Do Nothing
 
-            Case lvSYRITRASubMenu.Visible
+            Case lvSYRITRASubMenu.Visible AndAlso TopMostWindow() Is Me
                 ListView_MoveDown(lvSYRITRASubMenu)
 
-            Case lvHelpSubMenu.Visible
+            Case lvHelpSubMenu.Visible AndAlso TopMostWindow() Is Me
                 ListView_MoveDown(lvHelpSubMenu)
 
             Case TopMostWindow() Is mFrmTag
@@ -627,6 +627,8 @@ Partial Public Class Main
 
         If MyDialog.ShowDialog(Me) = Windows.Forms.DialogResult.Cancel Then
             e.Cancel = True
+
+            MyDialog.UnsubscribeToActivate(New EventHandler(AddressOf Main_Deactivate))
 
             Return
         End If
