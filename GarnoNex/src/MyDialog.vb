@@ -44,6 +44,11 @@ Public Class MyDialog
         SetButtons(False)
     End Sub
 
+    Private Sub MyDialog_HandleDestroyed(sender As Object, e As EventArgs) Handles MyBase.HandleDestroyed
+        RemoveHandler gLorleNia.Detected, AddressOf Detected
+        RemoveHandler gLorleNia.Removed, AddressOf Removed
+    End Sub
+
     Private Sub OKClicked()
         ' DialogResult is set before Close so that ShowDialog returns OK rather than the default
         ' result for a closed form.
