@@ -51,6 +51,7 @@ Public Class PlayUpdater
 
     ' Current info, to be used to detect change in game
     Private mCurrentGameKey As Integer
+    Private mUpdateLockObject As New Object
 
     ' Previous play info to be used to detect change in plays
     Private mPrevPlaysRaw As String             ' Raw play-by-play data as xml, to detect a change
@@ -106,12 +107,16 @@ Public Class PlayUpdater
 
         ' This runs synchronously on the thread raising GameChanged, separately from the worker
         ' loop.
-        If mCurrentGameKey <> e.GameKey Then
-            mCurrentGameKey = e.GameKey
+        Dim gameChanged As Boolean = False
+        SyncLock mUpdateLockObject
+            If mCurrentGameKey <> e.GameKey Then
+                mCurrentGameKey = e.GameKey
+                gameChanged = True
+            End If
+        End SyncLock
 
-            ' Game is changing, execute an update immediately
-            RunUpdatePlays()
-        End If
+        ' Game is changing, execute an update immediately
+        If gameChanged Then RunUpdatePlays()
 
     End Sub
 
@@ -138,9 +143,12 @@ Public Class PlayUpdater
 
     ' Run update plays
     Friend Sub RunUpdatePlays()
+        Dim playsChangedArgs As PlaysChangedEventArgs = Nothing
 
-        ' Any exception that reaches here, including one from a PlaysChanged handler, is only
-        ' logged and skips the roster update for this pass.
+        SyncLock mUpdateLockObject
+
+        ' Any exception that reaches here is only logged and skips the roster update for this
+        ' pass.
         Try
 
             ' Get play data. First try to download it from the web, then use last available data if web is not accessible
@@ -156,7 +164,7 @@ Public Class PlayUpdater
                     playByPlayRaw = util.HttpGetString(String.Format("{0}/{1}/{2}/{3}/{4}/gsisplaybyplay.xml",
                                                      ConfigurationManager.AppSettings("GSIS_URL").ToString(),
                                                      CurrentGame.Season, CurrentGame.SeasonType, CurrentGame.Week, mCurrentGameKey),
-                                                     Encoding.UTF7, 0)
+                                                     Encoding.UTF8, 0)
 
                 End If
 
@@ -226,8 +234,8 @@ Public Class PlayUpdater
                             mPrevPlays = gameUpdate
                         End SyncLock
 
-                        ' Raise Plays changed event
-                        RaiseEvent PlaysChanged(Me, New PlaysChangedEventArgs(PrevPlays))
+                        ' Raise Plays changed event, below, once the lock is released
+                        playsChangedArgs = New PlaysChangedEventArgs(PrevPlays)
 
                     End If
 
@@ -241,6 +249,16 @@ Public Class PlayUpdater
         Catch ex As Exception
             Console.WriteLine(ex.Message & vbCrLf & ex.StackTrace)
         End Try
+        End SyncLock
+
+        ' A handler may wait on the UI thread, which can itself be waiting for the lock.
+        If playsChangedArgs IsNot Nothing Then
+            Try
+                RaiseEvent PlaysChanged(Me, playsChangedArgs)
+            Catch ex As Exception
+                Console.WriteLine(ex.Message & vbCrLf & ex.StackTrace)
+            End Try
+        End If
 
     End Sub
 
@@ -280,7 +298,7 @@ Public Class PlayUpdater
             gameRosterRaw = util.HttpGetString(String.Format("{0}/{1}/{2}/{3}/{4}/roster.xml",
                                              ConfigurationManager.AppSettings("GSIS_URL").ToString(),
                                              CurrentGame.Season, CurrentGame.SeasonType, CurrentGame.Week, mCurrentGameKey),
-                                             Encoding.UTF7, 0)
+                                             Encoding.UTF8, 0)
             ' An empty download is not saved, so the cached file keeps the last good roster.
             If Not String.IsNullOrEmpty(gameRosterRaw) Then
 
@@ -345,7 +363,7 @@ Public Class PlayUpdater
                 ' Update the list of Players for the Game
                 Dim newPlayerRoster As New List(Of Player)
                 ' The loop reuses the xmlNode variable declared above.
-                For Each xmlNode In gameRosterDoc.SelectSingleNode("RosterFile").ChildNodes
+                For Each xmlNode In gameRosterDoc.SelectNodes("RosterFile/* | RosterFile/Rosters/Player")
 
                     If xmlNode.Name = "Player" Then
 
