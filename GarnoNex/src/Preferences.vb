@@ -62,6 +62,11 @@ Public Class Preferences
             tbDiskCleanupThreshold.SelectAll()
             Util.MessageBox("Please enter a numeric critical disk space amt", MsgBoxStyle.Exclamation, "Critical Disk Space Amt Required", True)
             Return False
+        ElseIf tbRecordingStopThreshold.Text.Trim = "" OrElse Not IsNumeric(tbRecordingStopThreshold.Text) Then
+            tbRecordingStopThreshold.Focus()
+            tbRecordingStopThreshold.SelectAll()
+            Util.MessageBox("Please enter a numeric recording stop threshold", MsgBoxStyle.Exclamation, "Recording Stop Threshold Required", True)
+            Return False
         ElseIf (txtNotLiveSeconds.Text.Trim = "") OrElse (Not IsNumeric(txtNotLiveSeconds.Text)) OrElse (CType(txtNotLiveSeconds.Text, Integer) < 0) Then
             txtNotLiveSeconds.Focus()
             txtNotLiveSeconds.SelectAll()
@@ -192,8 +197,9 @@ Public Class Preferences
                     Dim playerClsid As String = registryKey.GetValue("").ToString
                     registryKey.Close()
                     registryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\Classes\CLSID\" & playerClsid & "\InprocServer32")
-                    mMediaPlayerVersion = FileVersionInfo.GetVersionInfo(registryKey.GetValue("").ToString).FileVersion
+                    Dim serverPath As String = CStr(registryKey.GetValue(""))
                     registryKey.Close()
+                    mMediaPlayerVersion = FileVersionInfo.GetVersionInfo(serverPath).FileVersion
                 Catch ex As Exception
                     ' "Error" is cached like a real version, so a failed lookup is not retried.
                     mMediaPlayerVersion = "Error"
@@ -299,6 +305,11 @@ Public Class Preferences
         End If
     End Sub
 
+
+    Private Sub frmPreferences_FormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+        RemoveHandler util.gLorleNia.Detected, AddressOf Me.Detected
+        RemoveHandler util.gLorleNia.Removed, AddressOf Me.Removed
+    End Sub
 
     Private Sub Detected(ByVal sender As System.Object, ByVal e As AxLorleNia._ILorleNiaAxEvents_DetectedEvent)
         SetButtons(True)
