@@ -189,10 +189,18 @@ Public Class RecordingsClass
     Private mXmlPath As String
 
     ''' <summary>
-    ''' The next ID is the current count plus one. With 3 entries, the new one gets 4.
+    ''' The next ID is the highest existing ID plus one. With IDs 1, 2 and 5, the new one gets 6.
     ''' </summary>
     Private Function GetNewID() As Integer
-        Return mRecordings.Count + 1
+        Dim maxID As Integer = 0
+
+        For Each rec As Recording In mRecordings
+            If rec.ID > maxID Then
+                maxID = rec.ID
+            End If
+        Next
+
+        Return maxID + 1
     End Function
 
     ''' <summary>
@@ -233,7 +241,9 @@ Public Class RecordingsClass
 
             ' Opened with FileShare.ReadWrite so the file can be read while another handle has it
             ' open.
-            mRecordings = CType(x.Deserialize(info.Open(System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.ReadWrite)), RecordingArray)
+            Using stream As System.IO.FileStream = info.Open(System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.ReadWrite)
+                mRecordings = CType(x.Deserialize(stream), RecordingArray)
+            End Using
 
             For Each rec As Recording In mRecordings
                 ' Must run before CheckForMissingFiles, because CaptureFilePath depends on
@@ -301,6 +311,7 @@ Public Class RecordingsClass
             rec.FrameRate = FrameRate
             rec.Game = Game
             rec.Tags = Nothing
+            rec.DVR_Path = System.IO.Directory.GetParent(mXmlPath).ToString
 
             mRecordings.Add(rec)
             UpdateXMLFile()
