@@ -51,6 +51,8 @@ Public Class frmTag
         lblWarning.Visible = False
         txtTagName.CloseDropDown()
         timerWarning.Stop()
+        RemoveHandler gLorleNia.Detected, AddressOf Detected
+        RemoveHandler gLorleNia.Removed, AddressOf Removed
     End Sub
 
     Private Sub frmTag_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
