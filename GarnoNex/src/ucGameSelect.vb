@@ -31,6 +31,8 @@ Public Class ucGameSelect
             ' Clearing discards the old controls. The selection is re-pointed below to the new
             ' control with the same GameKey, and if none matches, it still refers to a removed
             ' control.
+            Dim oldControls(flp.Controls.Count - 1) As Control
+            flp.Controls.CopyTo(oldControls, 0)
             flp.Controls.Clear()
             flp.SuspendLayout()
             For Each currentGame As Game In gGSIS.Games
@@ -47,6 +49,9 @@ Public Class ucGameSelect
                 End If
             Next
             flp.ResumeLayout()
+            For Each oldCtrl As Control In oldControls
+                oldCtrl.Dispose()
+            Next
         Catch ex As Exception
             Throw ex
         End Try
