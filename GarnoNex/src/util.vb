@@ -131,6 +131,9 @@ Module util
 
         Try
             ' Remove frames from HHMMSSFF
+            Dim parts() As String = SMPTE.Split(":"c, ";"c, "."c)
+            Dim h, m, s As Integer
+            If parts.Length >= 3 AndAlso Integer.TryParse(parts(0), h) AndAlso Integer.TryParse(parts(1), m) AndAlso Integer.TryParse(parts(2), s) Then Return h * 3600 + m * 60 + s
             Dim dt As Date = Date.Parse(SMPTE)
             ts = New TimeSpan(dt.Hour, dt.Minute, dt.Second)
             Return ts.TotalSeconds
@@ -194,6 +197,7 @@ Module util
             Throw ex
         Finally
             wRequestObject = Nothing
+            If wResponseObject IsNot Nothing Then wResponseObject.Close()
             wResponseObject = Nothing
         End Try
     End Function
