@@ -11,7 +11,7 @@ Namespace AppVisibility
         ''' <summary>
         ''' A ByRef Boolean is marshalled here as a 4-byte Win32 BOOL, not a 1-byte value.
         ''' </summary>
-        Sub IsLauncherVisible(<Out()> ByRef visibile As Boolean)
+        Sub IsLauncherVisible(<Out(), MarshalAs(UnmanagedType.Bool)> ByRef visibile As Boolean)
         Sub Advise(<[In]()> ByVal callback As IAppVisibilityEvents, <Out()> ByRef cookie As Integer)
         Sub Unadvise(<[In]()> ByVal cookie As Integer)
     End Interface
