@@ -142,18 +142,17 @@ Public Class API
             ' DataContractSerializer for String() expects an ArrayOfstring root in the data
             ' contract arrays namespace. A reply with any other root makes ReadObject throw, and
             ' that exception is not caught here.
-            Dim x = New System.Runtime.Serialization.DataContractSerializer(GetType(String()))
-            Dim readStreamTask = response.Content.ReadAsStreamAsync
-            readStreamTask.Wait()
-            Dim stream As Stream = readStreamTask.Result
-            seasons = x.ReadObject(stream)
+            If response.IsSuccessStatusCode Then
+                Dim x = New System.Runtime.Serialization.DataContractSerializer(GetType(String()))
+                Dim readStreamTask = response.Content.ReadAsStreamAsync
+                readStreamTask.Wait()
+                Dim stream As Stream = readStreamTask.Result
+                seasons = x.ReadObject(stream)
+            End If
         End Using
 
         Return seasons.ToList
     End Function
-    ''' <summary>
-    ''' The nickname and lastname values are placed into the query as given.
-    ''' </summary>
     Friend Shared Function GetPlayers(league As String, nickname As String, lastname As String) As List(Of Player)
         Dim players As List(Of Player) = Nothing
         Dim httpClientHandler = New HttpClientHandler()
@@ -161,7 +160,7 @@ Public Class API
         Using httpClient As HttpClient = New HttpClient(httpClientHandler)
             httpClient.DefaultRequestHeaders.Accept.TryParseAdd("application/xml")
             httpClient.BaseAddress = New Uri(ServiceURL)
-            Dim task = httpClient.GetAsync(String.Format("GameVideo/GetPlayerByName?league={0}&nickname={1}&lastname={2}", league, nickname, lastname))
+            Dim task = httpClient.GetAsync(String.Format("GameVideo/GetPlayerByName?league={0}&nickname={1}&lastname={2}", league, Uri.EscapeDataString(If(nickname, "")), Uri.EscapeDataString(If(lastname, ""))))
             task.Wait()
             Dim response As HttpResponseMessage = task.Result
             If response.IsSuccessStatusCode Then
@@ -210,7 +209,7 @@ Public Class API
             If String.IsNullOrEmpty(statYardsFrom) = False Then urlBuilder.AppendFormat("&statYardsFrom={0}", statYardsFrom)
             If String.IsNullOrEmpty(statYardsTo) = False Then urlBuilder.AppendFormat("&statYardsTo={0}", statYardsTo)
             If String.IsNullOrEmpty(statId) = False Then urlBuilder.AppendFormat("&statId={0}", statId)
-            If String.IsNullOrEmpty(playDescription) = False Then urlBuilder.AppendFormat("&playDescription={0}", playDescription)
+            If String.IsNullOrEmpty(playDescription) = False Then urlBuilder.AppendFormat("&playDescription={0}", Uri.EscapeDataString(playDescription))
             If String.IsNullOrEmpty(numberOfItems) = False Then urlBuilder.AppendFormat("&numberOfItems={0}", numberOfItems)
             ' timeRemaining defaults to "15:00", so it is sent on every search unless the caller
             ' passes an empty string or Nothing.
@@ -273,7 +272,7 @@ Public Class API
             If String.IsNullOrEmpty(statYardsFrom) = False Then urlBuilder.AppendFormat("&statYardsFrom={0}", statYardsFrom)
             If String.IsNullOrEmpty(statYardsTo) = False Then urlBuilder.AppendFormat("&statYardsTo={0}", statYardsTo)
             If String.IsNullOrEmpty(statId) = False Then urlBuilder.AppendFormat("&statId={0}", statId)
-            If String.IsNullOrEmpty(playDescription) = False Then urlBuilder.AppendFormat("&playDescription={0}", playDescription)
+            If String.IsNullOrEmpty(playDescription) = False Then urlBuilder.AppendFormat("&playDescription={0}", Uri.EscapeDataString(playDescription))
             If String.IsNullOrEmpty(numberOfItems) = False Then urlBuilder.AppendFormat("&numberOfItems={0}", numberOfItems)
             ' timeRemaining defaults to "15:00", so it is sent on every search unless the caller
             ' passes an empty string or Nothing.
@@ -309,11 +308,13 @@ Public Class API
             ' DataContractSerializer for Integer() expects an ArrayOfint root in the data contract
             ' arrays namespace. A reply with any other root makes ReadObject throw, and that
             ' exception is not caught here.
-            Dim x = New System.Runtime.Serialization.DataContractSerializer(GetType(Integer()))
-            Dim readStreamTask = response.Content.ReadAsStreamAsync
-            readStreamTask.Wait()
-            Dim stream As Stream = readStreamTask.Result
-            weeks = x.ReadObject(stream)
+            If response.IsSuccessStatusCode Then
+                Dim x = New System.Runtime.Serialization.DataContractSerializer(GetType(Integer()))
+                Dim readStreamTask = response.Content.ReadAsStreamAsync
+                readStreamTask.Wait()
+                Dim stream As Stream = readStreamTask.Result
+                weeks = x.ReadObject(stream)
+            End If
         End Using
 
         Dim ws As New List(Of String)
