@@ -89,6 +89,7 @@ Public Class CameraAngleCollection
         ' read of DefaultCollection builds a new one.
         If mDefaultCollection IsNot Nothing Then mDefaultCollection.Clear()
         mDefaultCollection = Nothing
+        Return True
     End Function
 
 End Class
