@@ -29,17 +29,19 @@ Public Class CredentialManager
 
     Private Shared Sub WritePassToFile(ByVal credentialData As Byte())
 
-        Dim userStoreFile = GetStore(IsolatedStorageScope.User Or IsolatedStorageScope.Domain Or _
+        Using userStoreFile = GetStore(IsolatedStorageScope.User Or IsolatedStorageScope.Domain Or _
                                      IsolatedStorageScope.Assembly, Nothing, Nothing)
-        ' FileMode.Create replaces any earlier record, so only the latest credentials are kept.
-        Dim userStream = New IsolatedStorageFileStream(mFilePath, FileMode.Create, FileAccess.Write, userStoreFile)
-        Dim writer = New StreamWriter(userStream)
+            ' FileMode.Create replaces any earlier record, so only the latest credentials are kept.
+            Using userStream = New IsolatedStorageFileStream(mFilePath, FileMode.Create, FileAccess.Write, userStoreFile)
+                Dim writer = New StreamWriter(userStream)
 
-        Dim str = writer.BaseStream
+                Dim str = writer.BaseStream
 
-        str.Write(credentialData, 0, credentialData.Length)
-        str.Close()
-        userStream.Close()
+                str.Write(credentialData, 0, credentialData.Length)
+                str.Close()
+                userStream.Close()
+            End Using
+        End Using
     End Sub
 
     Public Shared Function RetrieveCredentials() As String()
@@ -56,28 +58,31 @@ Public Class CredentialManager
 
     Private Shared Function ReadCredentialFromFile() As Byte()
 
-        Dim userStoreFile = GetStore(IsolatedStorageScope.User Or IsolatedStorageScope.Domain Or _
+        Using userStoreFile = GetStore(IsolatedStorageScope.User Or IsolatedStorageScope.Domain Or _
                                      IsolatedStorageScope.Assembly, Nothing, Nothing)
-        Dim userStream = New IsolatedStorageFileStream(mFilePath, FileMode.Open, FileAccess.Read, userStoreFile)
-        Dim userReader = New StreamReader(userStream)
+            Using userStream = New IsolatedStorageFileStream(mFilePath, FileMode.Open, FileAccess.Read, userStoreFile)
+                Dim userReader = New StreamReader(userStream)
 
-        Dim str = userReader.BaseStream
+                Dim str = userReader.BaseStream
 
-        ' The array is sized to the whole file, with an upper bound of Length - 1.
-        ReDim ReadCredentialFromFile(CInt(str.Length - 1))
-        str.Read(ReadCredentialFromFile, 0, ReadCredentialFromFile.Length)
+                ' The array is sized to the whole file, with an upper bound of Length - 1.
+                ReDim ReadCredentialFromFile(CInt(str.Length - 1))
+                str.Read(ReadCredentialFromFile, 0, ReadCredentialFromFile.Length)
 
-        str.Close()
-        userStream.Close()
+                str.Close()
+                userStream.Close()
+            End Using
+        End Using
     End Function
 
     Public Shared Sub ClearUserCredential()
         Try
-            Dim iso As IsolatedStorageFile = GetStore(IsolatedStorageScope.User Or IsolatedStorageScope.Domain Or _
+            Using iso As IsolatedStorageFile = GetStore(IsolatedStorageScope.User Or IsolatedStorageScope.Domain Or _
                                                       IsolatedStorageScope.Assembly, Nothing, Nothing)
-            ' Errors, such as no saved file, are ignored, so clearing with nothing saved does
-            ' nothing.
-            iso.DeleteFile(mFilePath)
+                ' Errors, such as no saved file, are ignored, so clearing with nothing saved does
+                ' nothing.
+                iso.DeleteFile(mFilePath)
+            End Using
         Catch ex As Exception
 
         End Try
