@@ -51,26 +51,27 @@ Public Class MyRenderer
                                 ByVal m_intWidth As Integer, ByVal m_intHeight As Integer, ByVal m_diameter As Integer, ByVal color As Color)
         Try
 
-            Dim p As Pen = New Drawing.Pen(color)
-            Dim r As RectangleF = New RectangleF(m_intxAxis, m_intyAxis, m_intWidth, m_intHeight)
-            Dim d As RectangleF = New RectangleF(r.Location, New SizeF(m_diameter, m_diameter))
+            Using p As Pen = New Drawing.Pen(color)
+                Dim r As RectangleF = New RectangleF(m_intxAxis, m_intyAxis, m_intWidth, m_intHeight)
+                Dim d As RectangleF = New RectangleF(r.Location, New SizeF(m_diameter, m_diameter))
 
-            ' d is reused, and each step moves only one coordinate, so the corners must stay
-            ' in this clockwise order from the top-left.
-            objGraphics.DrawArc(p, d, 180, 90)
-            objGraphics.DrawLine(p, m_intxAxis + CInt(m_diameter / 2), m_intyAxis, m_intxAxis + m_intWidth - CInt(m_diameter / 2), m_intyAxis)
+                ' d is reused, and each step moves only one coordinate, so the corners must stay
+                ' in this clockwise order from the top-left.
+                objGraphics.DrawArc(p, d, 180, 90)
+                objGraphics.DrawLine(p, m_intxAxis + CInt(m_diameter / 2), m_intyAxis, m_intxAxis + m_intWidth - CInt(m_diameter / 2), m_intyAxis)
 
-            d.X = r.Right - m_diameter
-            objGraphics.DrawArc(p, d, 270, 90)
-            objGraphics.DrawLine(p, m_intxAxis + m_intWidth, m_intyAxis + CInt(m_diameter / 2), m_intxAxis + m_intWidth, m_intyAxis + m_intHeight - CInt(m_diameter / 2))
+                d.X = r.Right - m_diameter
+                objGraphics.DrawArc(p, d, 270, 90)
+                objGraphics.DrawLine(p, m_intxAxis + m_intWidth, m_intyAxis + CInt(m_diameter / 2), m_intxAxis + m_intWidth, m_intyAxis + m_intHeight - CInt(m_diameter / 2))
 
-            d.Y = r.Bottom - m_diameter
-            objGraphics.DrawArc(p, d, 0, 90)
-            objGraphics.DrawLine(p, m_intxAxis + CInt(m_diameter / 2), m_intyAxis + m_intHeight, m_intxAxis + m_intWidth - CInt(m_diameter / 2), m_intyAxis + m_intHeight)
+                d.Y = r.Bottom - m_diameter
+                objGraphics.DrawArc(p, d, 0, 90)
+                objGraphics.DrawLine(p, m_intxAxis + CInt(m_diameter / 2), m_intyAxis + m_intHeight, m_intxAxis + m_intWidth - CInt(m_diameter / 2), m_intyAxis + m_intHeight)
 
-            d.X = r.Left
-            objGraphics.DrawArc(p, d, 90, 90)
-            objGraphics.DrawLine(p, m_intxAxis, m_intyAxis + CInt(m_diameter / 2), m_intxAxis, m_intyAxis + m_intHeight - CInt(m_diameter / 2))
+                d.X = r.Left
+                objGraphics.DrawArc(p, d, 90, 90)
+                objGraphics.DrawLine(p, m_intxAxis, m_intyAxis + CInt(m_diameter / 2), m_intxAxis, m_intyAxis + m_intHeight - CInt(m_diameter / 2))
+            End Using
 
 
         Catch ex As Exception
@@ -87,14 +88,15 @@ Public Class MyRenderer
 
             MyBase.OnRenderToolStripBackground(e)
 
-            Dim bgBrush As LinearGradientBrush = New LinearGradientBrush(e.AffectedBounds, backColor, backColor, LinearGradientMode.Vertical)
-            Dim darkline As SolidBrush = New SolidBrush(Color.DarkGray)
-            ' This is a 1-pixel line one pixel above the bottom edge, sized from the whole
-            ' ToolStrip rather than AffectedBounds.
-            Dim border As Rectangle = New Rectangle(0, e.ToolStrip.Height - 2, e.ToolStrip.Width, 1)
+            Using bgBrush As LinearGradientBrush = New LinearGradientBrush(e.AffectedBounds, backColor, backColor, LinearGradientMode.Vertical),
+                darkline As SolidBrush = New SolidBrush(Color.DarkGray)
+                ' This is a 1-pixel line one pixel above the bottom edge, sized from the whole
+                ' ToolStrip rather than AffectedBounds.
+                Dim border As Rectangle = New Rectangle(0, e.ToolStrip.Height - 2, e.ToolStrip.Width, 1)
 
-            e.Graphics.FillRectangle(bgBrush, e.AffectedBounds)
-            e.Graphics.FillRectangle(darkline, border)
+                e.Graphics.FillRectangle(bgBrush, e.AffectedBounds)
+                e.Graphics.FillRectangle(darkline, border)
+            End Using
 
         Catch ex As Exception
 
@@ -106,16 +108,17 @@ Public Class MyRenderer
 
             MyBase.OnRenderSeparator(e)
 
-            Dim darkline As SolidBrush = New SolidBrush(Color.Black)
-            Dim lightline As SolidBrush = New SolidBrush(Color.White)
+            Using darkline As SolidBrush = New SolidBrush(Color.Black),
+                lightline As SolidBrush = New SolidBrush(Color.White)
 
-            ' Black at y=3 over white at y=4 gives an etched groove; for an item 100 wide,
-            ' both run 95 pixels from x=3.
-            Dim dark As Rectangle = New Rectangle(3, 3, e.Item.Width - 5, 1)
-            Dim light As Rectangle = New Rectangle(3, 4, e.Item.Width - 5, 1)
+                ' Black at y=3 over white at y=4 gives an etched groove; for an item 100 wide,
+                ' both run 95 pixels from x=3.
+                Dim dark As Rectangle = New Rectangle(3, 3, e.Item.Width - 5, 1)
+                Dim light As Rectangle = New Rectangle(3, 4, e.Item.Width - 5, 1)
 
-            e.Graphics.FillRectangle(darkline, dark)
-            e.Graphics.FillRectangle(lightline, light)
+                e.Graphics.FillRectangle(darkline, dark)
+                e.Graphics.FillRectangle(lightline, light)
+            End Using
 
         Catch ex As Exception
 
@@ -162,19 +165,21 @@ Public Class MyRenderer
                     ' For an item of 60x22 this gives (3,2,54,18); silver is drawn just
                     ' outside it and white one more pixel out.
                     Dim rctBG As Rectangle = New Rectangle(3, 2, e.Item.Width - 6, e.Item.Height - 4)
-                    Dim bgGradient As LinearGradientBrush = New LinearGradientBrush(rctBG, Me.clrSelectedBG_White, Color.Silver, LinearGradientMode.Vertical)
-                    e.Graphics.FillRectangle(bgGradient, rctBG)
-                    Me.DrawRoundedRectangle(e.Graphics, rctBG.Left - 1, rctBG.Top - 1, rctBG.Width, rctBG.Height + 1, 4, Color.Silver)
-                    Me.DrawRoundedRectangle(e.Graphics, rctBG.Left - 2, rctBG.Top - 2, rctBG.Width + 2, rctBG.Height + 3, 4, Color.White)
+                    Using bgGradient As LinearGradientBrush = New LinearGradientBrush(rctBG, Me.clrSelectedBG_White, Color.Silver, LinearGradientMode.Vertical)
+                        e.Graphics.FillRectangle(bgGradient, rctBG)
+                        Me.DrawRoundedRectangle(e.Graphics, rctBG.Left - 1, rctBG.Top - 1, rctBG.Width, rctBG.Height + 1, 4, Color.Silver)
+                        Me.DrawRoundedRectangle(e.Graphics, rctBG.Left - 2, rctBG.Top - 2, rctBG.Width + 2, rctBG.Height + 3, 4, Color.White)
+                    End Using
 
                 ElseIf e.Item.IsOnDropDown AndAlso e.Item.Selected Then
 
                     ' Drop-down highlights start one pixel further right than top-level ones.
                     Dim rctBG As Rectangle = New Rectangle(4, 2, e.Item.Width - 6, e.Item.Height - 4)
-                    Dim bgGradient As LinearGradientBrush = New LinearGradientBrush(rctBG, Me.clrSelectedBG_White, Me.clrSelectedBG_Blue, LinearGradientMode.Vertical)
-                    Dim shadowBrush As SolidBrush = New SolidBrush(Me.clrSelectedBG_Border)
-                    e.Graphics.FillRectangle(bgGradient, rctBG)
-                    Me.DrawRoundedRectangle(e.Graphics, rctBG.Left - 1, rctBG.Top - 1, rctBG.Width, rctBG.Height + 1, 6, Me.clrSelectedBG_Border)
+                    Using bgGradient As LinearGradientBrush = New LinearGradientBrush(rctBG, Me.clrSelectedBG_White, Me.clrSelectedBG_Blue, LinearGradientMode.Vertical),
+                        shadowBrush As SolidBrush = New SolidBrush(Me.clrSelectedBG_Border)
+                        e.Graphics.FillRectangle(bgGradient, rctBG)
+                        Me.DrawRoundedRectangle(e.Graphics, rctBG.Left - 1, rctBG.Top - 1, rctBG.Width, rctBG.Height + 1, 6, Me.clrSelectedBG_Border)
+                    End Using
 
                 End If
 
@@ -183,10 +188,11 @@ Public Class MyRenderer
                 ' onto its drop-down.
                 If (CType(e.Item, ToolStripMenuItem)).DropDown.Visible AndAlso Not e.Item.IsOnDropDown Then
                     Dim rctBG As Rectangle = New Rectangle(3, 2, e.Item.Width - 6, e.Item.Height - 4)
-                    Dim bgGradient As LinearGradientBrush = New LinearGradientBrush(rctBG, Color.White, Color.Silver, LinearGradientMode.Vertical)
-                    e.Graphics.FillRectangle(bgGradient, rctBG)
-                    Me.DrawRoundedRectangle(e.Graphics, rctBG.Left - 1, rctBG.Top - 1, rctBG.Width, rctBG.Height + 1, 4, Color.Silver)
-                    Me.DrawRoundedRectangle(e.Graphics, rctBG.Left - 2, rctBG.Top - 2, rctBG.Width + 2, rctBG.Height + 3, 4, Color.White)
+                    Using bgGradient As LinearGradientBrush = New LinearGradientBrush(rctBG, Color.White, Color.Silver, LinearGradientMode.Vertical)
+                        e.Graphics.FillRectangle(bgGradient, rctBG)
+                        Me.DrawRoundedRectangle(e.Graphics, rctBG.Left - 1, rctBG.Top - 1, rctBG.Width, rctBG.Height + 1, 4, Color.Silver)
+                        Me.DrawRoundedRectangle(e.Graphics, rctBG.Left - 2, rctBG.Top - 2, rctBG.Width + 2, rctBG.Height + 3, 4, Color.White)
+                    End Using
 
                 End If
 
@@ -197,9 +203,10 @@ Public Class MyRenderer
                 Dim mRect As Rectangle = New Rectangle(0, 0, e.Item.Width, e.Item.Height)
                 ' This repeats the value of backColor as a literal, so changing that field
                 ' does not change this gradient.
-                Dim bgGradient As LinearGradientBrush = New LinearGradientBrush(mRect, Color.White, Color.FromArgb(93, 93, 93), LinearGradientMode.Vertical)
+                Using bgGradient As LinearGradientBrush = New LinearGradientBrush(mRect, Color.White, Color.FromArgb(93, 93, 93), LinearGradientMode.Vertical)
 
-                e.Graphics.FillRectangle(bgGradient, mRect)
+                    e.Graphics.FillRectangle(bgGradient, mRect)
+                End Using
 
             End If
 
@@ -220,22 +227,23 @@ Public Class MyRenderer
             If item.Checked And Not e.Item.Selected Then
                 ' The recolouring works on a clone, so e.Image itself is left unchanged; the
                 ' per-pixel loop runs on every paint of a checked item.
-                Dim map As Bitmap = CType(e.Image.Clone(), Bitmap)
-                For x As Integer = 0 To map.Width - 1
-                    For y As Integer = 0 To map.Height - 1
+                Using map As Bitmap = CType(e.Image.Clone(), Bitmap)
+                    For x As Integer = 0 To map.Width - 1
+                        For y As Integer = 0 To map.Height - 1
 
 
-                        ' Color.Name of an unnamed colour is its ARGB value in hex, so only
-                        ' pixels whose ARGB is exactly 0 stay unchanged; all others,
-                        ' semi-transparent ones included, become opaque white to show on the
-                        ' dark background.
-                        If Not map.GetPixel(x, y).Name = "0" Then
-                            map.SetPixel(x, y, Color.White)
-                        End If
+                            ' Color.Name of an unnamed colour is its ARGB value in hex, so only
+                            ' pixels whose ARGB is exactly 0 stay unchanged; all others,
+                            ' semi-transparent ones included, become opaque white to show on the
+                            ' dark background.
+                            If Not map.GetPixel(x, y).Name = "0" Then
+                                map.SetPixel(x, y, Color.White)
+                            End If
+                        Next
                     Next
-                Next
 
-                e.Graphics.DrawImage(map, New Point(5, 3))
+                    e.Graphics.DrawImage(map, New Point(5, 3))
+                End Using
             Else
                 MyBase.OnRenderItemCheck(e)
             End If
