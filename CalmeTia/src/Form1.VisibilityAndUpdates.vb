@@ -68,13 +68,10 @@ Partial Public Class Form1
 
             currentVersion = Application.ProductVersion.ToString
 
-            ' Parse versions and remove period
+            ' Parse versions and compare them part by part
             ' If the version is older than the latest then prompt to install most recent version
             If updateValue <> "" AndAlso Regex.IsMatch(updateValue, "^[0-9]+(\.[0-9]+)*\z") Then
-                ' Dots are stripped and the digits compared as one integer, so "1.2.3" becomes
-                ' 123. A digit string too long for Integer throws, and the Catch below ends the
-                ' check silently.
-                If CInt(currentVersion.Replace(".", "")) < CInt(updateValue.Replace(".", "")) Then
+                If New Version(currentVersion) < New Version(updateValue) Then
 
                     Dim rtn = Messagebox.Show("A new version of CalmeTia is available. After downloading, run setup.exe to install." & vbNewLine & vbNewLine & "Would you like to download the new version now?", "Software Update Available", Messagebox.MessageBoxButtons.YesNo, Windows.Forms.MessageBoxIcon.Question, "", Messagebox.MsgBoxStyle.AllowSysModal, Me)
                     ' Yes starts the browser and then ends the process at once. No leaves the
