@@ -207,8 +207,8 @@ Partial Public Class Form1
         ' The combo must already hold at least four items, or this throws.
         cboPlayType.SelectedIndex = 3
 
-        ' Any exception from here to the end of this Try is swallowed by the empty Catch, and
-        ' every setting after the failing line is skipped. Examples are a missing "value"
+        ' Any exception from here to the end of this Try is reported to the user by the Catch,
+        ' and every setting after the failing line is skipped. Examples are a missing "value"
         ' attribute (GetNamedItem returns Nothing), a non-numeric CInt or CBool value, or a failed
         ' Decrypt. The per-key defaults after that point are not applied either, because those
         ' defaults run only when their key is missing.
@@ -713,6 +713,7 @@ Partial Public Class Form1
 
             End If
         Catch ex As Exception
+            SYRITRAMessageBox.Messagebox.Show("Error loading user preferences. Some settings may not have been applied." & ChrW(10) & ChrW(10) & "Error Details:" & ex.Message, [Global].gAppName, MessageBoxButtons.OK, MessageBoxIcon.Error, ex)
         End Try
 
 
