@@ -196,7 +196,8 @@ Partial Public Class Form1
                     ' removed again by their display text.
                     If sSelectedWeek <> Me.cboWeek.Text Then
                         For Each sGame As String In alGames
-                            Me.drpGames.Items.RemoveAt(Me.drpGames.FindStringExact(sGame))
+                            Dim iGameIdx As Integer = Me.drpGames.FindStringExact(sGame)
+                            If iGameIdx <> -1 Then Me.drpGames.Items.RemoveAt(iGameIdx)
                         Next
                         Exit Sub
                     End If
@@ -268,14 +269,14 @@ Partial Public Class Form1
         ' A highlighted item in the open list is drawn black on silver. The edit portion and other
         ' items are drawn white on dim gray.
         If ((e.State And DrawItemState.Selected) = DrawItemState.Selected) And Not ((e.State And DrawItemState.ComboBoxEdit) = DrawItemState.ComboBoxEdit) Then
-            e.Graphics.FillRectangle(New SolidBrush(Color.Silver), e.Bounds)
+            e.Graphics.FillRectangle(Brushes.Silver, e.Bounds)
         Else
-            e.Graphics.FillRectangle(New SolidBrush(Color.DimGray), e.Bounds)
+            e.Graphics.FillRectangle(Brushes.DimGray, e.Bounds)
         End If
         If ((e.State And DrawItemState.Selected) = DrawItemState.Selected) And Not ((e.State And DrawItemState.ComboBoxEdit) = DrawItemState.ComboBoxEdit) Then
-            e.Graphics.DrawString(sender.Items(e.Index).ToString(), e.Font, New SolidBrush(Color.Black), e.Bounds.Left, e.Bounds.Top)
+            e.Graphics.DrawString(sender.Items(e.Index).ToString(), e.Font, Brushes.Black, e.Bounds.Left, e.Bounds.Top)
         Else
-            e.Graphics.DrawString(sender.Items(e.Index).ToString(), e.Font, New SolidBrush(Color.White), e.Bounds.Left, e.Bounds.Top)
+            e.Graphics.DrawString(sender.Items(e.Index).ToString(), e.Font, Brushes.White, e.Bounds.Left, e.Bounds.Top)
         End If
     End Sub
 
@@ -324,6 +325,7 @@ Partial Public Class Form1
         Catch ex As Exception
             Messagebox.Show("Error loading play list of selected Game." & vbLf & vbLf & ex.Message, gAppName, Messagebox.MessageBoxButtons.OK, MessageBoxIcon.Error, ex)
         Finally
+            mGameSelCommited = False
             Me.Cursor = Cursors.Arrow
         End Try
     End Sub
