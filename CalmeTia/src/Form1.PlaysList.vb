@@ -91,8 +91,8 @@ Partial Public Class Form1
                 'Ignore this one...it has invalid data.
             Else
                 ' Only the previously kept clip is compared, so a repeat is dropped only when it
-                ' directly follows its twin. lastMarkin/lastMarkout hold the stored marks, which
-                ' for TV broadcast clips are the shifted values.
+                ' directly follows its twin. lastMarkin/lastMarkout hold the raw marks, before any
+                ' TV broadcast shift.
                 If playDetailListItem.Attributes("MarkInFrame").Value = lastMarkin And playDetailListItem.Attributes("MarkOutFrame").Value = lastMarkout Then
                     'Ignore this one....we have a duplicate record.
                 Else
@@ -115,8 +115,8 @@ Partial Public Class Form1
 
                     oVideoClip.Orientation = playDetailListItem.Attributes("Location").Value
 
-                    lastMarkin = oVideoClip.MarkIn
-                    lastMarkout = oVideoClip.MarkOut
+                    lastMarkin = CLng(playDetailListItem.Attributes("MarkInFrame").Value)
+                    lastMarkout = CLng(playDetailListItem.Attributes("MarkOutFrame").Value)
                     ' A media item missing from the game leaves FileName empty, and RelativePath
                     ' then stays empty, so this clip is never found on disk.
                     oTVBroadcastMediaItem = gLocatorGames.GetGame(oPlay.Gamekey).LocatorMediaItems.GetMediaItem(playDetailListItem.Attributes("ID").Value)
