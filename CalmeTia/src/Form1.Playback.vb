@@ -55,6 +55,7 @@ Partial Public Class Form1
       Dim sPop As String
       sPop = ""
       Dim VideoClip As VideoClip = Nothing
+      Dim sIndexFilePath As Form = Nothing
 
       Try
         ' The rate is captured before VideoStill, which sets curPlayRate to 0, and it is reapplied
@@ -202,8 +203,6 @@ Partial Public Class Form1
           Exit Sub
         End If
 
-        Dim sIndexFilePath As Form = Nothing
-
         CheckForIndexFile(VideoClip.FullPath, sIndexFilePath)
 
         ' A negative rate restarts through the current media instead of loading the clip through
@@ -220,11 +219,12 @@ Partial Public Class Form1
             bFileWasLoaded = mPresentationMode.SetCurrentMedia(VideoClip)
             If Not bFileWasLoaded Then
               displayMediaNotLoadedMessage()
+            Else
+              If gLoadedHDNetworkFile <> "" Then
+                mPresentationMode.UnloadMedia(gLoadedHDNetworkFile)
+              End If
+              gLoadedHDNetworkFile = VideoClip.FullPath
             End If
-            If gLoadedHDNetworkFile <> "" Then
-              mPresentationMode.UnloadMedia(gLoadedHDNetworkFile)
-            End If
-            gLoadedHDNetworkFile = VideoClip.FullPath
           Else
             bFileWasLoaded = mPresentationMode.SetCurrentMedia(VideoClip)
             If Not bFileWasLoaded Then
@@ -295,6 +295,12 @@ Partial Public Class Form1
 
       Finally
         Cursor = Cursors.Arrow
+        If Not (sIndexFilePath Is Nothing) Then
+          Try
+            sIndexFilePath.Close()
+          Catch ex As Exception
+          End Try
+        End If
       End Try
     End If
 
@@ -681,9 +687,9 @@ Partial Public Class Form1
 
     End Try
     ' mUserFullScreenMonitor is 1-based, as shown in the list, while FullScreenMonitor is 0-based.
-    ' A chosen monitor beyond the current count falls back to index 0.
+    ' A chosen monitor beyond the current count falls back to the last monitor.
     If mNumMonitors < mUserFullScreenMonitor Then
-      CalroMex.FullScreenMonitor = 0
+      CalroMex.FullScreenMonitor = mNumMonitors - 1
     Else 'if user's monitor is removed, then default to last available monitor in user's system - 1713
       If CalroMex.FullScreenMonitor <> mUserFullScreenMonitor - 1 Then
         CalroMex.FullScreenMonitor = mUserFullScreenMonitor - 1
