@@ -19,11 +19,11 @@ Partial Public Class Form1
             If gTabletModeControllerPosition = eTabletModeControllerPositions.Left Then
                 ' Left edge of the full-screen monitor, centred vertically. The halves are
                 ' Doubles rounded to whole pixels, e.g. 1080 / 2 - 300 / 2 = 390.
-                mFrmThumbstick.Location = New Point(Screen.AllScreens(CalroMex.FullScreenMonitor).Bounds.Location.X, (Screen.AllScreens(CalroMex.FullScreenMonitor).Bounds.Height / 2) - (mFrmThumbstick.Height / 2))
+                mFrmThumbstick.Location = New Point(Screen.AllScreens(CalroMex.FullScreenMonitor).Bounds.Location.X, Screen.AllScreens(CalroMex.FullScreenMonitor).Bounds.Location.Y + (Screen.AllScreens(CalroMex.FullScreenMonitor).Bounds.Height / 2) - (mFrmThumbstick.Height / 2))
             Else
                 ' Right edge flush with the monitor: left + width - controller width, e.g.
                 ' 1920 + 1920 - 200 = 3640.
-                mFrmThumbstick.Location = New Point(Screen.AllScreens(CalroMex.FullScreenMonitor).Bounds.Location.X + Screen.AllScreens(CalroMex.FullScreenMonitor).Bounds.Size.Width - mFrmThumbstick.Width, (Screen.AllScreens(CalroMex.FullScreenMonitor).Bounds.Height / 2) - (mFrmThumbstick.Height / 2))
+                mFrmThumbstick.Location = New Point(Screen.AllScreens(CalroMex.FullScreenMonitor).Bounds.Location.X + Screen.AllScreens(CalroMex.FullScreenMonitor).Bounds.Size.Width - mFrmThumbstick.Width, Screen.AllScreens(CalroMex.FullScreenMonitor).Bounds.Location.Y + (Screen.AllScreens(CalroMex.FullScreenMonitor).Bounds.Height / 2) - (mFrmThumbstick.Height / 2))
             End If
         Else
             ' Hiding also resets the pause button, so the next Show starts in play mode.
@@ -41,9 +41,9 @@ Partial Public Class Form1
         If mFrmThumbstick.Visible = False Then Exit Sub
         If Not gTabletModeControllerPosition = eTabletModeControllerPositions.Off Then
             If gTabletModeControllerPosition = eTabletModeControllerPositions.Left Then
-                mFrmThumbstick.Location = New Point(Screen.AllScreens(CalroMex.FullScreenMonitor).Bounds.Location.X, (Screen.AllScreens(CalroMex.FullScreenMonitor).Bounds.Height / 2) - (mFrmThumbstick.Height / 2))
+                mFrmThumbstick.Location = New Point(Screen.AllScreens(CalroMex.FullScreenMonitor).Bounds.Location.X, Screen.AllScreens(CalroMex.FullScreenMonitor).Bounds.Location.Y + (Screen.AllScreens(CalroMex.FullScreenMonitor).Bounds.Height / 2) - (mFrmThumbstick.Height / 2))
             Else
-                mFrmThumbstick.Location = New Point(Screen.AllScreens(CalroMex.FullScreenMonitor).Bounds.Location.X + Screen.AllScreens(CalroMex.FullScreenMonitor).Bounds.Size.Width - mFrmThumbstick.Width, (Screen.AllScreens(CalroMex.FullScreenMonitor).Bounds.Height / 2) - (mFrmThumbstick.Height / 2))
+                mFrmThumbstick.Location = New Point(Screen.AllScreens(CalroMex.FullScreenMonitor).Bounds.Location.X + Screen.AllScreens(CalroMex.FullScreenMonitor).Bounds.Size.Width - mFrmThumbstick.Width, Screen.AllScreens(CalroMex.FullScreenMonitor).Bounds.Location.Y + (Screen.AllScreens(CalroMex.FullScreenMonitor).Bounds.Height / 2) - (mFrmThumbstick.Height / 2))
             End If
         End If
     End Sub
@@ -320,6 +320,7 @@ Partial Public Class Form1
                 End If
                 For Each item As ListViewItem In lvwPlays.SelectedItems
                     Dim rP As Play = item.Tag
+                    Dim bPlayAdded As Boolean = False
                     For Each rVC As VideoClip In rP.VideoClips
                         ' Clips without a relative path are skipped.
                         If rVC.RelativePath = "" Then
@@ -386,6 +387,7 @@ Partial Public Class Form1
                                 oPlay.MarkOut = rVC.MarkOut
                                 oPlay.RelativePath = rVC.RelativePath
                                 oPL.MediaItems.Add(oPlay)
+                                bPlayAdded = True
                                 ' Add mediaitem to list of mediaitems (used in case we add annotations).
                                 If lvwPlays.SelectedItems.Count = 1 Then
                                     mTaggedMediaItems.Add(oPlay)
@@ -400,14 +402,15 @@ Partial Public Class Form1
                             oVideoClip.MarkOut = rVC.MarkOut
                             oVideoClip.RelativePath = rVC.RelativePath
                             oPL.MediaItems.Add(oVideoClip)
+                            bPlayAdded = True
                             If lvwPlays.SelectedItems.Count = 1 Then
                                 mTaggedMediaItems.Add(oVideoClip)
                             End If
                         End If
                     Next
-                    ' Counts plays, not clips. A play counts even when none of its clips
-                    ' passed the checkboxes.
-                    lNumPlaysAdded += 1
+                    ' Counts plays, not clips. A play counts only when at least one of its
+                    ' clips was added.
+                    If bPlayAdded Then lNumPlaysAdded += 1
                 Next
                 ' A single selection leads to the comment prompt. Several lead to a summary
                 ' message instead.
@@ -460,6 +463,7 @@ Partial Public Class Form1
                         gr.DrawString(sc, l, oBgBrush, 10, oImage.Height - 50)
                         gr.Dispose()
                         oBgBrush.Dispose()
+                        oFRBrush.Dispose()
                         l.Dispose()
                         Dim b As Rectangle = Rectangle.Round(oImage.GetBounds(pageUnit))
                         ' The bits are locked as 32bpp ARGB, so the stride and the depth of 32
