@@ -20,7 +20,8 @@ Partial Public Class Form1
         Dim frmWait As Form = Nothing
         ResetZoomLevel()
 
-        ' Requires a selected play. ChangeClip checks this before calling.
+        ' Requires a selected play; nothing is done when none is selected.
+        If lvwPlays.SelectedItems.Count = 0 Then Exit Sub
         Dim objPlay As Play = DirectCast(lvwPlays.SelectedItems(0).Tag, Play)
 
         Dim oVideoClip As VideoClip
@@ -57,7 +58,7 @@ Partial Public Class Form1
                         lblBottomText.Text = oNewVideoClip.Annotations
                         mPresentationMode.SetBottomText(lblBottomText.Text)
                         ' Lets the new bottom text paint before the clip loads.
-                        Application.DoEvents()
+                        lblBottomText.Refresh()
 
                     Catch oExcept As Exception
                         'Ignore
