@@ -114,6 +114,7 @@ Partial Public Class Form1
         If CalroMex.FullScreen = True And gTabletMode = True And gTabletModeControllerPosition <> eTabletModeControllerPositions.Off Then ShowThumbstick(True)
 
         gShuttlePROv2Present = False
+        gShuttleXpressPresent = False
 
         If gAppState = eAppState.Tagging Then
             'Set button up on Press Shortcut form
@@ -378,6 +379,8 @@ Partial Public Class Form1
         Dim db As Double
 
         Try
+            If gAppState = eAppState.Tagging Then Exit Sub
+
             ' The edit form receives every trigger value before the arming logic, so it sees the
             ' raw analog range.
             If mFrmEditVideo Is Nothing = False Then
