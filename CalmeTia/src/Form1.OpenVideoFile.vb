@@ -153,18 +153,19 @@ Partial Public Class Form1
             ' Toggles the controller between the left and right edges of the full-screen monitor
             ' and centres it vertically; a 1080-high screen and a 300-high form give y = 390.
             If gTabletModeControllerPosition = eTabletModeControllerPositions.Left Then
-                gTabletModeControllerPosition = eTabletModeControllerPositions.Right
                 mFrmThumbstick.Location = New System.Drawing.Point(System.Windows.Forms.Screen.AllScreens(Me.CalroMex.FullScreenMonitor).Bounds.Location.X + System.Windows.Forms.Screen.AllScreens(Me.CalroMex.FullScreenMonitor).Bounds.Size.Width - mFrmThumbstick.Width, _
-                                                             CInt(System.Windows.Forms.Screen.AllScreens(Me.CalroMex.FullScreenMonitor).Bounds.Height / 2 - mFrmThumbstick.Height / 2))
+                                                             CInt(System.Windows.Forms.Screen.AllScreens(Me.CalroMex.FullScreenMonitor).Bounds.Y + System.Windows.Forms.Screen.AllScreens(Me.CalroMex.FullScreenMonitor).Bounds.Height / 2 - mFrmThumbstick.Height / 2))
+                gTabletModeControllerPosition = eTabletModeControllerPositions.Right
             Else
-                gTabletModeControllerPosition = eTabletModeControllerPositions.Left
                 mFrmThumbstick.Location = New System.Drawing.Point(System.Windows.Forms.Screen.AllScreens(Me.CalroMex.FullScreenMonitor).Bounds.Location.X, _
-                                                                    CInt(System.Windows.Forms.Screen.AllScreens(Me.CalroMex.FullScreenMonitor).Bounds.Height / 2 - mFrmThumbstick.Height / 2))
+                                                                    CInt(System.Windows.Forms.Screen.AllScreens(Me.CalroMex.FullScreenMonitor).Bounds.Y + System.Windows.Forms.Screen.AllScreens(Me.CalroMex.FullScreenMonitor).Bounds.Height / 2 - mFrmThumbstick.Height / 2))
+                gTabletModeControllerPosition = eTabletModeControllerPositions.Left
             End If
             mFrmThumbstick.picY.Refresh()
             ' The chosen side is saved so it is kept for the next session.
             InsertConfigValue("TabletModeControllerPosition", CInt(gTabletModeControllerPosition), "User.config", "Preferences/UserInterface")
         Catch ex As Exception
+            Messagebox.Show("Error moving or saving the controller position.", gAppName, Messagebox.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Warning, ex)
         End Try
     End Sub
 
@@ -184,6 +185,7 @@ Partial Public Class Form1
             panCommand.Text = "Command: Tag Play"
             TagCurrentPlay()
         Catch ex As Exception
+            Messagebox.Show("Error tagging the current play.", gAppName, Messagebox.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Warning, ex)
         End Try
     End Sub
 
@@ -248,8 +250,10 @@ Partial Public Class Form1
                 Dim frmSel As New frmOfflinePlaylistSelector(playlistData)
                 If frmSel.ShowDialog() = Windows.Forms.DialogResult.OK AndAlso frmSel.SelectedPlaylist IsNot Nothing Then
                     playlistData = frmSel.SelectedPlaylist
+                    frmSel.Dispose()
                     frmSel = Nothing
                 Else
+                    frmSel.Dispose()
                     Exit Sub
                 End If
             End If
