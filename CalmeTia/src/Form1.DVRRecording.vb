@@ -305,12 +305,12 @@ Partial Public Class Form1
 
                     If iIndex > -1 And dblOffsetTime > 0 Then
 
-                        If Me.CalroMex.KeyFrameNumbersEncoded.Length <> 0 And iIndex <= Me.CalroMex.KeyFrameNumbersEncoded.Length Then
+                        If Me.CalroMex.KeyFrameNumbersEncoded.Length <> 0 And iIndex < Me.CalroMex.KeyFrameNumbersEncoded.Length Then
 
 
                             oVideoClip.MarkIn = Me.CalroMex.KeyFrameNumbersEncoded(iIndex)
 
-                        ElseIf Me.CalroMex.KeyFrameNumbersDisplay.Length <> 0 And iIndex <= Me.CalroMex.KeyFrameNumbersDisplay.Length Then
+                        ElseIf Me.CalroMex.KeyFrameNumbersDisplay.Length <> 0 And iIndex < Me.CalroMex.KeyFrameNumbersDisplay.Length Then
 
 
                             oVideoClip.MarkIn = Me.CalroMex.KeyFrameNumbersDisplay(iIndex)
@@ -433,6 +433,11 @@ Partial Public Class Form1
             End If
 
         Catch ex As Exception
+
+            Me.Cursor = System.Windows.Forms.Cursors.Arrow
+            mLoadRecordingsPathOnStartup = ""
+            ofrmLoadVisionDVRWizard.mLoadRecordingsOnLoad = False
+            ofrmLoadVisionDVRWizard.txtRecordingsPath.Text = ""
 
             SYRITRAMessageBox.Messagebox.Show("Error opening Vision DVR Recording." & vbCrLf & vbCrLf & "Details: " & ex.Message, gAppName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, "", MsgBoxStyle.ApplicationModal, Nothing)
         End Try
