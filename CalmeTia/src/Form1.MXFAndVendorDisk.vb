@@ -311,30 +311,30 @@ Partial Public Class Form1
             If cboGamesTeam.Items.Count > 0 Then
                 cboGamesTeam.SelectedIndex = 0
             End If
-            Dim ofImportDVD As New frmImportDVD
-            ' The import dialog gets the helper player, not the main one.
-            ofImportDVD.CalroMex = helperCalroMex
-            Me.Cursor = Cursors.Arrow
-            ofImportDVD.ShowDialog(Me)
-            ' Pending messages are processed so the form repaints after the dialog closes, before
-            ' the media loads.
-            Application.DoEvents()
-            If ofImportDVD.DialogResult = Windows.Forms.DialogResult.OK Then
-                Me.CalroMex.ClearMedia()
-                ClearPlays()
-                Dim oClip As New VideoClip
-                oClip.FullPath = ofImportDVD.mDestFile
-                oClip.RelativePath = ""
-                oClip.MarkIn = 0
-                oClip.MarkOut = -1
-                mPresentationMode.SetCurrentMedia(oClip)
-                VideoPlay(gGetAction("Play").FuncParam)
-                mPresentationMode.SetBottomText(Me.CalroMex.CurrentMedia)
-                lblBottomText.Text = Me.CalroMex.CurrentMedia
-                mPresentationMode.SetTopText("")
-                lblTopText.Text = ""
-            End If
-            ofImportDVD.Dispose()
+            Using ofImportDVD As New frmImportDVD
+                ' The import dialog gets the helper player, not the main one.
+                ofImportDVD.CalroMex = helperCalroMex
+                Me.Cursor = Cursors.Arrow
+                ofImportDVD.ShowDialog(Me)
+                ' Pending messages are processed so the form repaints after the dialog closes, before
+                ' the media loads.
+                Application.DoEvents()
+                If ofImportDVD.DialogResult = Windows.Forms.DialogResult.OK Then
+                    Me.CalroMex.ClearMedia()
+                    ClearPlays()
+                    Dim oClip As New VideoClip
+                    oClip.FullPath = ofImportDVD.mDestFile
+                    oClip.RelativePath = ""
+                    oClip.MarkIn = 0
+                    oClip.MarkOut = -1
+                    mPresentationMode.SetCurrentMedia(oClip)
+                    VideoPlay(gGetAction("Play").FuncParam)
+                    mPresentationMode.SetBottomText(Me.CalroMex.CurrentMedia)
+                    lblBottomText.Text = Me.CalroMex.CurrentMedia
+                    mPresentationMode.SetTopText("")
+                    lblTopText.Text = ""
+                End If
+            End Using
 
         Catch ex As Exception
             Messagebox.Show("Error importing DVD." & Chr(13) & Chr(10) & Chr(13) & Chr(10) & ex.Message, gAppName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, ex)
