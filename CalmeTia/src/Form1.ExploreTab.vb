@@ -94,7 +94,7 @@ Partial Public Class Form1
                 Dim iMyRowHeight As Integer = lvwPlays.Items(0).Bounds.Height
 
                 'Check to see if the scroll bar is active
-                Dim iTotalRowsCanFit As Integer = lvwPlays.ClientRectangle.Height / iMyRowHeight
+                Dim iTotalRowsCanFit As Integer = (lvwPlays.ClientRectangle.Height - lvwPlays.TopItem.Bounds.Top) \ iMyRowHeight
                 ' Using >= means a list that exactly fills the client area is treated as having a
                 ' scroll bar, so 17 px is taken off column 9.
                 If iMyPlayCount >= iTotalRowsCanFit Then
@@ -163,7 +163,7 @@ Partial Public Class Form1
                 Dim iMyRowHeight As Integer = lvwPlaylistItems.Items(0).Bounds.Height
 
                 'Check to see if the scroll bar is active
-                Dim iTotalRowsCanFit As Integer = lvwPlaylistItems.ClientRectangle.Height / iMyRowHeight
+                Dim iTotalRowsCanFit As Integer = (lvwPlaylistItems.ClientRectangle.Height - lvwPlaylistItems.TopItem.Bounds.Top) \ iMyRowHeight
                 ' This only widens the last column to the fill width. A column that is already
                 ' wider keeps its width, and the 17 px below is subtracted from whatever width it
                 ' has.
@@ -323,20 +323,22 @@ Partial Public Class Form1
             If gLastExploreTabFolder <> "" Then
                 Dim targetNode As TreeNode
 
-                ' This walks the saved path one level at a time by node Text. Each Expand raises
-                ' BeforeExpand, which loads the next level before the inner loop searches it. Root
-                ' nodes in view 1 carry a "   (path)" suffix, so the first element never matches
-                ' there and no node is selected.
+                ' This walks the saved path one level at a time by the folder name in each node's
+                ' Tag. Each Expand raises BeforeExpand, which loads the next level before the inner
+                ' loop searches it. The walk stops at the first element that has no matching node.
                 For Each sPathElement As String In gLastExploreTabFolder.Split("\")
+                    Dim blnFound As Boolean = False
                     For Each item As TreeNode In objParentNodeCollection
-                        If sPathElement = item.Text Then
+                        If sPathElement = IO.Path.GetFileName(CStr(item.Tag)) Then
                             item.Expand()
                             item.EnsureVisible()
                             objParentNodeCollection = item.Nodes
                             targetNode = item
+                            blnFound = True
                             Exit For
                         End If
                     Next
+                    If Not blnFound Then Exit For
                 Next
                 ' If nothing matched, targetNode is Nothing and the selection is cleared.
                 trvExplore.SelectedNode = targetNode
@@ -349,7 +351,8 @@ Partial Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' Builds one level of the tree from all online base paths. parentRelativePath "" with a
+    ''' Builds one level of the tree from all online base paths (in view 1, below the root, from
+    ''' the root node's base path only). parentRelativePath "" with a
     ''' Nothing parent fills the root.
     ''' </summary>
     Private Sub LoadSubFolders(ByVal parentRelativePath As String, ByVal parentTreeNode As TreeNode)
@@ -370,6 +373,7 @@ Partial Public Class Form1
                 Try
                     ' Offline and Disabled paths are skipped without an error.
                     If objVideoPath.State = VideoPathState.Offline Or objVideoPath.State = VideoPathState.Disabled Then Continue For
+                    If cboViewExplore.SelectedIndex = 1 AndAlso parentTreeNode IsNot Nothing AndAlso Not GetRootNode(parentTreeNode).Text.EndsWith("   (" & objVideoPath.Path & ")") Then Continue For
 
                     objFolder = New IO.DirectoryInfo(IO.Path.Combine(objVideoPath.Path, parentRelativePath))
 
@@ -391,8 +395,8 @@ Partial Public Class Form1
 
                             ' Folders are merged by name across all base paths, and the first path
                             ' that holds a name creates its node. In view 1 the name check is
-                            ' bypassed, so every path adds its own node.
-                            If Not (HashFolders.ContainsKey(objFolder.Name)) Or cboViewExplore.SelectedIndex = 1 Then
+                            ' bypassed at the root, so every path adds its own root node.
+                            If Not (HashFolders.ContainsKey(objFolder.Name)) Or (cboViewExplore.SelectedIndex = 1 AndAlso parentTreeNode Is Nothing) Then
                                 Try
                                     blnHasDirectories = False
                                     ' Look for subdirectories under this directory.
@@ -410,7 +414,7 @@ Partial Public Class Form1
 
                                 ' The Tag holds the path relative to the base paths, not a full
                                 ' path. Expanding a node therefore reloads that folder from every
-                                ' online base path.
+                                ' online base path, or in view 1 from its root node's base path only.
                                 objNewTreeNode.Tag = IO.Path.Combine(parentRelativePath, objFolder.Name)
 
                                 ' Add this node to the treeview structure.
@@ -470,7 +474,7 @@ Partial Public Class Form1
             'Get some help, look at below message for some error details.
 
             If parentTreeNode IsNot Nothing Then
-                MessageBox.Show("Error loading subfolders of node '" & parentTreeNode.Name & "'.", gAppName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, ex)
+                MessageBox.Show("Error loading subfolders of node '" & parentTreeNode.Text & "'.", gAppName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, ex)
             Else
                 MessageBox.Show("Explore Tab Error." & vbCrLf & vbCrLf & "Error Details: " & ex.Message, gAppName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, ex)
             End If
@@ -479,6 +483,13 @@ Partial Public Class Form1
             Me.Cursor = System.Windows.Forms.Cursors.Arrow
         End Try
     End Sub
+
+    Private Function GetRootNode(ByVal node As TreeNode) As TreeNode
+        While node.Parent IsNot Nothing
+            node = node.Parent
+        End While
+        Return node
+    End Function
 
     ''' <summary>
     ''' Children are reloaded from disk on every expand, not cached.
@@ -519,9 +530,7 @@ Partial Public Class Form1
             objPlay = New Play
             objPlay.IsVideoFound = True
 
-            ' The extension test is case-sensitive, so ".VisionPlaylist" is listed as a Media
-            ' File.
-            If System.IO.Path.GetExtension(sMediaFile) = ".visionplaylist" Then
+            If String.Equals(System.IO.Path.GetExtension(sMediaFile), ".visionplaylist", StringComparison.OrdinalIgnoreCase) Then
                 objLVI = lvwPlays.Items.Add("Offline Playlist".PadRight(30))
             Else
                 objLVI = lvwPlays.Items.Add("Media File".PadRight(30))
@@ -543,7 +552,7 @@ Partial Public Class Form1
             ' A MarkOut of -1 is set for every clip built from a bare file.
             objNewVideoClip.MarkOut = -1
             objNewVideoClip.FileName = System.IO.Path.GetFileNameWithoutExtension(sMediaFile)
-            If System.IO.Path.GetExtension(sMediaFile) = ".visionplaylist" Then
+            If String.Equals(System.IO.Path.GetExtension(sMediaFile), ".visionplaylist", StringComparison.OrdinalIgnoreCase) Then
                 objNewVideoClip.Name = "Offline Playlist"
             Else
                 objNewVideoClip.Name = "Media File"
