@@ -176,11 +176,6 @@ Partial Public Class Form1
           Directory.CreateDirectory(sTempPath)
         End If
 
-        'check if item is last item in list
-        If iSequence = itemCount - 1 Then
-          mQueueingCloudDownloads = False
-        End If
-
         ' The tag array comes back as tagObjects in DownloadComplete, pairing each finished file
         ' with its item and target playlist.
         mFrmDownloadManager.ListViewEx.StartDownload(uriMediaSource, destMediaPath, New Object() {oWSMediaItem, oPlaylist})
@@ -309,6 +304,13 @@ Partial Public Class Form1
             If iSequence = 0 Then
               mCloudDownloadedMediaItemID = oVideoClip.MediaItemID
             End If
+          End If
+        End If
+        'check if item is last item in list
+        If iSequence = itemCount - 1 Then
+          mQueueingCloudDownloads = False
+          If mFrmDownloadManager.ListViewEx.mNumQueued = 0 Then
+            DownloadComplete(0, Nothing)
           End If
         End If
         iSequence += 1
