@@ -156,6 +156,10 @@ Partial Public Class Form1
                 mCloudWorker.RunWorkerAsync(oNodeCloudRoot)
             End If
 
+            If mCloudPing IsNot Nothing Then
+                mCloudPing.Stop()
+                mCloudPing.Dispose()
+            End If
             mCloudPing = New System.Windows.Forms.Timer()
             ' 540000 ms is 9 minutes between pings.
             mCloudPing.Interval = 540000
@@ -533,13 +537,6 @@ Partial Public Class Form1
             Dim lvi As ListViewItem
             Dim ch As ColumnHeader
 
-            Dim strItems As String = ""
-            If oMI.MediaItems.Count = 1 Then
-                strItems = "Item"
-            Else
-                strItems = "Items"
-            End If
-
             Dim iCount As Integer = 0
 
             For Each itmMI As WSMediaItem In oMI.MediaItems.MediaItems
@@ -579,7 +576,7 @@ Partial Public Class Form1
             If iCount = 0 Then
                 lblCloudPlaylistName.Text = oMI.Name
             Else
-                lblCloudPlaylistName.Text = oMI.Name & " (" & iCount & " " & strItems & ")"
+                lblCloudPlaylistName.Text = oMI.Name & " (" & iCount & " " & If(iCount = 1, "Item", "Items") & ")"
             End If
 
             lblCloudPlaylistName.ForeColor = System.Drawing.Color.White
