@@ -405,6 +405,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub cMnuNewPlaylist_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cMnuNewPlaylist.Click
+        Dim f As frmPlaylistAttributes = Nothing
         Try
             ' With no node selected this throws, and the catch below shows the error.
             Dim oCurrentMPL As MediaPlayList = CType(trvPlaylists.SelectedNode.Tag, MediaPlayList)
@@ -413,7 +414,7 @@ Partial Public Class Form1
             'Set Inherit Permission to true
             oNewMPL.InheritPermissions = True
 
-            Dim f As New frmPlaylistAttributes
+            f = New frmPlaylistAttributes
             f.MediaPlayList = oNewMPL
             'Added to fix the problem that the original cursor stays around after clicking OK
             Me.ShowCursor()
@@ -456,6 +457,8 @@ Partial Public Class Form1
 
         Catch ex As Exception
             NFLMessageBox.Messagebox.Show("Error creating new playlist. " & vbNewLine & vbNewLine & ex.Message, gAppName, NFLMessageBox.Messagebox.MessageBoxButtons.OK, MessageBoxIcon.Exclamation, ex)
+        Finally
+            If f IsNot Nothing Then f.Dispose()
         End Try
 
     End Sub
