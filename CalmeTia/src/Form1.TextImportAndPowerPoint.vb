@@ -43,6 +43,7 @@ Partial Public Class Form1
         Dim bNameCol As Boolean = False
         Dim bCommentCol As Boolean = False
         Dim bDescriptionCol As Boolean = False
+        Dim bConnOpened As Boolean = False
         Dim m_PlaysNotImported As New ArrayList
         Dim SearchFieldObjArr As New ArrayList
         Dim MediaFile As VideoClip
@@ -159,16 +160,17 @@ Partial Public Class Form1
 
                 'connect to database
                 Try
-                    ' The connection is opened once, for the first data row. Only that row's
-                    ' league picks the database, and every later row reuses the same connection.
-                    ' The Finally block closes it.
-                    If nRows = 1 Then
+                    ' The connection is opened once, for the first data row that has both keys.
+                    ' Only that row's league picks the database, and every later row reuses the
+                    ' same connection. The Finally block closes it.
+                    If Not bConnOpened Then
                         'Make sure that gSqlConnLeague and gOSqlConn have been set
                         If gOSqlConn Is Nothing Or gSqlConnLeague <> sLeague Then
                             'First make the connection so things are set up correctly
                             connectToDB(sLeague, False)
                         End If
                         gOSqlConn.Open()
+                        bConnOpened = True
                     End If
                 Catch ex As Exception
                     Messagebox.Show("Unable to perform import" & vbCrLf & vbCrLf & ex.Message, gAppName, Messagebox.MessageBoxButtons.OK, MessageBoxIcon.Error, ex)
@@ -187,7 +189,9 @@ Partial Public Class Form1
                     oSqlComm.CommandTimeout = 30
                     oSqlComm.CommandType = CommandType.StoredProcedure
                     oSqlReader = oSqlComm.ExecuteReader
-                    oSqlReader.Read()
+                    If Not oSqlReader.Read() Then
+                        Throw New InvalidOperationException("GameKey/Play ID combination not found." & vbCrLf & vbCrLf & "GameKey: " & sCurrGameKey & vbCrLf & "Play ID: " & sCurrPlayId)
+                    End If
 
                     PlayObj = New Play
                     ' A League column that is present but empty for a row falls back to the
@@ -209,10 +213,10 @@ Partial Public Class Form1
                     PlayObj.HomeclubCode = oSqlReader("HomeClub")
                     PlayObj.VisitClubCode = oSqlReader("VisitClub")
                     PlayObj.PlayId = CInt(oSqlReader("PlayId"))
-                    PlayObj.Quarter = CShort(IIf(Not (IsDBNull(oSqlReader("Quarter"))), oSqlReader("Quarter"), ""))
+                    PlayObj.Quarter = CShort(IIf(Not (IsDBNull(oSqlReader("Quarter"))), oSqlReader("Quarter"), 0))
                     PlayObj.ClockTime = CStr(IIf(Not (IsDBNull(oSqlReader("ClockTime"))), oSqlReader("ClockTime"), ""))
                     PlayObj.PossessionTeam = CStr(IIf(Not (IsDBNull(oSqlReader("PossessionTeam"))), oSqlReader("PossessionTeam"), ""))
-                    PlayObj.Down = CShort(IIf(Not (IsDBNull(oSqlReader("Down"))), oSqlReader("Down"), ""))
+                    PlayObj.Down = CShort(IIf(Not (IsDBNull(oSqlReader("Down"))), oSqlReader("Down"), 0))
                     ' A null YardsToGo becomes 0, which makes the name below empty.
                     PlayObj.YardsToGo = CShort(IIf(Not (IsDBNull(oSqlReader("YardsToGo"))), oSqlReader("YardsToGo"), 0))
                     PlayObj.YardLine = CStr(IIf(Not (IsDBNull(oSqlReader("YardLine"))), oSqlReader("YardLine"), ""))
@@ -364,6 +368,7 @@ Partial Public Class Form1
             If (Not gOSqlConn Is Nothing) Then
                 If (gOSqlConn.State = ConnectionState.Open) Then gOSqlConn.Close()
             End If
+            If (reader IsNot Nothing) Then reader.Dispose()
             Cursor = Cursors.Arrow
 
             panProgressLbl.Text = ""
