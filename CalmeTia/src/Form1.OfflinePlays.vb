@@ -273,7 +273,10 @@ Partial Public Class Form1
             If chkEndzone.Checked Then iCheckCount += 1
             If chkNetwork.Checked Then iCheckCount += 1
             ' With no angle checked, the routine ends without a message.
-            If iCheckCount = 0 Then Exit Sub
+            If iCheckCount = 0 Then
+                MediaLibrary.ParentObject.MediaItems.Remove(MediaLibrary, False)
+                Exit Sub
+            End If
 
             'Loop through each selected Play in lvwPlays and add filtered video clips to the media library
             Dim iCount As Integer = lvwPlays.SelectedItems.Count
@@ -442,6 +445,7 @@ Partial Public Class Form1
             Me.Cursor = System.Windows.Forms.Cursors.Arrow
             panProgressLbl.Text = ""
             panProgressLbl.Visible = False
+            frmOfflinePlaylist.Dispose()
         End Try
 
     End Sub
