@@ -59,6 +59,7 @@ Partial Public Class Form1
                     ' This is reset for each clip so a file found for an earlier clip is never
                     ' reused.
                     strVideoClipRendererFilePath = ""
+                    strPath = oVideoClip.RelativePath
 
                     'Loop thru video base paths to find the video clip
                     For Each oVIdeoPath As [Global].VideoPath In [Global].gArrVideoBasePath
@@ -155,7 +156,7 @@ Partial Public Class Form1
 
             'Error during video clip extraction
             If rtnCode <> Global.CalroMex.ErrorCode.Undefined Then
-                SYRITRAMessageBox.Messagebox.Show("Video Clip extraction encountered an error." & vbNewLine & vbNewLine & eRtn.ToString(), [Global].gAppName, Messagebox.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Exclamation, "", Messagebox.MsgBoxStyle.OKOnly, Nothing)
+                SYRITRAMessageBox.Messagebox.Show("Video Clip extraction encountered an error." & vbNewLine & vbNewLine & rtnCode.ToString(), [Global].gAppName, Messagebox.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Exclamation, "", Messagebox.MsgBoxStyle.OKOnly, Nothing)
                 Exit Sub
             End If
 
