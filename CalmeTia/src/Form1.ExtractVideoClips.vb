@@ -50,6 +50,7 @@ Partial Public Class Form1
             ShowCursor()
             ' Only Cancel stops here; every other dialog result goes on to extraction.
             If extractMediaForm.ShowDialog(Me) = DialogResult.Cancel Then
+                extractMediaForm.Dispose()
                 Exit Sub
             End If
 
@@ -175,6 +176,7 @@ Partial Public Class Form1
         Catch ex As Exception
             NFLMessageBox.Messagebox.Show("Playlist video clip extraction failed." & vbCrLf & vbCrLf & ex.Message, gAppName, NFLMessageBox.Messagebox.MessageBoxButtons.OK, MessageBoxIcon.Error, ex)
         Finally
+            extractMediaForm.Dispose()
             Me.Cursor = System.Windows.Forms.Cursors.Arrow
             panProgressLbl.Text = ""
             panProgressLbl.Visible = False
@@ -198,10 +200,14 @@ Partial Public Class Form1
                     newFilename &= count.ToString("000") & "_"
                 ElseIf fieldID = -1 Then
                     newFilename &= playlist.Name & "_"
-                ElseIf (olvwItem.SubItems(fieldID).Text & "" <> "") Then
+                ElseIf fieldID < olvwItem.SubItems.Count AndAlso (olvwItem.SubItems(fieldID).Text & "" <> "") Then
                     newFilename &= olvwItem.SubItems(fieldID).Text & "_"
                 End If
             Next
+
+            If newFilename = "" Then
+                newFilename = count.ToString("000") & "_"
+            End If
 
             'Remove last underscore
             newFilename = newFilename.Substring(0, newFilename.Length - 1)
@@ -232,8 +238,8 @@ Partial Public Class Form1
     End Function
 
     ''' <summary>
-    ''' Exports each selected row to extractPath. A name is added to arrExtractedFilenames only for
-    ''' rows whose media file was found. Any split error makes the result Error_Extraction.
+    ''' Exports each selected row to extractPath. A name is added to arrExtractedFilenames for each
+    ''' row, Nothing where its media file was not found. Any split error makes the result Error_Extraction.
     ''' </summary>
     Private Function ExtractVideoClipsMediaItems(ByVal oMPL As JalnoTra.MediaPlayList, ByVal extractPath As String, ByRef arrFilenamePatternFields As ArrayList, ByRef arrExtractedFilenames As ArrayList, ByRef retErr As Global.CalroMex.ErrorCode) As eExtractReturnCodes
         Try
@@ -327,7 +333,8 @@ jump:
                         End If
                     End If
                 Else
-                    ' silently drop the entry and look for the next one...
+                    ' no file for this row; Nothing keeps the later names in step with the rows
+                    arrExtractedFilenames.Add(Nothing)
                     extractReturnCode = eExtractReturnCodes.Success_Some_Media_Files_Not_Found
                 End If
 
@@ -381,6 +388,7 @@ jump:
         Try
             ShowCursor()
             If extractMediaForm.ShowDialog(Me) = DialogResult.Cancel Then
+                extractMediaForm.Dispose()
                 Exit Sub
             End If
 
@@ -449,6 +457,10 @@ jump:
                 End If
                 panProgressLbl.Text = "Adding play #" & sequence & " to Playlist"
                 Application.DoEvents()
+                If arrExtractedFilenames.Item(sequence - 1) Is Nothing Then
+                    sequence += 1
+                    Continue For
+                End If
                 ' DestMI is the source item. Annotations are read from it and written to the
                 ' clone.
                 DestMI = CType(lvItem.Tag, JalnoTra.MediaItem)
@@ -492,6 +504,8 @@ jump:
         Catch ex As Exception
             NFLMessageBox.Messagebox.Show("Video clip extraction failed." & vbCrLf & vbCrLf & ex.Message, gAppName, NFLMessageBox.Messagebox.MessageBoxButtons.OK, MessageBoxIcon.Error, ex)
         Finally
+            extractMediaForm.Dispose()
+            Me.Cursor = System.Windows.Forms.Cursors.Arrow
             panProgressLbl.Text = ""
             panProgressLbl.Visible = False
         End Try
