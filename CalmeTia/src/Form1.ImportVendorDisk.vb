@@ -116,9 +116,9 @@ Partial Public Class Form1
             Dim bpFnd As Boolean = False
             Dim ig2 As VideoPath
             For Each ig2 In gArrVideoBasePath
-                ' InStr finds the base path anywhere in the disk path, not only as a prefix.
+                ' The base path must be a prefix of the disk path that ends at a folder boundary.
                 ' The first configured path that matches wins.
-                If InStr(VendorDiskPath, ig2.Path, CompareMethod.Text) Then
+                If VendorDiskPath.StartsWith(ig2.Path, StringComparison.OrdinalIgnoreCase) AndAlso (Strings.Right(ig2.Path, 1) Like "[\/]" OrElse Mid(VendorDiskPath, Len(ig2.Path) + 1, 1) Like "[\/]") Then
                     bpFnd = True
                     VendorDiskBasePath = ig2.Path
                     Exit For
@@ -254,8 +254,8 @@ Partial Public Class Form1
                             End Try
                         End If
 
-                        ' Replace is case-sensitive, while the base-path match above used
-                        ' CompareMethod.Text, so both sides are lowercased first.
+                        ' Replace is case-sensitive, while the base-path match above ignored
+                        ' case, so both sides are lowercased first.
                         VendorDiskPath = LCase(VendorDiskPath)
                         VendorDiskBasePath = LCase(VendorDiskBasePath)
 
