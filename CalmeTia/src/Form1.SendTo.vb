@@ -148,11 +148,13 @@ Partial Public Class Form1
                             'decide whether to add videoclip from case to case basis
                             MatchFound = False
                             ' In this mode the clip shown in the player replaces the loop's clip
-                            ' and always counts as a match. The Exit For after the playlist loop
-                            ' then ends the clip loop, so each selected play sends one clip.
+                            ' and counts as a match when the play has a clip at that index. The Exit For after the playlist loop
+                            ' then ends the clip loop, so each selected play sends at most one clip.
                             If gPreferencesPlaylistsPlayTagging = ePreferencesPlaylistsPlayTagging.CurrentVideoClip Then
-                                PlayVC = selPlay.VideoClips.Item(curVideoClipIndex)
-                                MatchFound = True
+                                If curVideoClipIndex < selPlay.VideoClips.Count Then
+                                    PlayVC = selPlay.VideoClips.Item(curVideoClipIndex)
+                                    MatchFound = True
+                                End If
                             End If
 
                             ' The "Coach..." names match case-sensitively, the short names in any
@@ -368,7 +370,7 @@ Partial Public Class Form1
 
                     ' Set the subject, body, and format of the mail item.
                     nflMailItem.Subject = "CalmeTia"
-                    nflMailItem.Body = "I sent you playlist '" & mp.Name & "' in your CalmeTia Inbox"
+                    nflMailItem.Body = "I sent you playlist '" & DisplayMessage & "' in your CalmeTia Inbox"
                     nflMailItem.BodyFormat = Outlook.OlBodyFormat.olFormatHTML
                     nflMailItem.Display()
                     nflMailItem = Nothing
