@@ -48,9 +48,9 @@ Partial Public Class Form1
             If lvwPlays.InvokeRequired Then
                 Dim d As New DelegateErrorGetPlayGSISData(AddressOf ErrorGetPlayGSISData)
                 Me.Invoke(d, New Object() {})
+            Else
+                AbortFindVideo()
             End If
-
-            AbortFindVideo()
 
         Catch ex As Exception
 
@@ -137,8 +137,8 @@ Partial Public Class Form1
 
     Private Sub LoadGameWeekTab(ByVal sLeague As String, ByVal sGamekey As String, ByVal sPlayId As String)
         'sLeague is required, sGamekey and sPlayId are optional.
-        Dim oSqlCmd As SqlClient.SqlCommand
-        Dim oSqlDr As SqlClient.SqlDataReader
+        Dim oSqlCmd As SqlClient.SqlCommand = Nothing
+        Dim oSqlDr As SqlClient.SqlDataReader = Nothing
 
         Try
 
@@ -160,35 +160,37 @@ Partial Public Class Form1
         Dim sWeek As String
         Dim sCommand As String
 
-        gOSqlConn.Open()
-        sCommand = "p_selectPlays"
-        oSqlCmd = New SqlClient.SqlCommand(sCommand, gOSqlConn)
-        AddParameter(oSqlCmd, True, "@GameKey", SqlDbType.Int, 0, sGamekey)
-        AddParameter(oSqlCmd, True, "@PlayId", SqlDbType.Int, 0, sPlayId)
-        oSqlCmd.CommandTimeout = 30
-        oSqlCmd.CommandType = CommandType.StoredProcedure
-        oSqlDr = oSqlCmd.ExecuteReader
+        Try
+            gOSqlConn.Open()
+            sCommand = "p_selectPlays"
+            oSqlCmd = New SqlClient.SqlCommand(sCommand, gOSqlConn)
+            AddParameter(oSqlCmd, True, "@GameKey", SqlDbType.Int, 0, sGamekey)
+            AddParameter(oSqlCmd, True, "@PlayId", SqlDbType.Int, 0, sPlayId)
+            oSqlCmd.CommandTimeout = 30
+            oSqlCmd.CommandType = CommandType.StoredProcedure
+            oSqlDr = oSqlCmd.ExecuteReader
 
-        ' With no rows there is no Season, Week or Season_Type to read, so everything is closed
-        ' here and the method stops.
-        If oSqlDr.HasRows = False Then
-            oSqlDr.Close()
-            oSqlCmd.Dispose()
+            ' With no rows there is no Season, Week or Season_Type to read, so everything is closed
+            ' here and the method stops.
+            If oSqlDr.HasRows = False Then
+                oSqlDr.Close()
+                oSqlCmd.Dispose()
+                gOSqlConn.Close()
+                MessageBox.Show("Unable to load game. Game data is missing from Gamevideo database.", gAppName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                Exit Sub
+            End If
+
+            oSqlDr.Read()
+
+            sSeason = CType(oSqlDr("Season"), String)
+            sSeasonType = CType(oSqlDr("Season_Type"), String)
+            ' The week is padded to two digits to match the cboWeek items, e.g. 3 becomes "03".
+            sWeek = Format(CType(oSqlDr("Week"), Integer), "00")
+        Finally
+            If oSqlDr IsNot Nothing Then oSqlDr.Close()
+            If oSqlCmd IsNot Nothing Then oSqlCmd.Dispose()
             gOSqlConn.Close()
-            MessageBox.Show("Unable to load game. Game data is missing from Gamevideo database.", gAppName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-            Exit Sub
-        End If
-
-        oSqlDr.Read()
-
-        sSeason = CType(oSqlDr("Season"), String)
-        sSeasonType = CType(oSqlDr("Season_Type"), String)
-        ' The week is padded to two digits to match the cboWeek items, e.g. 3 becomes "03".
-        sWeek = Format(CType(oSqlDr("Week"), Integer), "00")
-
-        oSqlDr.Close()
-        oSqlCmd.Dispose()
-        gOSqlConn.Close()
+        End Try
 
         cboLeague.Text = sLeague
 
@@ -204,12 +206,14 @@ Partial Public Class Form1
             Else
                 ' This message reaches the user through the caller's Catch, which shows
                 ' ex.Message.
+                mAppLoading = False
                 Throw New Exception("Check your video paths under 'File->Manage Video Paths' to make sure you have access to " & sSeason & " " & sSeasonType & " " & sWeek & " video.")
             End If
 
             If cboSeasonType.Items.IndexOf(sSeasonType) <> -1 Then
                 cboSeasonType.Text = sSeasonType
             Else
+                mAppLoading = False
                 Throw New Exception("Check your video paths under 'File->Manage Video Paths' to make sure you have access to " & sSeason & " " & sSeasonType & " " & sWeek & " video.")
             End If
 
