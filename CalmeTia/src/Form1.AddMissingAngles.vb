@@ -193,6 +193,9 @@ Partial Public Class Form1
                             xmlAnglesDoc.Load(strXmlFilename)
                             ' search for selected play in GameVideo xml file
                             Dim xmlAnglesPlayNode As XmlNode = xmlAnglesDoc.SelectSingleNode("NFLGameVideo/Game/Plays/Play[@PlayId='" & JoinPlayVideoClip.PlayID & "']")
+                            If xmlAnglesPlayNode Is Nothing Then
+                                NumNotFound += 1
+                            Else
                             ' Each child node is one angle. NFLPlayJoin is rebuilt and looked up
                             ' again for every node, so its VideoClips reflect only that lookup.
                             For Each xmlAnglePlayNode As XmlNode In xmlAnglesPlayNode.ChildNodes
@@ -360,6 +363,7 @@ Partial Public Class Form1
                                     Next
                                 End If
                             Next
+                            End If
                         Else
                             NumNotFound += 1
                         End If
@@ -380,6 +384,7 @@ Partial Public Class Form1
                 End If
             End If
         Catch ex As Exception
+            If gOSqlConn IsNot Nothing AndAlso gOSqlConn.State <> ConnectionState.Closed Then gOSqlConn.Close()
             Messagebox.Show("Unable to add missing angles for Playlist items." & vbCrLf & vbCrLf & ex.Message, gAppName, Messagebox.MessageBoxButtons.OK, MessageBoxIcon.Warning)
         Finally
             If Not bCancel Then
