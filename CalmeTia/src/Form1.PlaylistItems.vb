@@ -519,6 +519,13 @@ Partial Public Class Form1
 
             ClearSortArrows()
 
+            ' The highlighted row is put back before sorting, since its index changes.
+            If mPrevIndex <> -1 Then
+                lvwPlaylistItems.Items(mPrevIndex).BackColor = mPrevBackColor
+                lvwPlaylistItems.Items(mPrevIndex).ForeColor = mPrevForeColor
+                mPrevIndex = -1
+            End If
+
             ' A second click on the same column sorts it descending and clears the remembered
             ' column. The third click then sorts ascending again.
             If mSortedColPlaylistItems = e.Column Then
