@@ -334,7 +334,7 @@ Partial Public Class Form1
             Next
 
             ' Select item in the same position as the deleted Item.
-            If Index <= lvwPlays.Items.Count And Not Index = -1 Then
+            If Index < lvwPlays.Items.Count And Not Index = -1 Then
                 lvwPlays.Items(Index).Selected = True
                 lvwPlays.Items(Index).Focused = True
             End If
@@ -342,6 +342,8 @@ Partial Public Class Form1
             ' Playback restarts at position 0 after the list has been rebuilt.
             Me.CalroMex.Play(0)
         Catch exp As Exception
+            Messagebox.Show("Error deleting selected media items." _
+                & vbCrLf & vbCrLf & exp.Message, gAppName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, exp)
         Finally
             ' Refresh RecycleBin node when the playlist has neither an original location nor a deleted date.
             If Not (myPlaylist Is Nothing) Then
