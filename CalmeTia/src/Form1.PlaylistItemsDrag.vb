@@ -143,9 +143,9 @@ Partial Public Class Form1
                 'Does not have vert scroll bar, so size last column with large width.
                 Dim intTotalCount As Integer = Me.lvwCloudMediaItems.Items.Count
                 Dim intRowHeight As Integer = Me.lvwCloudMediaItems.Items(0).Bounds.Height
-                ' This is the number of rows that fit in the client area. Once the item count
-                ' reaches it, a vertical scroll bar is assumed.
-                Dim intNumRows As Integer = CInt(Me.lvwCloudMediaItems.ClientRectangle.Height / intRowHeight)
+                ' This is the number of rows that fit below the column header. Once the item
+                ' count reaches it, a vertical scroll bar is assumed.
+                Dim intNumRows As Integer = (Me.lvwCloudMediaItems.ClientRectangle.Height - Me.lvwCloudMediaItems.TopItem.Bounds.Top) \ intRowHeight
                 'Has vert scroll bar...remove width of vert scroll bar from last collumn width.
                 If Me.lvwCloudMediaItems.Columns(Me.lvwCloudMediaItems.Columns.Count - 1).Width < Me.lvwCloudMediaItems.Width - intColumnsWidths - 2 Then
                     Me.lvwCloudMediaItems.Columns(Me.lvwCloudMediaItems.Columns.Count - 1).Width = Me.lvwCloudMediaItems.Width - intColumnsWidths - 2
@@ -199,6 +199,7 @@ Partial Public Class Form1
                     If headerRect.Contains(p) = False Then
                         e.Effect = DragDropEffects.None
                         Me.lvwPlaylistItems.Invalidate()
+                        g.Dispose()
                         Exit Sub
                     End If
                     e.Effect = DragDropEffects.Move
@@ -209,9 +210,11 @@ Partial Public Class Form1
                     ' Empty space below the rows means append, so the marker goes under the last
                     ' row.
                     selItem = Me.lvwPlaylistItems.Items(Me.lvwPlaylistItems.Items.Count - 1)
-                    g.DrawLine(New Pen(c, 2), New Point(selItem.Bounds.X, selItem.Bounds.Y + selItem.Bounds.Height), New Point(selItem.Bounds.X + Me.lvwPlaylistItems.Bounds.Width, selItem.Bounds.Y + selItem.Bounds.Height))
-                    g.FillPolygon(New SolidBrush(c), New Point() {New Point(selItem.Bounds.X, selItem.Bounds.Y + selItem.Bounds.Height - 5), New Point(selItem.Bounds.X + 5, selItem.Bounds.Y + selItem.Bounds.Height), New Point(selItem.Bounds.X, selItem.Bounds.Y + selItem.Bounds.Height + 5)})
-                    g.FillPolygon(New SolidBrush(c), New Point() {New Point(Me.lvwPlaylistItems.Bounds.Width - 4, selItem.Bounds.Y + selItem.Bounds.Height - 5), New Point(Me.lvwPlaylistItems.Bounds.Width - 9, selItem.Bounds.Y + selItem.Bounds.Height), New Point(Me.lvwPlaylistItems.Bounds.Width - 4, selItem.Bounds.Y + selItem.Bounds.Height + 5)})
+                    Using markerPen As New Pen(c, 2), markerBrush As New SolidBrush(c)
+                        g.DrawLine(markerPen, New Point(selItem.Bounds.X, selItem.Bounds.Y + selItem.Bounds.Height), New Point(selItem.Bounds.X + Me.lvwPlaylistItems.Bounds.Width, selItem.Bounds.Y + selItem.Bounds.Height))
+                        g.FillPolygon(markerBrush, New Point() {New Point(selItem.Bounds.X, selItem.Bounds.Y + selItem.Bounds.Height - 5), New Point(selItem.Bounds.X + 5, selItem.Bounds.Y + selItem.Bounds.Height), New Point(selItem.Bounds.X, selItem.Bounds.Y + selItem.Bounds.Height + 5)})
+                        g.FillPolygon(markerBrush, New Point() {New Point(Me.lvwPlaylistItems.Bounds.Width - 4, selItem.Bounds.Y + selItem.Bounds.Height - 5), New Point(Me.lvwPlaylistItems.Bounds.Width - 9, selItem.Bounds.Y + selItem.Bounds.Height), New Point(Me.lvwPlaylistItems.Bounds.Width - 4, selItem.Bounds.Y + selItem.Bounds.Height + 5)})
+                    End Using
                     g.Dispose()
                 Else
                     If playPreviousDragOver IsNot Nothing Then
@@ -229,14 +232,17 @@ Partial Public Class Form1
                         If lvItem.Index = selItem.Index Then
                             e.Effect = DragDropEffects.None
                             selItem.EnsureVisible()
+                            g.Dispose()
                             Exit Sub
                         End If
                     Next
                     ' A line on the row's top edge shows that the items go before it, matching
                     ' mnuBefore in DragDrop.
-                    g.DrawLine(New Pen(c, 2), New Point(selItem.Bounds.X, selItem.Bounds.Y), New Point(selItem.Bounds.X + Me.lvwPlaylistItems.Bounds.Width, selItem.Bounds.Y))
-                    g.FillPolygon(New SolidBrush(c), New Point() {New Point(selItem.Bounds.X, selItem.Bounds.Y - 5), New Point(selItem.Bounds.X + 5, selItem.Bounds.Y), New Point(selItem.Bounds.X, selItem.Bounds.Y + 5)})
-                    g.FillPolygon(New SolidBrush(c), New Point() {New Point(Me.lvwPlaylistItems.Bounds.Width - 4, selItem.Bounds.Y - 5), New Point(Me.lvwPlaylistItems.Bounds.Width - 9, selItem.Bounds.Y), New Point(Me.lvwPlaylistItems.Bounds.Width - 4, selItem.Bounds.Y + 5)})
+                    Using markerPen As New Pen(c, 2), markerBrush As New SolidBrush(c)
+                        g.DrawLine(markerPen, New Point(selItem.Bounds.X, selItem.Bounds.Y), New Point(selItem.Bounds.X + Me.lvwPlaylistItems.Bounds.Width, selItem.Bounds.Y))
+                        g.FillPolygon(markerBrush, New Point() {New Point(selItem.Bounds.X, selItem.Bounds.Y - 5), New Point(selItem.Bounds.X + 5, selItem.Bounds.Y), New Point(selItem.Bounds.X, selItem.Bounds.Y + 5)})
+                        g.FillPolygon(markerBrush, New Point() {New Point(Me.lvwPlaylistItems.Bounds.Width - 4, selItem.Bounds.Y - 5), New Point(Me.lvwPlaylistItems.Bounds.Width - 9, selItem.Bounds.Y), New Point(Me.lvwPlaylistItems.Bounds.Width - 4, selItem.Bounds.Y + 5)})
+                    End Using
                     g.Dispose()
                     selItem.EnsureVisible()
                     e.Effect = DragDropEffects.Move
