@@ -7,6 +7,10 @@ Partial Public Class Form1
         Dim item As ListViewItem = lvwPlays.GetItemAt(p.X, p.Y)
         Dim objects As Object
         Dim pDragOverColor As Color = Color.Red
+        If lvwPlays.SelectedItems.Count = 0 Then
+            e.Effect = DragDropEffects.None
+            Exit Sub
+        End If
         Dim dest As ListViewItem = lvwPlays.SelectedItems(0)
         Dim info As Play = dest.Tag
         'want to drag across other playlists,but not actual playlists
@@ -31,6 +35,7 @@ Partial Public Class Form1
             If Not bounds.Contains(p) Then
                 e.Effect = DragDropEffects.None
                 lvwPlays.Invalidate()
+                g.Dispose()
                 Exit Sub
             End If
             e.Effect = DragDropEffects.Move
@@ -40,10 +45,12 @@ Partial Public Class Form1
             End If
             ' For a drop at the end, the marker goes under the last item's bottom edge.
             item = lvwPlays.Items(lvwPlays.Items.Count - 1)
-            g.DrawLine(New Pen(pDragOverColor, 2), New Point(item.Bounds.X, item.Bounds.Y + item.Bounds.Height), New Point(item.Bounds.X + lvwPlays.Bounds.Width, item.Bounds.Y + item.Bounds.Height))
-            ' Small 5 px arrowheads mark both ends of the insertion line.
-            g.FillPolygon(New SolidBrush(pDragOverColor), New Point() {New Point(item.Bounds.X, item.Bounds.Y + item.Bounds.Height - 5), New Point(item.Bounds.X + 5, item.Bounds.Y + item.Bounds.Height), New Point(item.Bounds.X, item.Bounds.Y + item.Bounds.Height + 5)})
-            g.FillPolygon(New SolidBrush(pDragOverColor), New Point() {New Point(lvwPlays.Bounds.Width - 4, item.Bounds.Y + item.Bounds.Height - 5), New Point(lvwPlays.Bounds.Width - 9, item.Bounds.Y + item.Bounds.Height), New Point(lvwPlays.Bounds.Width - 4, item.Bounds.Y + item.Bounds.Height + 5)})
+            Using dragPen As New Pen(pDragOverColor, 2), dragBrush As New SolidBrush(pDragOverColor)
+                g.DrawLine(dragPen, New Point(item.Bounds.X, item.Bounds.Y + item.Bounds.Height), New Point(item.Bounds.X + lvwPlays.Bounds.Width, item.Bounds.Y + item.Bounds.Height))
+                ' Small 5 px arrowheads mark both ends of the insertion line.
+                g.FillPolygon(dragBrush, New Point() {New Point(item.Bounds.X, item.Bounds.Y + item.Bounds.Height - 5), New Point(item.Bounds.X + 5, item.Bounds.Y + item.Bounds.Height), New Point(item.Bounds.X, item.Bounds.Y + item.Bounds.Height + 5)})
+                g.FillPolygon(dragBrush, New Point() {New Point(lvwPlays.Bounds.Width - 4, item.Bounds.Y + item.Bounds.Height - 5), New Point(lvwPlays.Bounds.Width - 9, item.Bounds.Y + item.Bounds.Height), New Point(lvwPlays.Bounds.Width - 4, item.Bounds.Y + item.Bounds.Height + 5)})
+            End Using
             g.Dispose() 'Release the graphics resources.
             GoTo AfterFinding
         ElseIf playPreviousDragOver Is Nothing Then
@@ -57,6 +64,7 @@ Partial Public Class Form1
             If SelectedItemResults.Index = item.Index Then
                 e.Effect = DragDropEffects.None
                 item.EnsureVisible()
+                g.Dispose()
                 Exit Sub
             End If
         Next
@@ -64,9 +72,11 @@ Partial Public Class Form1
         ' The marker sits on the hovered item's top edge, meaning the drop lands before it. It is
         ' drawn straight onto the control, so it stays until the Invalidate calls above erase it
         ' when the hovered item changes.
-        g.DrawLine(New Pen(pDragOverColor, 2), New Point(item.Bounds.X, item.Bounds.Y), New Point(item.Bounds.X + lvwPlays.Bounds.Width, item.Bounds.Y))
-        g.FillPolygon(New SolidBrush(pDragOverColor), New Point() {New Point(item.Bounds.X, item.Bounds.Y - 5), New Point(item.Bounds.X + 5, item.Bounds.Y), New Point(item.Bounds.X, item.Bounds.Y + 5)})
-        g.FillPolygon(New SolidBrush(pDragOverColor), New Point() {New Point(lvwPlays.Bounds.Width - 4, item.Bounds.Y - 5), New Point(lvwPlays.Bounds.Width - 9, item.Bounds.Y), New Point(lvwPlays.Bounds.Width - 4, item.Bounds.Y + 5)})
+        Using dragPen As New Pen(pDragOverColor, 2), dragBrush As New SolidBrush(pDragOverColor)
+            g.DrawLine(dragPen, New Point(item.Bounds.X, item.Bounds.Y), New Point(item.Bounds.X + lvwPlays.Bounds.Width, item.Bounds.Y))
+            g.FillPolygon(dragBrush, New Point() {New Point(item.Bounds.X, item.Bounds.Y - 5), New Point(item.Bounds.X + 5, item.Bounds.Y), New Point(item.Bounds.X, item.Bounds.Y + 5)})
+            g.FillPolygon(dragBrush, New Point() {New Point(lvwPlays.Bounds.Width - 4, item.Bounds.Y - 5), New Point(lvwPlays.Bounds.Width - 9, item.Bounds.Y), New Point(lvwPlays.Bounds.Width - 4, item.Bounds.Y + 5)})
+        End Using
         g.Dispose() 'Release the graphics resources.
 
         item.EnsureVisible()
@@ -279,8 +289,10 @@ AfterFinding:
         ' Nodes with an original parent path or a deleted date take no drops.
         If CStr(CurrentPlaylist.OriginalParentPath) <> "" Or GetDeletedDate(CurrentPlaylist) <> "" Then
 
-            nodePreviousDragOver.BackColor = Color.Empty
-            nodePreviousDragOver.ForeColor = Color.Empty
+            If nodePreviousDragOver IsNot Nothing Then
+                nodePreviousDragOver.BackColor = Color.Empty
+                nodePreviousDragOver.ForeColor = Color.Empty
+            End If
             e.Effect = DragDropEffects.None
             DragAndDropAutoScroll(p, NodeDragOver)
             Exit Sub
@@ -314,8 +326,10 @@ AfterFinding:
                     ' The Recycle Bin is identified by both its name and its system flag. Plays
                     ' cannot be dropped into it; on other playlists they are always copied.
                     If Playlist.Name = "Recycle Bin" And Playlist.IsSystemPlaylist Then
-                        nodePreviousDragOver.BackColor = Color.Empty
-                        nodePreviousDragOver.ForeColor = Color.Empty
+                        If nodePreviousDragOver IsNot Nothing Then
+                            nodePreviousDragOver.BackColor = Color.Empty
+                            nodePreviousDragOver.ForeColor = Color.Empty
+                        End If
 
                         e.Effect = DragDropEffects.None
 
@@ -338,8 +352,10 @@ AfterFinding:
                     ' again.
                     If GetDeletedDate(mediaItem) <> "" And Playlist.Name = "Recycle Bin" And Playlist.IsSystemPlaylist Then
 
-                        nodePreviousDragOver.BackColor = Color.Empty
-                        nodePreviousDragOver.ForeColor = Color.Empty
+                        If nodePreviousDragOver IsNot Nothing Then
+                            nodePreviousDragOver.BackColor = Color.Empty
+                            nodePreviousDragOver.ForeColor = Color.Empty
+                        End If
                         e.Effect = DragDropEffects.None
                         DragAndDropAutoScroll(p, NodeDragOver)
                         Exit Sub
@@ -350,8 +366,10 @@ AfterFinding:
             ' Dropping onto the currently selected node, where the items were dragged from, is
             ' refused.
             If NodeDragOver.Equals(trvPlaylists.SelectedNode) Then
-                nodePreviousDragOver.BackColor = Color.Empty
-                nodePreviousDragOver.ForeColor = Color.Empty
+                If nodePreviousDragOver IsNot Nothing Then
+                    nodePreviousDragOver.BackColor = Color.Empty
+                    nodePreviousDragOver.ForeColor = Color.Empty
+                End If
 
                 e.Effect = DragDropEffects.None
                 DragAndDropAutoScroll(p, NodeDragOver)
@@ -371,8 +389,10 @@ AfterFinding:
             ' own descendants.
             Do While (Not targetNode.Parent Is Nothing)
                 If targetNode.Parent.Equals(droppedNode) Then
-                    nodePreviousDragOver.BackColor = Color.Empty
-                    nodePreviousDragOver.ForeColor = Color.Empty
+                    If nodePreviousDragOver IsNot Nothing Then
+                        nodePreviousDragOver.BackColor = Color.Empty
+                        nodePreviousDragOver.ForeColor = Color.Empty
+                    End If
                     e.Effect = DragDropEffects.None
                     DragAndDropAutoScroll(p, NodeDragOver)
                     Exit Sub
@@ -387,8 +407,10 @@ AfterFinding:
                 ' Dropping onto the node itself or its current parent would change nothing, so
                 ' both are refused.
                 If NodeDragOver.Equals(droppedNode.Parent) Or NodeDragOver.Equals(droppedNode) Then
-                    nodePreviousDragOver.BackColor = Color.Empty
-                    nodePreviousDragOver.ForeColor = Color.Empty
+                    If nodePreviousDragOver IsNot Nothing Then
+                        nodePreviousDragOver.BackColor = Color.Empty
+                        nodePreviousDragOver.ForeColor = Color.Empty
+                    End If
                     e.Effect = DragDropEffects.None
                     DragAndDropAutoScroll(p, NodeDragOver)
                     trvPlaylists.Refresh()
@@ -411,8 +433,10 @@ AfterFinding:
             ' System playlists cannot be dragged at all, and deleted playlists cannot be
             ' re-dropped into the Recycle Bin.
             If (CStr(GetDeletedDate(droppedPlaylist)) <> "" And Playlist.Name = "Recycle Bin" And Playlist.IsSystemPlaylist) Or isPlaylistDeleted = True Or droppedPlaylist.IsSystemPlaylist = True Then
-                nodePreviousDragOver.BackColor = Color.Empty
-                nodePreviousDragOver.ForeColor = Color.Empty
+                If nodePreviousDragOver IsNot Nothing Then
+                    nodePreviousDragOver.BackColor = Color.Empty
+                    nodePreviousDragOver.ForeColor = Color.Empty
+                End If
 
                 e.Effect = DragDropEffects.None
                 DragAndDropAutoScroll(p, NodeDragOver)
@@ -426,7 +450,7 @@ AfterFinding:
             If (XCoordofCursor) < NodeDragOver.Bounds.Height / 3 Then
                 'can not add into files; do nothing)
 
-                If Not NodeDragOver.Parent.Equals(droppedNode.Parent) Then
+                If NodeDragOver.Parent IsNot droppedNode.Parent Then
                     Exit Sub
                 End If
                 DrawFolderTopPlaceholders(trvPlaylists, NodeDragOver)
@@ -439,7 +463,7 @@ AfterFinding:
                 Exit Sub
             ElseIf (XCoordofCursor) > (2 * NodeDragOver.Bounds.Height) / 3 Then
                 'can not add below files; do nothing 
-                If Not NodeDragOver.Parent.Equals(droppedNode.Parent) Then
+                If NodeDragOver.Parent IsNot droppedNode.Parent Then
                     Exit Sub
                 End If
                 DrawLeafBottomPlaceholders(trvPlaylists, NodeDragOver, droppedNode.Parent)
@@ -455,8 +479,10 @@ AfterFinding:
 
             End If
         Else
-            nodePreviousDragOver.BackColor = Color.Empty
-            nodePreviousDragOver.ForeColor = Color.Empty
+            If nodePreviousDragOver IsNot Nothing Then
+                nodePreviousDragOver.BackColor = Color.Empty
+                nodePreviousDragOver.ForeColor = Color.Empty
+            End If
             e.Effect = DragDropEffects.None
             trvPlaylists.Refresh()
             Exit Sub
