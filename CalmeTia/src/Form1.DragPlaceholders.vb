@@ -25,7 +25,9 @@ Partial Public Class Form1
             g.FillPolygon(IIf(gOldUI, Brushes.Black, Brushes.White), rightTriangle)
 
             Dim rectLineColor As Color = CType(IIf(gOldUI, Color.Black, Color.White), Color)
-            g.DrawLine(New Pen(rectLineColor, 2), New Point(leftPos, NodeOver.Bounds.Bottom), New Point(rightPos, NodeOver.Bounds.Bottom))
+            Using oPen As New Pen(rectLineColor, 2)
+                g.DrawLine(oPen, New Point(leftPos, NodeOver.Bounds.Bottom), New Point(rightPos, NodeOver.Bounds.Bottom))
+            End Using
             g.Dispose()
         Catch ex As Exception
 
@@ -49,7 +51,9 @@ Partial Public Class Form1
             g.FillPolygon(IIf(gOldUI, Brushes.Black, Brushes.White), rightTriangle)
 
             Dim rectLineColor As Color = CType(IIf(gOldUI, Color.Black, Color.White), Color)
-            g.DrawLine(New Pen(rectLineColor, 2), New Point(leftPos, NodeOver.Bounds.Top), New Point(rightPos, NodeOver.Bounds.Top))
+            Using oPen As New Pen(rectLineColor, 2)
+                g.DrawLine(oPen, New Point(leftPos, NodeOver.Bounds.Top), New Point(rightPos, NodeOver.Bounds.Top))
+            End Using
             g.Dispose()
         Catch ex As Exception
 
@@ -119,11 +123,11 @@ Partial Public Class Form1
                 ' parent. The walk stops at ParentID 0 or when a lookup returns Nothing.
                 If oMPLTarget.ParentID.Value <> 0 Then
                     oMPLTemporaryHierarchy = gMPLManager.GetMediaPlaylist(oMPLTarget.ParentID)
-                    oArrListTempHierarchy.Insert(0, oMPLTemporaryHierarchy)
+                    If Not oMPLTemporaryHierarchy Is Nothing Then oArrListTempHierarchy.Insert(0, oMPLTemporaryHierarchy)
                     Do Until oMPLTemporaryHierarchy Is Nothing
                         If oMPLTemporaryHierarchy.ParentID.Value = 0 Then Exit Do
                         oMPLTemporaryHierarchy = gMPLManager.GetMediaPlaylist(oMPLTemporaryHierarchy.ParentID)
-                        oArrListTempHierarchy.Insert(0, oMPLTemporaryHierarchy)
+                        If Not oMPLTemporaryHierarchy Is Nothing Then oArrListTempHierarchy.Insert(0, oMPLTemporaryHierarchy)
                     Loop
                 End If
             End If
@@ -134,7 +138,7 @@ Partial Public Class Form1
             For Each oMPLTemporaryHierarchy In oArrListTempHierarchy
                 For Each oNode As TreeNode In oColNode
                     With oNode
-                        If CType(.Tag, MediaPlayList).MediaItemID = oMPLTemporaryHierarchy.MediaItemID Then
+                        If .Tag.GetType.ToString <> "CalmeTia.MediaOrganizerService.WSMediaItem" AndAlso CType(.Tag, MediaPlayList).MediaItemID = oMPLTemporaryHierarchy.MediaItemID Then
                             .Expand()
                             oColNode = .Nodes
                             Exit For
