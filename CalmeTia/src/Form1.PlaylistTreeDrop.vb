@@ -46,8 +46,8 @@ Partial Public Class Form1
             Dim picItem As ListViewItem
             If selectedItems Is Nothing Then
                 nodeSource = CType(e.Data.GetData("System.Windows.Forms.TreeNode"), TreeNode)
-                ' Dropping a playlist on itself does nothing.
-                If nodeSource.Equals(targetNode) Then
+                ' Dropping a playlist on empty space or on itself does nothing.
+                If targetNode Is Nothing OrElse nodeSource.Equals(targetNode) Then
                     Exit Sub
                 End If
                 Dim m As MediaPlayList = CType(nodeSource.Tag, MediaPlayList)
@@ -357,7 +357,7 @@ Partial Public Class Form1
                     ' Only a move changes the source playlist. movedItem is the last item handled,
                     ' so its parent is the one refreshed, and every selected item is taken to
                     ' share that parent.
-                    If Not (e.KeyState = 8) Then
+                    If Not (e.KeyState = 8) Or somethingChanged Then
                         If somethingChanged Then
                             If Not movedItem Is Nothing Then
                                 movedItem.ParentObject.MediaItems.Refresh()
@@ -421,6 +421,7 @@ Partial Public Class Form1
                         gOVER.DrawString(lscommand, gOVERFont, gOVERBrush, 10, BMOVER.Height - (50))
                         gOVER.Dispose()
                         gOVERBrush.Dispose()
+                        gOVERBrushBlue.Dispose()
                         gOVERFont.Dispose()
                         Dim bmr As Rectangle = Rectangle.Round(BMOVER.GetBounds(unit))
                         ' The pixels are locked as 32bpp ARGB to match the 32 bits per pixel
