@@ -70,8 +70,8 @@ Partial Public Class Form1
                 oPlayList.AppendChild(oClub)
 
                 Dim oVideoType As XmlElement = oXMLDoc.CreateElement("", "VideoType", "")
-                ' This assumes a video type is selected. With none, indexing throws, the empty
-                ' Catch below ends the save, and no file is written.
+                ' This assumes a video type is selected. With none, indexing throws, the
+                ' Catch below ends the save with a message, and no file is written.
                 oVideoType.SetAttribute("value", lvwVideoTypeGSIS.SelectedItems(0).Tag)
                 oPlayList.AppendChild(oVideoType)
 
@@ -224,7 +224,7 @@ Partial Public Class Form1
             End If
             dlg.Dispose()
         Catch oEx As Exception
-
+            NFLMessageBox.Messagebox.Show("Unable to save search parameters." & vbCrLf & vbCrLf & oEx.Message, gAppName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         Finally
             Me.Cursor = Cursors.Arrow
         End Try
@@ -421,7 +421,9 @@ Partial Public Class Form1
             e.Graphics.FillRectangle(Brushes.CornflowerBlue, New Rectangle(e.Bounds.X, e.Bounds.Y, e.Bounds.Width, e.Bounds.Height))
         Else
 
-            e.Graphics.FillRectangle(New SolidBrush(Color.FromArgb(75, 75, 75)), e.Bounds)
+            Using oBrush As New SolidBrush(Color.FromArgb(75, 75, 75))
+                e.Graphics.FillRectangle(oBrush, e.Bounds)
+            End Using
 
         End If
         ' DrawItem can fire with e.Index of -1 on an empty list, and the count check keeps
@@ -473,7 +475,13 @@ Partial Public Class Form1
         End Try
         'Connect to the GameVideo database
 
-        gOSqlConn.Open()
+        Try
+            gOSqlConn.Open()
+        Catch oEx As Exception
+            Me.Cursor = Cursors.Arrow
+            NFLMessageBox.Messagebox.Show("Error connecting to Gamevideo database" & vbCrLf & vbCrLf & oEx.Message, gAppName, MessageBoxButtons.OK, MessageBoxIcon.Error, oEx)
+            Exit Sub
+        End Try
 
         Dim oSQLCmd As New SqlCommand("p_getSeason", gOSqlConn)
         Dim oSQLRdr As SqlDataReader
