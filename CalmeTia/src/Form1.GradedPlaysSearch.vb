@@ -210,24 +210,30 @@ Partial Public Class Form1
             ' point has already exited.
             Dim Comm As System.Data.SqlClient.SqlCommand = Nothing
 
-            Comm = New System.Data.SqlClient.SqlCommand("p_searchGradedPlays", conn)
-            AddParameter(Comm, True, "@Season", SqlDbType.VarChar, 100, GetCommaDelimitedList(lvwSeasonOffSearch))
-            AddParameter(Comm, True, "@SeasonType", SqlDbType.VarChar, 13, cboSeasonTypeOffSearch.SelectedItem.mValue)
-            AddParameter(Comm, True, "@Week", SqlDbType.VarChar, 41, GetCommaDelimitedList(lvwWeekOffSearch))
-            AddParameter(Comm, True, "@PlayType", SqlDbType.VarChar, 20, GetCommaDelimitedList(lvwPlayTypeOffSearch))
-            AddParameter(Comm, True, "@Quarter", SqlDbType.VarChar, 20, GetCommaDelimitedList(lvwQtrOffSearch))
-            AddParameter(Comm, True, "@Down", SqlDbType.VarChar, 10, GetCommaDelimitedList(lvwDownOffSearch))
-            AddParameter(Comm, False, "@ClubId", SqlDbType.Int, 0, cboClubOffSearch.SelectedItem.mValue)
-            AddParameter(Comm, True, "@OfficialPosition", SqlDbType.VarChar, 20, GetCommaDelimitedList(lvwOffPositionOffSearch))
-            AddParameter(Comm, True, "@Official", SqlDbType.VarChar, 2000, GetCommaDelimitedList(lvwOfficialOffSearch))
-            AddParameter(Comm, True, "@FoulCode", SqlDbType.VarChar, 1000, GetCommaDelimitedList(lvwFoulCodeOffSearch))
-            ' Each grading mark is passed as a single "Y" or "N" character.
-            AddParameter(Comm, True, "@CC", SqlDbType.VarChar, 1, IIf(chkCCOffSearch.Checked, "Y", "N"))
-            AddParameter(Comm, True, "@PC", SqlDbType.VarChar, 1, IIf(chkPCOffSearch.Checked, "Y", "N"))
-            AddParameter(Comm, True, "@NC", SqlDbType.VarChar, 1, IIf(chkNCOffSearch.Checked, "Y", "N"))
-            AddParameter(Comm, True, "@IC", SqlDbType.VarChar, 1, IIf(chkICOffSearch.Checked, "Y", "N"))
-            AddParameter(Comm, True, "@IJ", SqlDbType.VarChar, 1, IIf(chkIJOffSearch.Checked, "Y", "N"))
-            AddParameter(Comm, True, "@IM", SqlDbType.VarChar, 1, IIf(chkIMOffSearch.Checked, "Y", "N"))
+            Try
+                Comm = New System.Data.SqlClient.SqlCommand("p_searchGradedPlays", conn)
+                AddParameter(Comm, True, "@Season", SqlDbType.VarChar, 100, GetCommaDelimitedList(lvwSeasonOffSearch))
+                AddParameter(Comm, True, "@SeasonType", SqlDbType.VarChar, 13, cboSeasonTypeOffSearch.SelectedItem.mValue)
+                AddParameter(Comm, True, "@Week", SqlDbType.VarChar, 41, GetCommaDelimitedList(lvwWeekOffSearch))
+                AddParameter(Comm, True, "@PlayType", SqlDbType.VarChar, 20, GetCommaDelimitedList(lvwPlayTypeOffSearch))
+                AddParameter(Comm, True, "@Quarter", SqlDbType.VarChar, 20, GetCommaDelimitedList(lvwQtrOffSearch))
+                AddParameter(Comm, True, "@Down", SqlDbType.VarChar, 10, GetCommaDelimitedList(lvwDownOffSearch))
+                AddParameter(Comm, False, "@ClubId", SqlDbType.Int, 0, cboClubOffSearch.SelectedItem.mValue)
+                AddParameter(Comm, True, "@OfficialPosition", SqlDbType.VarChar, 20, GetCommaDelimitedList(lvwOffPositionOffSearch))
+                AddParameter(Comm, True, "@Official", SqlDbType.VarChar, 2000, GetCommaDelimitedList(lvwOfficialOffSearch))
+                AddParameter(Comm, True, "@FoulCode", SqlDbType.VarChar, 1000, GetCommaDelimitedList(lvwFoulCodeOffSearch))
+                ' Each grading mark is passed as a single "Y" or "N" character.
+                AddParameter(Comm, True, "@CC", SqlDbType.VarChar, 1, IIf(chkCCOffSearch.Checked, "Y", "N"))
+                AddParameter(Comm, True, "@PC", SqlDbType.VarChar, 1, IIf(chkPCOffSearch.Checked, "Y", "N"))
+                AddParameter(Comm, True, "@NC", SqlDbType.VarChar, 1, IIf(chkNCOffSearch.Checked, "Y", "N"))
+                AddParameter(Comm, True, "@IC", SqlDbType.VarChar, 1, IIf(chkICOffSearch.Checked, "Y", "N"))
+                AddParameter(Comm, True, "@IJ", SqlDbType.VarChar, 1, IIf(chkIJOffSearch.Checked, "Y", "N"))
+                AddParameter(Comm, True, "@IM", SqlDbType.VarChar, 1, IIf(chkIMOffSearch.Checked, "Y", "N"))
+            Catch
+                conn.Close()
+                conn.Dispose()
+                Throw
+            End Try
 
             ' 300 seconds is the 5 minutes quoted in the timeout message below. Change both
             ' together.
