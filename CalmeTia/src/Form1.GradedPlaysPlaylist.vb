@@ -127,7 +127,7 @@ Partial Public Class Form1
                     currentPlay.Quarter = IIf(IsDBNull(oReader("Quarter")) = False, oReader("Quarter"), "")
                     currentPlay.ClockTime = IIf(IsDBNull(oReader("ClockTime")) = False, oReader("ClockTime"), "")
                     currentPlay.PossessionTeam = IIf(IsDBNull(oReader("PossessionTeam")) = False, oReader("PossessionTeam"), "")
-                    currentPlay.Down = IIf(IsDBNull(oReader("Down")) = False, oReader("Down"), "")
+                    currentPlay.Down = IIf(IsDBNull(oReader("Down")) = False, oReader("Down"), 0)
                     currentPlay.YardsToGo = IIf(IsDBNull(oReader("YardsToGo")) = False, oReader("YardsToGo"), 0)
                     currentPlay.YardLine = IIf(IsDBNull(oReader("YardLine")) = False, oReader("YardLine"), "")
                     currentPlay.PlayDescription = IIf(IsDBNull(oReader("PlayDescription")) = False, oReader("PlayDescription"), "")
