@@ -84,6 +84,7 @@ Partial Public Class Form1
             ' A player already in the list is ignored, so each player id appears at most once.
             For Each TVP In lstPlayersPP.Items
                 If TVP.mValue.ToString = lookupForm.mLookupGSISPlayerId Then
+                    lookupForm.Dispose()
                     Exit Sub
                 End If
             Next
@@ -150,18 +151,20 @@ Partial Public Class Form1
 
     Private Sub SetTabInfo(ByVal sLeague As String, ByVal sSeason As String, ByVal sSeasonType As String, ByVal sWeek As String, ByVal sGamekey As String)
         cboLeague.Text = sLeague
-        mAppLoading = True
         ' If any of season, season type or week is empty, only the league is set and the tab is
         ' not switched.
         If sSeason <> "" And sSeasonType <> "" And sWeek <> "" Then
+            mAppLoading = True
             If cboSeason.Items.IndexOf(sSeason) <> -1 Then
                 cboSeason.Text = sSeason
             Else
+                mAppLoading = False
                 Throw New Exception("Check your video paths under 'File->Manage Video Paths' to make sure you have access to " & sSeason & " " & sSeasonType & " " & sWeek & " video.")
             End If
             If cboSeasonType.Items.IndexOf(sSeasonType) <> -1 Then
                 cboSeasonType.Text = sSeasonType
             Else
+                mAppLoading = False
                 Throw New Exception("Check your video paths under 'File->Manage Video Paths' to make sure you have access to " & sSeason & " " & sSeasonType & " " & sWeek & " video.")
             End If
             If cboWeek.Items.IndexOf(sWeek) <> -1 Then
@@ -572,6 +575,7 @@ Partial Public Class Form1
 
         Try
             If aggColumns.Items.Count = 0 Then
+                g.Dispose()
                 Exit Sub
             End If
 
@@ -586,11 +590,15 @@ Partial Public Class Form1
             ' the top edge of the target item.
             If moveToIndex = (ListBox.NoMatches) Then
                 moveToBounds = aggColumns.GetItemRectangle(aggColumns.Items.Count - 1)
-                g.DrawLine(New Pen(myPen, 1), New Point(moveToBounds.X, moveToBounds.Y + moveToBounds.Height), New Point(moveToBounds.X + moveToBounds.Width, moveToBounds.Y + moveToBounds.Height))
+                Using linePen As New Pen(myPen, 1)
+                    g.DrawLine(linePen, New Point(moveToBounds.X, moveToBounds.Y + moveToBounds.Height), New Point(moveToBounds.X + moveToBounds.Width, moveToBounds.Y + moveToBounds.Height))
+                End Using
                 g.Dispose()
             Else
                 moveToBounds = aggColumns.GetItemRectangle(moveToIndex)
-                g.DrawLine(New Pen(myPen, 1), New Point(moveToBounds.X, moveToBounds.Y), New Point(moveToBounds.X + moveToBounds.Width, moveToBounds.Y))
+                Using linePen As New Pen(myPen, 1)
+                    g.DrawLine(linePen, New Point(moveToBounds.X, moveToBounds.Y), New Point(moveToBounds.X + moveToBounds.Width, moveToBounds.Y))
+                End Using
                 g.Dispose()
             End If
             e.Effect = DragDropEffects.Move
