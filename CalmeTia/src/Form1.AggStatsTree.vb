@@ -283,8 +283,6 @@ Partial Public Class Form1
             VideoPlay(gGetAction("Play").FuncParam)
             Cursor = Cursors.Arrow
 
-            ToolTip1.SetToolTip(lblBottomText, lblBottomText.Text)
-
             Try
                 ' An out-of-range clip index is ignored, and the bottom text stays empty.
                 Dim y As VideoClip = x.VideoClips(curVideoClipIndex)
@@ -292,6 +290,8 @@ Partial Public Class Form1
                 mPresentationMode.SetBottomText(lblBottomText.Text)
             Catch ex As Exception
             End Try
+
+            ToolTip1.SetToolTip(lblBottomText, lblBottomText.Text)
 
         Catch ex As Exception
             MessageBox.Show("Error playing video of selected play." & vbCrLf & vbCrLf & ex.Message, gAppName, , MessageBoxIcon.Warning, ex)
@@ -459,13 +459,15 @@ Partial Public Class Form1
             End If
 
             Try
-                Dim Z As VideoClip = x.VideoClips(curVideoClipIndex)
+                Dim Z As VideoClip = CType(trvAggStats.SelectedNode.Tag, Play).VideoClips(curVideoClipIndex)
                 lblBottomText.Text = Z.Annotations
                 mPresentationMode.SetBottomText(lblBottomText.Text)
             Catch ex As Exception
             End Try
 
         Catch ex As Exception
+            Cursor = Cursors.Arrow
+            MessageBox.Show("Error playing video of selected play." & vbCrLf & vbCrLf & ex.Message, gAppName, , MessageBoxIcon.Warning, ex)
         End Try
     End Sub
 
