@@ -143,6 +143,9 @@ Partial Public Class Form1
         End If
       End If
     Catch ex As Exception
+      If m.Msg = WM_DEVICECHANGE Or m.Msg = WM_COPYDATA Then
+        SYRITRAMessageBox.Messagebox.Show(ex.Message, gAppName, SYRITRAMessageBox.Messagebox.MessageBoxButtons.OK, MessageBoxIcon.Exclamation, "", SYRITRAMessageBox.Messagebox.MsgBoxStyle.DefaultButton1, Me)
+      End If
     End Try
   End Sub
 
