@@ -186,6 +186,7 @@ Partial Public Class Form1
 
                         oGraphics.Dispose()
                         oSolidBrush.Dispose()
+                        oSolidBrushName.Dispose()
                         oFont.Dispose()
 
                         ' Lock the bitmap's bits.
