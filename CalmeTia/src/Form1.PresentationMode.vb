@@ -88,6 +88,7 @@ Partial Public Class Form1
             ' leaves the Recycle Bin.
             cMnuNewPlaylist.Enabled = True
             cMnuImportVendorDisk.Enabled = True
+            cMnuExtractPlaylistVideo.Enabled = True
         End If
 
     End Sub
@@ -99,6 +100,8 @@ Partial Public Class Form1
     Private Sub cMnuDelMediaItem_Opening(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cMnuDelMediaItem.Opening
 
         Dim oMediaPlayList As MediaPlayList = trvPlaylists.SelectedNode.Tag
+
+        cMnuExtractVideoClipsMediaItem.Enabled = True
 
         ' Do not enable extract video for playlist under recycle bin
         If oMediaPlayList.OriginalParentPath <> "" _
