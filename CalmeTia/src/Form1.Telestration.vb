@@ -69,8 +69,9 @@ Partial Public Class Form1
 #Region "Menu Bar Options 1 of 2"
 
     Private Sub mnuPreferences_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPreferences.Click
+        Dim formPreferences As frmPreferences = Nothing
         Try
-            Dim formPreferences As New frmPreferences
+            formPreferences = New frmPreferences
 
             Application.DoEvents()
             ShowCursor()
@@ -123,6 +124,10 @@ Partial Public Class Form1
             ' A form shown with ShowDialog is not disposed when it closes, so it is disposed here.
             formPreferences.Dispose()
         Catch ex As Exception
+            If formPreferences IsNot Nothing Then
+                formPreferences.Dispose()
+            End If
+            NFLMessageBox.Messagebox.Show("Error applying preferences." + vbCrLf + vbCrLf + ex.Message, gAppName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, ex)
         End Try
     End Sub
 
