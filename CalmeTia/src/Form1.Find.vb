@@ -156,6 +156,20 @@ Partial Public Class Form1
         End Try
     End Function
 
+    Private Function playAnnotationsContainText(olvwItem As ListViewItem, searchText As String) As Boolean
+        Try
+            Dim oPlay As Play = olvwItem.Tag
+            For Each oVidClip As VideoClip In oPlay.VideoClips
+                If UCase(oVidClip.Annotations) Like "*" & UCase(Replace(searchText, " ", "*")) & "*" Then
+                    Return True
+                End If
+            Next
+        Catch ex As Exception
+
+        End Try
+        Return False
+    End Function
+
     Private Function mediaItemContainsText(olvwItem As ListViewItem, searchText As String) As Boolean
         Dim bFound As Boolean
 
@@ -244,8 +258,8 @@ Partial Public Class Form1
                 For iNewPlayIndex = iCurPlayIndex - 1 To 0 Step -1
                     olvwItem = lvwPlays.Items.Item(iNewPlayIndex)
                     If playContainsText(olvwItem, txtMenuFind.Text) Then
-                        ' A play matched only through clip annotations is not in arrMenuFindPlays,
-                        ' so IndexOf returns -1 and the status reads "0 of N".
+                        ' The position comes from arrMenuFindPlays, which also holds plays matched
+                        ' only through clip annotations.
                         lblFindStatus.Text = arrMenuFindPlays.IndexOf(olvwItem.Index) + 1 & " of " & arrMenuFindPlays.Count
                         If btnCloudDownloadManager.Visible Then
                             btnCloudDownloadManager.Location = New Point(lblFindStatus.Location.X + lblFindStatus.Width + 4, lblFindStatus.Location.Y)
@@ -285,16 +299,17 @@ Partial Public Class Form1
                     txtMenuFind_TextChanged(sender, e)
                 End If
                 If lvwPlaylistItems.SelectedItems.Count = 0 Then
-                    iCurPlayIndex = 0
+                    iCurPlayIndex = -1
                 Else
                     iCurPlayIndex = lvwPlaylistItems.SelectedItems.Item(0).Index
                 End If
-                ' With no selection the start is 0 and this pass begins at 1, so item 0 is only
-                ' reached in the wrap pass below.
                 For iNewPlayIndex = iCurPlayIndex + 1 To lvwPlaylistItems.Items.Count - 1
                     olvwItem = lvwPlaylistItems.Items.Item(iNewPlayIndex)
                     If mediaItemContainsText(olvwItem, txtMenuFind.Text) Then
                         lblFindStatus.Text = arrMenuFindPlaylists.IndexOf(olvwItem.Index) + 1 & " of " & arrMenuFindPlaylists.Count
+                        If btnCloudDownloadManager.Visible Then
+                            btnCloudDownloadManager.Location = New Point(lblFindStatus.Location.X + lblFindStatus.Width + 4, lblFindStatus.Location.Y)
+                        End If
                         Exit Sub
                     End If
                 Next
@@ -303,6 +318,9 @@ Partial Public Class Form1
                     olvwItem = lvwPlaylistItems.Items.Item(iNewPlayIndex)
                     If mediaItemContainsText(olvwItem, txtMenuFind.Text) Then
                         lblFindStatus.Text = arrMenuFindPlaylists.IndexOf(olvwItem.Index) + 1 & " of " & arrMenuFindPlaylists.Count
+                        If btnCloudDownloadManager.Visible Then
+                            btnCloudDownloadManager.Location = New Point(lblFindStatus.Location.X + lblFindStatus.Width + 4, lblFindStatus.Location.Y)
+                        End If
                         Exit Sub
                     End If
                 Next
@@ -313,7 +331,7 @@ Partial Public Class Form1
                 End If
                 VideoStill()
                 If lvwPlays.SelectedItems.Count = 0 Then
-                    iCurPlayIndex = 0
+                    iCurPlayIndex = -1
                 Else
                     iCurPlayIndex = lvwPlays.SelectedItems.Item(0).Index
                 End If
@@ -321,6 +339,9 @@ Partial Public Class Form1
                     olvwItem = lvwPlays.Items.Item(iNewPlayIndex)
                     If playContainsText(olvwItem, txtMenuFind.Text) Then
                         lblFindStatus.Text = arrMenuFindPlays.IndexOf(olvwItem.Index) + 1 & " of " & arrMenuFindPlays.Count
+                        If btnCloudDownloadManager.Visible Then
+                            btnCloudDownloadManager.Location = New Point(lblFindStatus.Location.X + lblFindStatus.Width + 4, lblFindStatus.Location.Y)
+                        End If
                         Exit Sub
                     End If
                 Next
@@ -329,6 +350,9 @@ Partial Public Class Form1
                     olvwItem = lvwPlays.Items.Item(iNewPlayIndex)
                     If playContainsText(olvwItem, txtMenuFind.Text) Then
                         lblFindStatus.Text = arrMenuFindPlays.IndexOf(olvwItem.Index) + 1 & " of " & arrMenuFindPlays.Count
+                        If btnCloudDownloadManager.Visible Then
+                            btnCloudDownloadManager.Location = New Point(lblFindStatus.Location.X + lblFindStatus.Width + 4, lblFindStatus.Location.Y)
+                        End If
                         Exit Sub
                     End If
                 Next
@@ -393,6 +417,7 @@ Partial Public Class Form1
 
     Private Sub txtMenuFind_TextChanged(sender As Object, e As EventArgs) Handles txtMenuFind.TextChanged
         Dim iIndex As Int32
+        Dim bRowFound As Boolean
         ' With Int16, more than 32,767 matching fields overflows. The exception is swallowed, the
         ' arrays are left partly filled and the label keeps its old text.
         Dim iResultCount As Int16
@@ -425,11 +450,11 @@ Partial Public Class Form1
 
                             For Each oField As ListViewItem.ListViewSubItem In .SubItems
                                 If fieldContainsText(oField.Text, txtMenuFind.Text) Then
-                                    ' This counts matching columns, not rows. A row that matches
-                                    ' in two columns adds its index twice, so "found" and the "of
-                                    ' N" total both count it twice.
+                                    ' This counts matching rows, not columns. The first matching
+                                    ' column adds the row and ends the scan of that row.
                                     iResultCount += 1
                                     arrMenuFindPlaylists.Add(.Index)
+                                    Exit For
                                 End If
                             Next
                         End With
@@ -437,13 +462,20 @@ Partial Public Class Form1
                 Else
                     For iIndex = 0 To lvwPlays.Items.Count - 1
                         With lvwPlays.Items.Item(iIndex)
-
+                            bRowFound = False
                             For Each oField As ListViewItem.ListViewSubItem In .SubItems
                                 If fieldContainsText(oField.Text, txtMenuFind.Text) Then
-                                    iResultCount += 1
-                                    arrMenuFindPlays.Add(.Index)
+                                    bRowFound = True
+                                    Exit For
                                 End If
                             Next
+                            If Not bRowFound Then
+                                bRowFound = playAnnotationsContainText(lvwPlays.Items.Item(iIndex), txtMenuFind.Text)
+                            End If
+                            If bRowFound Then
+                                iResultCount += 1
+                                arrMenuFindPlays.Add(.Index)
+                            End If
                         End With
                     Next
                 End If
