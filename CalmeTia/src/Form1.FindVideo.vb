@@ -69,7 +69,7 @@ Partial Public Class Form1
                 Throw
             End Try
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
@@ -390,7 +390,7 @@ Partial Public Class Form1
                 Dim MediaNode As XmlNode = ANFLDocument.SelectNodes("NFLGameVideo/Game/Media[contains(@ID, 'TVBroadcast')]").Item(0)
                 If Not MediaNode Is Nothing Then
                     If MediaNode.Attributes("FramesPerSecond").Value <> "" Then
-                        FPS = CDbl(MediaNode.Attributes("FramesPerSecond").Value)
+                        FPS = Double.Parse(MediaNode.Attributes("FramesPerSecond").Value, System.Globalization.CultureInfo.InvariantCulture)
                     End If
                 End If
 
@@ -404,7 +404,7 @@ Partial Public Class Form1
                 If gLocatorGames.GetGame(oPlay.Gamekey) Is Nothing Then
                     'Lookup location of each Media ID
                     'Each gamekey needs to be located only once and path is stored in locator
-                    oLocatorGame = gLocatorGames.AddGame(oPlay.Gamekey)
+                    Dim oMediaItems As New System.Collections.Generic.List(Of String())
                     sSubbedRelPath = oPlay.League & "\" & oPlay.Season & "\" & oPlay.SeasonType & "\" & oPlay.Week & "\" & oPlay.HomeClubName & " vs " & oPlay.VisitClubName
                     For Each MediaNode In LocatorNodes
                         sLocatorFullPath = MediaNode.ChildNodes(0).Attributes.GetNamedItem("FileName").Value
@@ -417,7 +417,11 @@ Partial Public Class Form1
                             sBannerLocator = System.IO.Path.Combine(sSubbedRelPath, sVideoFileName)
                             sLocatorRelPath = System.IO.Path.Combine(oPlay.League & "\" & oPlay.Season & "\" & oPlay.SeasonType & "\" & oPlay.Week, sVideoFileName)
                         End If
-                        oLocatorGame.LocatorMediaItems.AddMediaItem(MediaNode.Attributes.GetNamedItem("ID").Value, sVideoFileName, sBannerLocator, sLocatorRelPath)
+                        oMediaItems.Add(New String() {MediaNode.Attributes.GetNamedItem("ID").Value, sVideoFileName, sBannerLocator, sLocatorRelPath})
+                    Next
+                    oLocatorGame = gLocatorGames.AddGame(oPlay.Gamekey)
+                    For Each sItem As String() In oMediaItems
+                        oLocatorGame.LocatorMediaItems.AddMediaItem(sItem(0), sItem(1), sItem(2), sItem(3))
                     Next
                     oLocatorGame.LocatorMediaItems.LocateMedia()
                 End If
