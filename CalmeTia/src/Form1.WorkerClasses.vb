@@ -47,7 +47,7 @@ Partial Public Class Form1
             For Each oVideoClip As VideoClip In oVideoClips
                 Dim oLocatorMediaItem As LocatorMediaItem
                 'See if there is a locatorMediaItemId
-                If oVideoClip.LocationMediaItemID Is Nothing Then
+                If oVideoClip.LocationMediaItemID Is Nothing OrElse oLocatorGame Is Nothing Then
                 Else
                     'find locatorMediaItem Object ... and the full path if it exists. 
                     oLocatorMediaItem = oLocatorGame.LocatorMediaItems.GetMediaItem(oVideoClip.LocationMediaItemID)
@@ -334,7 +334,7 @@ Partial Public Class Form1
                                 If oLocatorGame Is Nothing Then
 
                                 Else
-                                    If oLocatorGame.SearchedForNetworkIndividualClips = False Then
+                                    If oLocatorGame.NetworkIndividualClipsExist = False Then
                                         oLocatorGame.SearchedForNetworkIndividualClips = True
                                         oLocatorGame.NetworkIndividualClipsExist = True
                                     End If
@@ -488,6 +488,8 @@ Partial Public Class Form1
                     connectToDB(oPlay.League.ToString, True)
                 End If
             Catch ex As Exception
+                bError = True
+                RaiseEvent ErrorGetPlayGSISData()
                 Return False
 
             End Try
