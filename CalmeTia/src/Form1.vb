@@ -520,16 +520,16 @@ Partial Public Class Form1
     ''' They stay joined until a matching call passes zero. The call fails, returning zero, when
     ''' both ids name the same thread or either thread has no message queue.
     ''' </summary>
-    Public Declare Function AttachThreadInput Lib "user32" (ByVal idAttach As Long, ByVal idAttachTo As Long, ByVal fAttach As Long) As Long
+    Public Declare Function AttachThreadInput Lib "user32" (ByVal idAttach As Integer, ByVal idAttachTo As Integer, ByVal fAttach As Integer) As Integer
     ''' <summary>
     ''' The return value is the id of the thread that created the window, which is the kind of id
     ''' AttachThreadInput takes. Zero means the handle did not name a window.
     ''' </summary>
-    Public Declare Function GetWindowThreadProcessId Lib "user32" (ByVal hwnd As Long, ByVal lpdwProcessId As Long) As Long
+    Public Declare Function GetWindowThreadProcessId Lib "user32" (ByVal hwnd As IntPtr, ByVal lpdwProcessId As IntPtr) As Integer
     ''' <summary>
     ''' Returns zero when no window is in the foreground, for example while activation is changing.
     ''' Check for zero before using the result as a window handle.
     ''' </summary>
-    Public Declare Function GetForegroundWindow Lib "user32" () As Long
+    Public Declare Function GetForegroundWindow Lib "user32" () As IntPtr
 
 End Class
