@@ -34,11 +34,13 @@ Module FormExtensions
                 Next
             Next
         Else
-            ' Only direct children are yielded here. Controls nested deeper than this level are
-            ' not returned.
+            ' Each child is yielded, then the controls nested under it.
             For Each controlArg In parentControl.Controls
                 Dim subControl As Control = controlArg
                 Yield subControl
+                For Each ctrl In GetAllControls(subControl)
+                    Yield ctrl
+                Next
             Next
 
         End If
