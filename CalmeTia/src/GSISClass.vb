@@ -163,8 +163,8 @@ Public Class GSISClass
             If Not String.IsNullOrEmpty(sXML) Then
                 mXmlDoc.LoadXml(sXML)
 
+                oNode = mXmlDoc.SelectSingleNode("GSISPlayByPlay/Game")
                 If Not Game.AdjustForDST Or Game.GMTOffset = 0 Then
-                    oNode = mXmlDoc.SelectSingleNode("GSISPlayByPlay/Game")
                     If oNode.Attributes("AdjustForDST").Value <> "" Then
                         Game.AdjustForDST = Convert.ToBoolean(oNode.Attributes("AdjustForDST").Value)
                     End If
