@@ -80,14 +80,16 @@ Public Class ListViewExtended
             Select Case m.Msg
                 Case WM_PAINT
                     Dim hDC As IntPtr = GetWindowDC(m.HWnd)
-                    Dim g As Graphics = Graphics.FromHdc(hDC)
-                    Dim pen As New Pen(Color.Gray, 1)
-                    Dim rec As Rectangle = ClientRectangle
-                    rec.Width += 1
-                    rec.Height += 1
-                    g.DrawRectangle(pen, rec)
-                    ReleaseDC(m.HWnd, hDC)
-                    g.Dispose()
+                    Try
+                        Using g As Graphics = Graphics.FromHdc(hDC), pen As New Pen(Color.Gray, 1)
+                            Dim rec As Rectangle = ClientRectangle
+                            rec.Width += 1
+                            rec.Height += 1
+                            g.DrawRectangle(pen, rec)
+                        End Using
+                    Finally
+                        ReleaseDC(m.HWnd, hDC)
+                    End Try
             End Select
         Catch ex As Exception
 
@@ -101,7 +103,9 @@ Public Class ListViewExtended
     Private Sub ListViewWinMessages_DrawColumnHeader(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DrawListViewColumnHeaderEventArgs) Handles Me.DrawColumnHeader
         Dim g As Graphics = e.Graphics
 
-        g.FillRectangle(New SolidBrush(Color.FromArgb(75, 75, 75)), e.Bounds)
+        Using headerBrush As New SolidBrush(Color.FromArgb(75, 75, 75))
+            g.FillRectangle(headerBrush, e.Bounds)
+        End Using
         g.DrawRectangle(Pens.DimGray, New Rectangle(e.Bounds.X, e.Bounds.Y, e.Bounds.Width, e.Bounds.Height - 1))
 
         Dim stringFormat As New StringFormat
@@ -109,6 +113,7 @@ Public Class ListViewExtended
         Using headerFont As Font = New Font("Tahoma", 11, FontStyle.Regular)
             e.Graphics.DrawString(e.Header.Text, headerFont, Brushes.White, New Point(e.Bounds.X + 5, e.Bounds.Height / 4 - 2), stringFormat)
         End Using
+        stringFormat.Dispose()
 
     End Sub
 
@@ -136,9 +141,14 @@ Public Class ListViewExtended
             Else
                 brs = New Drawing2D.LinearGradientBrush(New Rectangle(e.Bounds.X, e.Bounds.Y, e.Bounds.Width, e.Bounds.Height), Color.Green, Color.White, 270, True)
             End If
-            e.Graphics.FillRectangle(brs, e.Bounds.X + 1, e.Bounds.Y + 2, sngWidth, e.Bounds.Height - 3)
+            Try
+                e.Graphics.FillRectangle(brs, e.Bounds.X + 1, e.Bounds.Y + 2, sngWidth, e.Bounds.Height - 3)
+            Finally
+                brs.Dispose()
+            End Try
             e.Graphics.DrawString(e.SubItem.Text & " %", Me.Font, Brushes.Black, e.Bounds.X + e.Bounds.Width / 2, e.Bounds.Y + 3, stringFormat)
             e.Graphics.DrawRectangle(Pens.LightGray, e.Bounds.X, e.Bounds.Y + 1, e.Bounds.Width - 1, e.Bounds.Height - 2)
+            stringFormat.Dispose()
 
         Else
             e.DrawDefault = True
