@@ -70,6 +70,7 @@ Public Class ListViewNoFlicker
                     rec.Width = rec.Width + 1
                     rec.Height = rec.Height + 1
                     g.DrawRectangle(p, rec)
+                    p.Dispose()
 
                     'Releases the device context (DC) 
                     ReleaseDC(m.HWnd, RC)
@@ -102,7 +103,9 @@ Public Class ListViewNoFlicker
             ' create a graphics object to draw
             Dim myg As Graphics = e.Graphics
             'draw the button background
-            myg.FillRectangle(New SolidBrush(Color.FromArgb(75, 75, 75)), e.Bounds)
+            Using headerBrush As New SolidBrush(Color.FromArgb(75, 75, 75))
+                myg.FillRectangle(headerBrush, e.Bounds)
+            End Using
 
 
             ' draw borders
@@ -131,6 +134,7 @@ Public Class ListViewNoFlicker
 
         Finally
             ' this is where we clean up the extra font-object.
+            myformat.Dispose()
             myfont.Dispose()
         End Try
     End Sub
