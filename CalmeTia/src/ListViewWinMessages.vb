@@ -76,6 +76,7 @@ Public Class ListViewWinMessages
                     rec.Width = rec.Width + 1
                     rec.Height = rec.Height + 1
                     g.DrawRectangle(p, rec)
+                    p.Dispose()
 
                     'Releases the device context (DC) 
                     ReleaseDC(m.HWnd, RC)
@@ -123,6 +124,8 @@ Public Class ListViewWinMessages
 
         End Try
 
+        MyBase.OnEnabledChanged(e)
+
     End Sub
 
     ''' <summary>
@@ -164,7 +167,9 @@ Public Class ListViewWinMessages
 
         Dim myg As Graphics = e.Graphics
         'draw the button background
-        myg.FillRectangle(New SolidBrush(Color.FromArgb(75, 75, 75)), e.Bounds)
+        Using bgBrush As New SolidBrush(Color.FromArgb(75, 75, 75))
+            myg.FillRectangle(bgBrush, e.Bounds)
+        End Using
 
         ' draw borders
         myg.DrawRectangle(Pens.DimGray, New Rectangle(e.Bounds.X, _
@@ -186,6 +191,7 @@ Public Class ListViewWinMessages
 
         Finally
             myfont.Dispose()
+            myformat.Dispose()
         End Try
 
     End Sub
