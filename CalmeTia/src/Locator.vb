@@ -244,7 +244,7 @@ Public Class LocatorMediaItem
 
                 If (GetFile(oVideoPath, RelativePath)) Then Exit For
 
-                If (GetFile(oVideoPath, RelativePathWeek)) Then
+                If (RelativePathWeek <> "" AndAlso GetFile(oVideoPath, RelativePathWeek)) Then
                     ' After a week-folder hit, RelativePath is overwritten, so later searches try
                     ' that folder first.
                     RelativePath = RelativePathWeek
