@@ -18,9 +18,11 @@ Public Class MediaOrganizerServiceClientFactory
     ''' </summary>
     Public Shared Sub CloseClient()
         If client IsNot Nothing Then
-            client.Abort()
-
-            client.Close()
+            Try
+                client.Close()
+            Catch
+                client.Abort()
+            End Try
 
             client = Nothing
         End If
@@ -55,6 +57,7 @@ Public Class MediaOrganizerServiceClientFactory
             If TryLogin(client, doit) Then Exit For
 
             'Replace the client
+            client.Abort()
             client = Nothing
             ' A client whose Open failed is faulted and cannot be reopened, so each retry needs a
             ' fresh client and a fresh credential dialog bound to it.
@@ -66,6 +69,8 @@ Public Class MediaOrganizerServiceClientFactory
 
             If i = 1 Then doit = True
         Next
+
+        gCloudusername = client.ClientCredentials.UserName.UserName
 
         Return TryCast(CType(client.ChannelFactory.CreateChannel(), IClientChannel), MediaOrganizerService.IMediaOrganizerService)
 
