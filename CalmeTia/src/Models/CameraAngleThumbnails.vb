@@ -142,7 +142,7 @@ Class CameraAngleThumbnails
                     Exit Do
                 End If
             End If
-        Loop While index <> 0
+        Loop While index > 0
 
         Return result
     End Function
