@@ -75,11 +75,13 @@ Namespace Models
                                 Exit For
                             End If
                         Next
-                        ' Drops the trailing comma left by the loop above.
-                        sGamekeys = Microsoft.VisualBasic.Left(sGamekeys, sGamekeys.Length - 1)
-                        sPlayIds = Microsoft.VisualBasic.Left(sPlayIds, sPlayIds.Length - 1)
-                        bFetched = GetPlayGSISDataMultiplegames(arrPlays, Playstemp.League, sGamekeys, sPlayIds, _
-                                                                bError, bGetPlayDescription)
+                        If arrPlays.Count > 0 Then
+                            ' Drops the trailing comma left by the loop above.
+                            sGamekeys = Microsoft.VisualBasic.Left(sGamekeys, sGamekeys.Length - 1)
+                            sPlayIds = Microsoft.VisualBasic.Left(sPlayIds, sPlayIds.Length - 1)
+                            bFetched = GetPlayGSISDataMultiplegames(arrPlays, Playstemp.League, sGamekeys, sPlayIds, _
+                                                                    bError, bGetPlayDescription)
+                        End If
                         ' Returning here still runs Finally, so bWorking is cleared and
                         ' FinishedGettingGSISData is raised.
                         If bError Then
@@ -118,6 +120,7 @@ Namespace Models
                         sGamekeys = ""
                         sPlayIds = ""
                         arrPlays.Clear()
+                        Playstemp = Nothing
                     End While
                 End If
             Catch ex As Exception
@@ -157,9 +160,9 @@ Namespace Models
                         If index > 0 AndAlso index Mod 150 = 0 Then
                             sGamekeys = Microsoft.VisualBasic.Left(sGamekeys, sGamekeys.Length - 1)
                             sPlayIds = Microsoft.VisualBasic.Left(sPlayIds, sPlayIds.Length - 1)
-                            ' The league comes from the play that opens the next batch. It is kept
-                            ' in sbFetched for the final batch.
-                            bFetched = GetPlayGSISDataMultiplegames(arrPlays, olvwitemtemp.League, sGamekeys, sPlayIds, _
+                            ' The league comes from the play that opens this batch. The next
+                            ' batch's league is kept in sbFetched for the final batch.
+                            bFetched = GetPlayGSISDataMultiplegames(arrPlays, CType(arrPlays(0), Play).League, sGamekeys, sPlayIds, _
                                                                     bError, bGetPlayDescription)
                             sbFetched = olvwitemtemp.League
                             If bError Then
@@ -233,13 +236,20 @@ Namespace Models
         ''' not every play matched.
         ''' </summary>
         Friend Function GetPlayGSISDataMultiplegames(ByRef arrPlays As ArrayList, sLeague As String, ByRef sGames As String, ByRef sPlays As String, ByRef bError As Boolean, bGetPlayDescription As Boolean) As Boolean
-            Dim col As PlayCollection = PlayCollection.GetPlaysMultipleGames(sLeague, sGames, sPlays)
+            Dim col As PlayCollection
+            Try
+                col = PlayCollection.GetPlaysMultipleGames(sLeague, sGames, sPlays)
+            Catch ex As Exception
+                bError = True
+                Return False
+            End Try
             Dim index As Integer = 0
             If col.Count > 0 Then
                 Dim tempPlay As Play
                 Dim previousitemIndex As Integer = -1
 
                 For Each Play As Play In col
+                    tempPlay = Nothing
                     Try
 
 
@@ -261,6 +271,7 @@ Namespace Models
 
                     End Try
 
+                    If tempPlay Is Nothing Then Continue For
                     tempPlay.Season = Play.Season
                     tempPlay.SeasonType = Play.SeasonType
                     tempPlay.Week = Play.Week
@@ -307,8 +318,8 @@ Namespace Models
 
             Dim col As PlayCollection = PlayCollection.GetPlays(oPlay.League, oPlay.Gamekey, oPlay.PlayId)
             Try
-                Dim foundPlay As Play = col.First
                 If col.Count > 0 Then
+                    Dim foundPlay As Play = col.First
                     oPlay.Season = foundPlay.Season
                     oPlay.SeasonType = foundPlay.SeasonType
                     oPlay.Week = foundPlay.Week
