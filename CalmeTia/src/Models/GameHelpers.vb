@@ -126,7 +126,7 @@ Public Class GameHelpers
             If gNode.GetNamedItem("StartTime") IsNot Nothing Then game.GameStartTime = gNode.GetNamedItem("StartTime").Value
             If gNode.GetNamedItem("StartTimeET") IsNot Nothing Then game.GameStartTimeET = gNode.GetNamedItem("StartTimeET").Value
 
-            If gNode.GetNamedItem("GameDate").Value IsNot Nothing Then
+            If gNode.GetNamedItem("GameDate") IsNot Nothing Then
                 game.GameDate = gNode.GetNamedItem("GameDate").Value
             End If
 
