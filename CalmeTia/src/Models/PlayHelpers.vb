@@ -146,11 +146,11 @@ Public Class PlayHelpers
                     ' Encoded frame numbers are used when that array is non-empty. The display
                     ' numbers are tried only when the encoded array is empty or the index is past
                     ' its length.
-                    If (keyFrameNumbersEncoded.Length <> 0 And index <= keyFrameNumbersEncoded.Length) Then
+                    If (keyFrameNumbersEncoded.Length <> 0 And index < keyFrameNumbersEncoded.Length) Then
 
                         videoClip.MarkIn = keyFrameNumbersEncoded(index)
 
-                    ElseIf (keyFrameNumbersDisplay.Length <> 0 And index <= keyFrameNumbersDisplay.Length) Then
+                    ElseIf (keyFrameNumbersDisplay.Length <> 0 And index < keyFrameNumbersDisplay.Length) Then
 
                         videoClip.MarkIn = keyFrameNumbersDisplay(index)
 
@@ -273,7 +273,7 @@ Public Class PlayHelpers
         ' loads skip the Media nodes entirely, so playPerspective then stays "PlayTypeHome".
         If (gLocatorGames.GetGame(game.GameKey) Is Nothing) Then
 
-            group = gLocatorGames.AddGame(game.GameKey)
+            group = New LocatorGame(game.GameKey)
 
             'Add XML file path for the game: don't use KeyFrame offset value now that we have PTS.
             group.XMLPath = game.GameFileName
@@ -286,10 +286,9 @@ Public Class PlayHelpers
             For Each mediaNode In mediaNodes
 
                 ' framesPerSecond is not reset for each node, so a blank value inherits the
-                ' previous Media node's rate, starting from 29.97. Non-numeric text throws on the
-                ' implicit conversion.
+                ' previous Media node's rate, starting from 29.97. Non-numeric text throws.
                 If (mediaNode.Attributes("FramesPerSecond").Value <> "") Then
-                    framesPerSecond = mediaNode.Attributes("FramesPerSecond").Value
+                    framesPerSecond = Double.Parse(mediaNode.Attributes("FramesPerSecond").Value, System.Globalization.CultureInfo.InvariantCulture)
                 End If
 
                 ' An empty PerspectiveClub counts as the home club. Only the last Media node's
@@ -320,6 +319,7 @@ Public Class PlayHelpers
                 group.LocatorMediaItems.AddMediaItem(mediaNode.Attributes.GetNamedItem("ID").Value, mediaFileName, mediaItemName, mediaItemPath, framesPerSecond)
                 'The FileName node in the XML ends with "-20000.mp4" which is the actual file.
             Next
+            gLocatorGames.Items.Add(group)
 
             'Call the sub which will find any missing media
             group.LocatorMediaItems.LocateMedia()
@@ -412,9 +412,7 @@ Public Class PlayHelpers
             End If
 
             If (Not CameraNode.Attributes("FramesPerSecond") Is Nothing AndAlso CameraNode.Attributes("FramesPerSecond").Value <> "") Then
-                ' Double.Parse uses the current culture, so the decimal separator in the file must
-                ' match it.
-                camerasource.FramesPerSecond = Double.Parse(CameraNode.Attributes("FramesPerSecond").Value)
+                camerasource.FramesPerSecond = Double.Parse(CameraNode.Attributes("FramesPerSecond").Value, System.Globalization.CultureInfo.InvariantCulture)
             End If
 
             game.Cameras.Add(camerasource)
@@ -468,6 +466,7 @@ Public Class PlayHelpers
 
                 'Get CameraSource for attributes
                 videoClip = New VideoClip()
+                Dim clipAdded As Boolean = False
                 playCameraSource = gLocatorGames.GetGame(thisPlay.Gamekey).LocatorCameraSources.GetCameraSource(cameraNode.Attributes("ID").Value)
 
                 'If the camera is the truck camera set the source to "network"
@@ -499,7 +498,7 @@ Public Class PlayHelpers
                         _mediaFile.FileName = mediaFile.Attributes("FileName").Value
                         _mediaFile.Type = mediaFile.Attributes("Type").Value
                         _mediaFile.Bitrate = mediaFile.Attributes("Bitrate").Value
-                        _mediaFile.FramesPerSecond = mediaFile.Attributes("FramesPerSecond").Value
+                        _mediaFile.FramesPerSecond = Double.Parse(mediaFile.Attributes("FramesPerSecond").Value, System.Globalization.CultureInfo.InvariantCulture)
                         _mediaFile.MarkInFrame = mediaFile.Attributes("MarkInFrame").Value
                         _mediaFile.MarkOutFrame = mediaFile.Attributes("MarkOutFrame").Value
 
@@ -520,7 +519,8 @@ Public Class PlayHelpers
                         'Get the correct media item for use by the app here.
                         If ((_chunk.Attributes("ID").Value = "000" Or (thisPlay.PlayId = 0 And _chunk.Attributes("ID").Value = "001")) _
                             AndAlso
-                            (mediaFile.Attributes("Bitrate").Value = Helpers.UserVideoQualityBitrate(playCameraSource) Or mediaFile.Attributes("Bitrate").Value = Helpers.UserVideoQualityBitrateOption2(playCameraSource))) Then
+                            (mediaFile.Attributes("Bitrate").Value = Helpers.UserVideoQualityBitrate(playCameraSource) Or mediaFile.Attributes("Bitrate").Value = Helpers.UserVideoQualityBitrateOption2(playCameraSource))) _
+                            AndAlso Not clipAdded Then
 
                             videoClip.MarkIn = mediaFile.Attributes("MarkInFrame").Value
                             videoClip.MarkOut = mediaFile.Attributes("MarkOutFrame").Value
@@ -542,6 +542,7 @@ Public Class PlayHelpers
 
                             'Add the one V3 VideoClip to the List of VideoClips
                             videoClips.Add(videoClip)
+                            clipAdded = True
                         End If
 
                     Next
