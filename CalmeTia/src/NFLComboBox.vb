@@ -47,17 +47,19 @@ Public Class NFLComboBox
 
     Protected Overrides Sub WndProc(ByRef m As Message)
 
-        Try
+        Dim RC As IntPtr = IntPtr.Zero
+        Dim g As Graphics = Nothing
 
-            ' The base paint runs first so the frame, focus outline and arrow land on top of it;
-            ' drawing before it would let the standard paint cover them.
-            MyBase.WndProc(m)
+        ' The base paint runs first so the frame, focus outline and arrow land on top of it;
+        ' drawing before it would let the standard paint cover them.
+        MyBase.WndProc(m)
+
+        Try
 
             If bOldUI Then
                 Exit Sub
             End If
 
-            Dim RC As IntPtr, g As Graphics
             Select Case m.Msg
                 Case &HF 'WM_PAINT
                     ' The window DC includes the non-client area, so coordinates start at the
@@ -68,8 +70,9 @@ Public Class NFLComboBox
 
                     ' A 4-pixel pen is centred on the rectangle edges, so part of each line falls
                     ' inside the control and paints over its outer pixels.
-                    Dim p As Pen = New Pen(Color.Gray, 4)
-                    g.DrawRectangle(p, Me.ClientRectangle)
+                    Using p As Pen = New Pen(Color.Gray, 4)
+                        g.DrawRectangle(p, Me.ClientRectangle)
+                    End Using
 
                     'If has focus - draw a dotted line around it!
                     If Me.ContainsFocus Then DrawFocusRectangle(g)
@@ -78,21 +81,23 @@ Public Class NFLComboBox
                     ' size normally and stretched to 17x23 in tablet mode. The resource name must
                     ' match the embedded file, including the namespace prefix.
                     If Not gTabletMode Then
-                        g.DrawImage(Image.FromStream(Assembly.GetExecutingAssembly().GetManifestResourceStream("CalmeTia.ComboBoxArrow.png")), New Point(Me.Width - 18, 2))
+                        Using s As System.IO.Stream = Assembly.GetExecutingAssembly().GetManifestResourceStream("CalmeTia.ComboBoxArrow.png"), img As Image = Image.FromStream(s)
+                            g.DrawImage(img, New Point(Me.Width - 18, 2))
+                        End Using
                     Else
-                        g.DrawImage(Image.FromStream(Assembly.GetExecutingAssembly().GetManifestResourceStream("CalmeTia.ComboBoxArrow.png")), New Rectangle(Me.Width - 18, 2, 17, 23))
+                        Using s As System.IO.Stream = Assembly.GetExecutingAssembly().GetManifestResourceStream("CalmeTia.ComboBoxArrow.png"), img As Image = Image.FromStream(s)
+                            g.DrawImage(img, New Rectangle(Me.Width - 18, 2, 17, 23))
+                        End Using
                     End If
-
-                    'Releases the device context (DC) 
-                    ReleaseDC(m.HWnd, RC)
-
-
-                    g.Dispose()
 
             End Select
 
         Catch ex As Exception
 
+        Finally
+            If g IsNot Nothing Then g.Dispose()
+            'Releases the device context (DC) 
+            If RC <> IntPtr.Zero Then ReleaseDC(m.HWnd, RC)
         End Try
 
     End Sub
@@ -110,10 +115,10 @@ Public Class NFLComboBox
             If (e.State And DrawItemState.Selected) = DrawItemState.Selected And Not _
                 (e.State And DrawItemState.ComboBoxEdit) = DrawItemState.ComboBoxEdit Then
 
-                e.Graphics.FillRectangle(New SolidBrush(Color.Silver), e.Bounds)
+                e.Graphics.FillRectangle(Brushes.Silver, e.Bounds)
             Else
 
-                e.Graphics.FillRectangle(New SolidBrush(Color.DimGray), e.Bounds)
+                e.Graphics.FillRectangle(Brushes.DimGray, e.Bounds)
             End If
 
             'color font text for more readibility
@@ -122,9 +127,9 @@ Public Class NFLComboBox
                 If (e.State And DrawItemState.Selected) = DrawItemState.Selected And Not _
                     (e.State And DrawItemState.ComboBoxEdit) = DrawItemState.ComboBoxEdit Then
 
-                    e.Graphics.DrawString(sender.Items(e.Index).ToString(), e.Font, New SolidBrush(Color.Black), e.Bounds.Left, e.Bounds.Top)
+                    e.Graphics.DrawString(sender.Items(e.Index).ToString(), e.Font, Brushes.Black, e.Bounds.Left, e.Bounds.Top)
                 Else
-                    e.Graphics.DrawString(sender.Items(e.Index).ToString(), e.Font, New SolidBrush(Color.White), e.Bounds.Left, e.Bounds.Top)
+                    e.Graphics.DrawString(sender.Items(e.Index).ToString(), e.Font, Brushes.White, e.Bounds.Left, e.Bounds.Top)
                 End If
 
             Else
@@ -132,9 +137,9 @@ Public Class NFLComboBox
                 If (e.State And DrawItemState.Selected) = DrawItemState.Selected And Not _
                     (e.State And DrawItemState.ComboBoxEdit) = DrawItemState.ComboBoxEdit Then
 
-                    e.Graphics.DrawString(sender.Items(e.Index).ToString(), e.Font, New SolidBrush(Color.Black), e.Bounds.Left, e.Bounds.Top)
+                    e.Graphics.DrawString(sender.Items(e.Index).ToString(), e.Font, Brushes.Black, e.Bounds.Left, e.Bounds.Top)
                 Else
-                    e.Graphics.DrawString(sender.Items(e.Index).ToString(), e.Font, New SolidBrush(Color.White), e.Bounds.Left, e.Bounds.Top)
+                    e.Graphics.DrawString(sender.Items(e.Index).ToString(), e.Font, Brushes.White, e.Bounds.Left, e.Bounds.Top)
                 End If
 
             End If
@@ -172,10 +177,16 @@ Public Class NFLComboBox
     ''' </summary>
     Private Sub DrawFocusRectangle(Optional ByVal g As Graphics = Nothing)
         Dim r As Rectangle = MakeFocusRect()
-        Dim p As Pen = New Pen(Color.White, 1)
-        p.DashStyle = DashStyle.Dot
-        If g Is Nothing Then g = Graphics.FromHwnd(Handle)
-        g.DrawRectangle(p, r)
+        Using p As Pen = New Pen(Color.White, 1)
+            p.DashStyle = DashStyle.Dot
+            If g Is Nothing Then
+                Using gw As Graphics = Graphics.FromHwnd(Handle)
+                    gw.DrawRectangle(p, r)
+                End Using
+            Else
+                g.DrawRectangle(p, r)
+            End If
+        End Using
     End Sub
 
 End Class
