@@ -39,12 +39,9 @@ Public Class NFLGroupBox
 
 
             Dim txtSize As Size = TextRenderer.MeasureText(Me.Text, Me.Font)
-            ' Only a repaint of the whole client area is drawn; for a partial invalidation the
-            ' method returns and that region is left as it is.
-            Dim rect As Rectangle = e.ClipRectangle
-            If (rect <> Me.ClientRectangle) Then
-                Return
-            End If
+            ' The frame is always laid out on the whole client area; for a partial invalidation
+            ' the graphics clip limits drawing to the invalidated region.
+            Dim rect As Rectangle = Me.ClientRectangle
 
             ' The frame starts half a caption height down so the top line runs through the middle
             ' of the text. E.g. a 14-pixel caption on a 200x100 box gives Y 7 and Height 93.
@@ -55,17 +52,17 @@ Public Class NFLGroupBox
             ' Width and height are reduced by one so the right and bottom edges stay inside the
             ' client area. The second path is one pixel further right and up and two pixels
             ' narrower, giving the inner line used in the old UI.
-            Dim oPath As GraphicsPath = CreatePath(0, rect.Y, Me.Width - 1, rect.Height - 1, 5, True, True, True, True)
-            Dim oPath2 As GraphicsPath = CreatePath(1, rect.Y - 1, Me.Width - 3, rect.Height - 1, 5, True, True, True, True)
+            Using oPath As GraphicsPath = CreatePath(0, rect.Y, Me.Width - 1, rect.Height - 1, 5, True, True, True, True), oPath2 As GraphicsPath = CreatePath(1, rect.Y - 1, Me.Width - 3, rect.Height - 1, 5, True, True, True, True)
+            Using oBackBrush As New SolidBrush(Me.BackColor), oForeBrush As New SolidBrush(Me.ForeColor), oPenGray As New Pen(Color.Gray), oPenLight As New Pen(Color.LightGray), oPenWhite As New Pen(Color.White)
 
             ''Fill Inside Gap
             If bOldUI Then
-                e.Graphics.FillPath(New SolidBrush(Me.BackColor), oPath)
-                e.Graphics.DrawPath(New Pen(Color.LightGray), oPath2)
-                e.Graphics.DrawPath(New Pen(Color.White), oPath)
+                e.Graphics.FillPath(oBackBrush, oPath)
+                e.Graphics.DrawPath(oPenLight, oPath2)
+                e.Graphics.DrawPath(oPenWhite, oPath)
             Else
-                e.Graphics.FillPath(New SolidBrush(Me.BackColor), oPath)
-                e.Graphics.DrawPath(New Pen(Color.Gray), oPath)
+                e.Graphics.FillPath(oBackBrush, oPath)
+                e.Graphics.DrawPath(oPenGray, oPath)
             End If
 
             rect.X = rect.X + 6
@@ -74,13 +71,15 @@ Public Class NFLGroupBox
             ' The caption box starts at the top of the control, 6 pixels in. It is filled with the
             ' back colour before the text is drawn, so the frame line is hidden behind the
             ' caption.
-            Dim rectText As Rectangle = e.ClipRectangle
+            Dim rectText As Rectangle = Me.ClientRectangle
             rectText.X = rectText.X + 6
             rectText.Width = txtSize.Width - 5
             rectText.Height = txtSize.Height
 
-            e.Graphics.FillRectangle(New SolidBrush(Me.BackColor), rectText)
-            e.Graphics.DrawString(Me.Text, Me.Font, New SolidBrush(Me.ForeColor), rectText)
+            e.Graphics.FillRectangle(oBackBrush, rectText)
+            e.Graphics.DrawString(Me.Text, Me.Font, oForeBrush, rectText)
+            End Using
+            End Using
 
         Catch ex As Exception
 
