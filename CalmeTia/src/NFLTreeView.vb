@@ -60,9 +60,9 @@ Public Class NFLTreeView
 
 
     Protected Overrides Sub WndProc(ByRef m As Message)
+        MyBase.WndProc(m)
         Try
 
-            MyBase.WndProc(m)
             ' Drawn after the base paint, on the window DC, so the frame covers the outer pixels
             ' of the border.
             If m.Msg = WM_PAINT Then 'Paints the treeview border
@@ -82,6 +82,7 @@ Public Class NFLTreeView
                 ReleaseDC(m.HWnd, RC)
 
                 g.Dispose()
+                p.Dispose()
 
             End If
 
@@ -144,6 +145,8 @@ Public Class NFLTreeView
         Catch ex As Exception
 
         End Try
+
+        MyBase.OnEnabledChanged(e)
 
     End Sub
 
