@@ -465,7 +465,7 @@ Public Class PresentationMode
                         sAllAttendeeIPs = sMessageParts(1).Split(",")
                         Dim sIP As String
                         For Each sIP In sAllAttendeeIPs
-                            If InStr(IPAddresses, sIP, CompareMethod.Text) = 0 Then
+                            If Array.IndexOf(IPAddresses.Split(","c), sIP) < 0 Then
                                 oUDPSocket.SendMessage("SYRITRAVideoNewPresenter" & DELIMITER & IPAddresses, ATTENDEE_PORTNUMBER, IPAddress.Parse(sIP))
                             End If
                         Next
@@ -620,7 +620,8 @@ Public Class PresentationMode
                     mCalroMex.Play(sMessageParts(3))
                 Case "UnloadMedia"
                     sRelmedia = sMessageParts(3)
-                    Dim msgKey As String = sRelmedia.Replace(System.IO.Path.GetExtension(sRelmedia), "")
+                    Dim msgKey As String = sRelmedia
+                    If Not mAttendeeLoadedMedia.ContainsKey(msgKey) Then msgKey = Path.ChangeExtension(sRelmedia, Nothing)
                     If mAttendeeLoadedMedia.ContainsKey(msgKey) Then
                         mCalroMex.UnloadMedia(CStr(mAttendeeLoadedMedia.Item(msgKey)))
                         mAttendeeLoadedMedia.Remove(msgKey)
