@@ -76,6 +76,8 @@ Public Class SYRITRAInputBox
 
         Catch ex As Exception
 
+        Finally
+            inputForm.Dispose()
         End Try
 
 
