@@ -20,8 +20,8 @@ Public Class SYRITRALabel
     End Function
 
     Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
+        MyBase.WndProc(m)
         Try
-            MyBase.WndProc(m)
             If m.Msg = WM_PAINT Then
                 Dim hDC As IntPtr = GetWindowDC(m.HWnd)
                 Dim g As Graphics = Graphics.FromHdc(hDC)
@@ -37,6 +37,7 @@ Public Class SYRITRALabel
                 g.DrawRectangle(p, r)
                 ReleaseDC(m.HWnd, hDC)
                 g.Dispose()
+                p.Dispose()
             End If
         Catch ex As Exception
 
