@@ -52,10 +52,10 @@ Public Class SYRITRAListView
     End Sub
 
     Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
+        ' The base paint runs first so the frame lands on top of it. In the old look nothing
+        ' is added.
+        MyBase.WndProc(m)
         Try
-            ' The base paint runs first so the frame lands on top of it. In the old look nothing
-            ' is added.
-            MyBase.WndProc(m)
             If bOldUI Then
                 Return
             End If
@@ -76,6 +76,7 @@ Public Class SYRITRAListView
                 g.DrawRectangle(p, r)
                 ReleaseDC(m.HWnd, hDC)
                 g.Dispose()
+                p.Dispose()
             End If
         Catch ex As Exception
 
@@ -83,6 +84,7 @@ Public Class SYRITRAListView
     End Sub
 
     Protected Overrides Sub OnEnabledChanged(e As EventArgs)
+        MyBase.OnEnabledChanged(e)
         Try
             ' Disabled colours are the same in both looks, apart from the background stored by
             ' setOldUI.
@@ -113,7 +115,9 @@ Public Class SYRITRAListView
     Private Sub SYRITRAListview_DrawColumnHeader(ByVal sender As Object, ByVal e As System.Windows.Forms.DrawListViewColumnHeaderEventArgs) Handles Me.DrawColumnHeader
 
         With e.Graphics
-            .FillRectangle(New SolidBrush(Color.FromArgb(75, 75, 75)), e.Bounds)
+            Using headerBrush As New SolidBrush(Color.FromArgb(75, 75, 75))
+                .FillRectangle(headerBrush, e.Bounds)
+            End Using
 
             ' The last column is narrowed by one pixel so its right edge stays inside the header.
             ' Other columns share their right edge with the next column's left edge.
@@ -143,6 +147,7 @@ Public Class SYRITRAListView
             Finally
                 ' The font is disposed even when DrawString throws.
                 headerFont.Dispose()
+                sf.Dispose()
             End Try
         End With
     End Sub  'DrawColumnText
