@@ -21,8 +21,8 @@ Public Class SYRITRAPanel
     End Function
 
     Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
+        MyBase.WndProc(m)
         Try
-            MyBase.WndProc(m)
             If m.Msg = WM_PAINT Then
                 ' The window DC includes the border area and is released with ReleaseDC once the
                 ' frame is drawn.
@@ -38,6 +38,7 @@ Public Class SYRITRAPanel
                 g.DrawRectangle(p, r)
                 ReleaseDC(m.HWnd, hDC)
                 g.Dispose()
+                p.Dispose()
             End If
         Catch ex As Exception
 
