@@ -48,25 +48,29 @@ Public Class SYRITRATextBox
     Private disabledBackColor As Color = Color.FromArgb(75, 75, 75)
 
     Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
+        MyBase.WndProc(m)
         Try
-            MyBase.WndProc(m)
             If bOldUI Then
                 Return
             End If
             If m.Msg = WM_PAINT Then
                 Dim hDC As IntPtr = GetWindowDC(m.HWnd)
-                Dim g As Graphics = Graphics.FromHdc(hDC)
-                Dim p As Pen = New Pen(Color.Gray, 1)
+                Try
+                    Using g As Graphics = Graphics.FromHdc(hDC)
+                        Using p As Pen = New Pen(Color.Gray, 1)
 
-                Dim r As Rectangle = Me.ClientRectangle
-                ' Unlike the other controls, the rectangle shrinks by one. For a 100x20 client
-                ' area the lines fall on pixels 0 and 99 across and 0 and 19 down.
-                r.Width -= 1
-                r.Height -= 1
+                            Dim r As Rectangle = Me.ClientRectangle
+                            ' Unlike the other controls, the rectangle shrinks by one. For a 100x20 client
+                            ' area the lines fall on pixels 0 and 99 across and 0 and 19 down.
+                            r.Width -= 1
+                            r.Height -= 1
 
-                g.DrawRectangle(p, r)
-                ReleaseDC(m.HWnd, hDC)
-                g.Dispose()
+                            g.DrawRectangle(p, r)
+                        End Using
+                    End Using
+                Finally
+                    ReleaseDC(m.HWnd, hDC)
+                End Try
             End If
         Catch ex As Exception
 
