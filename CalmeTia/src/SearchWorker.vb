@@ -45,6 +45,7 @@ Public Class SearchWorker
         oWorkerThread.WorkerSupportsCancellation = True
 
         ' Start the asynchronous execution of the BGW2.
+        mCanceled = False
         oWorkerThread.RunWorkerAsync(oParams)
 
     End Sub
@@ -67,7 +68,8 @@ Public Class SearchWorker
 
         ' if no error is present
         ' and the operation was not canceled...
-        If e.Error Is Nothing And Not e.Cancelled Then
+        If e.Error IsNot Nothing Then mError = e.Error
+        If e.Error Is Nothing And Not e.Cancelled And Not mCanceled Then
 
             ' store the passed back result
             mPlaySearchResult = DirectCast(e.Result, List(Of PlaySearchResult))
@@ -92,6 +94,7 @@ Public Class SearchWorker
     Private Sub CancelQuery()
         ' toggle the cancel flag
         Me.mCanceled = True
+        If oWorkerThread IsNot Nothing Then oWorkerThread.CancelAsync()
         ' cause the while loop to exit
         Me.mDone = True
     End Sub
