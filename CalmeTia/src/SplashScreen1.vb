@@ -93,9 +93,9 @@ Public NotInheritable Class SplashScreen1
                     Dim webRequestx As System.Net.WebRequest
 
                     webRequestx = System.Net.WebRequest.Create("http://localhost:8345/CalmeTia/MessageXML?" & xmlMessage)
-                    ' Timeout is in milliseconds; any failure or missing reply is ignored, as this
-                    ' process exits next either way.
-                    webRequestx.Timeout = 5
+                    ' The request waits for the running instance to answer; any failure is ignored,
+                    ' as this process exits next either way.
+                    webRequestx.Timeout = System.Threading.Timeout.Infinite
 
                     Try
                         webRequestx.GetResponse()
