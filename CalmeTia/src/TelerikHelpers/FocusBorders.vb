@@ -16,7 +16,7 @@ Namespace TelerikHelpers
     ''' </remarks>
     Friend Module FocusBorders
         ''' <summary>
-        ''' Saved borders are keyed by parent name and control name, not by instance. Only list
+        ''' Saved borders are keyed by form type, parent name and control name, not by instance. Only list
         ''' views and tree views get an entry, and entries are never removed, so they outlive the
         ''' form they came from.
         ''' </summary>
@@ -98,10 +98,13 @@ Namespace TelerikHelpers
         ''' </remarks>
         Private Function GetControlKey(ByVal control As Control) As String
 
-            ' For example, a list view "lsvPlays" on panel "pnlSearch" gives "pnlSearch.lsvPlays".
+            ' For example, a list view "lsvPlays" on panel "pnlSearch" of form type "App.FrmMain"
+            ' gives "App.FrmMain.pnlSearch.lsvPlays".
             ' Parent must not be Nothing, or this throws. Two controls with equal names under
-            ' equal-named parents share one entry.
-            Return control.Parent.Name & "." & control.Name
+            ' equal-named parents on the same form type share one entry.
+            Dim ownerForm As System.Windows.Forms.Form = control.FindForm()
+            Dim formKey As String = If(ownerForm IsNot Nothing, ownerForm.GetType().FullName, String.Empty)
+            Return formKey & "." & control.Parent.Name & "." & control.Name
 
         End Function
 
