@@ -16,8 +16,8 @@ Public Class GameVisualItem
     ' set the conditional formatting based on state
     Private ReadOnly disabledForeColor As Color = Color.LightGray
     ''' <summary>
-    ''' Normal text colour. The enabled branch of SynchronizeProperties resets every label to this
-    ''' colour.
+    ''' Normal text colour. The enabled branch of SynchronizeProperties resets every label except
+    ''' the "AT" separator to this colour.
     ''' </summary>
     Private ReadOnly gameDataFontColor As Color = Color.FromArgb(0, 0, 0)
     ''' <summary>
@@ -172,6 +172,7 @@ Public Class GameVisualItem
         ' PM". Day and AM/PM strings follow the current culture.
         gameDateTime.Text = $"{currentGame.GameStartTimeET:ddd h:mm tt}"
         visitClubCode.Text = currentGame.VisitClubCode
+        visitClubCode.ToolTipText = visitClubCode.Text
         ' Visitor score comes first, matching the visitor-AT-home order of the club columns.
         visitScore.Text = currentGame.VisitScore.ToString
         scoreSeparator.Text = "-"
@@ -204,7 +205,7 @@ Public Class GameVisualItem
             scoreSeparator.ForeColor = gameDataFontColor
             homeScore.ForeColor = gameDataFontColor
             homeClubCode.ForeColor = gameDataFontColor
-            teamSeparator.ForeColor = gameDataFontColor
+            teamSeparator.ForeColor = atWordColor
         End If
 
     End Sub
