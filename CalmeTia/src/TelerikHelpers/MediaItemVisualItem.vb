@@ -155,7 +155,7 @@ Namespace TelerikHelpers
             ' The base item's own text is cleared so it does not draw over the child elements.
             Text = ""
             ' Play must not be Nothing here, or this line throws before any text is set.
-            gameData.Text = $"{dataItem.Play.Gamekey} {dataItem.Play.PlayId} {dataItem.Play.GameData} {dataItem.Play.GameData}"
+            gameData.Text = $"{dataItem.Play.Gamekey} {dataItem.Play.PlayId} {dataItem.Play.GameData}"
             playDescr.Text = dataItem.Play.PlayDescription
 
             MediaItemCount.Text = dataItem.MediaItemCount.ToString
