@@ -339,7 +339,7 @@ Partial Friend Class CameraLayoutCellHelper
         cameraLocations.Add("ground left 25", New CameraLayoutCell() With {.Column = 0, .Row = 0})
         cameraLocations.Add("ground main 50", New CameraLayoutCell() With {.Column = 0, .Row = 0})
         cameraLocations.Add("ground moat", New CameraLayoutCell() With {.Column = 0, .Row = 0})
-        cameraLocations.Add("ground off field", New CameraLayoutCell() With {.Column = 2, .Row = 8})
+        cameraLocations.Add("ground off field", New CameraLayoutCell() With {.Column = -1, .Row = -1})
         cameraLocations.Add("ground right 25", New CameraLayoutCell() With {.Column = 0, .Row = 0})
         cameraLocations.Add("ground roaming", New CameraLayoutCell() With {.Column = -1, .Row = -1})
         cameraLocations.Add("ground sideline", New CameraLayoutCell() With {.Column = 0, .Row = 0})
