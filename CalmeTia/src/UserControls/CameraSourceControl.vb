@@ -22,8 +22,9 @@ Public Class CameraSourceControl
         End Get
         Set(value As Boolean)
             _isSelected = value
-            ' This setter updates only the star image, not the menu text.
+            ' This setter updates the star image and the menu text.
             SetStarImage()
+            mnuVidPopupRemove.Text = If(_isSelected, CameraAngleSelectedMenuText, CameraAngleNotSelectedMenuText)
         End Set
     End Property
 
@@ -57,8 +58,8 @@ Public Class CameraSourceControl
 
     Private Sub pbxCameraThumbnail_Layout(sender As Object, e As LayoutEventArgs) Handles pbxCameraThumbnail.Layout
         ' Runs on every thumbnail layout, re-reading the current back colour as the un-highlighted
-        ' colour.
-        defaultHighlightColor = pbxCameraThumbnail.BackColor
+        ' colour while not highlighted.
+        If Not _highlighted Then defaultHighlightColor = pbxCameraThumbnail.BackColor
         SetThumbnailStar(pbxCameraThumbnail, pbxSelectionStar)
     End Sub
 
@@ -151,11 +152,12 @@ Public Class CameraSourceControl
     Protected Overrides Sub OnPaint(e As PaintEventArgs)
         MyBase.OnPaint(e)
         If isFocused Then
-            Dim dottedPen As New Pen(Color.White, 0.5F)
+            Using dottedPen As New Pen(Color.White, 0.5F)
             dottedPen.DashStyle = Drawing2D.DashStyle.Dot
             ' Width - 1 and Height - 1 keep the right and bottom edges inside the control.
             Dim focusRect As New Rectangle(0, 0, Width - 1, Height - 1)
             e.Graphics.DrawRectangle(dottedPen, focusRect)
+            End Using
         End If
     End Sub
     Protected Overrides Sub OnKeyDown(e As KeyEventArgs)
