@@ -67,8 +67,9 @@ Partial Public Class PlaySelectorControl
                 VideoPlay(gGetAction("Play").FuncParam)
             End If
             Me.Cursor = Cursors.Arrow
-            ' Broadcast and All29 files stay loaded in their slots, so they are not unloaded here.
-            If curMedia <> oVideoClip.FullPath And InStr(curMedia, "_TVBroadcast") = 0 And InStr(curMedia, "_All29") = 0 And curMedia <> "" Then
+            ' Broadcast, network and All29 files stay loaded in their slots, so they are not
+            ' unloaded here.
+            If curMedia <> oVideoClip.FullPath And InStr(curMedia, "_TVBroadcast") = 0 And InStr(curMedia, "_Network") = 0 And InStr(curMedia, "_All29") = 0 And curMedia <> "" Then
                 Me.presentationMode.UnloadMedia(curMedia)
             End If
 
