@@ -151,7 +151,7 @@ Namespace UserControls
                             'close bug tracking 7/31/2014
                             presentationMode.SetBottomText(newVideoClip1.Annotations)
                             'end close bug tracking
-                            Application.DoEvents()
+                            rlblBottomText.Refresh()
 
                         Catch ex As Exception
 
@@ -253,13 +253,17 @@ Namespace UserControls
                                 ' Stepping back lands on the previous clip's last chunk when
                                 ' chunks are shown for its angle, otherwise on 0. Example: a
                                 ' previous clip with 4 chunks gives currentChunkIndex = 3.
-                                currentVideoClipIndex -= 1
-                                If ShowChunksForAngle(_currentPlay.VideoClips.Item(currentVideoClipIndex)) Then
-                                    currentChunkIndex = _currentPlay.VideoClips.Item(currentVideoClipIndex).collChunks.Count - 1
+                                If currentVideoClipIndex > 0 Then
+                                    currentVideoClipIndex -= 1
+                                    If ShowChunksForAngle(_currentPlay.VideoClips.Item(currentVideoClipIndex)) Then
+                                        currentChunkIndex = _currentPlay.VideoClips.Item(currentVideoClipIndex).collChunks.Count - 1
+                                    Else
+                                        currentChunkIndex = 0
+                                    End If
+                                    newVideoClip = GetPrevVideoClip(_currentPlay)
                                 Else
-                                    currentChunkIndex = 0
+                                    newVideoClip = Nothing
                                 End If
-                                newVideoClip = GetPrevVideoClip(_currentPlay)
                             End If
                         Else
                             currentVideoClipIndex -= 1
@@ -452,21 +456,24 @@ Namespace UserControls
 
                             ' Stepping back past the first clip opens the previous play at its
                             ' last clip and last chunk, using the override values. They are
-                            ' computed from _currentPlay before PrevPlay is called. When
+                            ' computed from the previous play before PrevPlay is called. When
                             ' currentPlayIndex is 0 no overrides are set.
                             If ucPlayList.SelectedPlayIndex > 0 Then
 
                                 If currentPlayIndex > 0 Then
 
-                                    gCurVideoClipIndexOverride = _currentPlay.VideoClips.Count - 1
+                                    Dim prevPlay = ucPlayList.FilteredPlays(currentPlayIndex - 1)
                                     ' With a single clip the only valid clip index is 0.
                                     If _currentPlay.VideoClips.Count = 1 Then
                                         currentVideoClipIndex = 0
                                     End If
-                                    If ShowChunksForAngle(_currentPlay.VideoClips.Item(currentVideoClipIndex)) Then
-                                        currentChunkIndexOverride = _currentPlay.VideoClips.Item(gCurVideoClipIndexOverride).collChunks.Count - 1
-                                    Else
-                                        currentChunkIndexOverride = 0
+                                    If prevPlay.VideoClips.Count > 0 Then
+                                        gCurVideoClipIndexOverride = prevPlay.VideoClips.Count - 1
+                                        If ShowChunksForAngle(prevPlay.VideoClips.Item(gCurVideoClipIndexOverride)) Then
+                                            currentChunkIndexOverride = prevPlay.VideoClips.Item(gCurVideoClipIndexOverride).collChunks.Count - 1
+                                        Else
+                                            currentChunkIndexOverride = 0
+                                        End If
                                     End If
 
                                 End If
@@ -489,11 +496,14 @@ Namespace UserControls
                         If ucPlayList.SelectedPlayIndex > 0 Then
 
                             If currentPlayIndex > 0 Then
-                                gCurVideoClipIndexOverride = _currentPlay.VideoClips.Count - 1
-                                If ShowChunksForAngle(_currentPlay.VideoClips.Item(currentVideoClipIndex)) Then
-                                    currentChunkIndexOverride = _currentPlay.VideoClips.Item(gCurVideoClipIndexOverride).collChunks.Count - 1
-                                Else
-                                    currentChunkIndexOverride = 0
+                                Dim prevPlay = ucPlayList.FilteredPlays(currentPlayIndex - 1)
+                                If prevPlay.VideoClips.Count > 0 Then
+                                    gCurVideoClipIndexOverride = prevPlay.VideoClips.Count - 1
+                                    If ShowChunksForAngle(prevPlay.VideoClips.Item(gCurVideoClipIndexOverride)) Then
+                                        currentChunkIndexOverride = prevPlay.VideoClips.Item(gCurVideoClipIndexOverride).collChunks.Count - 1
+                                    Else
+                                        currentChunkIndexOverride = 0
+                                    End If
                                 End If
 
                             End If
@@ -807,6 +817,8 @@ Namespace UserControls
                     CalroMex.Position = 0
 
                     VideoPlay(1)
+
+                    Exit Sub
 
                 Else
 
