@@ -82,6 +82,7 @@ Namespace UserControls
                     End If
                 End If
             Catch ex As Exception
+                logger.Error(ex)
             End Try
         End Sub
 
