@@ -252,8 +252,10 @@ Partial Public Class PlaySelectorControl
                 Dim frmPLSelector As New frmOfflinePlaylistSelector(oMPL)
                 If frmPLSelector.ShowDialog = DialogResult.OK AndAlso frmPLSelector.SelectedPlaylist IsNot Nothing Then
                     oMPL = frmPLSelector.SelectedPlaylist
+                    frmPLSelector.Dispose()
                     frmPLSelector = Nothing
                 Else
+                    frmPLSelector.Dispose()
                     Exit Sub
                 End If
             End If
@@ -498,8 +500,8 @@ Partial Public Class PlaySelectorControl
                 End Select
             Next
 
-            UpdatePlay(mediaPlays(0), 1, mediaPlays.Count)
             If mediaPlays.Count > 0 Then
+                UpdatePlay(mediaPlays(0), 1, mediaPlays.Count)
                 gsisData.bGetPlayDescription = True
                 gsisData.mError = False
                 ' Wait blocks the calling thread until the lookup finishes, so the play list below
@@ -538,11 +540,13 @@ Partial Public Class PlaySelectorControl
             oPlay.League = ""
             oPlay.Gamekey = -1
             oPlay.PlayId = -1
-            oPlay.Season = selectedRecording.Game.Season
-            oPlay.SeasonType = selectedRecording.Game.SeasonType
-            oPlay.Week = selectedRecording.Game.Week
-            oPlay.VisitClubCode = selectedRecording.Game.VisitorClubCode
-            oPlay.HomeclubCode = selectedRecording.Game.HomeClubCode
+            If selectedRecording.Game IsNot Nothing Then
+                oPlay.Season = selectedRecording.Game.Season
+                oPlay.SeasonType = selectedRecording.Game.SeasonType
+                oPlay.Week = selectedRecording.Game.Week
+                oPlay.VisitClubCode = selectedRecording.Game.VisitorClubCode
+                oPlay.HomeclubCode = selectedRecording.Game.HomeClubCode
+            End If
             oPlay.PlayDescription = tag.Name
             oPlay.Sequence = Format(0, "000000.000000")
             oClips = New VideoClips
