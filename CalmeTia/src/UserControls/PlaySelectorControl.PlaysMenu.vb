@@ -110,11 +110,11 @@ Namespace UserControls
                                         'File name is gameKey_play_cameraSource_videoSource_markIn.extension
                                         If Path.GetExtension(oVideoClip.RelativePath).Length = 3 Then
                                             'RelativePath is to a folder.
-                                            strFiles = Directory.GetFiles(strVideoFilePath, Path.GetFileNameWithoutExtension(oVideoClip.RelativePath).Replace(Path.GetFileName(oVideoClip.RelativePath).Split("_")(4), "*") & ".*")
+                                            strFiles = Directory.GetFiles(strVideoFilePath, Path.GetFileNameWithoutExtension(oVideoClip.RelativePath).Replace(Path.GetFileNameWithoutExtension(oVideoClip.RelativePath).Split("_")(4), "*") & ".*")
                                             ' The camera-source folder is searched only when the
                                             ' main folder gave no matches.
                                             If strFiles.Length = 0 And Directory.Exists(strVideoFilePathCameraSource) Then
-                                                strFiles = Directory.GetFiles(strVideoFilePathCameraSource, Path.GetFileNameWithoutExtension(oVideoClip.RelativePath).Replace(Path.GetFileName(oVideoClip.RelativePath).Split("_")(4), "*") & ".*")
+                                                strFiles = Directory.GetFiles(strVideoFilePathCameraSource, Path.GetFileNameWithoutExtension(oVideoClip.RelativePath).Replace(Path.GetFileNameWithoutExtension(oVideoClip.RelativePath).Split("_")(4), "*") & ".*")
                                             End If
                                         Else
                                             'RelativePath is to a file.
@@ -329,9 +329,9 @@ Namespace UserControls
                             sentPlay.Name = If(selPlay.Down = 0 Or selPlay.YardsToGo = 0, "", selPlay.PossessionTeam & " " & selPlay.Down & "-" & selPlay.YardsToGo & " " & selPlay.YardLine)
                             If {"North", "South", "East", "West"}.Contains(playClip.Orientation) Then sentPlay.Orientation = [Enum].Parse(GetType(JalnoTra.Orientation), playClip.Orientation)
 
-                            ' In current-clip mode the clip in the player is sent, once per play.
+                            ' In current-clip mode the clip in the player is sent, once per play that has it.
                             Dim sendClip As Boolean = False
-                            If gPreferencesPlaylistsPlayTagging = ePreferencesPlaylistsPlayTagging.CurrentVideoClip Then
+                            If gPreferencesPlaylistsPlayTagging = ePreferencesPlaylistsPlayTagging.CurrentVideoClip AndAlso currentVideoClipIndex < selPlay.VideoClips.Count Then
                                 playClip = selPlay.VideoClips.Item(currentVideoClipIndex)
                                 sendClip = True
                             End If
@@ -460,6 +460,7 @@ Namespace UserControls
             Dim newVideoClip As JalnoTra.VideoClip = Nothing
             Dim newCClip As JalnoTra.Play
             Dim include As Boolean
+            Dim playAdded As Boolean
             Dim i As Integer = 0
 
             ShowCursor()
@@ -492,6 +493,7 @@ Namespace UserControls
                     taggedMediaItems.Clear()
                 End If
                 For Each srcPlay In ucPlayList.SelectedPlays
+                    playAdded = False
                     ' Only create Playlist contents from video content added to the thumbnail.
                     ' Using the video path confirms that the video exists in the database.
                     For Each srcClip In srcPlay.VideoClips
@@ -584,6 +586,7 @@ Namespace UserControls
 
                                     ' Add new video clips to the MPL play media item collection.
                                     targetPlaylist.MediaItems.Add(newClip)
+                                    playAdded = True
 
                                     ' Add new Play media item to the "taggedMediaItems" collection.
                                     If Me.ucPlayList.SelectedPlays.Count = 1 Then
@@ -616,7 +619,10 @@ Namespace UserControls
                                                     newCClip.RelativePath = oMediaFile.RelativePathCameraSource
 
                                                     targetPlaylist.MediaItems.Add(newCClip)
-                                                    taggedMediaItems.Add(newCClip)
+                                                    playAdded = True
+                                                    If Me.ucPlayList.SelectedPlays.Count = 1 Then
+                                                        taggedMediaItems.Add(newCClip)
+                                                    End If
 
                                                     Exit For
                                                 End If
@@ -633,6 +639,7 @@ Namespace UserControls
                                 newVideoClip.MarkOut = CInt(srcClip.MarkOut)
                                 newVideoClip.RelativePath = srcClip.RelativePath
                                 targetPlaylist.MediaItems.Add(newVideoClip)
+                                playAdded = True
 
                                 If Me.ucPlayList.SelectedPlays.Count = 1 Then
                                     taggedMediaItems.Add(newVideoClip)
@@ -641,9 +648,8 @@ Namespace UserControls
                         End If
                     Next
 
-                    ' i counts selected plays, not items added, so the message below reports every
-                    ' selected play even when some added nothing.
-                    i += 1
+                    ' i counts plays, not items; a play counts only when it added an item.
+                    If playAdded Then i += 1
                 Next
 
                 ' Refreshing once after all adds, then notifying subscribers, lets other views
@@ -676,9 +682,9 @@ Namespace UserControls
                         ' Set comments and prompt comment area.
                         Me.txtNotes.Text = ""
                         Me.txtNotes.Enabled = True
-                        Me.txtNotes.Focus()
                         Me.txtNotes.Visible = True
                         Me.txtNotes.BringToFront()
+                        Me.txtNotes.Focus()
 
                         Me.presentationMode.SetBottomText("")
                         Me.rlblBottomText.Text = ""
@@ -706,6 +712,7 @@ Namespace UserControls
                         g.Dispose()
 
                         sb.Dispose()
+                        sb2.Dispose()
                         textFont.Dispose()
 
                         Dim rect As Rectangle = Rectangle.Round(overlay.GetBounds(pxUnit))
