@@ -37,7 +37,7 @@ Namespace UserControls
                 End If
 
                 ' This needs at least one clip on the first selected play. Otherwise the exception
-                ' is swallowed by the empty Catch and nothing is deleted.
+                ' is reported by the Catch and nothing is deleted.
                 playlist = ucPlayList.SelectedPlays(0).VideoClips(0).oMPLParent
 
                 If ucPlayList.SelectedPlays.Count = 1 Then
@@ -102,7 +102,7 @@ Namespace UserControls
 
                 ' set selected play's index 
                 ' a value of -1 indcates there are no plays in the playlist so we skip the setting
-                If (intOrigIndex <= ucPlayList.FilteredPlayCount And intOrigIndex <> -1) Then
+                If (intOrigIndex < ucPlayList.FilteredPlayCount And intOrigIndex <> -1) Then
                     ucPlayList.SelectedPlayIndex = intOrigIndex
                 End If
 
@@ -111,7 +111,7 @@ Namespace UserControls
 
 
             Catch ex As Exception
-
+                RadMessageBox.Show("Unable to delete." & vbCrLf & vbCrLf & ex.Message, gAppName, MessageBoxButtons.OK, RadMessageIcon.Error)
             Finally
                 ' refresh Rec Bin if Deleted playlist is nothing there, but in original playlist in temp location (// path not setup as 'Deleted')
                 If (playlist IsNot Nothing) Then
@@ -193,6 +193,7 @@ Namespace UserControls
         Private Sub ExtractVideoClipsAdHoc(extractPath As String, Optional showSuccess As Boolean = True)
             Dim fileExtractSuccess As Boolean
             Dim extractErrorCode As CalroMex.ErrorCode
+            Dim extractFailed As Boolean = False
             Dim rErrorCode As CalroMex.ErrorCode
             Dim FullName As String = ""
             Dim directoryName As String = ""
@@ -220,6 +221,7 @@ Namespace UserControls
                             Continue For
                         End If
                         mediafilefullpath = ""
+                        FullName = vidClip.RelativePath
                         ' Offline and disabled base paths are never searched.
                         For Each videoBasePath As VideoPath In gArrVideoBasePath
                             If videoBasePath.State = VideoPathState.Offline Or videoBasePath.State = VideoPathState.Disabled Then
@@ -245,7 +247,7 @@ Namespace UserControls
                                     ' {Sequence}_{Gamekey}_{PlayId}_Coach_{Timestamp}.*
                                     ' {Sequence}_{Gamekey}_{PlayId}_Coach.*
                                     If System.IO.Path.GetExtension(vidClip.RelativePath).Length = 3 Then
-                                        fileName = IO.Directory.GetFiles(directoryName, System.IO.Path.GetFileNameWithoutExtension(vidClip.RelativePath).Replace(System.IO.Path.GetFileName(vidClip.RelativePath).Split("_")(4), "*") & ".*")
+                                        fileName = IO.Directory.GetFiles(directoryName, System.IO.Path.GetFileNameWithoutExtension(vidClip.RelativePath).Replace(System.IO.Path.GetFileNameWithoutExtension(vidClip.RelativePath).Split("_")(4), "*") & ".*")
                                     Else
                                         fileName = IO.Directory.GetFiles(directoryName, System.IO.Path.GetFileName(vidClip.RelativePath).Replace(System.IO.Path.GetFileName(vidClip.RelativePath).Split("_")(4), "*") & ".*")
                                     End If
@@ -310,10 +312,11 @@ Namespace UserControls
                                     fileExtractSuccess = Me.CalroMex.SplitMedia(mediafilefullpath, CType(vidClip.MarkIn, Integer), CType(vidClip.MarkOut, Integer), IO.Path.Combine(extractPath, destFileName), Global.CalroMex.SplitMediaMode.AudioVideo, Nothing, Nothing, rErrorCode)
                                 End If
                                 If Not fileExtractSuccess Then
-                                    ' Only the code from a failed split is kept. After the loop, a
-                                    ' nonzero code selects the error message over the
+                                    ' Only the code from a failed split is kept. After the loop, any
+                                    ' failure selects the error message over the
                                     ' partial-success message.
                                     extractErrorCode = rErrorCode
+                                    extractFailed = True
                                 End If
                             End If
                         Else
@@ -337,9 +340,9 @@ Namespace UserControls
                     Next
                 Next
                 ' Check extract fail
-                If extractErrorCode <> 0 Then
+                If extractFailed Then
                     ' If there was an extract error, show error message
-                    RadMessageBox.Show("Video Clip extraction encountered an error." & vbNewLine & vbNewLine & returnCode.ToString, gAppName, MessageBoxButtons.OK, RadMessageIcon.Error)
+                    RadMessageBox.Show("Video Clip extraction encountered an error." & vbNewLine & vbNewLine & extractErrorCode.ToString, gAppName, MessageBoxButtons.OK, RadMessageIcon.Error)
                 ElseIf returnCode = [Global].eExtractReturnCodes.Success_Some_Media_Files_Not_Found Then
                     RadMessageBox.Show("Video Clip extraction completed however some video clips were unable to be extracted.", gAppName, MessageBoxButtons.OK, RadMessageIcon.Info)
                 Else
@@ -410,11 +413,12 @@ Namespace UserControls
                 Exit Sub
             End Try
 
+            Dim sw1 As StreamWriter = Nothing
             Try
                 Me.Cursor = Cursors.WaitCursor
 
                 ' Call the builtin function to create the streamwriter
-                Dim sw1 As StreamWriter = New StreamWriter(strFileName)
+                sw1 = New StreamWriter(strFileName)
 
                 'write the headers
                 sw1.Write("Season" & vbTab)
@@ -460,6 +464,9 @@ Namespace UserControls
             Catch ex As Exception
                 RadMessageBox.Show("An error occurred when exporting data to a txt file." & vbNewLine & ex.Message, gAppName, MessageBoxButtons.OK, RadMessageIcon.Exclamation)
             Finally
+                If sw1 IsNot Nothing Then
+                    sw1.Dispose()
+                End If
                 Me.Cursor = Cursors.Arrow
             End Try
         End Sub
