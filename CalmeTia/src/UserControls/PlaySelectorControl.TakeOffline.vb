@@ -114,7 +114,10 @@ Partial Public Class PlaySelectorControl
             If cameraAngleThumbs.IsCameraAngleSelected(Models.CameraSourceId.All29) Then selectedSourcesCount += 1
 
             ' With no camera angle selected the export stops here without a message.
-            If selectedSourcesCount = 0 Then Exit Sub
+            If selectedSourcesCount = 0 Then
+                _mpl.ParentObject.MediaItems.Remove(_mpl, False)
+                Exit Sub
+            End If
 
             Dim totalPlaysChecked As Integer = ucPlayList.SelectedPlays.Count
             Dim totalPlaysProcessed As Integer = 0
@@ -297,6 +300,7 @@ Partial Public Class PlaySelectorControl
             ' Runs on every Exit Sub inside the Try as well, so the wait cursor never stays after
             ' an early return.
             Me.Cursor = Cursors.Arrow
+            frmSelection.Dispose()
         End Try
 
     End Sub
@@ -440,7 +444,7 @@ Partial Public Class PlaySelectorControl
 
                         'Sub clip
                         If Path.GetExtension(videoClip.RelativePath).Length = 3 Then
-                            allFiles = Directory.GetFiles(lFullPath, Path.GetFileNameWithoutExtension(videoClip.RelativePath).Replace(Path.GetFileName(videoClip.RelativePath).Split("_"c)(4), "*") & ".*")
+                            allFiles = Directory.GetFiles(lFullPath, Path.GetFileNameWithoutExtension(videoClip.RelativePath).Replace(Path.GetFileNameWithoutExtension(videoClip.RelativePath).Split("_"c)(4), "*") & ".*")
                         Else
                             allFiles = Directory.GetFiles(lFullPath, Path.GetFileName(videoClip.RelativePath).Replace(Path.GetFileName(videoClip.RelativePath).Split("_"c)(4), "*") & ".*")
                         End If
