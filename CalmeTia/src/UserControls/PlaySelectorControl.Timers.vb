@@ -145,8 +145,8 @@ Partial Public Class PlaySelectorControl
 
                 End If
             End If
-        Catch
-
+        Catch ex As Exception
+            Trace.WriteLine("Error in function 'timerOverlays_Tick'. Error: " & ex.Message)
         End Try
 
     End Sub
@@ -352,13 +352,18 @@ Partial Public Class PlaySelectorControl
                         End If
 
                         Dim i As Short
-                        ' Subtracts the whole hours of the local UTC offset, taken as an absolute
-                        ' value, and wraps below zero to the previous day. Minutes of a half-hour
-                        ' offset are dropped. Example: with an offset of -5 h and timecode hour 2,
-                        ' the hour steps 1, 0, 23, 22, 21.
-                        For i = 1 To Math.Abs(local.GetUtcOffset(CurrentPlayGameStartTime).Hours)
-                            If clockFrame2.timecode.hours = 0 Then clockFrame2.timecode.hours = 24
-                            clockFrame2.timecode.hours -= 1
+                        ' Applies the whole hours of the local UTC offset, adding for a positive
+                        ' offset and subtracting for a negative one, wrapping across midnight.
+                        ' Minutes of a half-hour offset are dropped. Example: with an offset of
+                        ' -5 h and timecode hour 2, the hour steps 1, 0, 23, 22, 21.
+                        Dim offsetHours As Integer = local.GetUtcOffset(CurrentPlayGameStartTime).Hours
+                        For i = 1 To Math.Abs(offsetHours)
+                            If offsetHours > 0 Then
+                                clockFrame2.timecode.hours = (clockFrame2.timecode.hours + 1) Mod 24
+                            Else
+                                If clockFrame2.timecode.hours = 0 Then clockFrame2.timecode.hours = 24
+                                clockFrame2.timecode.hours -= 1
+                            End If
                         Next
                         time_counter = ExtensionMethods.ToDisplayString(clockFrame2.timecode)
                     Else
@@ -408,7 +413,7 @@ Partial Public Class PlaySelectorControl
         ' A play id of 0 or -1 means no real play. In that case the player is cleared, unless an
         ' MXF file is playing.
         If (Me._currentPlay.PlayId <> 0 And Me._currentPlay.PlayId <> -1) Or Me.isPlayingMXFFile Then
-            Me.ChangeVideoClip(1, _autoPlay)
+            Me.ChangeVideoClip(1, autoPlay)
         Else
             Me.CalroMex.ClearCurrentMedia()
             RaiseEvent MediaFileChanged(Me, New MediaFileChangedEventArgs("", ""))
@@ -420,7 +425,7 @@ Partial Public Class PlaySelectorControl
     Private Sub PlayPrevCameraAngle(Optional ByVal autoPlay As Boolean = True)
 
         If Me.calroMexInitialized And Me.currentCameraAngle IsNot Nothing Then
-            Me.ChangeVideoClip(-1, _autoPlay)
+            Me.ChangeVideoClip(-1, autoPlay)
         Else
             Me.CalroMex.ClearCurrentMedia()
             RaiseEvent MediaFileChanged(Me, New MediaFileChangedEventArgs("", ""))
@@ -457,9 +462,9 @@ Partial Public Class PlaySelectorControl
                 If currentChunkIndex < 0 Then
                     currentChunkIndex = 0
                 End If
-                ' Skips chunks that yield no media file. The loop has no upper bound, so it ends
-                ' only when a file is found or when indexing past the last chunk throws.
-                While (currentChunkIndex >= 0)
+                ' Skips chunks that yield no media file. The loop ends when a file is found or
+                ' when the last chunk has been tried.
+                While (currentChunkIndex >= 0 AndAlso currentChunkIndex < Me.currentVideoClip.collChunks.Count)
                     Dim oChunk As Chunk = Me.currentVideoClip.collChunks(currentChunkIndex)
                     oMediaFile = Me.GetPlayViewAndChunkDetails(Me.currentVideoClip, CType(currentChunkIndex, Short))
 
@@ -469,7 +474,7 @@ Partial Public Class PlaySelectorControl
                     currentChunkIndex += 1
                 End While
 
-                currentFilePath = oMediaFile.FullPath
+                currentFilePath = If(oMediaFile IsNot Nothing, oMediaFile.FullPath, "")
 
                 Me.SetTopAndBottomText()
 
