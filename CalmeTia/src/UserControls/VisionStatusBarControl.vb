@@ -738,26 +738,26 @@ Public Class VisionStatusBarControl
     End Property
     Public Property ProgressColor As Color
         Get
-            Return lblProgressHeader.ForeColor
+            Return rpbrProgress.ForeColor
         End Get
         Set(value As Color)
-            lblProgressHeader.ForeColor = value
+            rpbrProgress.ForeColor = value
         End Set
     End Property
     Public Property ProgressBackColor As Color
         Get
-            Return lblProgressHeader.BackColor
+            Return rpbrProgress.BackColor
         End Get
         Set(value As Color)
-            lblProgressHeader.BackColor = value
+            rpbrProgress.BackColor = value
         End Set
     End Property
     Public Property ProgressFont As Font
         Get
-            Return lblProgressHeader.Font
+            Return rpbrProgress.Font
         End Get
         Set(value As Font)
-            lblProgressHeader.Font = value
+            rpbrProgress.Font = value
         End Set
     End Property
     Public Property ProgressHeader As String
