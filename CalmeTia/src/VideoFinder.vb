@@ -102,7 +102,7 @@ Friend Class VideoFinder
                                 If arrFilenameParts.Count = 5 AndAlso IsNumeric(arrFilenameParts(0)) AndAlso IsNumeric(arrFilenameParts(1)) Then
                                     'it is an individual clip, so we need to remove Framerate from relative path and replace with * to find it
                                     If IO.Path.GetExtension(oVideoClip.RelativePath).Length = 3 Then
-                                        oFiles = IO.Directory.GetFiles(strPlayPath, IO.Path.GetFileNameWithoutExtension(oVideoClip.RelativePath).Replace(IO.Path.GetFileName(oVideoClip.RelativePath).Split("_")(4), "*") & ".*")
+                                        oFiles = IO.Directory.GetFiles(strPlayPath, IO.Path.GetFileNameWithoutExtension(oVideoClip.RelativePath).Replace(IO.Path.GetFileNameWithoutExtension(oVideoClip.RelativePath).Split("_")(4), "*") & ".*")
                                     Else
                                         oFiles = IO.Directory.GetFiles(strPlayPath, IO.Path.GetFileName(oVideoClip.RelativePath).Replace(IO.Path.GetFileName(oVideoClip.RelativePath).Split("_")(4), "*") & ".*")
                                     End If
@@ -218,12 +218,14 @@ Friend Class VideoFinder
             'build out the path for the download
             sPlayTypePath = mXMLDownloadPlay.League & "\" & mXMLDownloadPlay.Season & "\" & mXMLDownloadPlay.SeasonType & "\" & mXMLDownloadPlay.Week & "\" & mXMLDownloadPlay.HomeClubName & " vs " & mXMLDownloadPlay.VisitClubName
             ' Abort stops the timer and clears working and abortFindVideo so a waiting run can
-            ' start. This tick still finishes its search.
+            ' start. The tracked play is released and this tick ends without searching.
             If abortFindVideo Then
                 abortFindVideo = False
                 working = False
                 mTimerXMLDownloaded.Stop()
                 mNumCheckIfXMLDownloaded = 0
+                mXMLDownloadPlay = Nothing
+                Exit Sub
             End If
             For Each oVideoBasePath As [Global].VideoPath In gArrVideoBasePath
                 If Not (oVideoBasePath.State = [Global].VideoPathState.Offline Or oVideoBasePath.State = [Global].VideoPathState.Disabled) Then
@@ -357,9 +359,12 @@ Friend Class VideoFinder
                     ' FileShare.ReadWrite lets the file be opened even while another process still
                     ' holds it open for writing.
                     streamLocation = New System.IO.FileStream(sXMLFile, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
-                    oXMLDoc.Load(streamLocation)
-                    streamLocation.Close()
-                    streamLocation.Dispose()
+                    Try
+                        oXMLDoc.Load(streamLocation)
+                    Finally
+                        streamLocation.Close()
+                        streamLocation.Dispose()
+                    End Try
                     gLoadedXML = oXMLDoc
                     gLoadedXMLFileName = IO.Path.GetFileName(sXMLFile)
                     gLoadedXMLFilePath = sXMLFile
@@ -390,7 +395,7 @@ Friend Class VideoFinder
                 oXMLNodeList = oXMLDoc.SelectNodes("NFLGameVideo/Game/Media")
                 Dim oLocatorGame As LocatorGame
                 If gLocatorGames.GetGame(oPlay.Gamekey) Is Nothing Then
-                    oLocatorGame = gLocatorGames.AddGame(oPlay.Gamekey)
+                    oLocatorGame = New LocatorGame(oPlay.Gamekey)
                     oLocatorGame.XMLPath = sXMLFile
                     Dim alternaterelativepath As String = ""
                     For Each oXMLMediaRef In oXMLNodeList
@@ -404,8 +409,9 @@ Friend Class VideoFinder
                             relativepath = IO.Path.Combine(vidPlayTypePath, filenamewithoutextension)
                             alternaterelativepath = IO.Path.Combine(oPlay.League & "\" & oPlay.Season & "\" & oPlay.SeasonType & "\" & oPlay.Week, filenamewithoutextension)
                         End If
-                        oLocatorGame.LocatorMediaItems.AddMediaItem(oXMLMediaRef.Attributes.GetNamedItem("ID").Value, filenamewithoutextension, relativepath, alternaterelativepath, CDbl(oXMLMediaRef.Attributes("FramesPerSecond").Value))
+                        oLocatorGame.LocatorMediaItems.AddMediaItem(oXMLMediaRef.Attributes.GetNamedItem("ID").Value, filenamewithoutextension, relativepath, alternaterelativepath, Double.Parse(oXMLMediaRef.Attributes("FramesPerSecond").Value, System.Globalization.CultureInfo.InvariantCulture))
                     Next
+                    gLocatorGames.Items.Add(oLocatorGame)
                     oLocatorGame.LocatorMediaItems.LocateMedia()
                 End If
 
@@ -499,7 +505,7 @@ Friend Class VideoFinder
                 'in some cases, we are passed a play when the game has already been loaded so there is no action,
                 'in some cases, we are passed a play when the game has NOT already been loaded so we add it,
                 If gLocatorGames.GetGame(oPlay.Gamekey) Is Nothing Then
-                    oLocatorGame = gLocatorGames.AddGame(oPlay.Gamekey)
+                    oLocatorGame = New LocatorGame(oPlay.Gamekey)
                     oLocatorGame.XMLPath = sXMLFile
 
                     'set the play type path now that we've resolved the document.
@@ -530,13 +536,14 @@ Friend Class VideoFinder
                             CameraSourceNativeBitrate = oXMLMediaRef.Attributes("NativeBitrate").Value
                         End If
                         If oXMLMediaRef.Attributes("FramesPerSecond").Value <> "" Then
-                            dblFramesPerSecond = CDbl(oXMLMediaRef.Attributes("FramesPerSecond").Value)
+                            dblFramesPerSecond = Double.Parse(oXMLMediaRef.Attributes("FramesPerSecond").Value, System.Globalization.CultureInfo.InvariantCulture)
                         End If
 
                         'Get the cameraSource ID.  Feed that ID into the function to create a media item for it.  
                         'In the next loop below, you'll get a feed that keys against it.
                         oLocatorGame.LocatorCameraSources.AddCameraSource(oXMLMediaRef.Attributes.GetNamedItem("ID").Value, CameraSourceName, CameraSourceDescription, CameraSourceSortOrder, CameraSourceCardinalDirection, CameraSourceGPSCoordinates, CameraSourceRelativeCoordinates, CameraSourceNativeBitrate, dblFramesPerSecond)
                     Next
+                    gLocatorGames.Items.Add(oLocatorGame)
 
                 End If
 
@@ -577,7 +584,7 @@ Friend Class VideoFinder
                                 oChunkMediaFile.FileName = oChunkMFXMLNode.Attributes("FileName").Value
                                 oChunkMediaFile.Type = oChunkMFXMLNode.Attributes("Type").Value
                                 oChunkMediaFile.Bitrate = oChunkMFXMLNode.Attributes("Bitrate").Value
-                                oChunkMediaFile.FramesPerSecond = CDbl(oChunkMFXMLNode.Attributes("FramesPerSecond").Value)
+                                oChunkMediaFile.FramesPerSecond = Double.Parse(oChunkMFXMLNode.Attributes("FramesPerSecond").Value, System.Globalization.CultureInfo.InvariantCulture)
                                 oChunkMediaFile.MarkInFrame = CLng(oChunkMFXMLNode.Attributes("MarkInFrame").Value)
                                 oChunkMediaFile.MarkOutFrame = CLng(oChunkMFXMLNode.Attributes("MarkOutFrame").Value)
                                 oChunkMediaFile.RelativePath = IO.Path.Combine(oPlay.League & "\" & oPlay.Season & "\" & oPlay.SeasonType & "\" & oPlay.Week & "\" & oPlay.HomeClubName & " vs " & oPlay.VisitClubName, oChunkMediaFile.FileName)
@@ -1202,7 +1209,7 @@ Friend Class VideoFinder
                                 oVideoClip.RelativePath = IO.Path.Combine(sRelPathGameFolder, oVideoClip.FileName)
                                 oVideoClip.FullPath = FullPath
                                 oVideoClips.Add(oVideoClip)
-                                If oLocatorGame Is Nothing OrElse oLocatorGame.SearchedForNetworkIndividualClips Then
+                                If oLocatorGame Is Nothing OrElse oLocatorGame.NetworkIndividualClipsExist Then
                                     Exit Sub
                                 Else
                                     oLocatorGame.SearchedForNetworkIndividualClips = True
