@@ -84,6 +84,10 @@ Public Class frmAddToPlaylist
             Application.DoEvents()
 
         Catch ex As Exception
+            If mLoading Then
+                mLoading = False
+                RadMessageBox.Show("Error loading playlists." + vbCrLf + vbCrLf + ex.Message, gAppName, MessageBoxButtons.OK, Telerik.WinControls.RadMessageIcon.Error)
+            End If
         End Try
     End Sub
 
@@ -179,7 +183,7 @@ Public Class frmAddToPlaylist
     ''' undo it.
     ''' </summary>
     Private Sub trvPlaylists_AfterSelect(ByVal sender As Object, ByVal e As RadTreeViewEventArgs) Handles trvPlayLists.SelectedNodeChanged
-        If mLoading = False Then
+        If mLoading = False AndAlso e.Node IsNot Nothing AndAlso TypeOf e.Node.Tag Is MediaPlayList Then
             gLastAddedToPlaylist = DirectCast(e.Node.Tag, MediaPlayList).MediaItemID
             InsertConfigValue("LastAddedToPlaylist", DirectCast(e.Node.Tag, MediaPlayList).MediaItemID, "User.config", "")
         End If
@@ -290,6 +294,7 @@ Public Class frmAddToPlaylist
             frmPlaylistAttributes.MediaPlayList = MPL
             frmResult = frmPlaylistAttributes.ShowDialog()
             If frmResult = Windows.Forms.DialogResult.Cancel Then
+                frmPlaylistAttributes.Dispose()
                 Exit Sub
             End If
             notes = frmPlaylistAttributes.Notes
