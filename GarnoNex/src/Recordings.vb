@@ -291,6 +291,11 @@ Public Class Recordings
     End Sub
 
 
+    Private Sub Recordings_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+        RemoveHandler util.gLorleNia.Detected, AddressOf Detected
+        RemoveHandler util.gLorleNia.Removed, AddressOf Removed
+    End Sub
+
     Private Sub Detected(ByVal sender As Object, ByVal e As AxLorleNia._ILorleNiaAxEvents_DetectedEvent)
         SetButtons(True)
     End Sub
