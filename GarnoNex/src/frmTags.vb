@@ -390,6 +390,11 @@ Partial Class frmTags
         End If
 
     End Sub
+    Private Sub Tags_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+        RemoveHandler gLorleNia.Detected, AddressOf Detected
+        RemoveHandler gLorleNia.Removed, AddressOf Removed
+    End Sub
+
     Private Sub Detected(sender As Object, e As AxLorleNia._ILorleNiaAxEvents_DetectedEvent)
         SetButtons(True)
     End Sub
