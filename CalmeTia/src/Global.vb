@@ -1233,6 +1233,7 @@ Module [Global]
             Throw ex
         Finally
             HTTP_Request = Nothing
+            If HTTP_Response IsNot Nothing Then HTTP_Response.Close()
             HTTP_Response = Nothing
         End Try
 
