@@ -203,7 +203,7 @@ Public Class frmLoadVisionDVRWizard
                                                                                      mSelectedRecording.Game.Season, _
                                                                                      mSelectedRecording.Game.SeasonType, _
                                                                                      mSelectedRecording.Game.Week, _
-                                                                                     mSelectedRecording.Game.GameKey), System.Text.Encoding.UTF7, 0)
+                                                                                     mSelectedRecording.Game.GameKey), System.Text.Encoding.UTF8, 0)
                             End If
 
                             ' The file is written only on a non-empty response, so a failed
