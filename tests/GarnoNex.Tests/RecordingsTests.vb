@@ -48,6 +48,20 @@ Public Class RecordingsTests
     End Sub
 
     <Fact>
+    Public Sub RemovingARecordingAddedAfterARemovalKeepsTheOthers()
+        Dim catalogue = NewCatalogue()
+        catalogue.AddRecording("2", "KRVH", "12/13/2026 18:00:00", 29.97)
+        catalogue.AddRecording("4", "KLKB", "12/13/2026 20:00:00", 29.97)
+        catalogue.AddRecording("7", "WFLD", "12/14/2026 13:00:00", 29.97)
+        catalogue.RemoveRecording(1)
+        catalogue.AddRecording("9", "KNPT", "12/14/2026 16:00:00", 29.97)
+
+        catalogue.RemoveRecording(catalogue.Recordings.Cast(Of RecordingsClass.Recording).Last().ID)
+
+        Assert.Equal({"KLKB", "WFLD"}, catalogue.Recordings.Cast(Of RecordingsClass.Recording).Select(Function(r) r.CallLetters))
+    End Sub
+
+    <Fact>
     Public Sub ListGroupsRecordingsUnderOneHeaderADay()
         Dim catalogue = NewCatalogue()
         catalogue.AddRecording("2", "KRVH", "12/13/2026 18:00:00", 29.97)
