@@ -31,4 +31,23 @@ Public Class TagTextTests
             [Global].gPlayUpdater.StopUpdater()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub AcceptingASuggestionClosesTheListAndRaisesOneTextChange()
+        Using form As New Form, box As New GuidedTextBox
+            form.Controls.Add(box)
+            form.Show()
+            box.Suggestions.Add(New DisplayValuePair("22 T.Marsh", "RVH22"))
+            box.Text = "RVH2"
+            Assert.True(box.DroppedDown)
+            Dim changes = 0
+            AddHandler box.TextChanged, Sub() changes += 1
+
+            box.PressButton(LorleNia.XBox360Button.A)
+
+            Assert.Equal("RVH22", box.Text)
+            Assert.False(box.DroppedDown)
+            Assert.Equal(1, changes)
+        End Using
+    End Sub
 End Class
