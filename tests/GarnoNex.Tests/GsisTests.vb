@@ -22,6 +22,24 @@ Public Class GsisTests
     End Sub
 
     <Fact>
+    Public Sub RosterPlayersListedUnderTheirClubAreRead()
+        ' GSIS_URL is not set here, so the download fails and the saved roster.xml is read.
+        File.WriteAllText([Global].gXmlPathRoster,
+            "<RosterFile GameKey=""58002""><GameKey GameKey=""58002"" HomeClubKey=""RVH"" VisitClubKey=""LKB"" />" &
+            "<Rosters ClubKey=""RVH""><Player JerseyNumber=""22"" Name=""T.Marsh"" Position=""RB"" Status=""ACT"" GSISPlayer_ID=""00-1"" ClubKey=""RVH"" FirstName=""T"" LastName=""Marsh"" /></Rosters>" &
+            "<Rosters ClubKey=""LKB""><Player JerseyNumber=""07"" Name=""M.Tate"" Position=""CB"" Status=""ACT"" GSISPlayer_ID=""00-2"" ClubKey=""LKB"" FirstName=""M"" LastName=""Tate"" /></Rosters></RosterFile>")
+        [Global].gPlayUpdater = New PlayUpdater()
+        Try
+            ' Another test leaves game 58001 current; a new key makes the updater load this roster.
+            [Global].CurrentGame = New Game With {.GameKey = 58002}
+
+            Assert.Equal({"T.Marsh", "M.Tate"}, [Global].gPlayUpdater.GameRoster.Select(Function(p) p.Name))
+        Finally
+            [Global].gPlayUpdater.StopUpdater()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ScoreboardFromTheSavedFeedListsTheWeeksGames()
         ' GSIS_URL is not set here, so the download fails and the saved scores.xml is read.
         File.WriteAllText(String.Format("{0}\scores.xml", CacheFolder),
