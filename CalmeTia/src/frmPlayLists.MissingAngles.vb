@@ -297,9 +297,8 @@ Partial Public Class frmPlayLists
 
                                 If eXMLVersionToUse = eXMLVersion.v2 Then
                                     ' The PlayID is placed inside single quotes in the XPath, so
-                                    ' it must not contain a single quote. If no Play node matches,
-                                    ' vPlay is Nothing and reading its ChildNodes throws into the
-                                    ' outer Catch.
+                                    ' it must not contain a single quote. A play missing from the
+                                    ' file counts as one not-found item.
                                     vPlay = vGameXMLDocument.SelectSingleNode("NFLGameVideo/Game/Plays/Play[@PlayId='" & FirstNewAngle.PlayID & "']")
                                     Dim vPlayObj As New Play
                                     vPlayObj.League = FirstNewAngle.League.LeagueName
@@ -319,6 +318,9 @@ Partial Public Class frmPlayLists
                                     sr.findVideoForSearch = True
                                     sr.FindVideoForPlay(vPlayObj, "")
 
+                                    If vPlay Is Nothing Then
+                                        lNotFoundCount = lNotFoundCount + 1
+                                    Else
                                     ' Each child node is one camera clip and must carry Source,
                                     ' ID, MarkInFrame and MarkOutFrame attributes. A missing
                                     ' attribute makes the lookup return Nothing, and reading its
@@ -597,6 +599,7 @@ Partial Public Class frmPlayLists
                                         End If
 
                                     Next
+                                    End If
                                 Else
                                     ' angles collects the chunk items built for one camera source.
                                     ' Each source branch clears it first, so chunks never carry
@@ -620,9 +623,11 @@ Partial Public Class frmPlayLists
                                     Dim vcamerasources As XmlNodeList
                                     vcamerasources = vGameXMLDocument.SelectNodes("NFLGameVideo/Game/CameraSourcesCollection/CameraSource")
                                     ' v3 files keep plays under PlaysCollection. The same
-                                    ' single-quote rule for PlayID applies, and a missing node
-                                    ' throws on the next line.
+                                    ' single-quote rule for PlayID applies.
                                     vPlay = vGameXMLDocument.SelectSingleNode("NFLGameVideo/Game/PlaysCollection/Play[@PlayId='" & vPlayObj.PlayId & "']")
+                                    If vPlay Is Nothing Then
+                                        lNotFoundCount = lNotFoundCount + 1
+                                    Else
 
                                     Dim vLocatorCameraSource As LocatorCameraSource = Nothing
                                     ' The camera sources come from the play's first child, keyed
@@ -1518,6 +1523,7 @@ Partial Public Class frmPlayLists
                                         End If
 
                                     Next
+                                    End If
 
                                 End If
                             Else
