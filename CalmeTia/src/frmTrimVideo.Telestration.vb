@@ -440,13 +440,13 @@ Partial Public Class frmTrimVideo
             ' grey even when its item is selected.
             If (e.State And DrawItemState.Selected) = DrawItemState.Selected And Not ((e.State And DrawItemState.ComboBoxEdit) = DrawItemState.ComboBoxEdit) Then
                 'Draw background
-                e.Graphics.FillRectangle(New SolidBrush(Color.Silver), e.Bounds)
+                e.Graphics.FillRectangle(Brushes.Silver, e.Bounds)
             Else
                 'Draw background
-                e.Graphics.FillRectangle(New SolidBrush(Color.DimGray), e.Bounds)
+                e.Graphics.FillRectangle(Brushes.DimGray, e.Bounds)
             End If
             'Draw foreground
-            e.Graphics.DrawString(sender.Items(e.Index).ToString(), e.Font, New SolidBrush(Color.White), e.Bounds.Left, e.Bounds.Top)
+            e.Graphics.DrawString(sender.Items(e.Index).ToString(), e.Font, Brushes.White, e.Bounds.Left, e.Bounds.Top)
         End If
         e.Graphics.Dispose()
 
