@@ -410,7 +410,9 @@ Partial Public Class frmPlayLists
             ' background.
             gr.FillPolygon(CType(IIf(gOldUI, Brushes.Black, Brushes.White), System.Drawing.Brush), ptaLeft)
             gr.FillPolygon(CType(IIf(gOldUI, Brushes.Black, Brushes.White), System.Drawing.Brush), ptaRight)
-            gr.DrawLine(New Pen(CType(IIf(gOldUI, Color.Black, Color.White), Color), 2), New Point(pLeft, boundTarget.Top), New Point(pRight, boundTarget.Top))
+            Using oPen As New Pen(CType(IIf(gOldUI, Color.Black, Color.White), Color), 2)
+                gr.DrawLine(oPen, New Point(pLeft, boundTarget.Top), New Point(pRight, boundTarget.Top))
+            End Using
             gr.Dispose()
 
         Catch ex As Exception
@@ -475,7 +477,9 @@ Partial Public Class frmPlayLists
 
             gr.FillPolygon(CType(IIf(gOldUI, Brushes.Black, Brushes.White), System.Drawing.Brush), ptaLeft)
             gr.FillPolygon(CType(IIf(gOldUI, Brushes.Black, Brushes.White), System.Drawing.Brush), ptaRight)
-            gr.DrawLine(New Pen(CType(IIf(gOldUI, Color.Black, Color.White), Color), 2), New Point(pLeft, boundTarget.Bottom), New Point(pRight, boundTarget.Bottom))
+            Using oPen As New Pen(CType(IIf(gOldUI, Color.Black, Color.White), Color), 2)
+                gr.DrawLine(oPen, New Point(pLeft, boundTarget.Bottom), New Point(pRight, boundTarget.Bottom))
+            End Using
             gr.Dispose()
         Catch ex As Exception
 
