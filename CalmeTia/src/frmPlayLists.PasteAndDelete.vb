@@ -359,14 +359,14 @@ Partial Public Class frmPlayLists
                     playList = gMPLManager.GetMediaPlaylist(oMPLTarget.ParentID.Value)
                     ' Inserting at 0 keeps the root first. For example, target D under C under B,
                     ' where B's ParentID is 0, gives [B, C].
-                    trace.Insert(0, playList)
+                    If Not playList Is Nothing Then trace.Insert(0, playList)
                     Do While Not playList Is Nothing
                         id = playList.ParentID.Value
                         If id = 0 Then
                             Exit Do
                         End If
                         playList = gMPLManager.GetMediaPlaylist(playList.ParentID.Value)
-                        trace.Insert(0, playList)
+                        If Not playList Is Nothing Then trace.Insert(0, playList)
                     Loop
                 End If
             End If
@@ -380,7 +380,7 @@ Partial Public Class frmPlayLists
                     treeNode = node
                     ' If a level has no match, itemsNode stays put and the next ancestor is
                     ' searched at the same level.
-                    If CType(treeNode.Tag, MediaPlayList).MediaItemID = playList.MediaItemID Then
+                    If treeNode.Tag.GetType.ToString <> "CalmeTia.MediaOrganizerService.WSMediaItem" AndAlso CType(treeNode.Tag, MediaPlayList).MediaItemID = playList.MediaItemID Then
                         treeNode.Expand()
                         itemsNode = treeNode.Nodes()
                         Exit For
