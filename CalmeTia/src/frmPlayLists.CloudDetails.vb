@@ -179,13 +179,6 @@ Partial Public Class frmPlayLists
                 End If
             End If
 
-            Dim strMediaItemLabel As String = ""
-            If oMPL.MediaItems.Count = 1 Then
-                strMediaItemLabel = "Item"
-            Else
-                strMediaItemLabel = "Items"
-            End If
-
             Dim itemCount As Integer = 0
             Dim lstItem As ListViewItem
             For Each wsItem As MediaOrganizerService.WSMediaItem In oMPL.MediaItems.MediaItems
@@ -226,7 +219,7 @@ Partial Public Class frmPlayLists
             If itemCount = 0 Then
                 lblCloudPlaylistName.Text = oMPL.Name
             Else
-                lblCloudPlaylistName.Text = oMPL.Name & " (" & itemCount & " " & strMediaItemLabel & ")"
+                lblCloudPlaylistName.Text = oMPL.Name & " (" & itemCount & " " & If(itemCount = 1, "Item", "Items") & ")"
             End If
             lblCloudPlaylistName.ForeColor = Color.Black
 
