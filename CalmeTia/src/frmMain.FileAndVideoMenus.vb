@@ -134,6 +134,10 @@ Partial Public Class frmMain
             Me.Cursor = Cursors.Arrow
             Application.DoEvents()
         Catch ex As Exception
+            Me.Cursor = Cursors.Arrow
+            loadRecordingsPathOnStartup = ""
+            loadVisionDVRForm.mLoadRecordingsOnLoad = False
+            loadVisionDVRForm.txtRecordingsPath.Text = ""
             RadMessageBox.Show("Error opening Vision DVR Recording." & vbCrLf & vbCrLf & "Details: " & ex.Message, gAppName, MessageBoxButtons.OK, Telerik.WinControls.RadMessageIcon.Exclamation)
         End Try
 
