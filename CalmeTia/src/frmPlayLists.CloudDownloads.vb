@@ -164,13 +164,6 @@ Partial Public Class frmPlayLists
                     Directory.CreateDirectory(IO.Path.GetDirectoryName(strDestFile))
                 End If
 
-                ' itemCount comes from the caller, while iItemCount counts only items that passed
-                ' the path check. This fires before the last StartDownload only when the two
-                ' agree; otherwise the flag is cleared in Finally.
-                If iItemCount = itemCount - 1 Then
-                    mQueueingCloudDownloads = False
-                End If
-
                 ' The source item and its target playlist travel with the download as its state.
                 mFrmDownloadManager.ListViewEx.StartDownload(strURL, strDestFile, New Object() {oItem, oPlaylist})
                 btnCloudDownloadManager.Text = "" & mFrmDownloadManager.ListViewEx.mNumQueued
@@ -301,6 +294,16 @@ Partial Public Class frmPlayLists
                         If iItemCount = 0 Then
                             mCloudDownloadedMediaItemID = oNFLMediaVideoClip.MediaItemID
                         End If
+                    End If
+                End If
+
+                ' itemCount comes from the caller, while iItemCount counts only items that passed
+                ' the path check. This fires once the last item is filed only when the two agree;
+                ' otherwise the flag is cleared in Finally.
+                If iItemCount = itemCount - 1 Then
+                    mQueueingCloudDownloads = False
+                    If mFrmDownloadManager.ListViewEx.mNumQueued = 0 Then
+                        DownloadComplete(0, Nothing)
                     End If
                 End If
 
@@ -466,12 +469,6 @@ Partial Public Class frmPlayLists
                     Directory.CreateDirectory(IO.Path.GetDirectoryName(strDestFile))
                 End If
 
-                ' Cleared before the last StartDownload only when itemCount matches the number of
-                ' items that passed the path check.
-                If iItemCount = itemCount - 1 Then
-                    mQueueingCloudDownloads = False
-                End If
-
                 mFrmDownloadManager.ListViewEx.StartDownload(strURL, strDestFile, New Object() {oItem, oPlaylist})
                 btnCloudDownloadManager.Text = "" & mFrmDownloadManager.ListViewEx.mNumQueued
                 If iItemCount = 0 Then
@@ -583,6 +580,15 @@ Partial Public Class frmPlayLists
                         If iItemCount = 0 Then
                             mCloudDownloadedMediaItemID = oNFLMediaVideoClip.MediaItemID
                         End If
+                    End If
+                End If
+
+                ' Cleared once the last item is filed, only when itemCount matches the number of
+                ' items that passed the path check.
+                If iItemCount = itemCount - 1 Then
+                    mQueueingCloudDownloads = False
+                    If mFrmDownloadManager.ListViewEx.mNumQueued = 0 Then
+                        DownloadComplete(0, Nothing)
                     End If
                 End If
 
