@@ -350,9 +350,6 @@ QueueFile:
                 End If
 
                 'add to queue
-                If i = itemCount - 1 Then
-                    mQueueingCloudDownloads = False
-                End If
                 mFrmDownloadManager.ListViewEx.StartDownload(relFilePath, targetDir, New Object() {mediaitem, targetPlaylist})
                 ' The button text shows how many downloads are queued.
                 btnCloudDownloadManager.Text = mFrmDownloadManager.ListViewEx.mNumQueued
@@ -496,6 +493,12 @@ QueueFile:
                         If i = 0 Then
                             mCloudDownloadedMediaItemID = oClip.MediaItemID  'return first cloud downloaded MediaItemID to previous selected item
                         End If
+                    End If
+                End If
+                If i = itemCount - 1 Then
+                    mQueueingCloudDownloads = False
+                    If mFrmDownloadManager.ListViewEx.mNumQueued = 0 Then
+                        DownloadComplete(0, Nothing)
                     End If
                 End If
                 i = i + 1
