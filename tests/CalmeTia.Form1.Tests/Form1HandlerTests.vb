@@ -107,4 +107,13 @@ Public Class Form1HandlerTests
         Assert.Equal("", player.Text)
         Assert.Equal("", Member(form, "mLookupPlayerId"))
     End Sub
+
+    <Fact>
+    Public Sub MediaAtEndWithNoPlaySelectedLeavesTheListAlone()
+        Dim form = NewForm1()
+        GetType(Form1).GetField("curZoomLevel", AnyMember).SetValue(form, 1.0)
+        ' The player reaches the end of its media while the play list is empty.
+        GetType(Form1).GetMethod("CalroMex_MediaAtEnd", AnyMember).Invoke(form, {form, EventArgs.Empty})
+        Assert.Empty(CType(Member(form, "lvwPlays"), ListView).Items)
+    End Sub
 End Class
