@@ -76,11 +76,10 @@ Partial Public Class PlaylistTests
         Dim sample = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../CalmeTia/sample/Media/NFL/2026/Reg/15/Hawks vs Bears/G58001_P00075_0003_000_04500.mpg"))
         Assert.Equal(IO.File.ReadAllBytes(sample), IO.File.ReadAllBytes(file))
         Dim plays = CType(Member(Member(Member(main, "ucPlaySelector"), "ucPlayList"), "Plays"), IEnumerable(Of CalmeTia.Play))
-        ' Both plays are filed in it; the prompt can come before the last is (the files are small), so the
-        ' main window holds at least the first.
+        ' Both plays are filed in it before the prompt loads it into the main window.
         downloaded.MediaItems.Refresh()
         Assert.Equal({"Play 51|51", "Play 75|75"}, Items(downloaded))
-        Assert.Equal(51, plays.First().PlayId)
+        Assert.Equal({51, 75}, plays.Select(Function(p) p.PlayId))
     End Sub
 
 End Class
