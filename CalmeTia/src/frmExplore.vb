@@ -97,14 +97,16 @@ Partial Public Class frmExplore : Inherits VisionDialogFormBase : Implements ISu
             'spllit the path name into an array of folder names
             '    ex: 1st token = <Primary Server Name>  2nd token = <Begin Date>
             nodesCurrentLevel = trvExplore.Nodes
-            ' Each path segment is matched against node Text exactly. foundNode ends as the
-            ' deepest node matched, or Nothing if no segment matched.
+            ' Each path segment is matched against the folder name in the node's Tag. The walk
+            ' stops at the first segment with no match; foundNode ends as the deepest node
+            ' matched, or Nothing if no segment matched.
             If gLastExploreTabFolder <> "" Then
 
                 Dim strTokens() As String = gLastExploreTabFolder.Split("\"c)
 
                 'iterate thru the sub folder strings
                 For Each sThisToken As String In strTokens
+                    Dim bFound As Boolean = False
 
                     'iterate thru the nodes at the current level
                     '  looking for the target string
@@ -113,7 +115,7 @@ Partial Public Class frmExplore : Inherits VisionDialogFormBase : Implements ISu
                     For Each tvn In nodesCurrentLevel
 
                         'found a match
-                        If sThisToken = tvn.Text Then
+                        If sThisToken = IO.Path.GetFileName(CStr(tvn.Tag)) Then
 
                             'if node is end of string of folders, expand it (just so we can see if
                             '  it has any children).  Otherwise if it is not the end of the string
@@ -130,6 +132,7 @@ Partial Public Class frmExplore : Inherits VisionDialogFormBase : Implements ISu
 
                             'save off the node we want selected in case it is end of target path
                             foundNode = tvn
+                            bFound = True
 
                             'since we have found this token in the current node collection, exit
                             '  loop and try to look for the next token in the child node collection
@@ -138,6 +141,7 @@ Partial Public Class frmExplore : Inherits VisionDialogFormBase : Implements ISu
                         End If
 
                     Next tvn
+                    If Not bFound Then Exit For
 
                 Next sThisToken
 
@@ -297,7 +301,7 @@ Partial Public Class frmExplore : Inherits VisionDialogFormBase : Implements ISu
 
         Catch ex As Exception
             If Not parentTreeNode Is Nothing Then
-                Telerik.WinControls.RadMessageBox.Show("Error loading subfolders of node '" + parentTreeNode.Name + "'.", _
+                Telerik.WinControls.RadMessageBox.Show("Error loading subfolders of node '" + parentTreeNode.Text + "'.", _
                                 gAppName, MessageBoxButtons.OK, Telerik.WinControls.RadMessageIcon.Exclamation)
             Else
                 Telerik.WinControls.RadMessageBox.Show("Explore Tab Error." + vbCrLf + vbCrLf +
@@ -528,9 +532,7 @@ Partial Public Class frmExplore : Inherits VisionDialogFormBase : Implements ISu
             mf.MediaItemType = MediaItemType.VideoClip
             mf.PlayTypeHome = Play.enumPlayType.Offense
 
-            ' The comparison is case-sensitive, so the extension in any other casing is labelled
-            ' as a media file.
-            If IO.Path.GetExtension(playlistPath) = ".visionplaylist" Then
+            If String.Equals(IO.Path.GetExtension(playlistPath), ".visionplaylist", StringComparison.OrdinalIgnoreCase) Then
 
                 lvi = lvwPlays.Items.Add("Offline Playlist".PadRight(30))
 
@@ -562,7 +564,7 @@ Partial Public Class frmExplore : Inherits VisionDialogFormBase : Implements ISu
             vc.MarkOut = -1
             vc.FileName = IO.Path.GetFileNameWithoutExtension(playlistPath)
 
-            If IO.Path.GetExtension(playlistPath) = ".visionplaylist" Then
+            If String.Equals(IO.Path.GetExtension(playlistPath), ".visionplaylist", StringComparison.OrdinalIgnoreCase) Then
 
                 vc.Name = "Offline Playlist"
 
