@@ -332,10 +332,8 @@ Partial Public Class frmPlayLists
                 'a scrollbar is displayed when the list is sorted and we need to adjust for that
                 Dim iNumberOfItems As Integer = lvwCloudMediaItems.Items.Count
                 Dim iBoundsHeight As Integer = lvwCloudMediaItems.Items(0).Bounds.Height
-                ' Dividing Integer by Integer with "/" gives a Double that is rounded into the
-                ' Integer. For example, 200 / 17 = 11.76 becomes 12, so 12 or more items are
-                ' treated as showing a vertical scrollbar.
-                Dim iNumItemsBeforeScroll As Integer = lvwCloudMediaItems.ClientRectangle.Height / iBoundsHeight
+                ' The rows that fit below the column header, rounded down.
+                Dim iNumItemsBeforeScroll As Integer = (lvwCloudMediaItems.ClientRectangle.Height - lvwCloudMediaItems.TopItem.Bounds.Top) \ iBoundsHeight
 
                 'set to full column width
                 If lvwCloudMediaItems.Columns(lvwCloudMediaItems.Columns.Count - 1).Width < lvwCloudMediaItems.Width - iWidthOfOtherColumns - 2 Then
