@@ -158,7 +158,8 @@ Partial Public Class frmPlayLists
                     End If
                 Else
                     ' A missing source does not stop the loop; the other items are still
-                    ' extracted.
+                    ' extracted. Nothing keeps the later names in step with the rows.
+                    arrExtractedFilenames.Add(Nothing)
                     retCode = eExtractReturnCodes.Success_Some_Media_Files_Not_Found
                 End If
 
