@@ -367,6 +367,7 @@ Partial Public Class frmPlayLists
 
         Try
             If ef.ShowDialog(Me) = Windows.Forms.DialogResult.Cancel Then
+                ef.Dispose()
                 Exit Sub
             End If
         Catch ex As Exception
@@ -418,6 +419,10 @@ Partial Public Class frmPlayLists
             For Each li As Telerik.WinControls.UI.ListViewDataItem In rlvwPlaylistItems.Items
                 If li.Selected = True Then
                     Application.DoEvents()
+                    If alPathRelToSourcePlaylist(pointer - 1) Is Nothing Then
+                        pointer += 1
+                        Continue For
+                    End If
                     Dim mi As JalnoTra.MediaItem = CType(li.Tag, JalnoTra.MediaItem)
                     ' The clone is edited, so the source item keeps its marks and path.
                     Dim p As JalnoTra.MediaItem = mi.Clone
@@ -471,6 +476,9 @@ Partial Public Class frmPlayLists
             End If
         Catch ex As Exception
             RadMessageBox.Show("Video clip extraction failed." & vbCrLf & vbCrLf & ex.Message, [Global].gAppName, MessageBoxButtons.OK, RadMessageIcon.Error)
+        Finally
+            ef.Dispose()
+            Cursor = Cursors.Arrow
         End Try
 
     End Sub
