@@ -340,11 +340,14 @@ Partial Public Class frmPlayLists
                 ElseIf fieldID = -1 Then
                     strOutput += playlist.Name & "_"
                 Else
-                    If olvwItem.SubItems(fieldID).ToString <> "" Then
+                    If fieldID < olvwItem.SubItems.Count AndAlso olvwItem.SubItems(fieldID).ToString <> "" Then
                         strOutput += (olvwItem.SubItems(fieldID)).ToString & "_"
                     End If
                 End If
             Next
+            If strOutput = "" Then
+                strOutput = count.ToString("000") & "_"
+            End If
             'Delete the last "_"
             strOutput = strOutput.Substring(0, CInt(strOutput.Length - 1))
 
