@@ -110,6 +110,7 @@ Partial Public Class frmMain
             End Try
 
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
