@@ -396,6 +396,7 @@ Partial Public Class PlaySelectorControl
         LoadRemote("NFL Remote")
         [Global].gXBOX360Present = False
         [Global].gShuttlePROv2Present = False
+        [Global].gShuttleXpressPresent = False
 
         'This needs to be last
         notifier.Notify(Me, MessageType.XboxRemoteRemoved, e)
@@ -623,6 +624,7 @@ Partial Public Class PlaySelectorControl
     Private Sub LorleNia_XBox360Triggers(sender As Object, e As AxLorleNia._ILorleNiaAxEvents_XBox360TriggerEvent) Handles LorleNia.XBox360Trigger
         Try
             If Me.Enabled = False Then Exit Sub
+            If [Global].gAppState = [Global].eAppState.Tagging Then Exit Sub
             If Form.ActiveForm Is Nothing = False Then
                 If Form.ActiveForm.Name = "frmTrimVideo" Then
                     notifier.Notify(Me, MessageType.XboxRemoteTrigger, e)
