@@ -367,8 +367,8 @@ Public Class frmTaggingShortcuts
             Else
                 Dim lviItemCount As Integer = lvw.Items.Count
                 Dim lviItemHeight As Integer = lvw.Items(0).Bounds.Height
-                ' The division is rounded to an Integer, so 177 / 17 gives 10 visible rows.
-                Dim lvwVisibleCount As Integer = lvw.ClientRectangle.Height / lviItemHeight
+                ' The rows that fit below the column header, rounded down.
+                Dim lvwVisibleCount As Integer = (lvw.ClientRectangle.Height - lvw.TopItem.Bounds.Top) \ lviItemHeight
 
                 If lviItemCount >= lvwVisibleCount Then
                     intLastColumnWidth = lvw.Width - intLeftColumnWidths - 18
