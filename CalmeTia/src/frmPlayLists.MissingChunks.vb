@@ -353,10 +353,10 @@ Partial Public Class frmPlayLists
         Dim ef As New frmExtractToNewPlaylist
         ' -1 marks the playlist-name pseudo-field. The real fields start at column 2 and carry
         ' their column index.
-        ef.availableFields.Items.Add(New [Global].TextValuePair(-1, "Playlist Name"))
+        ef.availableFields.Items.Add(New TextValuePair(-1, "Playlist Name"))
         For c As Int16 = 2 To rlvwPlaylistItems.Columns.Count - 1
             Dim col As ListViewDetailColumn = CType(rlvwPlaylistItems.Columns(c), ListViewDetailColumn)
-            ef.availableFields.Items.Add(New [Global].TextValuePair(col.Index, col.HeaderText))
+            ef.availableFields.Items.Add(New TextValuePair(col.Index, col.HeaderText))
         Next
         If rlvwPlaylistItems.Items.Count > 0 Then
             Dim example As ListViewDataItem = CType(rlvwPlaylistItems.Items(0), ListViewDataItem)
@@ -377,7 +377,7 @@ Partial Public Class frmPlayLists
         Dim ecErrorCode As CalroMex.ErrorCode = Nothing
         Dim alName As New ArrayList
         Dim alPathRelToSourcePlaylist As New ArrayList
-        For Each f As [Global].TextValuePair In ef.selectedFields.Items
+        For Each f As TextValuePair In ef.selectedFields.Items
             alName.Add(f.mValue)
         Next
 
