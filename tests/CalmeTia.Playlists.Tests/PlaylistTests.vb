@@ -241,6 +241,39 @@ Public Class PlaylistTests
     End Sub
 
     <Fact>
+    Public Sub ExtractedItemsGoToANewPlaylistEachOnItsOwnFileWhenOneHasNoVideo()
+        Dim source = NewPlaylist("Extract items " & Now.Ticks, 68, 44)
+        Dim media = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../CalmeTia/sample/Media"))
+        Dim root = source.ParentObject, folder = Path.Combine(media, "Extract" & Now.Ticks)
+        Dim list As Telerik.WinControls.UI.RadListView = Member(form, "rlvwPlaylistItems")
+        list.MultiSelect = True
+        ' Play 68's clip points at a file that no video path holds.
+        For Each item As Telerik.WinControls.UI.ListViewDataItem In list.Items
+            If CType(item.Tag, JalnoTra.Play).PlayID = 68 Then CType(item.Tag, JalnoTra.VideoClip).RelativePath = "NFL\2026\Reg\14\Gulls vs Hawks\Missing"
+            item.Selected = True
+        Next
+        WithDialogs(Sub() CallMember(form, "ExtractVideoClips"),
+                    look:=Sub(dialog)
+                              If TypeOf dialog IsNot frmExtractToNewPlaylist Then Return
+                              CType(Member(dialog, "txtPath"), TextBox).Text = folder
+                              CType(Member(dialog, "chkCreateNewPlaylist"), CheckBox).Checked = True
+                              dialog.GetType().GetField("mMPLTarget", Any).SetValue(dialog, root)
+                              CType(Member(dialog, "txtPlaylistName"), TextBox).Text = source.Name & " items"
+                              CType(Member(dialog, "OK_Button"), Button).PerformClick()
+                          End Sub)
+        root.MediaItems.Refresh()
+        Dim extracted As MediaPlayList = root.MediaItems.Cast(Of MediaItem).Single(Function(m) m.Name = source.Name & " items")
+        created.Add(extracted)
+        Try
+            Assert.Equal({"Play 44|44"}, Items(extracted))
+            Dim clip = extracted.MediaItems.Cast(Of JalnoTra.VideoClip).Single()
+            Assert.Single(Directory.GetFiles(Path.Combine(media, Path.GetDirectoryName(clip.RelativePath)), Path.GetFileName(clip.RelativePath) & ".*"))
+        Finally
+            Directory.Delete(folder, True)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub UserSelectionListsTheUsersEachTimeItOpens()
         NewPlaylist("Users " & Now.Ticks)
         Dim counts As New List(Of Integer)
