@@ -113,6 +113,25 @@ Public Class GamesTests
     End Sub
 
     <Fact>
+    Public Sub ExploreSelectsTheLastFolderAgainInTheDetailedView()
+        gArrVideoBasePath.Clear()
+        gArrVideoBasePath.Add(New [Global].VideoPath(SampleMedia, [Global].VideoPathState.Connected))
+        Using explore As New frmExplore(New SynchronizedCollection(Of CloudDownloadService.S3Request), Nothing, Nothing, New Models.Notifier())
+            explore.Show()
+            ' Mono's Clear would move a selection to the next root folder and keep that one instead.
+            explore.trvExplore.SelectedNode = Nothing
+            gLastExploreTabFolder = "NFL\2026\Reg\15\Hawks vs Bears"
+            explore.rtbViewExplore.ToggleState = Telerik.WinControls.Enumerations.ToggleState.On
+            Try
+                Assert.Equal("Hawks vs Bears", Path.GetFileName(CStr(explore.trvExplore.SelectedNode?.Tag)))
+                Assert.Equal(9, explore.lvwPlays.Items.Count)
+            Finally
+                explore.rtbViewExplore.ToggleState = Telerik.WinControls.Enumerations.ToggleState.Off
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SelectGameOffersTheWeeksGameFromTheFoldersAndATeamsGamesFromTheApi()
         gArrVideoBasePath.Clear()
         gArrVideoBasePath.Add(New [Global].VideoPath(SampleMedia, [Global].VideoPathState.Connected))
