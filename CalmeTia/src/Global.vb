@@ -1002,9 +1002,9 @@ Module [Global]
                     ' Offline and disabled base paths are skipped. The first remaining base path
                     ' in list order that matches wins.
                     If Not .State = VideoPathState.Offline And Not .State = VideoPathState.Disabled Then
-                        ' InStr matches the base path anywhere in fullPath, ignoring case, not
-                        ' only as a prefix.
-                        If InStr(fullPath, .Path, CompareMethod.Text) <> 0 Then
+                        ' The base path must start fullPath, ignoring case, and end at a folder
+                        ' boundary.
+                        If InStr(fullPath, .Path, CompareMethod.Text) = 1 AndAlso (Right(.Path, 1) Like "[\/]" OrElse Mid(fullPath & "\", Len(.Path) + 1, 1) Like "[\/]") Then
 
                             'Removed delimeted presented by @ to allow DB comparison with the path
                             'Pass the complete file path without the @ for file existance check and Substring it in the file playing area
