@@ -41,9 +41,9 @@ Public Class frmExtractToNewPlaylist
                 End If
 
                 For Each lObj As VideoPath In gArrVideoBasePath
-                    ' The comparison ignores case, and the first configured path found anywhere in
-                    ' the text wins.
-                    If InStr(txtPath.Text, lObj.Path, CompareMethod.Text) Then
+                    ' The comparison ignores case, and the first configured path that starts the
+                    ' text and ends at a folder boundary wins.
+                    If InStr(txtPath.Text, lObj.Path, CompareMethod.Text) = 1 AndAlso (Strings.Right(lObj.Path, 1) Like "[\/]" OrElse Mid(txtPath.Text & "\", Len(lObj.Path) + 1, 1) Like "[\/]") Then
                         blnFound = True
                         mVideoBasepath = LCase(lObj.Path)
                         Exit For
