@@ -90,13 +90,16 @@ Partial Public Class frmMain
                 ' Cancelling, or confirming with no selection, leaves the current play list
                 ' unchanged.
                 If oPlaylistSelector.ShowDialog() <> DialogResult.OK Then
+                    oPlaylistSelector.Dispose()
                     Exit Sub
                 Else
                     If oPlaylistSelector.SelectedPlaylist IsNot Nothing Then
                         oMPL = oPlaylistSelector.SelectedPlaylist
                     Else
+                        oPlaylistSelector.Dispose()
                         Exit Sub
                     End If
+                    oPlaylistSelector.Dispose()
                     oPlaylistSelector = Nothing
                 End If
             End If
