@@ -553,13 +553,14 @@ Partial Public Class frmPlayLists
 #End Region
 
     Private Sub CreateNewPlaylist()
+        Dim frmPA As frmPlaylistAttributes = Nothing
         Try
             ' Requires the selected node to hold a database playlist. A cloud node or no selection
             ' ends in the error message.
             Dim pl = DirectCast(trvPlayLists.SelectedNode.Tag, MediaPlayList)
             Dim newPL As New MediaPlayList
             newPL.InheritPermissions = True 'default is to inherit permissions 
-            Dim frmPA As New frmPlaylistAttributes
+            frmPA = New frmPlaylistAttributes
             frmPA.MediaPlayList = newPL
             If frmPA.ShowDialog = DialogResult.Cancel Then
                 Return
@@ -591,6 +592,8 @@ Partial Public Class frmPlayLists
             frmPA.Dispose()
         Catch ex As Exception
             RadMessageBox.Show("Error creating new playlist. " & vbNewLine & vbNewLine & ex.Message, gAppName, MessageBoxButtons.OK, RadMessageIcon.Error)
+        Finally
+            If frmPA IsNot Nothing Then frmPA.Dispose()
         End Try
     End Sub
 
