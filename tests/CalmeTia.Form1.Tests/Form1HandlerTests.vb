@@ -116,4 +116,42 @@ Public Class Form1HandlerTests
         GetType(Form1).GetMethod("CalroMex_MediaAtEnd", AnyMember).Invoke(form, {form, EventArgs.Empty})
         Assert.Empty(CType(Member(form, "lvwPlays"), ListView).Items)
     End Sub
+
+    ' A drag that starts before any play is selected, or before any tree node was highlighted.
+    <Fact>
+    Public Sub DragOverWithNothingSelectedOrHighlightedRefusesTheDrop()
+        Dim globals As Type = GetType(Form1).Assembly.GetType("CalmeTia.Global")
+        CType(Member(globals, "gSqlConnsAppConfig"), Hashtable)("GamevideoUser") = "Data Source=127.0.0.1,14330;User ID=sa;Password=StandIn1"
+        Dim form = NewForm1()
+        Dim overPlays As New DragEventArgs(New DataObject(CType(Member(form, "lvwPlays"), ListView).SelectedItems), 1, 0, 0, DragDropEffects.All, DragDropEffects.Move)
+        GetType(Control).GetMethod("OnDragOver", AnyMember).Invoke(Member(form, "lvwPlays"), {overPlays})
+        Assert.Equal(DragDropEffects.None, overPlays.Effect)
+
+        ' A playlist dragged over itself as the first move of the drag.
+        GetType(Form1).GetMethod("InitializePlaylistManager", AnyMember).Invoke(form, Nothing)
+        Dim root = CType(Member(globals, "gMPLManager"), JalnoTra.MediaPlayListManager).Root
+        Dim parent As New JalnoTra.MediaPlayList With {.Name = "Drag test"}
+        Dim child As JalnoTra.MediaItem = Nothing
+        root.MediaItems.Add(parent)
+        Try
+            parent.MediaItems.Add(New JalnoTra.MediaPlayList With {.Name = "Drag test child"})
+            ' Read back as the tree reads playlists, with the parent the database stored.
+            parent.MediaItems.Refresh()
+            child = parent.MediaItems("Drag test child")
+            Dim tree = CType(Member(form, "trvPlaylists"), TreeView)
+            Dim parentNode As New TreeNode(parent.Name) With {.Tag = parent}
+            tree.Nodes.Insert(0, parentNode)
+            parentNode.Nodes.Add("")
+            ' Expanding builds the child nodes from the playlist, as the tree does.
+            parentNode.Expand()
+            Dim childNode = parentNode.Nodes(0)
+            Dim over = tree.PointToScreen(New Drawing.Point(childNode.Bounds.X + 2, childNode.Bounds.Y + 2))
+            Dim overTree As New DragEventArgs(New DataObject(childNode), 1, over.X, over.Y, DragDropEffects.All, DragDropEffects.Move)
+            GetType(Control).GetMethod("OnDragOver", AnyMember).Invoke(tree, {overTree})
+            Assert.Equal(DragDropEffects.None, overTree.Effect)
+        Finally
+            If child IsNot Nothing Then parent.MediaItems.Remove(child, False)
+            root.MediaItems.Remove(parent, False)
+        End Try
+    End Sub
 End Class
