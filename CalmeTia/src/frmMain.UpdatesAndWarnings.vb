@@ -41,7 +41,7 @@ Partial Public Class frmMain
             Dim sAppVersion As String = System.Windows.Forms.Application.ProductVersion
 
             If sLatestVersion <> "" Then
-                If CInt(sAppVersion.Replace(".", "")) < CInt(sLatestVersion.Replace(".", "")) Then
+                If New Version(sAppVersion) < New Version(sLatestVersion) Then
 
                     ' The dialog must be shown on the UI thread, so a background caller is
                     ' marshalled to UpdateSoftware.
