@@ -553,7 +553,7 @@ Partial Public Class frmMain
 			End If
 
 		Catch ex As Exception
-
+			RadMessageBox.Show(Me, ex.Message, gAppName, MessageBoxButtons.OK, RadMessageIcon.Exclamation)
 		End Try
 
 	End Sub
