@@ -39,6 +39,7 @@ Partial Public Class frmPlayLists
         Dim lastPlayId As String = ""
         Dim notAddedPlayNames As ArrayList = New ArrayList
         Dim annotationCollectionFieldNames As ArrayList = New ArrayList
+        Dim txtReader As StreamReader = Nothing
 
         videoFinder = New VideoFinder(mediaCenterRequests, notifier)
 
@@ -63,7 +64,7 @@ Partial Public Class frmPlayLists
         Try
             ' FileShare.ReadWrite lets the file be read while another program still has it open
             ' for writing.
-            Dim txtReader As StreamReader = New StreamReader(New FileStream(txtFile, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
+            txtReader = New StreamReader(New FileStream(txtFile, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
 
             ' Only a completely empty file is rejected. A header-only file goes on to the options
             ' dialog and reports done with nothing added.
@@ -387,6 +388,7 @@ Partial Public Class frmPlayLists
         Finally
             ' Runs on every exit from this Try, including the early Exit Sub paths, so the list
             ' view is reloaded and the cursor is reset even when nothing was imported.
+            If txtReader IsNot Nothing Then txtReader.Dispose()
             LoadMediaItemsInListView(Me.trvPlayLists.SelectedNode, True)
             Me.Cursor = Cursors.Arrow
         End Try
