@@ -277,7 +277,7 @@ Partial Public Class frmPlaySearch
             sfd.Dispose()
 
         Catch ex As Exception
-
+            Telerik.WinControls.RadMessageBox.Show("Unable to save search parameters." & vbCrLf & vbCrLf & ex.Message, gAppName, MessageBoxButtons.OK, Telerik.WinControls.RadMessageIcon.Exclamation)
         Finally
             Me.Cursor = Cursors.Arrow
         End Try
