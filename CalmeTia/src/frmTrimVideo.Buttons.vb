@@ -523,9 +523,9 @@ Partial Public Class frmTrimVideo
 
         ' Before the search, lframe falls back to the last key frame's number, taken from the
         ' encoded numbers first, then the display numbers.
-        If CalroMex.KeyFrameNumbersEncoded.Length <> 0 And ma <= CalroMex.KeyFrameNumbersEncoded.Length Then
+        If CalroMex.KeyFrameNumbersEncoded.Length <> 0 And ma < CalroMex.KeyFrameNumbersEncoded.Length Then
             lframe = CalroMex.KeyFrameNumbersEncoded(ma)
-        ElseIf CalroMex.KeyFrameNumbersDisplay.Length <> 0 And ma <= CalroMex.KeyFrameNumbersDisplay.Length Then
+        ElseIf CalroMex.KeyFrameNumbersDisplay.Length <> 0 And ma < CalroMex.KeyFrameNumbersDisplay.Length Then
             lframe = CalroMex.KeyFrameNumbersDisplay(ma)
         End If
 
@@ -560,9 +560,9 @@ Partial Public Class frmTrimVideo
 
 
         If lKeyFrameMatched > -1 Then
-            If CalroMex.KeyFrameNumbersEncoded.Length <> 0 And lKeyFrameMatched <= CalroMex.KeyFrameNumbersEncoded.Length Then
+            If CalroMex.KeyFrameNumbersEncoded.Length <> 0 And lKeyFrameMatched < CalroMex.KeyFrameNumbersEncoded.Length Then
                 lframe = CalroMex.KeyFrameNumbersEncoded(lKeyFrameMatched)
-            ElseIf CalroMex.KeyFrameNumbersDisplay.Length <> 0 And lKeyFrameMatched <= CalroMex.KeyFrameNumbersDisplay.Length Then
+            ElseIf CalroMex.KeyFrameNumbersDisplay.Length <> 0 And lKeyFrameMatched < CalroMex.KeyFrameNumbersDisplay.Length Then
                 lframe = CalroMex.KeyFrameNumbersDisplay(lKeyFrameMatched)
             End If
         Else
