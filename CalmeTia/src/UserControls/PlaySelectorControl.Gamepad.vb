@@ -266,9 +266,9 @@ Partial Public Class PlaySelectorControl
         Dim maxIndex As Integer = timecodes.Count - 1
         ' Until a closer match is found, the last keyframe's number is the default. Encoded frame
         ' numbers are preferred over display numbers.
-        If (CalroMex.KeyFrameNumbersEncoded.Length <> 0 And maxIndex <= CalroMex.KeyFrameNumbersEncoded.Length) Then
+        If (CalroMex.KeyFrameNumbersEncoded.Length <> 0 And maxIndex < CalroMex.KeyFrameNumbersEncoded.Length) Then
             AbsoluteFrame = CType(CalroMex.KeyFrameNumbersEncoded, UInteger())(maxIndex)
-        ElseIf (CalroMex.KeyFrameNumbersDisplay.Length <> 0 And maxIndex <= CalroMex.KeyFrameNumbersDisplay.Length) Then
+        ElseIf (CalroMex.KeyFrameNumbersDisplay.Length <> 0 And maxIndex < CalroMex.KeyFrameNumbersDisplay.Length) Then
             AbsoluteFrame = CType(CalroMex.KeyFrameNumbersDisplay, UInteger())(maxIndex)
         End If
 
@@ -300,9 +300,9 @@ Partial Public Class PlaySelectorControl
             End If
         Next
         If (smallestIndex > -1) Then
-            If (CalroMex.KeyFrameNumbersEncoded.Length <> 0 And smallestIndex <= CalroMex.KeyFrameNumbersEncoded.Length) Then
+            If (CalroMex.KeyFrameNumbersEncoded.Length <> 0 And smallestIndex < CalroMex.KeyFrameNumbersEncoded.Length) Then
                 AbsoluteFrame = CType(CalroMex.KeyFrameNumbersEncoded, UInteger())(smallestIndex)
-            ElseIf (CalroMex.KeyFrameNumbersDisplay.Length <> 0 And smallestIndex <= CalroMex.KeyFrameNumbersDisplay.Length) Then
+            ElseIf (CalroMex.KeyFrameNumbersDisplay.Length <> 0 And smallestIndex < CalroMex.KeyFrameNumbersDisplay.Length) Then
                 AbsoluteFrame = CType(CalroMex.KeyFrameNumbersDisplay, UInteger())(smallestIndex)
             End If
 
