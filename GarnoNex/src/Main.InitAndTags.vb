@@ -46,9 +46,9 @@ Partial Public Class Main
         Dim smpteTimecodes As Global.CalroMex.SmpteTimecode() = Me.CalroMex.KeyFrameSmpteTimecode
 
         Dim interval As Integer = smpteTimecodes.Count() - 1
-        If Me.CalroMex.KeyFrameNumbersEncoded.Length <> 0 And interval <= Me.CalroMex.KeyFrameNumbersEncoded.Length Then
+        If Me.CalroMex.KeyFrameNumbersEncoded.Length <> 0 And interval < Me.CalroMex.KeyFrameNumbersEncoded.Length Then
             thisKeyFrameTimestamp = Me.CalroMex.KeyFrameNumbersEncoded(interval)
-        ElseIf Me.CalroMex.KeyFrameNumbersDisplay.Length <> 0 And interval <= Me.CalroMex.KeyFrameNumbersDisplay.Length Then
+        ElseIf Me.CalroMex.KeyFrameNumbersDisplay.Length <> 0 And interval < Me.CalroMex.KeyFrameNumbersDisplay.Length Then
             thisKeyFrameTimestamp = Me.CalroMex.KeyFrameNumbersDisplay(interval)
         End If
 
@@ -83,10 +83,10 @@ Partial Public Class Main
         If keyFrameIndex > -1 Then
             ' Encoded key frame numbers are preferred, and display numbers are used only when no
             ' encoded ones exist.
-            If Me.CalroMex.KeyFrameNumbersEncoded.Length <> 0 And keyFrameIndex <= Me.CalroMex.KeyFrameNumbersEncoded.Length Then
+            If Me.CalroMex.KeyFrameNumbersEncoded.Length <> 0 And keyFrameIndex < Me.CalroMex.KeyFrameNumbersEncoded.Length Then
                 'use this if it's available:
                 lastKeyFrameTimestamp = Me.CalroMex.KeyFrameNumbersEncoded(keyFrameIndex)
-            ElseIf Me.CalroMex.KeyFrameNumbersDisplay.Length <> 0 And keyFrameIndex <= Me.CalroMex.KeyFrameNumbersDisplay.Length Then
+            ElseIf Me.CalroMex.KeyFrameNumbersDisplay.Length <> 0 And keyFrameIndex < Me.CalroMex.KeyFrameNumbersDisplay.Length Then
                 'use this if it's available:
                 lastKeyFrameTimestamp = Me.CalroMex.KeyFrameNumbersDisplay(keyFrameIndex)
             End If
