@@ -30,6 +30,31 @@ Public Class GamesTests
     End Sub
 
     <Fact>
+    Public Sub GameFileWithoutAGameDateStillLoads()
+        Dim folder As String = Path.Combine(Path.GetTempPath(), "CalmeTia.Games.Tests", "NoGameDate")
+        Directory.CreateDirectory(folder)
+        Dim file As String = Path.Combine(folder, "G58001_20261213_v3.xml")
+        IO.File.WriteAllText(file, IO.File.ReadAllText(Path.Combine(SampleMedia, "NFL/2026/Reg/15/Hawks vs Bears/G58001_20261213_v3.xml")).Replace(" GameDate=""2026-12-13""", ""))
+        Dim game = Models.GameHelpers.LoadGameFromFile(file)
+        Assert.Equal(58001, game.GameKey)
+        Assert.Equal(9, game.Plays.Count)
+    End Sub
+
+    <Fact>
+    Public Sub MediaWithoutAWeekPathIsNotFoundBesideTheVideoPath()
+        ' A file of the same name in the folder above the video path is not the media.
+        Dim root As String = Path.Combine(Path.GetTempPath(), "CalmeTia.Games.Tests", "Locator")
+        Directory.CreateDirectory(Path.Combine(root, "Media"))
+        IO.File.WriteAllText(Path.Combine(root, "G57990_Broadcast.mpg"), "")
+        gArrVideoBasePath.Clear()
+        gArrVideoBasePath.Add(New [Global].VideoPath(Path.Combine(root, "Media"), [Global].VideoPathState.Connected))
+        Dim item As New LocatorMediaItem("1", "G57990_Broadcast", Path.Combine(root, "Moved", "G57990_Broadcast"))
+        item.LocateMedia()
+        Assert.False(item.MediaExists)
+        Assert.Equal(Path.Combine(root, "Moved", "G57990_Broadcast"), item.RelativePath)
+    End Sub
+
+    <Fact>
     Public Sub VideoFinderFindsEachAngleOfAPlayInItsGameFolder()
         gArrVideoBasePath.Clear()
         gArrVideoBasePath.Add(New [Global].VideoPath(SampleMedia, [Global].VideoPathState.Connected))
