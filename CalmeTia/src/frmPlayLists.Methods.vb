@@ -282,7 +282,10 @@ Partial Public Class frmPlayLists
             dlg.MediaPlayList = mediaPlaylist
 
             ' On Cancel, notes are not saved and the tree node is left as it is.
-            If dlg.ShowDialog = Windows.Forms.DialogResult.Cancel Then Exit Sub
+            If dlg.ShowDialog = Windows.Forms.DialogResult.Cancel Then
+                dlg.Dispose()
+                Exit Sub
+            End If
 
             Dim sNotes As String
 
