@@ -221,7 +221,10 @@ Partial Public Class Form1
             oMPL = CType(trvPlaylists.SelectedNode.Tag, MediaPlayList)
             oFrmPlaylist.MediaPlayList = oMPL
             ShowCursor()
-            If oFrmPlaylist.ShowDialog() = Windows.Forms.DialogResult.Cancel Then Exit Sub
+            If oFrmPlaylist.ShowDialog() = Windows.Forms.DialogResult.Cancel Then
+                oFrmPlaylist.Dispose()
+                Exit Sub
+            End If
 
             notes = oFrmPlaylist.Notes
             ' Notes are saved only after the dialog returns OK.
