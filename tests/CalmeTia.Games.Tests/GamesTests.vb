@@ -68,6 +68,16 @@ Public Class GamesTests
     End Sub
 
     <Fact>
+    Public Sub AnAbortedFindFreesTheXmlDownloadPollForTheNextPlay()
+        ' A new command aborts the find while the finder polls for a game XML still downloading.
+        Dim finder As New VideoFinder() With {.abortFindVideo = True}
+        finder.mXMLDownloadPlay = New Play With {.League = "NFL", .Gamekey = 58002, .Season = "2026", .SeasonType = "Reg", .Week = "16",
+                                                 .HomeClubName = "Hawks", .VisitClubName = "Gulls"}
+        finder.CheckIfXMLDownloaded(Nothing, EventArgs.Empty)
+        Assert.Null(finder.mXMLDownloadPlay)
+    End Sub
+
+    <Fact>
     Public Sub ApiListRepliesParseIntoTheirModels()
         Assert.Equal(4, API.GetClubs("NFL").Count)
         Assert.Equal({58001}, API.GetGames("NFL", "2026", 2).Select(Function(g) g.Gamekey).ToArray())
