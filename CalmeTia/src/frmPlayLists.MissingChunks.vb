@@ -116,9 +116,12 @@ Partial Public Class frmPlayLists
                     ' FileShare.ReadWrite lets the index be read while another process still has
                     ' it open for writing.
                     Dim fs As System.IO.FileStream = New System.IO.FileStream(mostRecentVersion, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
-                    xmlDoc.Load(fs)
-                    fs.Close()
-                    fs.Dispose()
+                    Try
+                        xmlDoc.Load(fs)
+                    Finally
+                        fs.Close()
+                        fs.Dispose()
+                    End Try
 
                     If xmlVersionUsed = [Global].eXMLVersion.NotSet Then
                         'No video clips found
