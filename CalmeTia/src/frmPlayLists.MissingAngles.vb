@@ -289,9 +289,12 @@ Partial Public Class frmPlayLists
                                 ' process has it open for writing. The stream is closed as soon as
                                 ' the document is loaded, since nothing reads it after that.
                                 Dim GameXmlStream As New System.IO.FileStream(pFileName, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
-                                vGameXMLDocument.Load(GameXmlStream)
-                                GameXmlStream.Close()
-                                GameXmlStream.Dispose()
+                                Try
+                                    vGameXMLDocument.Load(GameXmlStream)
+                                Finally
+                                    GameXmlStream.Close()
+                                    GameXmlStream.Dispose()
+                                End Try
 
                                 Dim vPlay As XmlNode
 
