@@ -308,8 +308,10 @@ Public Class frmTaggingShortcuts
         Dim g As Graphics = e.Graphics
 
         ' Draw a colored rectangle for the column.
-        g.FillRectangle(New SolidBrush(Color.FromArgb(75, 75, 75)), _
-            e.Bounds)
+        Using headerBrush As New SolidBrush(Color.FromArgb(75, 75, 75))
+            g.FillRectangle(headerBrush, _
+                e.Bounds)
+        End Using
 
         ' Draw the column border.
         If Not e.ColumnIndex = lvw.Columns.Count - 1 Then
@@ -334,6 +336,7 @@ Public Class frmTaggingShortcuts
                                   New Point(e.Bounds.X + 5, e.Bounds.Height / 4 - 2), strFormat)
         Finally
             fnt.Dispose()
+            strFormat.Dispose()
         End Try
 
 
