@@ -573,7 +573,9 @@ Partial Public Class frmTrimVideo
             Dim oPicBox As PictureBox = CType(arrClips.Item(mCurClip), Clip).mPicBox
             Dim oGraphics As Graphics = panelClips.CreateGraphics
             oGraphics.Clear(panelClips.BackColor)
-            oGraphics.DrawRectangle(New Pen(Color.RoyalBlue, 5), New Rectangle(oPicBox.Location.X - 3, oPicBox.Location.Y - 3, oPicBox.Width + 5, oPicBox.Height + 5))
+            Using framePen As New Pen(Color.RoyalBlue, 5)
+                oGraphics.DrawRectangle(framePen, New Rectangle(oPicBox.Location.X - 3, oPicBox.Location.Y - 3, oPicBox.Width + 5, oPicBox.Height + 5))
+            End Using
             oGraphics.Dispose()
         Catch ex As Exception
 
