@@ -665,7 +665,9 @@ Partial Public Class frmTrimVideo
             oGraphics.Clear(panelTelestrations.BackColor)
             If mCurTelestration >= 0 Then
                 Dim oPicBox As PictureBox = CType(arrTelestrations.Item(mCurTelestration), Telestration).mPicBox
-                oGraphics.DrawRectangle(New Pen(Color.RoyalBlue, 5), New Rectangle(oPicBox.Location.X - 3, oPicBox.Location.Y - 3, oPicBox.Width + 5, oPicBox.Height + 5))
+                Using framePen As New Pen(Color.RoyalBlue, 5)
+                    oGraphics.DrawRectangle(framePen, New Rectangle(oPicBox.Location.X - 3, oPicBox.Location.Y - 3, oPicBox.Width + 5, oPicBox.Height + 5))
+                End Using
             End If
             oGraphics.Dispose()
         Catch ex As Exception
