@@ -30,6 +30,7 @@ Partial Public Class frmTrimVideo
             ' The 5-pixel pen is centred on the rectangle, so the rectangle is grown by about 3
             ' pixels on each side to draw outside the thumbnail.
             oGraphics.DrawRectangle(p, New Rectangle(pB.Location.X - 3, pB.Location.Y - 3, pB.Width + 5, pB.Height + 5))
+            p.Dispose()
             oGraphics.Dispose()
 
             'store control's index for later delete operation.
