@@ -554,9 +554,8 @@ Partial Public Class PlaySelectorControl
             CheckForIndexFile(oVideoClip.FullPath, orgFileName)
             Me.Cursor = Cursors.WaitCursor
 
-            ' This overload caches only _TVBroadcast in slot 0. _Network files take the plain
-            ' branch and are unloaded at the end like other media.
-            If (InStr(oVideoClip.FullPath, "_TVBroadcast") <> 0) And gLoadedMediaFiles(0) <> oVideoClip.FullPath Then
+            ' TV broadcast and network files are kept in slot 0 and All29 files in slot 1.
+            If (InStr(oVideoClip.FullPath, "_TVBroadcast") <> 0 OrElse InStr(oVideoClip.FullPath, "_Network") <> 0) And gLoadedMediaFiles(0) <> oVideoClip.FullPath Then
                 If presentationMode.SetCurrentMediaAndPosition(oVideoClip, -1) = False Then
                     DisplayMediaNotLoadedMessage()
                 End If
@@ -597,7 +596,7 @@ Partial Public Class PlaySelectorControl
             VideoPlay(_currentPlayRate)
             Me.Cursor = Cursors.Arrow
 
-            If curMedia <> oVideoClip.FullPath And (InStr(curMedia, "_TVBroadcast") = 0) And InStr(curMedia, "_All29") = 0 And curMedia <> "" Then
+            If curMedia <> oVideoClip.FullPath And (InStr(curMedia, "_TVBroadcast") = 0 And InStr(curMedia, "_Network") = 0) And InStr(curMedia, "_All29") = 0 And curMedia <> "" Then
                 presentationMode.UnloadMedia(curMedia)
             End If
 
