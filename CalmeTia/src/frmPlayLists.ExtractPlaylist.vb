@@ -235,7 +235,7 @@ Partial Public Class frmPlayLists
                                     ' added. Any other extension, or none, is kept as part of the
                                     ' name.
                                     If Path.GetExtension(CurrentVideoClip.RelativePath).Length = 3 Then
-                                        files = Directory.GetFiles(MediaFilePath, Path.GetFileNameWithoutExtension(CurrentVideoClip.RelativePath).Replace(Path.GetFileName(CurrentVideoClip.RelativePath).Split("_")(4), "*") + ".*")
+                                        files = Directory.GetFiles(MediaFilePath, Path.GetFileNameWithoutExtension(CurrentVideoClip.RelativePath).Replace(Path.GetFileNameWithoutExtension(CurrentVideoClip.RelativePath).Split("_")(4), "*") + ".*")
                                     Else
                                         files = Directory.GetFiles(MediaFilePath, Path.GetFileName(CurrentVideoClip.RelativePath).Replace(Path.GetFileName(CurrentVideoClip.RelativePath).Split("_")(4), "*") + ".*")
                                     End If
