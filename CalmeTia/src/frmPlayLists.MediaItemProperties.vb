@@ -82,7 +82,7 @@ Partial Public Class frmPlayLists
                                     ' two-letter extension such as ".ts".
                                     If Path.GetExtension(oVideoClip.RelativePath).Length = 3 Then
 
-                                        videoFileNames = System.IO.Directory.GetFiles(srcVideoDirPath, Path.GetFileNameWithoutExtension(oVideoClip.RelativePath).Replace(Path.GetFileName(oVideoClip.RelativePath).Split("_"c)(4), "*") + ".*")
+                                        videoFileNames = System.IO.Directory.GetFiles(srcVideoDirPath, Path.GetFileNameWithoutExtension(oVideoClip.RelativePath).Replace(Path.GetFileNameWithoutExtension(oVideoClip.RelativePath).Split("_"c)(4), "*") + ".*")
 
                                     Else
 
