@@ -206,6 +206,52 @@ Public Class GamesTests
     End Sub
 
     <Fact>
+    Public Sub ALoopedVideoFileRestartsAtItsEndInsteadOfMovingOnToTheListsNextClip()
+        Dim gameFolder = Path.Combine(SampleMedia, "NFL/2026/Reg/15/Hawks vs Bears")
+        Dim clips As New VideoClips()
+        For Each angle In {"0003", "0004"}
+            clips.Add(New VideoClip With {.Source = If(angle = "0003", "CoachSideline", "CoachEndzone"),
+                                          .FullPath = Path.Combine(gameFolder, "G58001_P00051_" & angle & "_000_04500.mpg")})
+        Next
+        Dim plays As New List(Of Play) From {New Play With {.League = "NFL", .Gamekey = 58001, .PlayId = 51, .VideoClips = clips}}
+        Dim file = Path.Combine(SampleMedia, "Clips/Sample clip.mpg")
+        If gGetAction("Play") Is Nothing Then gActions.Add(New Action("Play", "VideoPlay", 1))
+        Using host As New Windows.Forms.Form()
+            Dim selector As New UserControls.PlaySelectorControl()
+            selector.Init(New SynchronizedCollection(Of CloudDownloadService.S3Request), New PresentationMode(selector.CalroMex), Nothing, New Models.Notifier())
+            host.Controls.Add(selector)
+            host.Show()
+            selector.LoadPlayList(plays, False)
+            selector.PlayExternalVideoFile(file)
+            Dim clipIndex = selector.currentVideoClipIndex
+            gLoopPlayback = True
+            Try
+                GetType(UserControls.PlaySelectorControl).GetMethod("CalroMex_MediaAtEnd", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(selector, {Nothing, EventArgs.Empty})
+            Finally
+                gLoopPlayback = False
+            End Try
+            Assert.Equal(file, selector.CalroMex.CurrentMedia)
+            Assert.Equal(clipIndex, selector.currentVideoClipIndex)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub InjuryTagsOfARecordingWithNoGameLoadIntoThePlaySelector()
+        Dim recording As New RecordingsClass.Recording With {.CallLetters = "KRVH", .StartDateTime = "12/13/2026 13:00:00", .Duration = 18000, .FrameRate = 29.97,
+                                                              .DVR_Path = Path.Combine(SampleMedia, "../DVR"),
+                                                              .Tags = New List(Of TagsClass.Tag) From {New TagsClass.Tag With {.ID = 1, .Name = "Knee, 22-T.Marsh", .MarkIn = 3600}}}
+        Using host As New Windows.Forms.Form()
+            Dim selector As New UserControls.PlaySelectorControl()
+            selector.Init(New SynchronizedCollection(Of CloudDownloadService.S3Request), Nothing, Nothing, New Models.Notifier())
+            host.Controls.Add(selector)
+            host.Show()
+            selector.LoadInjuryTags(recording)
+            Assert.Equal({"Knee, 22-T.Marsh"}, selector.ucPlayList.Plays.Select(Function(p) p.PlayDescription).ToArray())
+            Assert.Equal(3600, selector.ucPlayList.Plays(0).VideoClips(0).MarkIn)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub DvrRecordingsPlayByPlayLoadsIntoThePlaySelector()
         ' A copy, since opening the catalogue rewrites it; the play-by-play's zone is found through TZDIR on Linux.
         Dim dvr As String = Path.Combine(Path.GetTempPath(), "CalmeTia.Games.Tests", "DVR")
