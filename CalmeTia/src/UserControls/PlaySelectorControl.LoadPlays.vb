@@ -106,8 +106,8 @@ Namespace UserControls
 
         Private Sub StartPlaylist(startCamera As CameraSource)
             ClearCurrentCameraAngleHighlight()
-            ' SelectedPlayIndex must be a valid index into Plays.
-            _currentPlay = ucPlayList.Plays(ucPlayList.SelectedPlayIndex)
+            ' SelectedPlayIndex must be a valid index into the shown plays.
+            _currentPlay = ucPlayList.FilteredPlays(ucPlayList.SelectedPlayIndex)
             currentCameraAngle = startCamera
             ' This is the starting camera's position among the thumbnails.
             currentVideoClipIndex = cameraAngleThumbs.IndexOf(startCamera.CameraSourceId)
