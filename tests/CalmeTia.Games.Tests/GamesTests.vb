@@ -206,6 +206,23 @@ Public Class GamesTests
     End Sub
 
     <Fact>
+    Public Sub AGamesListStartsOnTheFirstPlayShownPastThePregameEntry()
+        ' Explore hands over every play of the game file, its pregame entry too, which the list does not show.
+        Dim plays As New List(Of Play)
+        For Each playId In {0, 36, 51}
+            plays.Add(New Play With {.League = "NFL", .Gamekey = 58001, .PlayId = playId, .VideoClips = New VideoClips()})
+        Next
+        Using host As New Windows.Forms.Form()
+            Dim selector As New UserControls.PlaySelectorControl()
+            selector.Init(New SynchronizedCollection(Of CloudDownloadService.S3Request), Nothing, Nothing, New Models.Notifier())
+            host.Controls.Add(selector)
+            host.Show()
+            selector.LoadPlayList(plays, False)
+            Assert.Same(plays(1), selector._currentPlay)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ALoopedVideoFileRestartsAtItsEndInsteadOfMovingOnToTheListsNextClip()
         Dim gameFolder = Path.Combine(SampleMedia, "NFL/2026/Reg/15/Hawks vs Bears")
         Dim clips As New VideoClips()
