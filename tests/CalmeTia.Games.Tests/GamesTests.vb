@@ -195,10 +195,7 @@ Public Class GamesTests
             plays.Add(New Play With {.League = "NFL", .Gamekey = 58001, .PlayId = playId, .VideoClips = New VideoClips()})
         Next
         Using host As New Windows.Forms.Form()
-            Dim selector As New UserControls.PlaySelectorControl()
-            selector.Init(New SynchronizedCollection(Of CloudDownloadService.S3Request), Nothing, Nothing, New Models.Notifier())
-            host.Controls.Add(selector)
-            host.Show()
+            Dim selector = ShowSelector(host)
             selector.LoadPlayList(plays, False)
             selector.ucPlayList.GotoPlay(1)
             Assert.Same(plays(1), selector._currentPlay)
@@ -213,10 +210,7 @@ Public Class GamesTests
             plays.Add(New Play With {.League = "NFL", .Gamekey = 58001, .PlayId = playId, .VideoClips = New VideoClips()})
         Next
         Using host As New Windows.Forms.Form()
-            Dim selector As New UserControls.PlaySelectorControl()
-            selector.Init(New SynchronizedCollection(Of CloudDownloadService.S3Request), Nothing, Nothing, New Models.Notifier())
-            host.Controls.Add(selector)
-            host.Show()
+            Dim selector = ShowSelector(host)
             selector.LoadPlayList(plays, False)
             Assert.Same(plays(1), selector._currentPlay)
         End Using
@@ -234,10 +228,7 @@ Public Class GamesTests
         Dim file = Path.Combine(SampleMedia, "Clips/Sample clip.mpg")
         If gGetAction("Play") Is Nothing Then gActions.Add(New Action("Play", "VideoPlay", 1))
         Using host As New Windows.Forms.Form()
-            Dim selector As New UserControls.PlaySelectorControl()
-            selector.Init(New SynchronizedCollection(Of CloudDownloadService.S3Request), New PresentationMode(selector.CalroMex), Nothing, New Models.Notifier())
-            host.Controls.Add(selector)
-            host.Show()
+            Dim selector = ShowSelector(host, True)
             selector.LoadPlayList(plays, False)
             selector.PlayExternalVideoFile(file)
             Dim clipIndex = selector.currentVideoClipIndex
@@ -258,10 +249,7 @@ Public Class GamesTests
                                                               .DVR_Path = Path.Combine(SampleMedia, "../DVR"),
                                                               .Tags = New List(Of TagsClass.Tag) From {New TagsClass.Tag With {.ID = 1, .Name = "Knee, 22-T.Marsh", .MarkIn = 3600}}}
         Using host As New Windows.Forms.Form()
-            Dim selector As New UserControls.PlaySelectorControl()
-            selector.Init(New SynchronizedCollection(Of CloudDownloadService.S3Request), Nothing, Nothing, New Models.Notifier())
-            host.Controls.Add(selector)
-            host.Show()
+            Dim selector = ShowSelector(host)
             selector.LoadInjuryTags(recording)
             Assert.Equal({"Knee, 22-T.Marsh"}, selector.ucPlayList.Plays.Select(Function(p) p.PlayDescription).ToArray())
             Assert.Equal(3600, selector.ucPlayList.Plays(0).VideoClips(0).MarkIn)
@@ -290,10 +278,7 @@ Public Class GamesTests
             Next
             Assert.Equal(Windows.Forms.DialogResult.OK, wizard.DialogResult)
             Assert.True(wizard.radPlayByPlay.Checked)
-            Dim selector As New UserControls.PlaySelectorControl()
-            selector.Init(New SynchronizedCollection(Of CloudDownloadService.S3Request), Nothing, Nothing, New Models.Notifier())
-            host.Controls.Add(selector)
-            host.Show()
+            Dim selector = ShowSelector(host)
             selector.LoadDVRPlays(wizard.mSelectedRecording)
             ' The GAME marker makes no play; each play's clip runs from its snap to the next one's.
             Assert.Equal({36, 51, 75}, selector.ucPlayList.Plays.Select(Function(p) CInt(p.PlayId)).ToArray())
@@ -303,5 +288,14 @@ Public Class GamesTests
             Assert.True(clip.MarkIn > 0 And clip.MarkOut = selector.ucPlayList.Plays(2).VideoClips(0).MarkIn - 1)
         End Using
     End Sub
+
+    ' A play selector shown in host, as frmMain hosts it.
+    Private Shared Function ShowSelector(host As Windows.Forms.Form, Optional withPresentation As Boolean = False) As UserControls.PlaySelectorControl
+        Dim selector As New UserControls.PlaySelectorControl()
+        selector.Init(New SynchronizedCollection(Of CloudDownloadService.S3Request), If(withPresentation, New PresentationMode(selector.CalroMex), Nothing), Nothing, New Models.Notifier())
+        host.Controls.Add(selector)
+        host.Show()
+        Return selector
+    End Function
 
 End Class
