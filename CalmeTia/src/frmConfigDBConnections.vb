@@ -94,6 +94,7 @@ Public Class frmConfigDBConnections
             Dim dr As DialogResult = RadMessageBox.Show("Do you want to save the changes to connection " & cboConnections.Text & "?", "Save Changes?", MessageBoxButtons.YesNoCancel, RadMessageIcon.Question)
             If dr = Windows.Forms.DialogResult.Yes Then
                 btnSave.PerformClick()
+                If mConnectionDirty Then Exit Sub
             ElseIf dr = Windows.Forms.DialogResult.Cancel Then
                 'If the user clicked cancel, we will not save or close the dialog
                 Exit Sub
@@ -110,9 +111,6 @@ Public Class frmConfigDBConnections
     End Sub
 
     Private Sub btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSave.Click
-        'Reset the dirty flag
-        mConnectionDirty = False
-
         'Validate fields, then save
         Try
             ' Only server and database are required; a blank user name or password is accepted.
@@ -222,6 +220,9 @@ Public Class frmConfigDBConnections
                 gOfficialDBDirty = True
             End If
 
+            'Reset the dirty flag
+            mConnectionDirty = False
+
             RadMessageBox.Show("Connection saved successfully.", gAppName, MessageBoxButtons.OK, RadMessageIcon.Info)
 
         Catch ex As Exception
@@ -239,6 +240,10 @@ Public Class frmConfigDBConnections
                 RemoveHandler cboConnections.SelectedIndexChanged, AddressOf cboConnections_SelectedIndexChanged
                 cboConnections.Text = mPrevConnSelection
                 btnSave.PerformClick()
+                If mConnectionDirty Then
+                    AddHandler cboConnections.SelectedIndexChanged, AddressOf cboConnections_SelectedIndexChanged
+                    Exit Sub
+                End If
                 cboConnections.Text = sConn
                 AddHandler cboConnections.SelectedIndexChanged, AddressOf cboConnections_SelectedIndexChanged
                 mConnectionDirty = False
@@ -275,7 +280,7 @@ Public Class frmConfigDBConnections
             ' be changed in the other.
             If InStr(strConn, "Integrated Security=True") = 0 Then
                 For Each str As String In myConnStrs
-                    If InStr(str, "Server") <> 0 Then
+                    If str.StartsWith("Server=") Then
                         txtDBServer.Text = Replace(str, "Server=", "")
                     ElseIf InStr(str, "Initial Catalog") <> 0 Then
                         txtDBName.Text = Replace(str, "Initial Catalog=", "")
