@@ -66,6 +66,8 @@ Public Class frmImportDVD
     End Class
 
     Private Sub btnImport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnImport.Click
+        Dim noteform As System.Windows.Forms.Form = Nothing
+        Dim separateOutputs As Integer = -1
         Try
             ' Index 0 is the "Select drive..." placeholder added in Load.
             If cboDrives.SelectedIndex = 0 Then
@@ -113,14 +115,26 @@ Public Class frmImportDVD
             Dim fileList() As String = Directory.GetFiles(dvdDrive, "vts_*_*.vob", SearchOption.AllDirectories)
             'Sort the file list so they are in order
             Array.Sort(fileList)
+            If Not chkCombineVOB.Checked Then
+                For n As Integer = 1 To fileList.Length
+                    Dim numberedFile As String = System.IO.Path.Combine(txtPath.Text, txtDestFilename.Text) & "_" & n & ".mpg"
+                    If IO.File.Exists(numberedFile) Then
+                        resetForm()
+                        Messagebox.Show("File '" & numberedFile & "' already exists. Please select a different destination filename and try again.", gAppName, Messagebox.MessageBoxButtons.OK, MessageBoxIcon.Exclamation, "", Messagebox.MsgBoxStyle.Normal, Nothing)
+                        Exit Sub
+                    End If
+                Next
+            End If
             lblImportStep.Text = "Importing VOB Files..."
             Application.DoEvents()
             If chkCombineVOB.Checked Then
+                separateOutputs = 0
                 mFileCombiner.CombineFiles(fileList, mDestFile)
             Else
-                ' In separate mode mDestFile names the first numbered output, and that is the file
-                ' removed on cancel.
+                ' In separate mode mDestFile names the first numbered output, and the numbered
+                ' outputs are removed on cancel.
                 mDestFile = System.IO.Path.Combine(txtPath.Text, txtDestFilename.Text) & "_1.mpg"
+                separateOutputs = fileList.Length
                 CopyVOBFiles(fileList, System.IO.Path.Combine(txtPath.Text, txtDestFilename.Text))
             End If
 
@@ -128,18 +142,19 @@ Public Class frmImportDVD
             ' closing, so the controls are not reset here.
             If mFileCombiner.mCancel Then
                 Try
-                    File.Delete(mDestFile)
+                    DeleteImportOutputs(separateOutputs)
                 Catch ex As Exception
                     Exit Sub
                 End Try
                 Exit Sub
             End If
+            separateOutputs = -1
             lblImportStep.Text = "Done"
 
             btnCancel.Enabled = False
             Application.DoEvents()
 
-            Dim noteform As New System.Windows.Forms.Form
+            noteform = New System.Windows.Forms.Form
             Dim note As New System.Windows.Forms.Label
 
             noteform.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedToolWindow
@@ -191,6 +206,8 @@ Public Class frmImportDVD
             Me.DialogResult = Windows.Forms.DialogResult.OK
             Me.Close()
         Catch ex As Exception
+            If separateOutputs >= 0 Then DeleteImportOutputs(separateOutputs)
+            If noteform IsNot Nothing Then noteform.Dispose()
             resetForm()
             Messagebox.Show("Error importing DVD." & ControlChars.NewLine & ControlChars.NewLine & ex.Message, gAppName, Messagebox.MessageBoxButtons.OK, MessageBoxIcon.Exclamation, ex)
         End Try
@@ -206,6 +223,19 @@ Public Class frmImportDVD
         btnImport.Enabled = True
         ' Clearing the flag stops the next import from stopping at its first check.
         mFileCombiner.mCancel = False
+    End Sub
+
+    Private Sub DeleteImportOutputs(ByVal separateOutputs As Integer)
+        Try
+            File.Delete(mDestFile)
+        Catch ex As Exception
+        End Try
+        For n As Integer = 1 To separateOutputs
+            Try
+                File.Delete(System.IO.Path.Combine(txtPath.Text, txtDestFilename.Text) & "_" & n & ".mpg")
+            Catch ex As Exception
+            End Try
+        Next
     End Sub
 
     Private Sub frmImportDVD_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
