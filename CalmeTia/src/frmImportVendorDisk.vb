@@ -59,10 +59,10 @@ Public Class frmImportVendorDisk
 
             rootNode.Expand()
             rootNode.EnsureVisible()
-            trvPreview.EndUpdate()
         Catch ex As Exception
             NFLMessageBox.Messagebox.Show("Error previewing Vendor Disk Import.", gAppName, NFLMessageBox.Messagebox.MessageBoxButtons.OK, MessageBoxIcon.Exclamation, ex)
         Finally
+            trvPreview.EndUpdate()
             ' Restores the cursor even when the preview fails.
             Me.Cursor = Cursors.Arrow
         End Try
@@ -97,10 +97,10 @@ Public Class frmImportVendorDisk
 
             rootNode.Expand()
             rootNode.EnsureVisible()
-            trvPreview.EndUpdate()
         Catch ex As Exception
             NFLMessageBox.Messagebox.Show("Error previewing Vendor Disk Import.", gAppName, NFLMessageBox.Messagebox.MessageBoxButtons.OK, MessageBoxIcon.Exclamation, ex)
         Finally
+            trvPreview.EndUpdate()
             Me.Cursor = Cursors.Arrow
         End Try
 
