@@ -130,7 +130,7 @@ Public Class frmJumpToPosition
 
     Private Sub btnJumpPTS_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnJumpPTS.Click
         ' Validate the PTS time entered is a valid value
-        If Not IsNumeric(lblPTS.Text) Then
+        If Not IsNumeric(lblPTS.Text) OrElse CDbl(lblPTS.Text) > Integer.MaxValue OrElse CDbl(lblPTS.Text) < Integer.MinValue Then
             Telerik.WinControls.RadMessageBox.Show("PTS Time number entered is not valid.", gAppName,
                                MessageBoxButtons.OK, Telerik.WinControls.RadMessageIcon.Exclamation)
             Exit Sub
