@@ -48,6 +48,7 @@ Partial Public Class frmMain
 
             Catch ex As Exception
                 RadMessageBox.Show("Problem connecting to Gamevideo database." & vbCrLf & vbCrLf & ex.Message, gAppName, MessageBoxButtons.OK, RadMessageIcon.Error)
+                quickSearchForm.Dispose()
                 Exit Sub
             End Try
 
@@ -311,10 +312,9 @@ Partial Public Class frmMain
 
                 telestrationToolsForm.Show(Me)
 
-                ' A normal-state presentation window is moved down by its own height, e.g. Y 100
-                ' and height 300 gives Y 400.
+                ' A normal-state presentation window gets the tools docked to its right edge.
                 If presentationForm IsNot Nothing AndAlso presentationForm.WindowState = FormWindowState.Normal Then
-                    presentationForm.Location = New Point(presentationForm.Location.X, presentationForm.Location.Y + presentationForm.Height)
+                    telestrationToolsForm.Location = New Point(presentationForm.Location.X + presentationForm.Width, presentationForm.Location.Y)
                 End If
 
                 If presentationForm Is Nothing Then
@@ -397,8 +397,9 @@ Partial Public Class frmMain
 
 
     Private Sub rmnuPreferences_Click(sender As Object, e As EventArgs) Handles rmnuPreferences.Click
+        Dim preferencesForm As frmPreferences = Nothing
         Try
-            Dim preferencesForm As New frmPreferences
+            preferencesForm = New frmPreferences
 
             ' DoEvents lets pending UI messages run before the player is stilled and the modal
             ' dialog opens.
@@ -464,8 +465,10 @@ Partial Public Class frmMain
             preferencesForm.Dispose()
 
         Catch ex As Exception
-            ' Failures here are only logged. The user sees no message.
+            ' Failures here are logged and reported to the user.
             logger.Error(ex)
+            RadMessageBox.Show("Error applying preferences." & vbCrLf & vbCrLf & ex.Message, gAppName, MessageBoxButtons.OK, RadMessageIcon.Error)
+            If preferencesForm IsNot Nothing Then preferencesForm.Dispose()
         End Try
     End Sub
 
@@ -649,6 +652,8 @@ Partial Public Class frmMain
             Me.Invoke(Sub()
                           ucPlaySelector.ShowCloudDownloadStatus()
                       End Sub)
+        Else
+            ucPlaySelector.ShowCloudDownloadStatus()
         End If
 
         If totalDownloads > 0 Then
