@@ -168,9 +168,9 @@ Partial Public Class frmMain
 
 			ofrmWebBrowser.Show(Me)
 
-			' Centres using the main form's size only. For a 1400x800 main form the window goes to
+			' Centres over the main form. For a 1400x800 main form at the origin the window goes to
 			' (350, 0).
-			ofrmWebBrowser.Location = New System.Drawing.Point(CInt(Me.Width / 2 - ofrmWebBrowser.Width / 2), CInt(Me.Height / 2 - ofrmWebBrowser.Height / 2))
+			ofrmWebBrowser.Location = New System.Drawing.Point(CInt(Me.Left + Me.Width / 2 - ofrmWebBrowser.Width / 2), CInt(Me.Top + Me.Height / 2 - ofrmWebBrowser.Height / 2))
 			ofrmWebBrowser.TopMost = True
 
 		End If
