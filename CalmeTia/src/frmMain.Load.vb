@@ -189,7 +189,7 @@ Partial Public Class frmMain
                         "*.mpg;*.mpeg;*.m2v;*.m2t;*.ts;*.m2ts;*.dv;*.omf;*.avi;*.mxf;*.wmv;*.asf;*.mov;*.mp4;*.m4v;*.visionplaylist"
                 ' The extension is lowercased first, so ".MP4" is accepted; only the first dropped
                 ' file is checked.
-                If FILE_EXTENSIONS.IndexOf(Path.GetExtension(files(0).ToLower)) <> -1 Then
+                If Array.IndexOf(FILE_EXTENSIONS.Split(";"c), "*" & Path.GetExtension(files(0).ToLower)) <> -1 Then
                     e.Effect = DragDropEffects.Copy
                 Else
                     e.Effect = DragDropEffects.None
