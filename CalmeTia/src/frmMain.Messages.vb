@@ -681,12 +681,13 @@ Partial Public Class frmMain
 
             rVal = bError
         Catch ex As Exception
-            ' After this, rVal holds no response, so the caller gets no result string.
+            ' The caller receives the exception message as error XML.
+            rVal = CreateErrorXML(ex.Message)
             RadMessageBox.Show("Received message from another application but encountered an error." & vbCrLf & vbCrLf & ex.Message,
                                gAppName, MessageBoxButtons.OK, RadMessageIcon.Error)
         Finally
             If Not InvokeRequired Then _
-                Cursor = Cursors.Arrow Else _
+                UseWaitCursor = False Else _
                 Me.InvokeFormAction(Sub() UseWaitCursor = False)
 
             ' Cleared on every path, including errors, so the next message is not held back.
