@@ -162,6 +162,7 @@ Partial Public Class frmMain
             Dim tmpPlayName As String = ""
             Dim tmpPlayNameGameKey As String = ""
             Dim tVidClips As VideoClips = Nothing
+            Dim tPlays As New List(Of Play)
 
             ' The position of a name in this list sets the order of known annotations in the
             ' joined text.
@@ -190,6 +191,9 @@ Partial Public Class frmMain
                             ' Create a Play object
                             Dim tPlay As New Play With {.League = sLeague, .Gamekey = oPlayMemory.GameKey, .PlayId = oPlayMemory.PlayID, .PlayDescription = oPlayMemory.Description}
                             Dim tmpPlayName2 As String = tPlay.Gamekey
+                            tVidClips = New VideoClips
+                            tPlay.VideoClips = tVidClips
+                            tPlays.Add(tPlay)
                         Else
                             ' We are adding another video clip to the existing play in the list. Do not change the Play name.
                         End If
@@ -328,10 +332,15 @@ Partial Public Class frmMain
                         tVidClips.Add(tClip)
 
                         Dim aPlay As New Play With {.VideoClips = tVidClips}
+                        tPlays.Add(aPlay)
 
                 End Select
 
             Next
+
+            If tPlays.Count > 0 Then
+                LoadPlaysFromCollection(tPlays)
+            End If
 
 
         Catch ex As Exception
@@ -610,6 +619,8 @@ Partial Public Class frmMain
             Me.Cursor = Cursors.Arrow
             RadMessageBox.Show("Error performing search against Gamevideo database." & vbCrLf & vbCrLf & _
             ex.Message, gAppName, MessageBoxButtons.OK, Telerik.WinControls.RadMessageIcon.Exclamation)
+        Finally
+            Me.Cursor = Cursors.Arrow
         End Try
 
     End Sub
