@@ -19,6 +19,7 @@ Partial Public Class frmMain
     Implements ISubscriber
 
 #Region "Members"
+    Private mSearchStatusFont As Font
 
 #End Region
 
@@ -78,9 +79,9 @@ Partial Public Class frmMain
                 Top = currentScreen.WorkingArea.Top
                 HoverLeftOrRight()
             ElseIf winKeyDown AndAlso e.KeyCode = Keys.Right Then
-                ' Half the working-area width is used as an absolute X. With a 1920-pixel working
-                ' area, Left becomes 960.
-                Left = currentScreen.WorkingArea.Width / 2
+                ' Left is placed at the middle of the screen's working area. With a 1920-pixel
+                ' working area starting at X 0, Left becomes 960.
+                Left = currentScreen.WorkingArea.Left + currentScreen.WorkingArea.Width / 2
                 Top = currentScreen.WorkingArea.Top
                 HoverLeftOrRight()
             ElseIf e.KeyCode = Keys.LWin OrElse e.KeyCode = Keys.RWin Then
@@ -96,8 +97,8 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub PerformAction(DeviceInterfaceName As String, ButtonName As String, BtnEvent As String)
-        ' Every failure is swallowed, so a missing device, a bad method name or an exception
-        ' inside the invoked method all make the button do nothing.
+        ' A missing device, an ambiguous method name or an exception inside the invoked method
+        ' is logged, and the button does nothing else. An unknown method name does nothing.
         Try
             ' Processes and performs the action associated with the given device, button, and button event.
             Dim InterfaceDevice = [Global].gGetInterfaceDevice(DeviceInterfaceName)
@@ -119,7 +120,7 @@ Partial Public Class frmMain
             If behavior.action.FuncParam = 0 Then
                 args = Nothing
                 ' GetMethod by name alone throws AmbiguousMatchException if the name has several
-                ' overloads. The catch below swallows it and the button does nothing.
+                ' overloads. The catch below logs it and the button does nothing.
                 mi = GetType(UserControls.PlaySelectorControl).GetMethod(behavior.action.FuncName)
             Else
                 args(0) = behavior.action.FuncParam
@@ -133,6 +134,7 @@ Partial Public Class frmMain
 
             mi.Invoke(ucPlaySelector, args)
         Catch ex As Exception
+            logger.Error(ex)
         End Try
     End Sub
 
@@ -210,7 +212,10 @@ Partial Public Class frmMain
                         End Using
                     Next
                 End Using
-                lblSearchStatus.Font = New Font(lblSearchStatus.Font.FontFamily, CSng(aFontSize))
+                Dim oldSearchStatusFont = mSearchStatusFont
+                mSearchStatusFont = New Font(lblSearchStatus.Font.FontFamily, CSng(aFontSize))
+                lblSearchStatus.Font = mSearchStatusFont
+                If oldSearchStatusFont IsNot Nothing Then oldSearchStatusFont.Dispose()
             End If
             lblSearchStatus.Text = t
         Catch ex As Exception
