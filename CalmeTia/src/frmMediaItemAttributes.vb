@@ -282,15 +282,12 @@ Public Class frmMediaItemAttributes
         ' handlers attached, so the user can correct it and commit again.
         Try
 
-            ' Set boolean to indicate that editing has ended
-            bEditing = False
-
             ' Update associated file object value
             Select Case mMediaItem.GetType.ToString
                 Case "JalnoTra.Play"
                     ' The comparison uses CDbl but the store uses CInt, which rounds halves to
-                    ' even. "6.5" stores 6 and "7.5" stores 8, while txtMarkIn keeps the typed
-                    ' text.
+                    ' even. "6.5" stores 6 and "7.5" stores 8, and txtMarkIn shows the stored
+                    ' value.
                     If oMPLPlay.MarkIn <> CDbl(oTextBox.Text) Then
                         oMPLPlay.MarkIn = CInt(oTextBox.Text)
                     End If
@@ -302,7 +299,10 @@ Public Class frmMediaItemAttributes
             End Select
 
             ' Set corresponding textbox label text to new markin textbox text
-            txtMarkIn.Text = oTextBox.Text
+            txtMarkIn.Text = CStr(CInt(oTextBox.Text))
+
+            ' Set boolean to indicate that editing has ended
+            bEditing = False
 
             ' Remove event handlers for the old textbox control
             RemoveHandler oTextBox.LostFocus, AddressOf MediaItemMarkIn_LostFocus
@@ -384,9 +384,6 @@ Public Class frmMediaItemAttributes
 
         Try
 
-            ' Set boolean to indicate that editing has ended
-            bEditing = False
-
             ' Update associated file object value
             Select Case mMediaItem.GetType.ToString
                 Case "JalnoTra.Play"
@@ -402,6 +399,9 @@ Public Class frmMediaItemAttributes
 
             ' Set corresponding textbox label text to new markout textbox text
             txtMarkOut.Text = oTextBox.Text
+
+            ' Set boolean to indicate that editing has ended
+            bEditing = False
 
             ' Remove event handlers for the old textbox control
             RemoveHandler oTextBox.LostFocus, AddressOf MediaItemMarkOut_LostFocus
