@@ -169,6 +169,8 @@ Partial Public Class frmPlayLists
                   uniqueValue4 = tmpInt.ToString
                   tmpInt = CInt(System.IO.Path.GetFileName(selectedItemVideoClip.RelativePath).Split("_")(1))
                   uniqueValue5 = tmpInt.ToString
+                Else
+                  Exit While
                 End If
 
                 If Not (uniqueValue2 = uniqueValue4 And uniqueValue3 = uniqueValue5) Then
@@ -263,6 +265,8 @@ Partial Public Class frmPlayLists
                   uniqueValue4 = tmpInt.ToString
                   tmpInt = CInt(System.IO.Path.GetFileName(prevSelectedItemVideoClip.RelativePath).Split("_")(1))
                   uniqueValue5 = tmpInt.ToString
+                Else
+                  Exit While
                 End If
 
                 ' check if game key & play id match - if not exit out of loop
