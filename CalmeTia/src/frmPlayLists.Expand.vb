@@ -258,8 +258,12 @@ Partial Public Class frmPlayLists
                 lvwCloudMediaItems.Columns.Insert(6, mCloudColumns.Item(1))
                 lvwCloudMediaItems.Columns.Insert(7, mCloudColumns.Item(2))
             End If
-            ' An exception in any earlier step is swallowed, and the cloud playlists are then not
-            ' reloaded.
+            ' An exception in any earlier step is swallowed, and the cloud playlists are still
+            ' reloaded below.
+        Catch ex As Exception
+
+        End Try
+        Try
             InitCloudPlaylists(False)
         Catch ex As Exception
 
