@@ -165,7 +165,7 @@ Partial Public Class frmPlayLists
 
                         '== Set Initial Play Index ==
                         If oPlayVideoClip.MediaItemID = InitMediaItemID Then
-                            gInitPlayIndex = PlayListPlayList.Count - 1
+                            gInitPlayIndex = PlayListPlayList.Count
                         End If
 
                         '== Add Media Item (Video Clip) ==
