@@ -137,7 +137,7 @@ Partial Public Class frmPlayLists
             Next
 
             'Delete the rest of the template slides.
-            If slideNumber < 50 Then
+            If slideNumber <= 50 Then
                 ' Deletes from the end backwards so earlier slide indexes don't shift while
                 ' deleting. This needs the template to hold at least 50 slides. For example, 3
                 ' clips placed leaves slideNumber at 4, so slides 50 down to 4 go and slides 1 to
@@ -199,6 +199,7 @@ Partial Public Class frmPlayLists
 
         Try
             If objOptions.ShowDialog(Me) = Windows.Forms.DialogResult.Cancel Then
+                objOptions.Dispose()
                 Exit Sub
             End If
         Catch ex As Exception
@@ -328,7 +329,7 @@ Partial Public Class frmPlayLists
                     trvPlayLists.SelectedNode.Expand()
                 End If
             End If
-            ' The options dialog is disposed only on this successful path.
+            ' The options dialog is disposed here and again in Finally for the other paths.
             objOptions.Dispose()
             Me.Cursor = Cursors.Arrow
             If (result = eExtractReturnCodes.Success_Some_Media_Files_Not_Found) Then
@@ -339,6 +340,7 @@ Partial Public Class frmPlayLists
         Catch ex As Exception
             RadMessageBox.Show("Playlist video clip extraction failed." & vbCrLf & vbCrLf & ex.Message, gAppName, MessageBoxButtons.OK, Telerik.WinControls.RadMessageIcon.Error)
         Finally
+            objOptions.Dispose()
             Me.Cursor = Cursors.Arrow
         End Try
 
@@ -522,6 +524,7 @@ Partial Public Class frmPlayLists
             End Try
             RadMessageBox.Show("Offline playlist process failed." & vbCrLf & vbCrLf & ex.Message, gAppName, MessageBoxButtons.OK, Telerik.WinControls.RadMessageIcon.Error)
         Finally
+            frmOfflineExport.Dispose()
             Me.Cursor = Cursors.Arrow
         End Try
 
