@@ -175,8 +175,8 @@ Partial Public Class frmPlayLists
                 ' Only perform "move" operation for "cut" items.  Copied library
                 ' items are not moved.
                 ' 
-                ' In addition, copied recycled items are actually
-                ' not "moved".  They are copied like library items.
+                ' In addition, copied recycled items are "moved"
+                ' (restored), like cut items, not copied.
 
                 If mClipboardCommand = "Cut" Or oSelectedMediaItem.OriginalParentPath <> "" Or Helpers.GetDeletedDate(oSelectedMediaItem) <> "" Then
                     Try
@@ -202,16 +202,14 @@ Partial Public Class frmPlayLists
                 End If
             Next
 
-            If mClipboardCommand = "Cut" Then
-                If itemMoved Then
-                    ' The loop variable is declared outside the For Each, so here it holds the
-                    ' last item processed, or the one that failed. Only that item's parent list is
-                    ' refreshed.
-                    If oSelectedMediaItem IsNot Nothing Then
-                        oSelectedMediaItem.ParentObject.MediaItems.Refresh()
-                    End If
-                    LoadMediaItemsInListView(trvPlayLists.SelectedNode, True)
+            If itemMoved Then
+                ' The loop variable is declared outside the For Each, so here it holds the
+                ' last item processed, or the one that failed. Only that item's parent list is
+                ' refreshed.
+                If oSelectedMediaItem IsNot Nothing Then
+                    oSelectedMediaItem.ParentObject.MediaItems.Refresh()
                 End If
+                LoadMediaItemsInListView(trvPlayLists.SelectedNode, True)
             End If
             oMPLTarget.MediaItems.Refresh()
         End If
