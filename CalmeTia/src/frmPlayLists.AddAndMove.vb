@@ -192,7 +192,7 @@ Partial Public Class frmPlayLists
         If treeNode IsNot Nothing Then
             ' An item with a non-empty original parent path or a deleted date always takes the
             ' move branch below, never the copy branch.
-            If Control.ModifierKeys And Keys.None Or (mediaItem.OriginalParentPath <> "") Or (GetDeletedDate(mediaItem) <> "") Then
+            If Control.ModifierKeys = Keys.None Or (mediaItem.OriginalParentPath <> "") Or (GetDeletedDate(mediaItem) <> "") Then
                 Try
                     targetMediaPlaylist.MoveHere(mediaItem, targetMediaPlaylist, Nothing, JalnoTra.NewItemLocation.After)
                 Catch ex As Exception
@@ -215,7 +215,7 @@ Partial Public Class frmPlayLists
             targetMediaPlaylist.MediaItems.Refresh()
         End If
         ' Update UI
-        If treeNode.Text = trvPlayLists.SelectedNode.Text AndAlso CType(treeNode.Tag, MediaPlayList).MediaItemID = CType(trvPlayLists.SelectedNode.Tag, MediaPlayList).MediaItemID Then
+        If treeNode IsNot Nothing AndAlso treeNode.Text = trvPlayLists.SelectedNode.Text AndAlso CType(treeNode.Tag, MediaPlayList).MediaItemID = CType(trvPlayLists.SelectedNode.Tag, MediaPlayList).MediaItemID Then
             ' Only the shown playlist is reloaded. It must match the target node by both text and
             ' MediaItemID.
             LoadMediaItemsInListView(trvPlayLists.SelectedNode, False)
