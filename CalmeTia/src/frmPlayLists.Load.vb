@@ -96,14 +96,16 @@ Partial Public Class frmPlayLists
     End Sub
 
     ''' <summary>
-    ''' Hiding and cancelling keeps this instance alive for reuse, so its notifier subscriptions and
+    ''' Hiding and cancelling a user close keeps this instance alive for reuse, so its notifier subscriptions and
     ''' loaded state persist; the position is saved on every close attempt.
     ''' </summary>
     Private Sub frmPlayLists_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         'Save form size/position for next time
         CalmeTia.Models.FormPositions.SaveFormPosition(Me)
-        Me.Hide()
-        e.Cancel = True
+        If e.CloseReason = CloseReason.UserClosing Then
+            Me.Hide()
+            e.Cancel = True
+        End If
     End Sub
 
     ''' <summary>
