@@ -167,8 +167,9 @@ Partial Public Class frmPlayLists
     Private Sub rlvwPlaylistItems_VisualItemMouseLeave(sender As Object, e As EventArgs)
         Dim visualItem As DetailListViewVisualItem = TryCast(sender, DetailListViewVisualItem)
         If visualItem IsNot Nothing Then
-            ' Leaving the item restores BackColor from BackColor2.
-            visualItem.BackColor = visualItem.BackColor2
+            ' Leaving the item restores the original BackColor and gradient style.
+            visualItem.ResetValue(LightVisualElement.BackColorProperty, ValueResetFlags.Local)
+            visualItem.ResetValue(LightVisualElement.GradientStyleProperty, ValueResetFlags.Local)
         End If
     End Sub
 
