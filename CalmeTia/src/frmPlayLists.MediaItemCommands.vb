@@ -295,7 +295,7 @@ Partial Public Class frmPlayLists
 
                     copyLVListViewItem = New ListViewDataItem
 
-                    For i = 0 To aListViewItem.SubItems.Count
+                    For i = 0 To aListViewItem.SubItems.Count - 1
                         copyLVListViewItem(i) = aListViewItem(i)
                     Next
 
