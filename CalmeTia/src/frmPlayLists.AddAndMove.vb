@@ -187,12 +187,12 @@ Partial Public Class frmPlayLists
     ''' Moves or copies one media item into targetMediaPlaylist, then reloads the list view if that
     ''' playlist is the one shown.
     ''' </summary>
-    Private Sub AddMediaItemToTreeNode(ByVal mediaItem As MediaItem, ByVal treeNode As RadTreeNode, ByVal targetMediaPlaylist As MediaPlayList, ByVal copyAnnotations As Boolean)
+    Private Sub AddMediaItemToTreeNode(ByVal mediaItem As MediaItem, ByVal treeNode As RadTreeNode, ByVal targetMediaPlaylist As MediaPlayList, ByVal copyAnnotations As Boolean, ByVal moveItem As Boolean)
         ' Add the media item to the media playlist
         If treeNode IsNot Nothing Then
             ' An item with a non-empty original parent path or a deleted date always takes the
             ' move branch below, never the copy branch.
-            If Control.ModifierKeys = Keys.None Or (mediaItem.OriginalParentPath <> "") Or (GetDeletedDate(mediaItem) <> "") Then
+            If moveItem Or (mediaItem.OriginalParentPath <> "") Or (GetDeletedDate(mediaItem) <> "") Then
                 Try
                     targetMediaPlaylist.MoveHere(mediaItem, targetMediaPlaylist, Nothing, JalnoTra.NewItemLocation.After)
                 Catch ex As Exception

@@ -93,9 +93,11 @@ Partial Public Class frmPlayLists
 
             ' Annotations are copied only when the user answers Yes.
             Dim copyAnnos As Boolean = False
+            ' The keys are read once, before a prompt takes the user's hand off them.
+            Dim moveItems As Boolean = (ModifierKeys = Keys.None)
             Const money As Boolean = True
             If money Then
-                If ModifierKeys And Keys.None Then
+                If moveItems Then
 
                     Dim answer As DialogResult =
                             RadMessageBox.Show(Me,
@@ -110,7 +112,7 @@ Partial Public Class frmPlayLists
                         Exit Sub
                     End If
                 Else
-                    ' Cancel is the default button, so pressing Enter aborts the drop. No moves
+                    ' Cancel is the default button, so pressing Enter aborts the drop. No copies
                     ' the items without annotations.
                     Dim answer As DialogResult =
                             RadMessageBox.Show(Me,
@@ -135,12 +137,12 @@ Partial Public Class frmPlayLists
                 For Each draggedItem As ListViewDataItem In radService.DraggedItems
                     ' We will always have a MediaItem in the Tag of our ListViewDataItem objects.
                     Dim mediaItem As MediaItem = CType(draggedItem.Tag, MediaItem)
-                    AddMediaItemToTreeNode(mediaItem, targetNode, targetPlaylist, copyAnnos)
+                    AddMediaItemToTreeNode(mediaItem, targetNode, targetPlaylist, copyAnnos, moveItems)
 
                 Next
             Else
                 Dim mediaItem As MediaItem = CType(radService.DraggedItem.Tag, MediaItem)
-                AddMediaItemToTreeNode(mediaItem, targetNode, targetPlaylist, copyAnnos)
+                AddMediaItemToTreeNode(mediaItem, targetNode, targetPlaylist, copyAnnos, moveItems)
 
             End If
 
@@ -313,17 +315,17 @@ Partial Public Class frmPlayLists
     ''' </summary>
     Private Sub trvPlayLists_PreviewDragOver(ByVal sender As Object, ByVal e As RadDragOverEventArgs)
 
-        Dim targetNodeElement As TreeNodeElement = DirectCast(e.HitTarget, TreeNodeElement)
-        Dim targetNode As RadTreeNode = targetNodeElement.Data
+        Dim targetNodeElement As TreeNodeElement = TryCast(e.HitTarget, TreeNodeElement)
+        Dim targetNode As RadTreeNode = If(targetNodeElement Is Nothing, Nothing, targetNodeElement.Data)
 
-
-        Dim nodeYPos As Integer = trvPlayLists.PointToClient(Cursor.Position).Y - targetNode.GetTreeNodeBounds().Top
 
         If targetNode Is Nothing Then
             e.CanDrop = False
             trvPlayLists.Refresh()
             Exit Sub
         End If
+
+        Dim nodeYPos As Integer = trvPlayLists.PointToClient(Cursor.Position).Y - targetNode.GetTreeNodeBounds().Top
 
         Dim sourceNodeElement As TreeNodeElement = TryCast(e.DragInstance, TreeNodeElement)
         Dim sourceNode As RadTreeNode = sourceNodeElement.Data
@@ -383,6 +385,7 @@ Partial Public Class frmPlayLists
                         End If
 
                     Catch ex As Exception
+                        RadMessageBox.Show(ex.Message, [Global].gAppName, MessageBoxButtons.OK, RadMessageIcon.Error)
                     End Try
 
                 ElseIf Not (ModifierKeys = Keys.Control) Or
