@@ -177,6 +177,7 @@ Partial Public Class frmPlaySearch
                 ' Duplicates are matched on the GSIS player ID, not the name, so a player already
                 ' listed leaves the list unchanged.
                 If i.Value.ToString() = playerLookupForm.mLookupGSISPlayerId Then
+                    playerLookupForm.Dispose()
                     Exit Sub
                 End If
             Next
