@@ -577,8 +577,8 @@ Partial Public Class frmPlaySearch
             ' Every failure in this method ends here with the same message. That includes a
             ' missing ContentType root, a node without a value attribute, non-numeric yardage for
             ' CDec, a Loop or MostRecentGamesFirst value that does not convert to Boolean, and
-            ' fewer player names than player ids. The original exception is not passed on.
-            Throw New Exception("Invalid search parameter data")
+            ' fewer player names than player ids. The original exception is passed on as the inner one.
+            Throw New Exception("Invalid search parameter data", ex)
 
         End Try
     End Sub
