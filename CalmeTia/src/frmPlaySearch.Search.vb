@@ -453,10 +453,12 @@ Partial Public Class frmPlaySearch
                 ' becomes 12.123457. A DB null becomes 0.
                 p.Sequence = CDbl(Format(CDbl(IIf(Not IsDBNull(row.Sequence), row.Sequence, 0)), "000000.000000"))
 
+                dateZeroProcessed = False
+
                 Try
 
-                    ' After the first failure here, every later play skips all date and time
-                    ' fields. Fields already set on the failing play stay set.
+                    ' A failure here skips the remaining date and time fields of this play only.
+                    ' Fields already set on the failing play stay set.
                     If dateZeroProcessed = False Then
 
                         p.TimeOfDay = IIf(Not IsDBNull(row.TimeOfDay), row.TimeOfDay, "")
