@@ -17,9 +17,9 @@ Public Class frmPlayerLookup
             Dim oItem As ListViewItem
             Dim players As List(Of Player)
 
+            Me.Cursor = Cursors.WaitCursor
             players = API.GetPlayers(gLeagueSearch, txtNickname.Text, txtLastName.Text)
 
-            Me.Cursor = Cursors.WaitCursor
             lvwPlayers.Items.Clear()
 
             If players.Count > 0 Then
