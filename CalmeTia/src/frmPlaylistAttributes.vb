@@ -378,7 +378,7 @@ Public Class frmPlaylistAttributes
         ElseIf lvwUsers.SelectedItems.Count > 1 Then
             Panel1.Enabled = False
         Else
-            Panel1.Enabled = True
+            Panel1.Enabled = Not mModifyDenied
             oPerm = CType(lvwUsers.SelectedItems(0).Tag, JalnoTra.Permission)
             lblPermissions.Text = "Permissions for " & oPerm.User.Name
 
@@ -469,8 +469,8 @@ Public Class frmPlaylistAttributes
             If lvwUsers.SelectedItems.Count = 0 Then 'Nothing selected so no need to act on it - technically
                 'this should never happen as the remove button is disabled if something isn't selected
                 Exit Sub
-            ElseIf lvwUsers.Items.Count = 1 Then 'Can't delete the last users permissions
-                ' This triggers only when the list holds exactly one row, inherited rows included.
+            ElseIf lvwUsers.SelectedItems.Count = lvwUsers.Items.Count Then 'Can't delete the last users permissions
+                ' This triggers when every row in the list is selected, inherited rows included.
                 Telerik.WinControls.RadMessageBox.Show("Playlists must have at least one user or group with permissions.", gAppName, 0, Global.Telerik.WinControls.RadMessageIcon.Info)
                 Exit Sub
             ElseIf lvwUsers.SelectedItems.Count = 1 Then
