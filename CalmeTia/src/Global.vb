@@ -136,7 +136,7 @@ Module [Global]
     Friend gTelestrationTool As SYRITRA.Telestration.DrawFlags
     Friend gTopBottomSizeSet As Boolean
     Friend gViewExploreSelectedIndex As Integer = 0
-    Friend gSpeedJumpingSeconds As Integer
+    Friend gSpeedJumpingSeconds As Double
     Friend gLastLoadedPlaylist As Integer
 	Friend gLastAddedToPlaylist As Integer
 	Friend gLastExploreTabFolder As String

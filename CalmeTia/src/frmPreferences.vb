@@ -179,8 +179,8 @@ Public Class frmPreferences
                 RadMessageBox.Show("HTTP listener port must be a positive number.", gAppName, MessageBoxButtons.OK, RadMessageIcon.Exclamation)
                 Exit Sub
             End If
-            If CDbl(txtHttpListenerPort.Text) <= 0 Then
-                RadMessageBox.Show("HTTP listener port value must be greater than zero.", gAppName, MessageBoxButtons.OK, RadMessageIcon.Exclamation)
+            If CDbl(txtHttpListenerPort.Text) <= 0 OrElse CDbl(txtHttpListenerPort.Text) > 65535 OrElse CDbl(txtHttpListenerPort.Text) <> Math.Floor(CDbl(txtHttpListenerPort.Text)) Then
+                RadMessageBox.Show("HTTP listener port value must be a whole number from 1 to 65535.", gAppName, MessageBoxButtons.OK, RadMessageIcon.Exclamation)
                 Exit Sub
             End If
             ' Angle selections must not be empty
@@ -218,10 +218,9 @@ Public Class frmPreferences
             'Video section
             'Speed Jumping seconds
             If gSpeedJumpingSeconds <> CDbl(txtSpeedJumpingSeconds.Text) Then
-                ' The text is saved exactly as typed, but the global holds CInt of it. For
-                ' example, "2.5" is stored as "2.5" and the global becomes 2, since CInt rounds
-                ' half to even.
-                gSpeedJumpingSeconds = CInt(txtSpeedJumpingSeconds.Text)
+                ' The text is saved exactly as typed, and the global holds the same value. For
+                ' example, "2.5" is stored as "2.5" and the global becomes 2.5.
+                gSpeedJumpingSeconds = CDbl(txtSpeedJumpingSeconds.Text)
                 InsertConfigValue("Seconds", txtSpeedJumpingSeconds.Text, "User.config", "Preferences/SpeedJumping")
             End If
 
@@ -258,14 +257,14 @@ Public Class frmPreferences
             End If
 
             'Playback speeds
-            If Not cmbSpeedFF.SelectedItem = CStr(gGetAction("FF").FuncParam) + "x" Then
+            If cmbSpeedFF.SelectedItem IsNot Nothing AndAlso Not cmbSpeedFF.SelectedItem = CStr(gGetAction("FF").FuncParam) + "x" Then
                 ' This takes one character, so every FF item must stay a single digit. For
                 ' example, "4x" gives "4", and on Load FindString("4") finds "4x" again.
                 gGetAction("FF").FuncParam = cmbSpeedFF.SelectedItem.Substring(0, 1)
                 'refresh actions
                 UpdateAction("FF", gGetAction("FF").FuncParam)
             End If
-            If Not cmbSpeedRev.SelectedItem = CStr(gGetAction("Reverse").FuncParam) + "x" Then
+            If cmbSpeedRev.SelectedItem IsNot Nothing AndAlso Not cmbSpeedRev.SelectedItem = CStr(gGetAction("Reverse").FuncParam) + "x" Then
                 ' This takes two characters to keep the sign, so every Rev item must be a minus
                 ' and one digit. For example, "-4x" gives "-4".
                 gGetAction("Reverse").FuncParam = cmbSpeedRev.SelectedItem.Substring(0, 2)
