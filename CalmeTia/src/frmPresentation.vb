@@ -68,8 +68,9 @@ Public Class frmPresentation
         Try
             If e.Button = MouseButtons.Right Then
                 Dim pnt As Point = New Point(e.X, e.Y)
-                Dim lb As ListView = sender
-                lb.GetItemAt(e.X, e.Y).Selected = True
+                Dim lb As Telerik.WinControls.UI.RadListView = DirectCast(sender, Telerik.WinControls.UI.RadListView)
+                Dim vVisualItem As Telerik.WinControls.UI.BaseListViewVisualItem = TryCast(lb.ElementTree.GetElementAtPoint(pnt), Telerik.WinControls.UI.BaseListViewVisualItem)
+                lb.SelectedItem = vVisualItem.Data
                 cMnuPresentation.Show(lb.PointToScreen(pnt))          '**    get the absolute position
             End If
         Catch ex As Exception
