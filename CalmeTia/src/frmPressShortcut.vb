@@ -123,17 +123,19 @@ Public Class frmPressShortcut
         Catch ex As Exception
             RadMessageBox.Show("Error loading tagging shortcuts." & vbCrLf & vbCrLf & ex.Message, gAppName, MessageBoxButtons.OK, RadMessageIcon.Error)
         End Try
-        ListView1.Items(0).Selected = True
+        If ListView1.Items.Count > 0 Then ListView1.Items(0).Selected = True
         ListView1.Focus()
     End Sub
 
     Friend Sub MoveToNextItem()
+        If ListView1.FocusedItem.Index >= ListView1.Items.Count - 1 Then Return
         ListView1.FocusedItem = ListView1.Items(ListView1.FocusedItem.Index + 1)
         ' Setting FocusedItem does not highlight the item, so Selected is set as well.
         ListView1.Items(ListView1.FocusedItem.Index).Selected = True
     End Sub
 
     Friend Sub MoveToPreviousItem()
+        If ListView1.FocusedItem.Index <= 0 Then Return
         ListView1.FocusedItem = ListView1.Items(ListView1.FocusedItem.Index - 1)
         ListView1.Items(ListView1.FocusedItem.Index).Selected = True
     End Sub
@@ -150,7 +152,11 @@ Public Class frmPressShortcut
         ListView1.Items(ListView1.FocusedItem.Index).Selected = True
     End Sub
     Friend Sub MoveToLeft()
-        ListView1.FocusedItem = ListView1.Items(ListView1.FocusedItem.Index - 8)
+        If ListView1.FocusedItem.Index - 8 < 0 Then
+            ListView1.FocusedItem = ListView1.Items(0)
+        Else
+            ListView1.FocusedItem = ListView1.Items(ListView1.FocusedItem.Index - 8)
+        End If
         ListView1.Items(ListView1.FocusedItem.Index).Selected = True
     End Sub
     Friend Sub SelectCurrentItem()
