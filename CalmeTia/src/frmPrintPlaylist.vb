@@ -23,6 +23,12 @@ Public Class frmPrintPlaylist
         If mRenderer IsNot Nothing Then
             ToolStripManager.Renderer = mRenderer
         End If
+        Dim vDoc As CrystalDecisions.CrystalReports.Engine.ReportDocument = TryCast(Me.CrystalReportViewer1.ReportSource, CrystalDecisions.CrystalReports.Engine.ReportDocument)
+        Me.CrystalReportViewer1.ReportSource = Nothing
+        If vDoc IsNot Nothing Then
+            vDoc.Close()
+            vDoc.Dispose()
+        End If
         Me.CrystalReportViewer1.Dispose()
     End Sub
     Private Sub frmPrintPlaylist_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load

@@ -118,6 +118,10 @@ namespace CrystalDecisions.CrystalReports.Engine
             }
         }
 
+        public void Close()
+        {
+        }
+
         public void Dispose()
         {
         }
