@@ -214,13 +214,15 @@ Public Class frmRoster
             ' Player Participation data:
             '
             If gameRoster(0).PlayerParticipationPlayer.Count = 0 Then
-                ' Index 1 is the play roster tab. With a single page left there is no index 1 to
-                ' remove.
-                If TabControl1.TabPages.Count > 1 Then
+                ' The play roster tab is removed only while it is still shown.
+                If TabControl1.TabPages.Contains(tabPlayRoster) Then
                     mPPTab = tabPlayRoster
-                    TabControl1.TabPages.RemoveAt(1)
+                    TabControl1.TabPages.Remove(tabPlayRoster)
                 End If
             Else
+                If Not TabControl1.TabPages.Contains(tabPlayRoster) Then
+                    TabControl1.TabPages.Insert(1, tabPlayRoster)
+                End If
                 For Each ppPlayer As CalmeTia.CalmeTiaAnywhere.PlayerParticipationPlayer In gameRoster(0).PlayerParticipationPlayer
                     ' A failure on one participant is ignored so the rest are still matched.
                     Try
