@@ -554,7 +554,7 @@ Partial Class frmSelectGame
             Me.Cursor = Cursors.Arrow
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
-            Telerik.WinControls.RadMessageBox.Show("Error building season dropdown using folder structure at path '" & sRootDirectory.Path & "'.", gAppName, MessageBoxButtons.OK, Telerik.WinControls.RadMessageIcon.Exclamation)
+            Telerik.WinControls.RadMessageBox.Show("Error building season dropdown using folder structure at path '" & sRootDirectory?.Path & "'.", gAppName, MessageBoxButtons.OK, Telerik.WinControls.RadMessageIcon.Exclamation)
         End Try
     End Sub
 
@@ -727,7 +727,7 @@ Partial Class frmSelectGame
             End If
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
-            Telerik.WinControls.RadMessageBox.Show("Error building week dropdown using folder structure at path '" & sRootDirectory.Path & "'.", gAppName, MessageBoxButtons.OK, Telerik.WinControls.RadMessageIcon.Exclamation)
+            Telerik.WinControls.RadMessageBox.Show("Error building week dropdown using folder structure at path '" & sRootDirectory?.Path & "'.", gAppName, MessageBoxButtons.OK, Telerik.WinControls.RadMessageIcon.Exclamation)
         End Try
     End Sub
 
@@ -752,10 +752,12 @@ Partial Class frmSelectGame
             ' A team's games cover the whole season, so the week is disabled. "<All>" is
             ' offered as the first season type so every type can be listed at once.
             rcboWeek.Enabled = False
-            If rcboSeasonType.Items(0).Text <> AllValuesListItemText Then
+            If rcboSeasonType.Items.Count = 0 OrElse rcboSeasonType.Items(0).Text <> AllValuesListItemText Then
                 rcboSeasonType.Items.Insert(0, New Telerik.WinControls.UI.RadListDataItem(AllValuesListItemText, AllValuesListItemText))
             End If
-            RefreshGamesTeams()
+            ' With no type selected, as in a season without type folders, "<All>" is selected and
+            ' its handler loads the team's games.
+            If rcboSeasonType.SelectedIndex = -1 Then rcboSeasonType.SelectedIndex = 0 Else RefreshGamesTeams()
         End If
     End Sub
 
@@ -998,7 +1000,7 @@ Partial Class frmSelectGame
                 End If
             Next
 
-            SortGames()
+            teamGames = teamGames.OrderBy(Function(g) g.GameDate).ThenBy(Function(g) g.GameStartTimeET).ToList()
             rlvwGames.DataSource = New BindingList(Of CalmeTia.Models.Game)(teamGames)
             rlvwGames.ListViewElement.SynchronizeVisualItems()
         Catch ex As Exception
