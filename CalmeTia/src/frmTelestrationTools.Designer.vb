@@ -59,7 +59,7 @@ Partial Class frmTelestrationTools
         '
         Me.Label3.AutoSize = True
         Me.Label3.Font = New System.Drawing.Font("Myriad Web Pro", 9.5!)
-        Me.Label3.ForeColor = System.Drawing.Color.White
+        Me.Label3.ForeColor = System.Drawing.Color.Black
         Me.Label3.Location = New System.Drawing.Point(85, 158)
         Me.Label3.Name = "Label3"
         Me.Label3.Size = New System.Drawing.Size(30, 15)
@@ -70,7 +70,7 @@ Partial Class frmTelestrationTools
         '
         Me.Label1.AutoSize = True
         Me.Label1.Font = New System.Drawing.Font("Myriad Web Pro", 9.5!)
-        Me.Label1.ForeColor = System.Drawing.Color.White
+        Me.Label1.ForeColor = System.Drawing.Color.Black
         Me.Label1.Location = New System.Drawing.Point(14, 158)
         Me.Label1.Name = "Label1"
         Me.Label1.Size = New System.Drawing.Size(36, 15)
@@ -81,7 +81,7 @@ Partial Class frmTelestrationTools
         '
         Me.lblPencil.AutoSize = True
         Me.lblPencil.Font = New System.Drawing.Font("Myriad Web Pro", 9.5!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.lblPencil.ForeColor = System.Drawing.Color.White
+        Me.lblPencil.ForeColor = System.Drawing.Color.Black
         Me.lblPencil.Location = New System.Drawing.Point(14, 9)
         Me.lblPencil.Name = "lblPencil"
         Me.lblPencil.Size = New System.Drawing.Size(41, 15)
@@ -158,7 +158,7 @@ Partial Class frmTelestrationTools
         '
         Me.lblX.AutoSize = True
         Me.lblX.Font = New System.Drawing.Font("Myriad Web Pro", 9.5!)
-        Me.lblX.ForeColor = System.Drawing.Color.White
+        Me.lblX.ForeColor = System.Drawing.Color.Black
         Me.lblX.Location = New System.Drawing.Point(14, 83)
         Me.lblX.Name = "lblX"
         Me.lblX.Size = New System.Drawing.Size(46, 15)
@@ -169,7 +169,7 @@ Partial Class frmTelestrationTools
         '
         Me.lblSpotlight.AutoSize = True
         Me.lblSpotlight.Font = New System.Drawing.Font("Myriad Web Pro", 9.5!)
-        Me.lblSpotlight.ForeColor = System.Drawing.Color.White
+        Me.lblSpotlight.ForeColor = System.Drawing.Color.Black
         Me.lblSpotlight.Location = New System.Drawing.Point(153, 83)
         Me.lblSpotlight.Name = "lblSpotlight"
         Me.lblSpotlight.Size = New System.Drawing.Size(58, 15)
@@ -180,7 +180,7 @@ Partial Class frmTelestrationTools
         '
         Me.lblRectangle.AutoSize = True
         Me.lblRectangle.Font = New System.Drawing.Font("Myriad Web Pro", 9.5!)
-        Me.lblRectangle.ForeColor = System.Drawing.Color.White
+        Me.lblRectangle.ForeColor = System.Drawing.Color.Black
         Me.lblRectangle.Location = New System.Drawing.Point(154, 9)
         Me.lblRectangle.Name = "lblRectangle"
         Me.lblRectangle.Size = New System.Drawing.Size(63, 15)
@@ -191,7 +191,7 @@ Partial Class frmTelestrationTools
         '
         Me.lblEllipse.AutoSize = True
         Me.lblEllipse.Font = New System.Drawing.Font("Myriad Web Pro", 9.5!)
-        Me.lblEllipse.ForeColor = System.Drawing.Color.White
+        Me.lblEllipse.ForeColor = System.Drawing.Color.Black
         Me.lblEllipse.Location = New System.Drawing.Point(85, 83)
         Me.lblEllipse.Name = "lblEllipse"
         Me.lblEllipse.Size = New System.Drawing.Size(43, 15)
@@ -202,7 +202,7 @@ Partial Class frmTelestrationTools
         '
         Me.lblLine.AutoSize = True
         Me.lblLine.Font = New System.Drawing.Font("Myriad Web Pro", 9.5!)
-        Me.lblLine.ForeColor = System.Drawing.Color.White
+        Me.lblLine.ForeColor = System.Drawing.Color.Black
         Me.lblLine.Location = New System.Drawing.Point(223, 9)
         Me.lblLine.Name = "lblLine"
         Me.lblLine.Size = New System.Drawing.Size(30, 15)
@@ -213,7 +213,7 @@ Partial Class frmTelestrationTools
         '
         Me.lblArrow.AutoSize = True
         Me.lblArrow.Font = New System.Drawing.Font("Myriad Web Pro", 9.5!)
-        Me.lblArrow.ForeColor = System.Drawing.Color.White
+        Me.lblArrow.ForeColor = System.Drawing.Color.Black
         Me.lblArrow.Location = New System.Drawing.Point(85, 9)
         Me.lblArrow.Name = "lblArrow"
         Me.lblArrow.Size = New System.Drawing.Size(40, 15)
