@@ -18,6 +18,10 @@ Public Class frmThumbstick
     ''' </summary>
     Private mCurLoc As Point = New Point(30, 33)
     Private mThumbImage As Image = Drawing.Image.FromStream(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream("CalmeTia.thumbstick.png"))
+    Private mXImage As Image = Drawing.Image.FromStream(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream("CalmeTia.ExitFullScreenWhite.png"))
+    Private mBImage As Image = Drawing.Image.FromStream(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream("CalmeTia.Tag.png"))
+    Private mRightArrowImage As Image = Drawing.Image.FromStream(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream("CalmeTia.RightArrowWhite.png"))
+    Private mLeftArrowImage As Image = Drawing.Image.FromStream(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream("CalmeTia.LeftArrowWhite.png"))
 
     Private Sub frmThumbstick_KeyUp(sender As Object, e As KeyEventArgs) Handles Me.KeyUp
 
@@ -30,17 +34,17 @@ Public Class frmThumbstick
     End Sub
 
     Private Sub picX_Paint(sender As System.Object, e As System.Windows.Forms.PaintEventArgs) Handles picX.Paint
-        e.Graphics.DrawImage(Image.FromStream(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream("CalmeTia.ExitFullScreenWhite.png")), 15, 14, 25, 25)
+        e.Graphics.DrawImage(mXImage, 15, 14, 25, 25)
     End Sub
     Private Sub picB_Paint(sender As System.Object, e As System.Windows.Forms.PaintEventArgs) Handles picB.Paint
-        e.Graphics.DrawImage(Image.FromStream(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream("CalmeTia.Tag.png")), 11, 9, 33, 33)
+        e.Graphics.DrawImage(mBImage, 11, 9, 33, 33)
     End Sub
     Private Sub picY_Paint(sender As System.Object, e As System.Windows.Forms.PaintEventArgs) Handles picY.Paint
         ' The arrow points right only when the controller position is 0.
         If gTabletModeControllerPosition = eTabletModeControllerPositions.Left Then
-            e.Graphics.DrawImage(Image.FromStream(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream("CalmeTia.RightArrowWhite.png")), 12, 10, 33, 33)
+            e.Graphics.DrawImage(mRightArrowImage, 12, 10, 33, 33)
         Else
-            e.Graphics.DrawImage(Image.FromStream(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream("CalmeTia.LeftArrowWhite.png")), 12, 10, 33, 33)
+            e.Graphics.DrawImage(mLeftArrowImage, 12, 10, 33, 33)
         End If
     End Sub
 
