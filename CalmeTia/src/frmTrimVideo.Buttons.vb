@@ -453,6 +453,7 @@ Partial Public Class frmTrimVideo
         End If
 
         Dim lfrmJumpToPosition As New frmJumpToPosition
+        Try
         lfrmJumpToPosition.mCurPositionFrames = CalroMex.Position
         lfrmJumpToPosition.mMaxPositionFrames = CalroMex.Duration
 
@@ -493,9 +494,9 @@ Partial Public Class frmTrimVideo
                 Dim lframe As Integer = CalculateFrame(lfrmJumpToPosition.mJumpTimecode)
                 ' A result of -1 fails both tests, so an unmatched timecode leaves the position
                 ' unchanged without a message.
-                If lframe > 0 And lframe < lfrmJumpToPosition.mMaxPositionFrames Then
+                If lframe >= 0 And lframe < lfrmJumpToPosition.mMaxPositionFrames Then
                     CalroMex.Position = lframe
-                ElseIf lframe = 0 Then
+                ElseIf lframe >= lfrmJumpToPosition.mMaxPositionFrames Then
                     RadMessageBox.Show("Timecode value is beyond currently loaded video.", gAppName, MessageBoxButtons.OK, RadMessageIcon.Error)
                 End If
 
@@ -505,7 +506,9 @@ Partial Public Class frmTrimVideo
             ' the file.
             oVideoTrimTrackBar.TrackBar1.Value = CalroMex.Position - mInitMarkIn
         End If
-        lfrmJumpToPosition.Dispose()
+        Finally
+            lfrmJumpToPosition.Dispose()
+        End Try
 
     End Sub
 
