@@ -130,8 +130,16 @@ Public Class frmVideoPathManager
     End Sub
 
     Private Sub btnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click, rbtnClose.Click
+        For Each _addedPath As VideoPath In mAddedDisabledPaths
+            gArrVideoBasePath.Remove(_addedPath)
+        Next
+        mAddedDisabledPaths.Clear()
         Me.Close()
 
+    End Sub
+
+    Private Sub frmVideoPathManager_FormClosed(sender As Object, e As FormClosedEventArgs) Handles MyBase.FormClosed
+        mTimerRefreshVideoPaths.Stop()
     End Sub
 
     Private Sub frmVideoPathManager_Load(sender As Object, e As EventArgs) Handles MyBase.Load
@@ -139,6 +147,8 @@ Public Class frmVideoPathManager
         lstVideoPaths.BeginUpdate()
 
         Dim _cloudVideoPath As String = IO.Path.Combine(gCloudVideoDownloadPath, "Cloud")
+
+        mAddedDisabledPaths.Clear()
 
         For Each item As VideoPath In gArrVideoBasePath
 
@@ -181,6 +191,7 @@ Public Class frmVideoPathManager
     Private WithEvents mTimerRefreshVideoPaths As New Timer
     Private mLoading As Boolean
     Private mMovingItem As Boolean
+    Private mAddedDisabledPaths As New List(Of VideoPath)
 
     Private Sub lstVideoPaths_ItemCheckedChanged(sender As Object, e As ListViewItemEventArgs) Handles lstVideoPaths.ItemCheckedChanged
 
@@ -284,6 +295,7 @@ Public Class frmVideoPathManager
                     Return
 
                 Catch ex As Exception
+                    pathInfo.State = VideoPathState.Offline
                     Return
                 End Try
 
@@ -534,6 +546,7 @@ Public Class frmVideoPathManager
 
         If lstVideoPaths.SelectedItems.Count = 0 Then
             SetStatusMessage("Please select a video path to edit.", Drawing.Color.DarkRed)
+            videoPathDialog.Dispose()
             Return
         End If
 
@@ -555,7 +568,9 @@ Public Class frmVideoPathManager
                 ' For an unchecked row, a Disabled entry is appended to the global list and the
                 ' row's State text stays as it was. SaveVideoPaths later rebuilds the list from
                 ' the rows.
-                gArrVideoBasePath.Add(New VideoPath(CStr(SelectedItem(1)), VideoPathState.Disabled))
+                Dim _disabledPath As New VideoPath(CStr(SelectedItem(1)), VideoPathState.Disabled)
+                gArrVideoBasePath.Add(_disabledPath)
+                mAddedDisabledPaths.Add(_disabledPath)
             Else
 
                 SelectedItem(2) = VideoPathState.Offline.ToString
