@@ -105,9 +105,9 @@ Public Class frmVideoProperties
         ' Each clip goes to the first branch whose source matches. Only Scoreboard and Endzone 2
         ' record that they were found, so only those two panels can be removed below.
         For Each VideoClip As VideoClip In mPlay.VideoClips
-            ' And binds tighter than Or here. The empty Full Path test applies only to the
-            ' SCOREBOARD spelling, so every CoachScoreboard clip refills the panel.
-            If VideoClip.Source = "CoachScoreboard" Or UCase(VideoClip.Source) = "SCOREBOARD" And lblScoFull.Text = "" Then
+            ' The empty Full Path test applies to both spellings, so only the first matching
+            ' clip fills the panel.
+            If (VideoClip.Source = "CoachScoreboard" Or UCase(VideoClip.Source) = "SCOREBOARD") And lblScoFull.Text = "" Then
                 lblScoMarkIn.Text = VideoClip.MarkIn
                 lblScoMarkOut.Text = VideoClip.MarkOut
                 lblScoRel.Text = VideoClip.RelativePath
@@ -123,7 +123,7 @@ Public Class frmVideoProperties
                 lblScoChunks.Text = IIf(VideoClip.collChunks.Count > 0, VideoClip.collChunks.Count, "N/A")
                 Me.ToolTip1.SetToolTip(Me.lblScoChunks, Me.lblScoChunks.Text)
                 bScoreboard = True
-            ElseIf VideoClip.Source = "CoachSideline" Or UCase(VideoClip.Source) = "SIDELINE" And lblSidFull.Text = "" Then
+            ElseIf (VideoClip.Source = "CoachSideline" Or UCase(VideoClip.Source) = "SIDELINE") And lblSidFull.Text = "" Then
                 lblSidMarkIn.Text = VideoClip.MarkIn
                 lblSidMarkOut.Text = VideoClip.MarkOut
                 lblSidRel.Text = VideoClip.RelativePath
@@ -133,7 +133,7 @@ Public Class frmVideoProperties
                 If VideoClip.FullPath = "" Then lblSidFull.BackColor = Color.Red
                 lblSidChunks.Text = IIf(VideoClip.collChunks.Count > 0, VideoClip.collChunks.Count, "N/A")
                 Me.ToolTip1.SetToolTip(Me.lblSidChunks, Me.lblSidChunks.Text)
-            ElseIf VideoClip.Source = "CoachEndzone" Or UCase(VideoClip.Source) = "ENDZONE" And lblEndFull.Text = "" Then
+            ElseIf (VideoClip.Source = "CoachEndzone" Or UCase(VideoClip.Source) = "ENDZONE") And lblEndFull.Text = "" Then
                 lblEndMarkIn.Text = VideoClip.MarkIn
                 lblEndMarkOut.Text = VideoClip.MarkOut
                 lblEndRel.Text = VideoClip.RelativePath
@@ -143,7 +143,7 @@ Public Class frmVideoProperties
                 If VideoClip.FullPath = "" Then lblEndFull.BackColor = Color.Red
                 lblEndChunks.Text = IIf(VideoClip.collChunks.Count > 0, VideoClip.collChunks.Count, "N/A")
                 Me.ToolTip1.SetToolTip(Me.lblEndChunks, Me.lblEndChunks.Text)
-            ElseIf VideoClip.Source = "CoachEndzone2" Or UCase(VideoClip.Source) = "ENDZONE2" And lblEnd2Full.Text = "" Then
+            ElseIf (VideoClip.Source = "CoachEndzone2" Or UCase(VideoClip.Source) = "ENDZONE2") And lblEnd2Full.Text = "" Then
                 lblEnd2MarkIn.Text = VideoClip.MarkIn
                 lblEnd2MarkOut.Text = VideoClip.MarkOut
                 lblEnd2Rel.Text = VideoClip.RelativePath
