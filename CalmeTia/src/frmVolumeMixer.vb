@@ -38,6 +38,7 @@ Public Class frmVolumeMixer
             If gVideoVolumeMuted Then
                 btnMuteVideoVolume.Image.Dispose()
                 btnMuteVideoVolume.Image = Image.FromStream(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("CalmeTia.VolumeMuted.png"))
+                ToolTip1.SetToolTip(btnMuteVideoVolume, "Unmute Video")
                 mMuted = eMutedState.Muted
             Else
                 btnMuteVideoVolume.Image.Dispose()
