@@ -75,6 +75,7 @@ Public Class httpListener
             Loop
 
         Catch ex As System.Net.HttpListenerException
+            System.Diagnostics.Trace.TraceError("HTTP listener could not run: " & ex.Message)
             Exit Sub
         Catch ex As System.Net.Sockets.SocketException
             ' Mono reports a port that is already taken so.
@@ -103,11 +104,11 @@ Public Class httpListener
             If listener Is Nothing Then Exit Sub
 
             context = listener.EndGetContext(result)
+            resp = context.Response
             requestText = context.Request.QueryString(0)
 
             sResponse = Task.Run(Function() Me.requestProcessor.Invoke(requestText)).Result
 
-            resp = context.Response
             resp.AddHeader("Access-Control-Allow-Origin", "*")
             Dim sendbuf() As Byte = System.Text.Encoding.UTF8.GetBytes(sResponse)
             resp.ContentLength64 = sendbuf.Length
