@@ -39,8 +39,7 @@ Public Class videoTrimTrackBar
     Friend Sub PaintMarkInMarkOut()
         Try
             Dim markerWidth As Single
-            Dim g As Graphics = Panel1.CreateGraphics
-            Dim font As New Font("Tahoma", 7, FontStyle.Bold, GraphicsUnit.Point)
+            Using g As Graphics = Panel1.CreateGraphics, font As New Font("Tahoma", 7, FontStyle.Bold, GraphicsUnit.Point)
             g.Clear(BackColor)
             ' A mark-in of -1 means no marks, so the panel is only cleared.
             If mMarkIn <> -1 Then
@@ -62,12 +61,12 @@ Public Class videoTrimTrackBar
                 ' Resource names must match the embedded resource names exactly; a missing stream
                 ' throws and the rest of the strip is not drawn.
                 If gOldUI Then
-                    g.DrawImage(Image.FromStream(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("CalmeTia.btnSetMarkIn.gif")), New PointF(newMarkInPos - 10, 5))
+                    DrawResourceImage(g, "CalmeTia.btnSetMarkIn.gif", New PointF(newMarkInPos - 10, 5))
                 Else
-                    g.DrawImage(Image.FromStream(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("CalmeTia.btnSetMarkInSmallWhite.png")), New PointF(newMarkInPos - 10, 5))
+                    DrawResourceImage(g, "CalmeTia.btnSetMarkInSmallWhite.png", New PointF(newMarkInPos - 10, 5))
                 End If
 
-                markerWidth = g.MeasureString(CStr(mMarkIn + mInitmarkIn), font).Width
+                Dim markInWidth As Single = g.MeasureString(CStr(mMarkIn + mInitmarkIn), font).Width
 
 
                 ' Grey strip from x 8 up to the mark-in icon.
@@ -85,9 +84,9 @@ Public Class videoTrimTrackBar
                 g.DrawLine(Pens.White, newMarkOutPos, 0, newMarkOutPos + 3, 3)
 
                 If gOldUI Then
-                    g.DrawImage(Image.FromStream(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("CalmeTia.btnSetMarkOut.gif")), New PointF(newMarkOutPos - 10, 5))
+                    DrawResourceImage(g, "CalmeTia.btnSetMarkOut.gif", New PointF(newMarkOutPos - 10, 5))
                 Else
-                    g.DrawImage(Image.FromStream(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("CalmeTia.btnSetMarkOutSmallWhite.png")), New PointF(newMarkOutPos - 10, 5))
+                    DrawResourceImage(g, "CalmeTia.btnSetMarkOutSmallWhite.png", New PointF(newMarkOutPos - 10, 5))
                 End If
                 markerWidth = g.MeasureString(CStr(mMarkOut + mInitmarkIn), font).Width
 
@@ -99,11 +98,11 @@ Public Class videoTrimTrackBar
 
                 ' Label goes left of mark-in in black when it fits, otherwise right of it in white
                 ' over the blue strip.
-                If newMarkInPos > markerWidth + 4 Then
+                If newMarkInPos > markInWidth + 4 Then
 
                     ' Shown numbers are offset by mInitmarkIn, so marks are relative to the clip
                     ' start.
-                    g.DrawString(CStr(mMarkIn + mInitmarkIn), font, Brushes.Black, newMarkInPos - markerWidth - 4, 11)
+                    g.DrawString(CStr(mMarkIn + mInitmarkIn), font, Brushes.Black, newMarkInPos - markInWidth - 4, 11)
                 Else
                     g.DrawString(CStr(mMarkIn + mInitmarkIn), font, Brushes.White, newMarkInPos + 8, 11)
                 End If
@@ -115,7 +114,7 @@ Public Class videoTrimTrackBar
                 End If
 
             End If
-            g.Dispose()
+            End Using
         Catch ex As Exception
 
         End Try
@@ -131,6 +130,12 @@ Public Class videoTrimTrackBar
     Private Sub TrackBar1_Scroll(sender As Object, e As System.EventArgs) Handles TrackBar1.Scroll
         RaiseEvent trackBarScroll(sender, e)
 
+    End Sub
+
+    Private Sub DrawResourceImage(g As Graphics, resourceName As String, position As PointF)
+        Using s As System.IO.Stream = System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(resourceName), img As Image = Image.FromStream(s)
+            g.DrawImage(img, position)
+        End Using
     End Sub
 
 #End Region
