@@ -173,10 +173,10 @@ Public Class VisionDialogFormBase
     End Sub
 
     Private Sub VisionDialogFormBase_OnPaint(sender As Object, e As PaintEventArgs) Handles MyBase.Paint
-        ' Only a repaint that starts at the origin draws the border, so a partial repaint does not
-        ' outline its own clip rectangle.
-        If e.ClipRectangle.X = 0 And e.ClipRectangle.Y = 0 Then
-            ControlPaint.DrawBorder(e.Graphics, e.ClipRectangle, Color.Silver, ButtonBorderStyle.Solid)
+        ' The border follows the whole client area; the graphics clip limits drawing to the
+        ' invalid region, so a partial repaint does not outline its own clip rectangle.
+        If Not e.ClipRectangle.IsEmpty Then
+            ControlPaint.DrawBorder(e.Graphics, Me.ClientRectangle, Color.Silver, ButtonBorderStyle.Solid)
         End If
 
         Dim form As Form = Me
@@ -184,7 +184,7 @@ Public Class VisionDialogFormBase
         ' Runs on every repaint: pulls the window back when its top edge is at or past the working
         ' area's top or bottom, so the title bar stays reachable.
         If (form.Location.Y <= rScreen.Top OrElse form.Location.Y >= rScreen.Bottom) Then
-            form.Top = rScreen.Top / 2
+            form.Top = rScreen.Top
         End If
 
         If (form.Location.X <= rScreen.Left OrElse form.Location.X >= rScreen.Right) Then
