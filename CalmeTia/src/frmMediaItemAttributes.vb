@@ -398,7 +398,7 @@ Public Class frmMediaItemAttributes
             End Select
 
             ' Set corresponding textbox label text to new markout textbox text
-            txtMarkOut.Text = oTextBox.Text
+            txtMarkOut.Text = CStr(CInt(oTextBox.Text))
 
             ' Set boolean to indicate that editing has ended
             bEditing = False
