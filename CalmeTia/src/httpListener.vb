@@ -78,7 +78,8 @@ Public Class httpListener
             System.Diagnostics.Trace.TraceError("HTTP listener could not run: " & ex.Message)
             Exit Sub
         Catch ex As System.Net.Sockets.SocketException
-            ' Mono reports a port that is already taken so.
+            ' Mono reports a port that is already taken, or denied, so.
+            System.Diagnostics.Trace.TraceError("HTTP listener could not run: " & ex.Message)
             Exit Sub
         Finally
             If listener IsNot Nothing Then
