@@ -436,7 +436,7 @@ Module [Global]
 
     End Sub
 
-    Friend Sub InsertTaggingShortcuts(ByVal oNode As Xml.XmlNode, ByVal configFile As String)
+    Friend Function InsertTaggingShortcuts(ByVal oNode As Xml.XmlNode, ByVal configFile As String) As Boolean
 
         Dim sPath As String = ""
 
@@ -489,9 +489,11 @@ Module [Global]
 
         Catch ex As Exception
             MsgBox("Error inserting Tagging Shortcuts in XML configuration file '" & sPath & configFile & "'." & vbCrLf & vbCrLf & ex.Message, MsgBoxStyle.Critical, "Error Saving Config File")
+            Return False
         End Try
+        Return True
 
-    End Sub
+    End Function
 
     Friend Sub InsertConfigValue(ByVal Key As String, ByVal Value As String, ByVal configFile As String, Optional ByVal relXPath As String = "")
 

@@ -86,9 +86,10 @@ Public Class frmTaggingShortcuts
             Next
 
             'Insert the new shortcuts into the user XML config file
-            InsertTaggingShortcuts(xmlConfig, "User.config")
+            If Not InsertTaggingShortcuts(xmlConfig, "User.config") Then Exit Sub
         Catch ex As Exception
             RadMessageBox.Show("Error saving tagging shortcuts." + vbCrLf + vbCrLf + "" + ex.Message, gAppName, MessageBoxButtons.OK, Global.Telerik.WinControls.RadMessageIcon.Error)
+            Exit Sub
         End Try
 
         ' Clearing the flag before Close stops FormClosing from asking about lost changes.
