@@ -150,7 +150,7 @@ Partial Public Class frmMain
                 audioRecBuffer = New Byte((size) - 1) {}
             End If
             System.Runtime.InteropServices.Marshal.Copy(data, audioRecBuffer, 0, size)
-            audioFifo.Write(audioRecBuffer, 0, audioRecBuffer.Length)
+            audioFifo.Write(audioRecBuffer, 0, size)
         Catch ex As Exception
         End Try
     End Sub
