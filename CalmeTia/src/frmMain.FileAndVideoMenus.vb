@@ -254,12 +254,17 @@ Partial Public Class frmMain
         '---- If the user wants to ouput the log to a text file, add a trace listener
         If frmMyDebug.chkDebugMode.Checked = True Then
             ' The name "TextWriter" is the key used to find and remove this listener when
-            ' debug mode is turned off.
-            Dim oTraceListener As New TextWriterTraceListener(debugfileName, "TextWriter")
-            Trace.Listeners.Add(oTraceListener)
+            ' debug mode is turned off. One already there keeps writing the same file.
+            If Trace.Listeners("TextWriter") Is Nothing Then
+                Dim oTraceListener As New TextWriterTraceListener(debugfileName, "TextWriter")
+                Trace.Listeners.Add(oTraceListener)
+            End If
         Else
-            '---- User selected No -> If there is a text trace listender, remove it
-            If Trace.Listeners("TextWriter") IsNot Nothing Then Trace.Listeners.Remove("TextWriter")
+            '---- User selected No -> If there is a text trace listender, close its file and remove it
+            If Trace.Listeners("TextWriter") IsNot Nothing Then
+                Trace.Listeners("TextWriter").Close()
+                Trace.Listeners.Remove("TextWriter")
+            End If
         End If
 
         '---- Ensure if a user calls frmDebug that it is disposed
