@@ -240,10 +240,10 @@ Partial Public Class frmPlayLists
                             Try
                                 plays = CalmeTiaAnywhere.API.GetPlays(FirstNewAngle.League.LeagueName, eLeague, ePlayID)
                             Catch ex As Exception
-                                ' A failed lookup stops the run with no message of its own. The
-                                ' Finally block still shows the summary with the counts reached so
-                                ' far and resets the cursor.
-                                Exit Sub
+                                ' A failed lookup is passed on to the outer Catch, which shows its
+                                ' message. The Finally block still shows the summary with the counts
+                                ' reached so far and resets the cursor.
+                                Throw
                             End Try
 
                             If plays.Count <= 0 Then
