@@ -757,6 +757,7 @@ Partial Public Class frmPlayLists
                                                                                     newAnnotation = New JalnoTra.UserAnnotation(myAnnotation.ID, myAnnotation.AnnotationName, myAnnotation.Value, ni.MediaItemID)
                                                                                     ni.UserAnnotations.Add(newAnnotation)
                                                                                 Next
+                                                                                Exit For
                                                                             End If
                                                                         Next
                                                                     End If
@@ -948,6 +949,7 @@ Partial Public Class frmPlayLists
                                                                                     newAnnotation = New JalnoTra.UserAnnotation(myAnnotation.ID, myAnnotation.AnnotationName, myAnnotation.Value, ni.MediaItemID)
                                                                                     ni.UserAnnotations.Add(newAnnotation)
                                                                                 Next
+                                                                                Exit For
                                                                             End If
                                                                         Next
                                                                     End If
@@ -1126,6 +1128,7 @@ Partial Public Class frmPlayLists
                                                                                     newAnnotation = New JalnoTra.UserAnnotation(myAnnotation.ID, myAnnotation.AnnotationName, myAnnotation.Value, ni.MediaItemID)
                                                                                     ni.UserAnnotations.Add(newAnnotation)
                                                                                 Next
+                                                                                Exit For
                                                                             End If
                                                                         Next
                                                                     End If
@@ -1314,6 +1317,7 @@ Partial Public Class frmPlayLists
                                                                                     newAnnotation = New JalnoTra.UserAnnotation(myAnnotation.ID, myAnnotation.AnnotationName, myAnnotation.Value, ni.MediaItemID)
                                                                                     ni.UserAnnotations.Add(newAnnotation)
                                                                                 Next
+                                                                                Exit For
                                                                             End If
                                                                         Next
                                                                     End If
@@ -1503,6 +1507,7 @@ Partial Public Class frmPlayLists
                                                                                     newAnnotation = New JalnoTra.UserAnnotation(myAnnotation.ID, myAnnotation.AnnotationName, myAnnotation.Value, ni.MediaItemID)
                                                                                     ni.UserAnnotations.Add(newAnnotation)
                                                                                 Next
+                                                                                Exit For
                                                                             End If
                                                                         Next
                                                                     End If
