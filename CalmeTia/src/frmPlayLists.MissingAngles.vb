@@ -1247,7 +1247,7 @@ Partial Public Class frmPlayLists
                                                             index = vCoach2ENDZONEMediaItemIndex + 1
                                                             Do While index < Me.rlvwPlaylistItems.Items.Count
                                                                 lItem = Me.rlvwPlaylistItems.Items(index).Tag
-                                                                If lItem.GetType.ToString <> "JalnoTra.VideoClip" Then
+                                                                If Strings.Left(lItem.Name, 5) <> "Chunk" Then
                                                                     Exit Do
                                                                 End If
                                                                 index = index + 1
