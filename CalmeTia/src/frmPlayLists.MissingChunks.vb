@@ -17,6 +17,7 @@ Partial Public Class frmPlayLists
         Try
             If trvPlayLists.SelectedNode Is Nothing Or rlvwPlaylistItems.SelectedItems.Count = 0 Then
                 RadMessageBox.Show("Select a media item and try again.", [Global].gAppName, MessageBoxButtons.OK, RadMessageIcon.Exclamation)
+                schedule_Done_Ran = True
                 Exit Try
             End If
 
@@ -331,8 +332,8 @@ Partial Public Class frmPlayLists
         Catch ex As Exception
             RadMessageBox.Show("Unable to add missing chunks for Playlist items." & vbCrLf & vbCrLf & ex.Message, [Global].gAppName, MessageBoxButtons.OK, RadMessageIcon.Exclamation)
         Finally
-            ' Shown after success and after silent exits, but not after the two error messages
-            ' that set schedule_Done_Ran.
+            ' Shown after success and after silent exits, but not after the messages that set
+            ' schedule_Done_Ran.
             If schedule_Done_Ran = False Then
                 RadMessageBox.Show("Done adding " & chunksAdded & " missing chunks.", [Global].gAppName, MessageBoxButtons.OK, RadMessageIcon.Info)
 
