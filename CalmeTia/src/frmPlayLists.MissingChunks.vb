@@ -58,14 +58,13 @@ Partial Public Class frmPlayLists
 
                 Dim p As JalnoTra.Play
                 ' This is an exact type-name match, so a subclass of Play does not pass. A
-                ' non-Play item ends the whole run, not just this item, and the Finally block
-                ' still reports the count so far.
+                ' non-Play item is skipped, and the run goes on with the next selected item.
                 If mitem.GetType().ToString() = "JalnoTra.Play" Then
                     p = CType(mitem, JalnoTra.Play)
                     gameKey = CStr(p.GameKey)
                     playID = CStr(p.PlayID)
                 Else
-                    Exit Sub
+                    Continue For
                 End If
 
                 Dim plays As List(Of CalmeTiaAnywhere.Play)
