@@ -68,12 +68,13 @@ Partial Public Class frmPlayLists
                 End If
 
                 Dim plays As List(Of CalmeTiaAnywhere.Play)
-                ' A failed lookup ends the run quietly. schedule_Done_Ran stays False, so the Done
-                ' message still shows the chunks added before it.
+                ' A failed lookup is passed on to the outer handler, which reports it.
+                ' schedule_Done_Ran stays False, so the Done message still shows the chunks added
+                ' before it.
                 Try
                     plays = CalmeTiaAnywhere.API.GetPlays(p.League.LeagueName, gameKey, playID)
                 Catch ex As Exception
-                    Exit Sub
+                    Throw
                 End Try
 
                 If plays.Count <= 0 Then
@@ -331,8 +332,8 @@ Partial Public Class frmPlayLists
         Catch ex As Exception
             RadMessageBox.Show("Unable to add missing chunks for Playlist items." & vbCrLf & vbCrLf & ex.Message, [Global].gAppName, MessageBoxButtons.OK, RadMessageIcon.Exclamation)
         Finally
-            ' Shown after success and after silent exits, but not after the messages that set
-            ' schedule_Done_Ran.
+            ' Shown after success and after errors caught above, but not after the messages that
+            ' set schedule_Done_Ran.
             If schedule_Done_Ran = False Then
                 RadMessageBox.Show("Done adding " & chunksAdded & " missing chunks.", [Global].gAppName, MessageBoxButtons.OK, RadMessageIcon.Info)
 
