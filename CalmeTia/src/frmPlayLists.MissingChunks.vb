@@ -303,6 +303,7 @@ Partial Public Class frmPlayLists
                                                     Next
 
                                                     chunksAdded += 1
+                                                    Exit For
                                                 End If
                                             Next
                                         End If
