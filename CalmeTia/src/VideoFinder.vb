@@ -594,11 +594,11 @@ Friend Class VideoFinder
                                 oChunkMediaFile.RelativePathCameraSource = IO.Path.Combine(oPlay.League & "\" & oPlay.Season & "\" & oPlay.SeasonType & "\" & oPlay.Week & "\" & oPlay.HomeClubName & " vs " & oPlay.VisitClubName & "\" & Format(CInt(oChunkArr.cameraSourceID), "0000"), oChunkMediaFile.FileName)
                                 oChunkMediaFile.FullPath = ""
                                 oChunkArr.collMediaFiles.Add(oChunkMediaFile)
-                                ' Only a media file in chunk "000" at one of the user's two
+                                ' Only the first media file in chunk "000" at one of the user's two
                                 ' quality bitrates produces a clip. A camera source without such a
                                 ' file still has its chunks parsed, but it adds nothing to the
                                 ' play's clips.
-                                If oChunkXMLNode.Attributes("ID").Value = "000" AndAlso (oChunkMFXMLNode.Attributes("Bitrate").Value = UserVideoQualityBitrate(oLocatorCameraSource) Or oChunkMFXMLNode.Attributes("Bitrate").Value = UserVideoQualityBitrateOption2(oLocatorCameraSource)) Then
+                                If oChunkXMLNode.Attributes("ID").Value = "000" AndAlso (oChunkMFXMLNode.Attributes("Bitrate").Value = UserVideoQualityBitrate(oLocatorCameraSource) Or oChunkMFXMLNode.Attributes("Bitrate").Value = UserVideoQualityBitrateOption2(oLocatorCameraSource)) AndAlso oVideoClips.IndexOf(oVideoClip) < 0 Then
                                     oVideoClip.MarkIn = CLng(oChunkMFXMLNode.Attributes("MarkInFrame").Value)
                                     oVideoClip.MarkOut = CLng(oChunkMFXMLNode.Attributes("MarkOutFrame").Value)
                                     oVideoClip.Orientation = oLocatorCameraSource.Orientation
