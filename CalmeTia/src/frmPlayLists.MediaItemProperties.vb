@@ -260,8 +260,8 @@ Partial Public Class frmPlayLists
                         Dim lvi = oLvitem
 
                         ' Only rows directly after this one are changed. The walk stops at the
-                        ' first row with a different game key or play ID, or with another item
-                        ' type.
+                        ' first row with a different game key or play ID, a clip whose file name
+                        ' gives none, or another item type.
                         Do While lvi.Index + 1 < Me.rlvwPlaylistItems.Items.Count
                             lvi = Me.rlvwPlaylistItems.Items(lvi.Index + 1)
                             Dim nextMI = CType(lvi.Tag, MediaItem)
@@ -286,6 +286,8 @@ Partial Public Class frmPlayLists
 
                                     videoFn = System.IO.Path.GetFileName(nextPC.RelativePath).Split("_")(0)
                                     clipPlayId = System.IO.Path.GetFileName(nextPC.RelativePath).Split("_")(1)
+                                Else
+                                    Exit Do
                                 End If
                                 If oPlay.GameKey = videoFn And oPlay.PlayID = clipPlayId Then
                                     nextPC.Name = txtEdit.Text
@@ -430,6 +432,8 @@ Partial Public Class frmPlayLists
 
                                     videoFn = System.IO.Path.GetFileName(nextPC.RelativePath).Split("_")(0)
                                     clipPlayId = System.IO.Path.GetFileName(nextPC.RelativePath).Split("_")(1)
+                                Else
+                                    Exit Do
                                 End If
 
                                 If oPlay.GameKey = videoFn And oPlay.PlayID = clipPlayId Then
