@@ -578,9 +578,13 @@ namespace Telerik.WinControls.UI
 
         private ListViewDataItem DataAt(Point location)
         {
-            var hit = view.HitTest(location);
+            var hit = HitTest(location);
             return hit.Item == null ? null : Items[hit.Item.Index];
         }
+
+        /// <summary>The list's hit test; a point outside it (a drag that leaves the list) hits nothing, where Mono's throws.</summary>
+        private ListViewHitTestInfo HitTest(Point point) =>
+            view.ClientRectangle.Contains(point) ? view.HitTest(point) : new ListViewHitTestInfo(null, null, ListViewHitTestLocations.None);
 
         private BaseListViewVisualItem VisualAt(Point location)
         {
@@ -599,7 +603,7 @@ namespace Telerik.WinControls.UI
 
         internal override RadElement ElementAt(Point point)
         {
-            var hit = view.HitTest(point);
+            var hit = HitTest(point);
             if (hit.Item == null) return ListViewElement.ViewElement;
             var item = Items[hit.Item.Index];
             if (viewType == ListViewType.DetailsView)
