@@ -419,9 +419,9 @@ Partial Public Class Form1
 
         Catch ex As Exception
             ' Any failure above, including a missing root, a node without a "value" attribute or a
-            ' list too short for its fallback index, surfaces only as this generic message, and
-            ' the original exception is discarded.
-            Throw New Exception("Invalid search parameter data")
+            ' list too short for its fallback index, surfaces as this generic message, with the
+            ' original exception as its inner one.
+            Throw New Exception("Invalid search parameter data", ex)
         End Try
 
 
