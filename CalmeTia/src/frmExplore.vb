@@ -181,7 +181,7 @@ Partial Public Class frmExplore : Inherits VisionDialogFormBase : Implements ISu
                     If Not parentTreeNode Is Nothing Then
 
                         'search only in specified folder of specified base, skip to the other base folders
-                        If rtbViewExplore.ToggleState = 1 And InStr(parentTreeNode.Text, vp.Path, CompareMethod.Text) = 0 Then
+                        If rtbViewExplore.ToggleState = 1 And Not parentTreeNode.Text.EndsWith("(" + vp.Path + ")", StringComparison.CurrentCultureIgnoreCase) Then
 
                             'skip this base folder since it is not the folder browsed to previously
                             Continue For
@@ -301,8 +301,8 @@ Partial Public Class frmExplore : Inherits VisionDialogFormBase : Implements ISu
 
         Catch ex As Exception
             If Not parentTreeNode Is Nothing Then
-                Telerik.WinControls.RadMessageBox.Show("Error loading subfolders of node '" + parentTreeNode.Text + "'.", _
-                                gAppName, MessageBoxButtons.OK, Telerik.WinControls.RadMessageIcon.Exclamation)
+                Telerik.WinControls.RadMessageBox.Show("Error loading subfolders of node '" + parentTreeNode.Text + "'." + vbCrLf + vbCrLf + _
+                                "Error Details: " + ex.Message, gAppName, MessageBoxButtons.OK, Telerik.WinControls.RadMessageIcon.Exclamation)
             Else
                 Telerik.WinControls.RadMessageBox.Show("Explore Tab Error." + vbCrLf + vbCrLf +
                                 "Error Details: " + ex.Message, gAppName, MessageBoxButtons.OK, Telerik.WinControls.RadMessageIcon.Exclamation)
