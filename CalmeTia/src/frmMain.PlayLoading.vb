@@ -586,7 +586,7 @@ Partial Public Class frmMain
 
             If sPPSearchType = "" Then sPPSearchType = "AND"
         Catch ex As Exception
-            Throw New Exception("Invalid search parameter data")
+            Throw New Exception("Invalid search parameter data", ex)
         End Try
     End Sub
 
