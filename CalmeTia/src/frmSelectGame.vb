@@ -269,13 +269,13 @@ Partial Class frmSelectGame
     End Sub
 
     ''' <summary>
-    ''' The silver border is drawn only for paints whose clip area starts at the top-left
-    ''' corner. ResizeRedraw, set in Load, makes each resize repaint the whole client area, so
-    ''' the border follows the new size.
+    ''' The silver border follows the whole client area; the graphics clip limits drawing to the
+    ''' invalid region, so a partial repaint does not outline its own clip rectangle. ResizeRedraw,
+    ''' set in Load, makes each resize repaint the whole client area, so the border follows the new size.
     ''' </summary>
     Private Sub frmSelectGame_OnPaint(ByVal sender As Object, ByVal e As PaintEventArgs) Handles MyBase.Paint
-        If e.ClipRectangle.X = 0 And e.ClipRectangle.Y = 0 Then
-            ControlPaint.DrawBorder(e.Graphics, e.ClipRectangle, Color.Silver, ButtonBorderStyle.Solid)
+        If Not e.ClipRectangle.IsEmpty Then
+            ControlPaint.DrawBorder(e.Graphics, Me.ClientRectangle, Color.Silver, ButtonBorderStyle.Solid)
         End If
     End Sub
 
