@@ -617,8 +617,8 @@ Partial Public Class Form1
 
 
             ' When column 2 is titled "Date", the saved columns are re-inserted at 2, 6 and 7 and
-            ' columns 3 and 4 are retitled. Any exception here is swallowed and skips the
-            ' reconnect.
+            ' columns 3 and 4 are retitled. Any exception here is swallowed, and the reconnect
+            ' still runs below.
             If (lvwCloudMediaItems.Columns(2).Text = "Date") Then
                 lvwCloudMediaItems.Columns.Insert(2, mCloudColumns.Item(0))
                 lvwCloudMediaItems.Columns(3).Text = "Source"
@@ -626,6 +626,9 @@ Partial Public Class Form1
                 lvwCloudMediaItems.Columns.Insert(6, mCloudColumns.Item(1))
                 lvwCloudMediaItems.Columns.Insert(7, mCloudColumns.Item(2))
             End If
+        Catch ex As Exception
+        End Try
+        Try
             InitCloudPlaylists()
         Catch ex As Exception
         End Try
