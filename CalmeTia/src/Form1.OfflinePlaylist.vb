@@ -394,6 +394,7 @@ Partial Public Class Form1
             SYRITRAMessageBox.Messagebox.Show("Offline playlist process failed." & vbNewLine & vbNewLine & ex.Message, [Global].gAppName, Messagebox.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error, ex)
             Exit Sub
         Finally
+            oOfflinePlaylistForm.Dispose()
             Me.Cursor = Cursors.Arrow
             panProgressLbl.Text = ""
             panProgressLbl.Visible = False
