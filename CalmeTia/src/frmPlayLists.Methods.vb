@@ -41,6 +41,7 @@ Partial Public Class frmPlayLists
         ' The dataset is filled in memory and handed to the print dialog. No playlist data is
         ' changed.
         Dim oDataset As New dsMediaItems
+        Dim oSelectDataDlg As frmPrintPlaylistSelData = Nothing
         Try
             Dim oLVItem As ListViewDataItem
             Dim oDataRow As DataRow
@@ -48,7 +49,6 @@ Partial Public Class frmPlayLists
             Dim PositionTitle As String = String.Empty
             Dim sGradeTitle As String = String.Empty
             Dim sCommentTitle As String = String.Empty
-            Dim oSelectDataDlg As frmPrintPlaylistSelData
             Dim nPlayRate As Decimal
             Dim bFound As Boolean
             Dim oCurrTextValuePair As TextValuePair
@@ -217,6 +217,7 @@ Partial Public Class frmPlayLists
         Catch ex As Exception
             Telerik.WinControls.RadMessageBox.Show("Error printing plays." & vbNewLine & vbNewLine & ex.Message, gAppName, MessageBoxButtons.OK, RadMessageIcon.Exclamation)
         Finally
+            If oSelectDataDlg IsNot Nothing Then oSelectDataDlg.Dispose()
             Me.Cursor = Cursors.Arrow
         End Try
     End Sub
