@@ -347,6 +347,7 @@ Partial Public Class Form1
         Dim ann1 As String = String.Empty
         Dim ann2 As String = String.Empty
         Dim ann3 As String = String.Empty
+        Dim oFrmAnn As frmPrintPlaylistSelData = Nothing
 
         Try
 
@@ -362,7 +363,7 @@ Partial Public Class Form1
             End If
 
             'Check which annotations will be shown in the playlist report
-            Dim oFrmAnn As New frmPrintPlaylistSelData
+            oFrmAnn = New frmPrintPlaylistSelData
             Dim oMPLItem As TextValuePair
 
             'Annotations added to the playlist
@@ -529,6 +530,7 @@ Partial Public Class Form1
             Messagebox.Show("Error printing plays." & vbCrLf & vbCrLf & ex.Message, gAppName, Messagebox.MessageBoxButtons.OK, MessageBoxIcon.Warning, ex)
             Exit Sub
         Finally
+            If oFrmAnn IsNot Nothing Then oFrmAnn.Dispose()
             Me.Cursor = Cursors.Arrow
         End Try
 
