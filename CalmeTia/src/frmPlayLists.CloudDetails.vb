@@ -386,7 +386,8 @@ Partial Public Class frmPlayLists
     ''' <summary>
     ''' Returns True to apply the change to all views of the play, False when no neighbour matched
     ''' or the user chose No, and Nothing on Cancel. bUpdatePrev and bUpdateNext are only assigned
-    ''' when that neighbour exists; otherwise they keep the caller's value.
+    ''' when that neighbour exists, and bUpdatePrev beside a play only when the previous clip's name
+    ''' parses; otherwise they keep the caller's value.
     ''' </summary>
     Private Function CheckIfNeedToUpdateAdjacentPlays(olvwItem As Telerik.WinControls.UI.ListViewDataItem, fieldName As String,
                                                       ByRef bUpdatePrev As Boolean, ByRef bUpdateNext As Boolean) As Boolean?
@@ -463,8 +464,8 @@ Partial Public Class frmPlayLists
                 If fileParts.Count = 5 AndAlso IsNumeric(fileParts(0)) AndAlso IsNumeric(fileParts(1)) Then
                     sGameKey = CInt(System.IO.Path.GetFileName(tmpAVClip.RelativePath).Split("_"c)(0)).ToString
                     sPlayID = CInt(System.IO.Path.GetFileName(tmpAVClip.RelativePath).Split("_"c)(1)).ToString
+                    bUpdatePrev = (tmpCPlay.GameKey = sGameKey And tmpCPlay.PlayID = sPlayID)
                 End If
-                bUpdatePrev = (tmpCPlay.GameKey = sGameKey And tmpCPlay.PlayID = sPlayID)
             Else
                 bUpdatePrev = True
             End If
