@@ -531,10 +531,11 @@ Public Class frmLoadVisionDVRWizard
                     .SelectedIndex = 0
                 End With
             End If
-            lvwPreview.EndUpdate()
         Catch ex As Exception
             Telerik.WinControls.RadMessageBox.Show("Error loading play by play." & vbCrLf & vbCrLf & "Details: " & ex.Message, gAppName, MessageBoxButtons.OK, Telerik.WinControls.RadMessageIcon.Error)
         Finally
+            ' Checked is True exactly when BeginUpdate ran above, also after an early exit or an error.
+            If radPlayByPlay.Checked Then lvwPreview.EndUpdate()
             Me.Cursor = Cursors.Arrow
         End Try
     End Sub
