@@ -95,7 +95,7 @@ Public Class frmExtractToNewPlaylist
             Me.Close()
 
         Catch ex As Exception
-
+            RadMessageBox.Show("Error saving the extraction settings." & vbNewLine & vbNewLine & ex.Message, gAppName, MessageBoxButtons.OK, Telerik.WinControls.RadMessageIcon.Error)
         End Try
     End Sub
     Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click
