@@ -459,19 +459,19 @@ Public Class frmTelestrationTools
     ''' </summary>
     Private Sub ClearAllLabels()
         lblPencil.Font = New Font(lblPencil.Font, FontStyle.Regular)
-        lblPencil.ForeColor = Color.White
+        lblPencil.ForeColor = Color.Black
         lblArrow.Font = New Font(lblArrow.Font, FontStyle.Regular)
-        lblArrow.ForeColor = Color.White
+        lblArrow.ForeColor = Color.Black
         lblLine.Font = New Font(lblLine.Font, FontStyle.Regular)
-        lblLine.ForeColor = Color.White
+        lblLine.ForeColor = Color.Black
         lblEllipse.Font = New Font(lblEllipse.Font, FontStyle.Regular)
-        lblEllipse.ForeColor = Color.White
+        lblEllipse.ForeColor = Color.Black
         lblRectangle.Font = New Font(lblRectangle.Font, FontStyle.Regular)
-        lblRectangle.ForeColor = Color.White
+        lblRectangle.ForeColor = Color.Black
         lblX.Font = New Font(lblPencil.Font, FontStyle.Regular)
-        lblX.ForeColor = Color.White
+        lblX.ForeColor = Color.Black
         lblSpotlight.Font = New Font(lblPencil.Font, FontStyle.Regular)
-        lblSpotlight.ForeColor = Color.White
+        lblSpotlight.ForeColor = Color.Black
     End Sub
 
     Private Sub btnClearTelestration_Click(sender As Object, e As EventArgs) Handles btnClearTelestration.Click
