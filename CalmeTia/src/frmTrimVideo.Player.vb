@@ -165,6 +165,8 @@ Partial Public Class frmTrimVideo
             ' mMarkOut of -1 means no mark-out is set, so any position is accepted.
             If oVideoTrimTrackBar.mMarkOut <> -1 And oVideoTrimTrackBar.TrackBar1.Value >= oVideoTrimTrackBar.mMarkOut Then
                 RadMessageBox.Show("MarkIn value must be less than MarkOut value.", gAppName, MessageBoxButtons.OK, Telerik.WinControls.RadMessageIcon.Error)
+                oVideoTrimTrackBar.PaintMarkInMarkOut()
+                Exit Sub
             Else
                 Timer1.Stop()
                 CalroMex.Play(0)
@@ -179,7 +181,7 @@ Partial Public Class frmTrimVideo
             oVideoTrimTrackBar.PaintMarkInMarkOut()
 
 
-            ' This runs whether or not the new mark was accepted. The clip stores the absolute
+            ' This runs only when the new mark was accepted. The clip stores the absolute
             ' frame, which is the trackbar mark plus mInitMarkIn.
             Dim oClip As Clip = arrClips.Item(mCurClip)
             With oClip.mPicBox
