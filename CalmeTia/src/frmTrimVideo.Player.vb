@@ -259,7 +259,7 @@ Partial Public Class frmTrimVideo
             Timer1.Start()
             btnPause.BringToFront()
         Catch ex As Exception
-
+            RadMessageBox.Show("Unable to play the video." & vbCrLf & vbCrLf & ex.Message, gAppName, MessageBoxButtons.OK, Telerik.WinControls.RadMessageIcon.Error)
         End Try
     End Sub
 
