@@ -307,7 +307,7 @@ Partial Public Class frmTrimVideo
             enableDisableSetMarkBtns()
 
         Catch ex As Exception
-
+            RadMessageBox.Show("Unable to move to frame " & oVideoTrimTrackBar.TrackBar1.Value & "." & vbCrLf & vbCrLf & ex.Message, gAppName, MessageBoxButtons.OK, Telerik.WinControls.RadMessageIcon.Error)
         End Try
     End Sub
 #End Region
