@@ -340,10 +340,10 @@ Partial Public Class frmTrimVideo
                                     ' wildcard, so any variant of that source matches.
                                     ' MTU4_VI16678516_BAL_GB_1 is searched as
                                     ' MTU4_VI16678516_BAL_GB_*.*.
-                                    files = IO.Directory.GetFiles(videoDir, IO.Path.GetFileNameWithoutExtension(mFileRelPath).Replace(IO.Path.GetFileNameWithoutExtension(mFileRelPath).Split("_")(4), "*") & ".*")
+                                    files = IO.Directory.GetFiles(videoDir, IO.Path.GetFileNameWithoutExtension(mFileRelPath).Substring(0, IO.Path.GetFileNameWithoutExtension(mFileRelPath).LastIndexOf("_") + 1) & "*.*")
                                 Else
                                     'When multiple sources are found without extension (for clips)
-                                    files = IO.Directory.GetFiles(videoDir, IO.Path.GetFileName(mFileRelPath).Replace(IO.Path.GetFileName(mFileRelPath).Split("_")(4), "*") & ".*")
+                                    files = IO.Directory.GetFiles(videoDir, IO.Path.GetFileName(mFileRelPath).Substring(0, IO.Path.GetFileName(mFileRelPath).LastIndexOf("_") + 1) & "*.*")
                                 End If
                             Else
                                 If IO.Path.GetExtension(mFileRelPath).Length = 3 Then
