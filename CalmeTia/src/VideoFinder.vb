@@ -102,9 +102,9 @@ Friend Class VideoFinder
                                 If arrFilenameParts.Count = 5 AndAlso IsNumeric(arrFilenameParts(0)) AndAlso IsNumeric(arrFilenameParts(1)) Then
                                     'it is an individual clip, so we need to remove Framerate from relative path and replace with * to find it
                                     If IO.Path.GetExtension(oVideoClip.RelativePath).Length = 3 Then
-                                        oFiles = IO.Directory.GetFiles(strPlayPath, IO.Path.GetFileNameWithoutExtension(oVideoClip.RelativePath).Replace(IO.Path.GetFileNameWithoutExtension(oVideoClip.RelativePath).Split("_")(4), "*") & ".*")
+                                        oFiles = IO.Directory.GetFiles(strPlayPath, IO.Path.GetFileNameWithoutExtension(oVideoClip.RelativePath).Substring(0, IO.Path.GetFileNameWithoutExtension(oVideoClip.RelativePath).LastIndexOf("_") + 1) & "*.*")
                                     Else
-                                        oFiles = IO.Directory.GetFiles(strPlayPath, IO.Path.GetFileName(oVideoClip.RelativePath).Replace(IO.Path.GetFileName(oVideoClip.RelativePath).Split("_")(4), "*") & ".*")
+                                        oFiles = IO.Directory.GetFiles(strPlayPath, IO.Path.GetFileName(oVideoClip.RelativePath).Substring(0, IO.Path.GetFileName(oVideoClip.RelativePath).LastIndexOf("_") + 1) & "*.*")
                                     End If
                                 Else
                                     If IO.Path.GetExtension(oVideoClip.RelativePath).Length = 3 Then
