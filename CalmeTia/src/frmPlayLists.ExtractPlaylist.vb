@@ -227,17 +227,16 @@ Partial Public Class frmPlayLists
 
                                 Dim splitFile As String() = Path.GetFileName(CurrentVideoClip.RelativePath).Split("_")
                                 ' Names like "20_3_a_b_c" have their fifth part replaced by "*" to
-                                ' match any variant, giving the pattern "20_3_a_b_*.*". Replace
-                                ' swaps every occurrence of that part, not only the last one.
+                                ' match any variant, giving the pattern "20_3_a_b_*.*".
                                 If splitFile.Count = 5 AndAlso IsNumeric(splitFile(0)) AndAlso IsNumeric(splitFile(1)) Then
                                     ' GetExtension includes the dot, so a length of 3 means a
                                     ' two-letter extension, which is stripped before ".*" is
                                     ' added. Any other extension, or none, is kept as part of the
                                     ' name.
                                     If Path.GetExtension(CurrentVideoClip.RelativePath).Length = 3 Then
-                                        files = Directory.GetFiles(MediaFilePath, Path.GetFileNameWithoutExtension(CurrentVideoClip.RelativePath).Replace(Path.GetFileNameWithoutExtension(CurrentVideoClip.RelativePath).Split("_")(4), "*") + ".*")
+                                        files = Directory.GetFiles(MediaFilePath, Path.GetFileNameWithoutExtension(CurrentVideoClip.RelativePath).Substring(0, Path.GetFileNameWithoutExtension(CurrentVideoClip.RelativePath).LastIndexOf("_") + 1) + "*.*")
                                     Else
-                                        files = Directory.GetFiles(MediaFilePath, Path.GetFileName(CurrentVideoClip.RelativePath).Replace(Path.GetFileName(CurrentVideoClip.RelativePath).Split("_")(4), "*") + ".*")
+                                        files = Directory.GetFiles(MediaFilePath, Path.GetFileName(CurrentVideoClip.RelativePath).Substring(0, Path.GetFileName(CurrentVideoClip.RelativePath).LastIndexOf("_") + 1) + "*.*")
                                     End If
                                 Else
                                     If Path.GetExtension(CurrentVideoClip.RelativePath).Length = 3 Then
