@@ -110,17 +110,17 @@ Namespace UserControls
                                         'File name is gameKey_play_cameraSource_videoSource_markIn.extension
                                         If Path.GetExtension(oVideoClip.RelativePath).Length = 3 Then
                                             'RelativePath is to a folder.
-                                            strFiles = Directory.GetFiles(strVideoFilePath, Path.GetFileNameWithoutExtension(oVideoClip.RelativePath).Replace(Path.GetFileNameWithoutExtension(oVideoClip.RelativePath).Split("_")(4), "*") & ".*")
+                                            strFiles = Directory.GetFiles(strVideoFilePath, Path.GetFileNameWithoutExtension(oVideoClip.RelativePath).Substring(0, Path.GetFileNameWithoutExtension(oVideoClip.RelativePath).LastIndexOf("_") + 1) & "*.*")
                                             ' The camera-source folder is searched only when the
                                             ' main folder gave no matches.
                                             If strFiles.Length = 0 And Directory.Exists(strVideoFilePathCameraSource) Then
-                                                strFiles = Directory.GetFiles(strVideoFilePathCameraSource, Path.GetFileNameWithoutExtension(oVideoClip.RelativePath).Replace(Path.GetFileNameWithoutExtension(oVideoClip.RelativePath).Split("_")(4), "*") & ".*")
+                                                strFiles = Directory.GetFiles(strVideoFilePathCameraSource, Path.GetFileNameWithoutExtension(oVideoClip.RelativePath).Substring(0, Path.GetFileNameWithoutExtension(oVideoClip.RelativePath).LastIndexOf("_") + 1) & "*.*")
                                             End If
                                         Else
                                             'RelativePath is to a file.
-                                            strFiles = Directory.GetFiles(strVideoFilePath, Path.GetFileName(oVideoClip.RelativePath).Replace(Path.GetFileName(oVideoClip.RelativePath).Split("_")(4), "*") & ".*")
+                                            strFiles = Directory.GetFiles(strVideoFilePath, Path.GetFileName(oVideoClip.RelativePath).Substring(0, Path.GetFileName(oVideoClip.RelativePath).LastIndexOf("_") + 1) & "*.*")
                                             If strFiles.Length = 0 And Directory.Exists(strVideoFilePathCameraSource) Then
-                                                strFiles = Directory.GetFiles(strVideoFilePathCameraSource, Path.GetFileName(oVideoClip.RelativePath).Replace(Path.GetFileName(oVideoClip.RelativePath).Split("_")(4), "*") & ".*")
+                                                strFiles = Directory.GetFiles(strVideoFilePathCameraSource, Path.GetFileName(oVideoClip.RelativePath).Substring(0, Path.GetFileName(oVideoClip.RelativePath).LastIndexOf("_") + 1) & "*.*")
                                             End If
                                         End If
                                     Else
