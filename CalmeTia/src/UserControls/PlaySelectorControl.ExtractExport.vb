@@ -247,9 +247,9 @@ Namespace UserControls
                                     ' {Sequence}_{Gamekey}_{PlayId}_Coach_{Timestamp}.*
                                     ' {Sequence}_{Gamekey}_{PlayId}_Coach.*
                                     If System.IO.Path.GetExtension(vidClip.RelativePath).Length = 3 Then
-                                        fileName = IO.Directory.GetFiles(directoryName, System.IO.Path.GetFileNameWithoutExtension(vidClip.RelativePath).Replace(System.IO.Path.GetFileNameWithoutExtension(vidClip.RelativePath).Split("_")(4), "*") & ".*")
+                                        fileName = IO.Directory.GetFiles(directoryName, System.IO.Path.GetFileNameWithoutExtension(vidClip.RelativePath).Substring(0, System.IO.Path.GetFileNameWithoutExtension(vidClip.RelativePath).LastIndexOf("_") + 1) & "*.*")
                                     Else
-                                        fileName = IO.Directory.GetFiles(directoryName, System.IO.Path.GetFileName(vidClip.RelativePath).Replace(System.IO.Path.GetFileName(vidClip.RelativePath).Split("_")(4), "*") & ".*")
+                                        fileName = IO.Directory.GetFiles(directoryName, System.IO.Path.GetFileName(vidClip.RelativePath).Substring(0, System.IO.Path.GetFileName(vidClip.RelativePath).LastIndexOf("_") + 1) & "*.*")
                                     End If
                                 Else
                                     If System.IO.Path.GetExtension(vidClip.RelativePath).Length = 3 Then
