@@ -584,9 +584,9 @@ Partial Public Class frmMain
 
                 Else
                     Dim lJumpFrame As Integer = ucPlaySelector.CalculateFrame(lFormJumpPosition.mJumpTimecode)
-                    If lJumpFrame > 0 And lJumpFrame < lFormJumpPosition.mMaxPositionFrames Then
+                    If lJumpFrame >= 0 And lJumpFrame < lFormJumpPosition.mMaxPositionFrames Then
                         ucPlaySelector.CalroMex.Position = lJumpFrame
-                    ElseIf lJumpFrame = 0 Then
+                    ElseIf lJumpFrame >= lFormJumpPosition.mMaxPositionFrames Then
                         RadMessageBox.Show("Timecode value is beyond currently loaded video.", gAppName, MessageBoxButtons.OK, RadMessageIcon.Exclamation)
                     End If
                 End If
