@@ -29,7 +29,7 @@ Public Class DialogMendTests
         Using form As New frmConfigDBConnections
             form.Show()
             GetFriend(form, "txtDBServer").Text = ""
-            Dim shown As List(Of String) = Answering("Yes", Sub() GetFriend(form, "btnClose").PerformClick())
+            Dim shown As List(Of String) = MessageBoxesShownBy(Sub() GetFriend(form, "btnClose").PerformClick(), "Yes")
             Assert.Equal({"Save Changes?", CStr(GetFriend(CalmeTiaGlobal, "gAppName"))}, shown)
             Assert.False(form.IsDisposed)
             Assert.True(GetFriend(form, "mConnectionDirty"))
@@ -58,7 +58,7 @@ Public Class DialogMendTests
             GetFriend(form, "txtPath").Text = target
             GetFriend(form, "txtDestFilename").Text = "Game"
             GetFriend(form, "chkLeaveVOB").Checked = True
-            Assert.Single(Answering("OK", Sub() GetFriend(form, "btnImport").PerformClick()))
+            Assert.Single(MessageBoxesShownBy(Sub() GetFriend(form, "btnImport").PerformClick(), "OK"))
         End Using
 
         Assert.Equal("kept", IO.File.ReadAllText(IO.Path.Combine(target, "Game_2.mpg")))
@@ -79,7 +79,7 @@ Public Class DialogMendTests
             form.Show()
             Dim rows As Telerik.WinControls.UI.RadListView = GetFriend(form, "lstVideoPaths")
             rows.SelectedIndex = 0
-            Answering("OK", Sub() CallFriend(form, "llEditVideoPath_LinkClicked", form, Nothing),
+            MessageBoxesShownBy(Sub() CallFriend(form, "llEditVideoPath_LinkClicked", form, Nothing), "OK",
                       Sub(dialog)
                           If TypeOf dialog IsNot frmVideoPath Then Return
                           GetFriend(dialog, "txtPath").Text = IO.Path.GetTempPath()
@@ -90,29 +90,5 @@ Public Class DialogMendTests
 
         Assert.Equal(videos, CStr(GetFriend(Assert.Single(basePaths.Cast(Of Object)), "Path")))
     End Sub
-
-    ''' <summary>
-    ''' Runs action, answering each message box it shows with the button named answer (closing it
-    ''' where there is none) and handing other open forms to look; returns the boxes' captions.
-    ''' </summary>
-    Private Shared Function Answering(answer As String, action As System.Action, Optional look As Action(Of Form) = Nothing) As List(Of String)
-        Dim shown As New List(Of String)
-        Using timer As New Timer With {.Interval = 100}
-            AddHandler timer.Tick, Sub()
-                                       For Each form As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                           If Not form.GetType().Name.Contains("MessageBox") Then
-                                               If look IsNot Nothing Then look(form)
-                                               Continue For
-                                           End If
-                                           shown.Add(form.Text)
-                                           Dim button As Button = form.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.Text.Replace("&", "") = answer)
-                                           If button IsNot Nothing Then button.PerformClick() Else form.Close()
-                                       Next
-                                   End Sub
-            timer.Start()
-            action()
-        End Using
-        Return shown
-    End Function
 
 End Class

@@ -59,18 +59,22 @@ Module Friends
     End Function
 
     ''' <summary>
-    ''' Runs action, closing any message box it shows (one would wait for a click here), and
-    ''' returns the captions of those boxes.
+    ''' Runs action, answering any message box it shows with the button named answer, or closing
+    ''' it where there is none (one would wait for a click here), and handing other open forms to
+    ''' look; returns the captions of those boxes.
     ''' </summary>
-    Function MessageBoxesShownBy(action As System.Action) As List(Of String)
+    Function MessageBoxesShownBy(action As System.Action, Optional answer As String = Nothing, Optional look As Action(Of Form) = Nothing) As List(Of String)
         Dim shown As New List(Of String)
         Using timer As New Timer With {.Interval = 100}
             AddHandler timer.Tick, Sub()
                                        For Each form As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                           If form.GetType().Name.Contains("MessageBox") Then
-                                               shown.Add(form.Text)
-                                               form.Close()
+                                           If Not form.GetType().Name.Contains("MessageBox") Then
+                                               If look IsNot Nothing Then look(form)
+                                               Continue For
                                            End If
+                                           shown.Add(form.Text)
+                                           Dim button As Button = form.Controls.OfType(Of Button).FirstOrDefault(Function(b) answer IsNot Nothing AndAlso b.Text.Replace("&", "") = answer)
+                                           If button IsNot Nothing Then button.PerformClick() Else form.Close()
                                        Next
                                    End Sub
             timer.Start()
