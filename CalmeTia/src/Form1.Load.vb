@@ -467,7 +467,7 @@ Partial Public Class Form1
 
                 xNodes = xmlDoc.SelectNodes("/configuration/appsettings/Preferences/SpeedJumping/Seconds")
                 If xNodes.Count > 0 Then
-                    gSpeedJumpingSeconds = CInt(xNodes(0).Attributes.GetNamedItem("value").Value)
+                    gSpeedJumpingSeconds = CDbl(xNodes(0).Attributes.GetNamedItem("value").Value)
                 Else
                     gSpeedJumpingSeconds = 30
                 End If
