@@ -1,6 +1,6 @@
 Imports System.Reflection
 
-Public Class MainMendTestsA
+Public Class MainWindowHandlerTests
 
     Private Shared Function Invoke(main As CalmeTia.frmMain, name As String, ParamArray args As Object()) As Object
         Return GetType(CalmeTia.frmMain).GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(main, args)

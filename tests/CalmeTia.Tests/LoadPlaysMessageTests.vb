@@ -4,7 +4,7 @@ Imports CalmeTia
 
 ' The search case needs the SQL Server and HTTP stand-ins: bash stubs/SqlServerStandIn/start.sh; bash stubs/HttpStandIn/start.sh
 ' Each command is handed over on the window's own thread, as a WM_COPYDATA message from another program is.
-Public Class MainMendTestsB
+Public Class LoadPlaysMessageTests
 
     Private Const Hidden As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
 
