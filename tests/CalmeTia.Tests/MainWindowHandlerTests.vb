@@ -9,7 +9,7 @@ Public Class MainWindowHandlerTests
     ''' <summary>A file without an extension dragged over the main window is not taken as a video.</summary>
     <Fact>
     Public Sub FileWithoutExtensionIsNotAcceptedAsDrop()
-        Dim main = MainWindowTests.StartMainWindow("mendsa-drop")
+        Dim main = MainWindowTests.StartMainWindow("drop")
         Dim data As New DataObject(DataFormats.FileDrop, New String() {"/tmp/notes"})
         Dim e As New DragEventArgs(data, 0, 0, 0, DragDropEffects.All, DragDropEffects.None)
         Invoke(main, "frmMain_DragEnter", main, e)
@@ -20,7 +20,7 @@ Public Class MainWindowHandlerTests
     ''' <summary>The download list changing on the UI thread, with downloads left, shows the cloud download status.</summary>
     <Fact>
     Public Sub DownloadListChangedOnUiThreadShowsStatus()
-        Dim main = MainWindowTests.StartMainWindow("mendsa-status")
+        Dim main = MainWindowTests.StartMainWindow("downloadstatus")
         Dim status As Control = main.Controls.Find("ctrlCloudDownloadStatus", True).Single()
         Assert.False(status.Visible)
         Invoke(main, "CloudDownloadServiceAPI_ItemDownloadListChanged", Nothing, New CloudDownloadService.CloudDownloadEventArgs(Nothing, 2))
@@ -31,7 +31,7 @@ Public Class MainWindowHandlerTests
     ''' <summary>A recorder callback of 4 bytes after one of 8 puts 4 more bytes in the audio fifo, not 8.</summary>
     <Fact>
     Public Sub ShorterRecorderCallbackWritesOnlyItsBytes()
-        Dim main = MainWindowTests.StartMainWindow("mendsa-audio")
+        Dim main = MainWindowTests.StartMainWindow("recorderaudio")
         Dim fifo = CType(GetType(CalmeTia.frmMain).GetField("audioFifo", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(main), IO.Stream)
         Dim data As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(8)
         Try
