@@ -4,7 +4,7 @@ Imports CalmeTia.CalmeTiaAnywhere
 Imports Xunit
 
 ' The select-game test needs the HTTP stand-in: bash stubs/HttpStandIn/start.sh
-Public Class GamesMendTests
+Public Class VideoPathFolderTests
 
     <Fact>
     Public Sub PickingATeamInASeasonWithoutTypeFoldersListsItsGames()
