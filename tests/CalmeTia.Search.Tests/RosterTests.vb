@@ -6,7 +6,7 @@ Imports Xunit
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ' Needs the HTTP stand-in and its sample games: bash stubs/HttpStandIn/start.sh
-Public Class SearchMendTests
+Public Class RosterTests
 
     <Fact>
     Public Sub ThePlayRosterTabComesBackForAPlayWithParticipation()
