@@ -1,7 +1,7 @@
 Imports System.Linq
 Imports CalmeTia
 
-Public Class DialogMendTests
+Public Class ConnectionImportAndVideoPathDialogTests
 
     Private Const SqlLogin As String = "Persist Security Info=False;User ID=ServerAdmin;Password=p;Initial Catalog=videoanalysis;Server=127.0.0.1,14330;Connect Timeout=10;Packet Size=4096"
 

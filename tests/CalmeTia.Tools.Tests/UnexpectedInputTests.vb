@@ -1,7 +1,7 @@
 Imports System.Linq
 Imports CalmeTia
 
-Public Class MiscMendTests
+Public Class UnexpectedInputTests
 
     ''' <summary>
     ''' A request without a query string still gets an answer from the HTTP listener, so the

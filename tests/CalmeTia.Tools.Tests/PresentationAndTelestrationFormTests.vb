@@ -1,7 +1,7 @@
 Imports System.Reflection
 Imports CalmeTia
 
-Public Class ToolsMendTestsTrim
+Public Class PresentationAndTelestrationFormTests
 
     Private Shared Function NewPresentationMode() As PresentationMode
         Return Activator.CreateInstance(GetType(PresentationMode), BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {New AxCalroMex.AxCalroMexAx}, Nothing)
