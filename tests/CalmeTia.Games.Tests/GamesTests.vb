@@ -21,7 +21,7 @@ Public Class GamesTests
         Dim v3 = Models.GameHelpers.LoadGameFromFile(Path.Combine(SampleMedia, "NFL/2026/Reg/15/Hawks vs Bears/G58001_20261213_v3.xml"))
         Assert.Equal("26-Reg-15 LKB@RVH", v3.GameDescription)
         Assert.Equal(9, v3.Plays.Count)
-        Assert.Equal({36, 51}, v3.Plays.Take(2).Select(Function(p) CInt(p.PlayId)).ToArray())
+        Assert.Equal({36, 51}, v3.Plays.Take(2).Select(Function(p) p.PlayId).ToArray())
         Assert.StartsWith("(14:56) 22-T.Marsh", v3.Plays(1).PlayDescription)
 
         Dim v2 = Models.GameHelpers.LoadGameFromFile(Path.Combine(SampleMedia, "NFL/2026/Reg/14/Gulls vs Hawks/G57990_20261206_v2.xml"))
@@ -281,7 +281,7 @@ Public Class GamesTests
             Dim selector = ShowSelector(host)
             selector.LoadDVRPlays(wizard.mSelectedRecording)
             ' The GAME marker makes no play; each play's clip runs from its snap to the next one's.
-            Assert.Equal({36, 51, 75}, selector.ucPlayList.Plays.Select(Function(p) CInt(p.PlayId)).ToArray())
+            Assert.Equal({36, 51, 75}, selector.ucPlayList.Plays.Select(Function(p) p.PlayId).ToArray())
             Dim clip As VideoClip = selector.ucPlayList.Plays(1).VideoClips(0)
             Assert.EndsWith("130000_KRVH.mpg", clip.FullPath)
             Assert.True(IO.File.Exists(clip.FullPath))
