@@ -114,7 +114,7 @@ namespace LorleNia
 
     /// <summary>
     /// Jog-shuttle buttons as bits. Where a caller tests a number for the action another caller
-    /// names (Form1 and PlaySelectorControl of 014), the name has that number. The ShuttleXpress
+    /// names (Form1 and PlaySelectorControl of CalmeTia), the name has that number. The ShuttleXpress
     /// names are its own buttons. shtlbtnJogSetDirection, the wheel knob and the OneTouch buttons
     /// have no number in any caller; they get free bits.
     /// </summary>
@@ -153,7 +153,7 @@ namespace LorleNia
     }
 
     /// <summary>
-    /// Same levels as XBox360BatteryLevel; 006 shows them by index 0 to 3 (empty to full).
+    /// Same levels as XBox360BatteryLevel; GarnoNex shows them by index 0 to 3 (empty to full).
     /// </summary>
     public enum BatteryLevel
     {

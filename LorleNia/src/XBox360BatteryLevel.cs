@@ -9,7 +9,7 @@ namespace LorleNia
         BATTERY_LEVEL_LOW = 1,
         BATTERY_LEVEL_MEDIUM = 2,
         BATTERY_LEVEL_FULL = 3,
-        // Spellings 014 uses
+        // Spellings CalmeTia uses
         XBox360BatteryLevel_Empty = BATTERY_LEVEL_EMPTY,
         XBox360BatteryLevel_Low = BATTERY_LEVEL_LOW,
         XBox360BatteryLevel_Medium = BATTERY_LEVEL_MEDIUM,

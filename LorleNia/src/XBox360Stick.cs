@@ -7,7 +7,7 @@ namespace LorleNia
     {
         LEFT_STICK,
         RIGHT_STICK,
-        // Spellings 014 uses
+        // Spellings CalmeTia uses
         XBox360Stick_Left = LEFT_STICK,
         XBox360Stick_Right = RIGHT_STICK
     }
