@@ -3,7 +3,7 @@ using System.Runtime.InteropServices;
 
 namespace SelveTec
 {
-    // The tuner/recorder control's own types that 006 names. Nothing in the program creates the
+    // The tuner/recorder control's own types that GarnoNex names. Nothing in the program creates the
     // control (its handles are never assigned), so these only have to compile; the source holds no
     // coclass, ProgID or interface GUID for them.
 
