@@ -23,10 +23,10 @@ namespace SYRITRA.MXF
             // Swap16 turns them back into 1.
             ushort major = reader.ReadUInt16();
             ushort minor = reader.ReadUInt16();
-            ushort build = reader.ReadUInt16();
             ushort patch = reader.ReadUInt16();
+            ushort build = reader.ReadUInt16();
             ushort release = reader.ReadUInt16();
-            return new Version(Utilities.Swap16(major), Utilities.Swap16(minor), Utilities.Swap16(build), Utilities.Swap16(patch), Utilities.Swap16(release));
+            return new Version(Utilities.Swap16(major), Utilities.Swap16(minor), Utilities.Swap16(patch), Utilities.Swap16(build), Utilities.Swap16(release));
         }
 
         public
