@@ -208,16 +208,16 @@ namespace SYRITRA.MXF
             // A pack counts as a file descriptor only if both tag 0x3001 and tag 0x3004 are
             // present, in any order.
             bool sample_rate = false;
-            bool container_duration = false;
+            bool essence_container = false;
             foreach (KeyValuePair<ushort, ByteInfo> pair in unknown.KeyValuePairs)
             {
                 if (false == sample_rate)
                     sample_rate = 0x3001 == pair.Key;
-                if (false == container_duration)
-                    container_duration = 0x3004 == pair.Key;
+                if (false == essence_container)
+                    essence_container = 0x3004 == pair.Key;
             }
             if (sample_rate)
-                return container_duration;
+                return essence_container;
             return false;
         }
 
