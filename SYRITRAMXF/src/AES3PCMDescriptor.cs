@@ -38,8 +38,7 @@ namespace SYRITRA.MXF
       bool b = true;
       byte[] data;
       int i;
-      ushort id = tag;
-      switch (id)
+      switch (tag)
       {
         // 11.6 AES3 PCM Descriptor Object
         case 0x3D0D:

@@ -28,8 +28,7 @@ namespace SYRITRA.MXF
     protected override bool CreateStructure(BinaryReader reader, ushort tag, ushort len)
     {
       bool b = true;
-      ushort id = tag;
-      switch (id)
+      switch (tag)
       {
         // 11.9 Generic Data Essence Descriptor Object
         case 0x3E01:

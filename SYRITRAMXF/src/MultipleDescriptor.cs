@@ -25,8 +25,7 @@ namespace SYRITRA.MXF
     protected override bool CreateStructure(BinaryReader reader, ushort tag, ushort len)
     {
       bool b = true;
-      ushort id = tag;
-      switch (id)
+      switch (tag)
       {
         // 11.10 Multiple Descriptor Object
         case 0x3F01:

@@ -31,8 +31,7 @@ namespace SYRITRA.MXF
     protected override bool CreateStructure(BinaryReader reader, ushort tag, ushort len)
     {
       bool b = true;
-      ushort id = tag;
-      switch (id)
+      switch (tag)
       {
         // 11.3 Wave Audio Descriptor Object
         case 0x3D0A:
