@@ -336,12 +336,12 @@ namespace JalnoTra
                 {
                     while (children[pos].MediaItemID != (int)rdr["MediaItemID"])
                         pos++;
-                    Overlay ua = new Overlay((int)rdr["OverlayID"],
+                    Overlay overlay = new Overlay((int)rdr["OverlayID"],
                         (int)rdr["Frame"],
                         (int)rdr["Duration"],
                         (byte[])rdr["Image"],
                         children[pos].MediaItemID);
-                    children[pos].Overlays.Load(ua);
+                    children[pos].Overlays.Load(overlay);
                 }
             }
             rdr.Close();
