@@ -365,11 +365,11 @@ namespace JalnoTra
         }
         internal static MediaItem CreateItem(int type)
         {
-            switch (type)
+            switch ((MediaType)type)
             {
-                case 1: return new MediaPlayList();
-                case 2: return new VideoClip();
-                case 3: return new Play();
+                case MediaType.PlayList: return new MediaPlayList();
+                case MediaType.VideoClip: return new VideoClip();
+                case MediaType.Play: return new Play();
             }
 
             throw new Exception("Unknown type");
