@@ -116,7 +116,7 @@ namespace JalnoTra
 		{
 			// The next ID is taken from the parent before the insert so that it can be stored with
 			// the new row.
-			int? iCurrentParentID = ParentObject.GetNextID(this);
+			int? nextID = ParentObject.GetNextID(this);
 			// The insert returns the new id and seqId through out parameters, and these set the
 			// object's identity.
 			Data.InsertMediaItem(out id, out seqId,
@@ -135,7 +135,7 @@ namespace JalnoTra
 				league == null ? (int?)null : league.LeagueID,
 				gameKey,
 				playID,
-				iCurrentParentID,
+				nextID,
 				false);
 		}
 
@@ -157,8 +157,8 @@ namespace JalnoTra
 			int iUserID = MediaPlayListManager.ThisUser.ID;
 			string sName = Name;
 			string sDesc = Description;
-			// Plays are always saved as subclips.
-			bool iSubclip = true;
+			// Plays are always saved as inheriting their playlist's permissions.
+			bool inheritPermissions = true;
 			string sPath = RelativePath;
 			long markIn = MarkIn;
 			long markOut = MarkOut;
@@ -172,7 +172,7 @@ namespace JalnoTra
 				iUserID,
 				sName,
 				sDesc,
-				iSubclip,
+				inheritPermissions,
 				sPath,
 				markIn,
 				markOut,
