@@ -179,9 +179,9 @@ namespace JalnoTra {
         /// Each imported overlay goes through Add and is saved to the database for this media item.
         /// </summary>
         internal void ReadXmlNode(XmlNode node) {
-            foreach (XmlNode annotationNode in node.ChildNodes) {
+            foreach (XmlNode overlayNode in node.ChildNodes) {
                 Overlay overlay = new Overlay();
-                overlay.ReadXmlNode(annotationNode);
+                overlay.ReadXmlNode(overlayNode);
                 Add(overlay);
             }
         }
