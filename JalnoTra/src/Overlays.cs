@@ -146,13 +146,13 @@ namespace JalnoTra {
 		/// <param name="Index"></param>
 		/// <returns></returns>
 		private Overlay GetOverlayByIndex( int Index ) {
-          IDictionaryEnumerator position = m_Overlays.GetEnumerator();
+          IDictionaryEnumerator enumerator = m_Overlays.GetEnumerator();
           Overlay overlayFound = null;
             try {
                 for (int x = 0; x < m_Overlays.Count; x++) {
-                    position.MoveNext();
+                    enumerator.MoveNext();
                     if (x == Index) {
-                        overlayFound = (Overlay)position.Value;
+                        overlayFound = (Overlay)enumerator.Value;
                     }
                 }
                 if (overlayFound == null) {

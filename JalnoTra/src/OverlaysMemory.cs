@@ -153,13 +153,13 @@ namespace JalnoTra {
         /// <param name="Index"></param>
         /// <returns></returns>
         private OverlayMemory GetOverlayByIndex(int Index) {
-            IDictionaryEnumerator position = m_Overlays.GetEnumerator();
+            IDictionaryEnumerator enumerator = m_Overlays.GetEnumerator();
             OverlayMemory overlayFound = null;
             try {
                 for (int x = 0; x < m_Overlays.Count; x++) {
-                    position.MoveNext();
+                    enumerator.MoveNext();
                     if (x == Index) {
-                        overlayFound = (OverlayMemory)position.Value;
+                        overlayFound = (OverlayMemory)enumerator.Value;
                     }
                 }
                 if (overlayFound == null) {
