@@ -250,16 +250,16 @@ namespace JalnoTra
                 int index = 0;
                 while (rdr.Read())
                 {
-                    int tmp = 0;
+                    int order = 0;
                     if (sorted)
                     {
-                        tmp = (int)rdr["AnnotationOrder"];
+                        order = (int)rdr["AnnotationOrder"];
                     }
                     else
                     {
-                        tmp = index++;
+                        order = index++;
                     }
-                    m_MediaItemUserAnnotationDefinitions.Add(MakeKey((int)rdr["UserAnnotationDefinitionID"], (int)rdr["ID"]), new MediaItemUserAnnotationDefinition((int)rdr["ID"], (int)rdr["MediaItemID"], (int)rdr["UserAnnotationDefinitionID"], (string)rdr["Annotationname"], (int)rdr["Size"], tmp));
+                    m_MediaItemUserAnnotationDefinitions.Add(MakeKey((int)rdr["UserAnnotationDefinitionID"], (int)rdr["ID"]), new MediaItemUserAnnotationDefinition((int)rdr["ID"], (int)rdr["MediaItemID"], (int)rdr["UserAnnotationDefinitionID"], (string)rdr["Annotationname"], (int)rdr["Size"], order));
 
                 }
                 rdr.Close();
