@@ -549,7 +549,7 @@ namespace SYRITRA.AutoUpdate
             }
             sw.Close();
             string strAutoUpdaterArgs = "pid=" + Process.GetCurrentProcess().Id.ToString() + " \"http=" + BASEURL + "\" \"file=" + Path.GetFileName(Assembly.GetEntryAssembly().Location) + "\" \"update=" + Path.GetFileNameWithoutExtension(Assembly.GetEntryAssembly().Location) + ".txt\"";
-            Process.Start(new ProcessStartInfo("AutoUpdater.exe", strAutoUpdaterArgs) { WorkingDirectory = Path.GetDirectoryName(Assembly.GetEntryAssembly().Location) });
+            Process.Start(new ProcessStartInfo(AUTOUPDATER_EXE, strAutoUpdaterArgs) { WorkingDirectory = Path.GetDirectoryName(Assembly.GetEntryAssembly().Location) });
         }
         /// <summary>
         /// Wrapper around WebClient that downloads a file relative to the base URL.
