@@ -407,20 +407,20 @@ namespace JalnoTra
         /// </summary>
         internal virtual void SaveChildren(XmlNode node)
         {
-            XmlNode node1 = node["Annotations"];
+            XmlNode annotationNode = node["Annotations"];
 
             userAnnotationsMemory = new UserAnnotationsMemory(0);
-            if (node1 != null)
+            if (annotationNode != null)
             {
-                userAnnotationsMemory.ReadXmlNode(node1);
+                userAnnotationsMemory.ReadXmlNode(annotationNode);
             }
 
-            XmlNode node2 = node["Overlays"];
+            XmlNode overlayNode = node["Overlays"];
 
             overlaysMemory = new OverlaysMemory(0);
-            if (node2 != null)
+            if (overlayNode != null)
             {
-                overlaysMemory.ReadXmlNode(node2);
+                overlaysMemory.ReadXmlNode(overlayNode);
             }
 
         }
