@@ -95,10 +95,10 @@ namespace JalnoTra
                             // No playlist found.
                             return null;
                         }
-                        MediaPlayList Playlist1 = new MediaPlayList();
-                        Playlist1.Load(rdr);
+                        MediaPlayList parentPlaylist = new MediaPlayList();
+                        parentPlaylist.Load(rdr);
                         rdr.Close();
-                        tempPlayList = Playlist1;
+                        tempPlayList = parentPlaylist;
                     }
                     if (tempPlayList != null && tempPlayList.Name == "Root" && tempPlayList.IsSystemPlaylist)
                     {
@@ -524,26 +524,26 @@ namespace JalnoTra
                         // with the same name as the original parent. Move the item to the newly created playlist
 
                         string strNewParentName = items[0].ParentObject.Name + " (" + items[0].ParentObject.id + ")";
-                        MediaPlayList Playlist1 = null;
+                        MediaPlayList subFolder = null;
 
 
 
                         // See if the name of the original parent exists as a playlist in the Recycle Bin folder
                         targetDir.LoadMediaItems();
-                        Playlist1 = (MediaPlayList)targetDir.FindByName(strNewParentName);
+                        subFolder = (MediaPlayList)targetDir.FindByName(strNewParentName);
 
-                        if (Playlist1 == null)
+                        if (subFolder == null)
                         {
                             // if the playlist does not exist in the Recycle Bin then just 
                             // create the new playlist
-                            Playlist1 = new MediaPlayList();
-                            Playlist1.Name = strNewParentName;
-                            Playlist1.Description = items[0].ParentObject.Description;
-                            Playlist1.InheritPermissions = true;
+                            subFolder = new MediaPlayList();
+                            subFolder.Name = strNewParentName;
+                            subFolder.Description = items[0].ParentObject.Description;
+                            subFolder.InheritPermissions = true;
 
                             // Save the parent media item in order to create a media id
-                            targetDir.MediaItems.Add(Playlist1);
-                            Playlist1.DeletedDate = DateTime.Now;
+                            targetDir.MediaItems.Add(subFolder);
+                            subFolder.DeletedDate = DateTime.Now;
 
                             items[0].ParentObject.UserAnnotationDefinitions.Reset();
 
@@ -552,11 +552,11 @@ namespace JalnoTra
                             {
                                 MediaItemUserAnnotationDefinition mi_ua = new MediaItemUserAnnotationDefinition(
                                         0,
-                                        Playlist1.MediaItemID,
+                                        subFolder.MediaItemID,
                                         mua.UserAnnotationDefinition.ID,
                                         mua.UserAnnotationDefinition.AnnotationName,
                                         mua.UserAnnotationDefinition.Size);
-                                Playlist1.UserAnnotationDefinitions.Add(mi_ua);
+                                subFolder.UserAnnotationDefinitions.Add(mi_ua);
                              }
 
                         }
@@ -572,7 +572,7 @@ namespace JalnoTra
                                     strMediaItemIDs = strMediaItemIDs + Convert.ToString(m.MediaItemID) + ",";
                                 }
                                 strMediaItemIDs = strMediaItemIDs.Remove(strMediaItemIDs.Length - 1, 1);
-                                Data.DeleteMediaItems(strMediaItemIDs, MediaPlayListManager.ThisUser.ID, Playlist1.MediaItemID);
+                                Data.DeleteMediaItems(strMediaItemIDs, MediaPlayListManager.ThisUser.ID, subFolder.MediaItemID);
                             }
                             catch (Exception ex)
                             {
@@ -670,22 +670,22 @@ namespace JalnoTra
                         // with the same name as the original parent. Move the item to the newly created playlist
 
                         string strNewParentName = item.ParentObject.Name + " (" + item.ParentObject.id + ")";
-                        MediaPlayList Playlist1 = null;
+                        MediaPlayList subFolder = null;
 
                         // See if the name of the original parent exists as a playlist in the Recycle Bin folder
                         targetDir.LoadMediaItems();
-                        Playlist1 = (MediaPlayList)targetDir.FindByName(strNewParentName);
+                        subFolder = (MediaPlayList)targetDir.FindByName(strNewParentName);
 
-                        if (Playlist1 == null)
+                        if (subFolder == null)
                         {
                             // if the playlist does not exist in the Recycle Bin then just 
                             // create the new playlist
-                            Playlist1 = new MediaPlayList();
-                            Playlist1.Name = strNewParentName;
-                            Playlist1.Description = item.ParentObject.Description;
-                            Playlist1.InheritPermissions = true;
-                            targetDir.MediaItems.Add(Playlist1);
-                            Playlist1.DeletedDate = DateTime.Now;
+                            subFolder = new MediaPlayList();
+                            subFolder.Name = strNewParentName;
+                            subFolder.Description = item.ParentObject.Description;
+                            subFolder.InheritPermissions = true;
+                            targetDir.MediaItems.Add(subFolder);
+                            subFolder.DeletedDate = DateTime.Now;
 
                             item.ParentObject.UserAnnotationDefinitions.Reset();
 
@@ -694,11 +694,11 @@ namespace JalnoTra
                             {
                                 MediaItemUserAnnotationDefinition mi_ua = new MediaItemUserAnnotationDefinition(
                                         0,
-                                        Playlist1.MediaItemID,
+                                        subFolder.MediaItemID,
                                         mua.UserAnnotationDefinition.ID,
                                         mua.UserAnnotationDefinition.AnnotationName,
                                         mua.UserAnnotationDefinition.Size);
-                                Playlist1.UserAnnotationDefinitions.Add(mi_ua);
+                                subFolder.UserAnnotationDefinitions.Add(mi_ua);
                             }
 
                         }
@@ -708,7 +708,7 @@ namespace JalnoTra
 
                         try
                         {
-                            Data.DeleteMediaItem(item.MediaItemID, MediaPlayListManager.ThisUser.ID, Playlist1.MediaItemID);
+                            Data.DeleteMediaItem(item.MediaItemID, MediaPlayListManager.ThisUser.ID, subFolder.MediaItemID);
                         }
                         catch (Exception ex)
                         {
