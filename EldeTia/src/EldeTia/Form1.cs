@@ -264,11 +264,11 @@ namespace EldeTia
                     // differences under about 0.05 GB do not count. For example, 8,053,063,680
                     // bytes is 7.5.
                     var aDriveFreeSpace = Math.Round((drive.AvailableFreeSpace / 1024.0 / 1024.0 / 1024.0), 1);
-                    var aSourceFreeSpace = Math.Round((_size / 1024.0 / 1024.0 / 1024.0), 1);
+                    var aSourceSize = Math.Round((_size / 1024.0 / 1024.0 / 1024.0), 1);
 
                     // The first drive that is short of space stops the whole start; nothing is
                     // copied.
-                    if (aDriveFreeSpace < aSourceFreeSpace)
+                    if (aDriveFreeSpace < aSourceSize)
                     {
                         MessageBox.Show("Drive " + liDrive.Text + " does not have enough free space to copy the video." + Environment.NewLine
                                     + Environment.NewLine + "Try the following steps:" + Environment.NewLine
@@ -507,7 +507,7 @@ namespace EldeTia
                 {
 
                     RecordingsClass recs = new RecordingsClass(Path.Combine(mMediaPathDVR, "Recordings.xml"));
-                    RecordingsClass.Game curentGame = null;
+                    RecordingsClass.Game currentGame = null;
                     // The first recording in sorted order that has a Game decides the current
                     // game.
                     recs.Sort();
@@ -516,7 +516,7 @@ namespace EldeTia
                     {
                         if (r.Game != null)
                         {
-                            curentGame = r.Game;
+                            currentGame = r.Game;
                             break;
                         }
                     }
@@ -557,7 +557,7 @@ namespace EldeTia
                         if ((DateTime.Compare(start.Date, DateTime.Now.Date) != 0) && (DateTime.Compare(start.Date, DateTime.Now.Date.AddDays(-1)) != 0))
                             continue;
 
-                        if (curentGame != null)
+                        if (currentGame != null)
                         {
                             // StartTimeET is parsed as Eastern time, shifted to local time, then
                             // to UTC. For example, 1:00 PM Eastern in summer (UTC-4) becomes 17:00
@@ -565,7 +565,7 @@ namespace EldeTia
                             // well.
                             var currentGameStartTimeUTC = TimeZoneInfo.ConvertTimeToUtc(
                                                                                 TimeZoneInfo.ConvertTime(
-                                                                                    DateTime.Parse(curentGame.StartTimeET), 
+                                                                                    DateTime.Parse(currentGame.StartTimeET), 
                                                                                         TimeZoneInfo.FindSystemTimeZoneById("Eastern Standard Time"), 
                                                                                         TimeZoneInfo.Local));
 
@@ -645,9 +645,9 @@ namespace EldeTia
                             }
                             catch (Exception)
                             {
-                                var opsItem = lvwSourceFiles.Items.Add(fi.FullName + duration);
-                                opsItem.Tag = fi;
-                                opsItem.ForeColor = Color.Red;
+                                var inUseItem = lvwSourceFiles.Items.Add(fi.FullName + duration);
+                                inUseItem.Tag = fi;
+                                inUseItem.ForeColor = Color.Red;
 
                                 continue;
                             }
@@ -702,9 +702,9 @@ namespace EldeTia
                             }
                             catch (Exception)
                             {
-                                var opsItem = lvwSourceFiles.Items.Add(fi.FullName + duration);
-                                opsItem.Tag = fi;
-                                opsItem.ForeColor = Color.Red;
+                                var inUseItem = lvwSourceFiles.Items.Add(fi.FullName + duration);
+                                inUseItem.Tag = fi;
+                                inUseItem.ForeColor = Color.Red;
 
                                 continue;
                             }
