@@ -127,15 +127,15 @@ public class RecordingsClass
                 {
                     if (!string.IsNullOrEmpty(this.TimeOfDay))
                     {
-                        string TempStr = string.Format("{0} {1}", this.GameDate, this.TimeOfDay);
+                        string dateTimeText = string.Format("{0} {1}", this.GameDate, this.TimeOfDay);
                         // Times before 10:00 are taken to belong to the next calendar day, so one
                         // day is added; for example 01:30 on game date D becomes D+1 01:30.
                         if (Microsoft.VisualBasic.DateAndTime.TimeValue(this.TimeOfDay) < Microsoft.VisualBasic.DateAndTime.TimeValue("10:00:00"))
                         {
-                            DateTime dd = DateAndTime.DateAdd(DateInterval.Day, 1, Convert.ToDateTime(TempStr));
-                            TempStr = dd.ToString();
+                            DateTime nextDay = DateAndTime.DateAdd(DateInterval.Day, 1, Convert.ToDateTime(dateTimeText));
+                            dateTimeText = nextDay.ToString();
                         }
-                        return System.TimeZone.CurrentTimeZone.ToLocalTime(Convert.ToDateTime(TempStr)).ToString("MM/dd/yyyy HH:mm:ss");
+                        return System.TimeZone.CurrentTimeZone.ToLocalTime(Convert.ToDateTime(dateTimeText)).ToString("MM/dd/yyyy HH:mm:ss");
                     }
                     return string.Empty;
                 }
