@@ -6,7 +6,7 @@ Public Class NFLStatsPivot
 	Dim mRootPivotField As New PivotField
 	Dim mRootPivotFields As New PivotFields
 	Dim mComparer As New PivotFieldComparer
-	Dim tempValue As String
+	Dim columnValue As String
 
 #Region "Constructor"
 	''' <summary>
@@ -165,9 +165,9 @@ Public Class NFLStatsPivot
 				End If
 
 				If IsDBNull(row(oPivotColumn.columnName)) Then
-					tempValue = ""
+					columnValue = ""
 				Else
-					tempValue = row(oPivotColumn.columnName)
+					columnValue = row(oPivotColumn.columnName)
 				End If
 
 
@@ -175,13 +175,13 @@ Public Class NFLStatsPivot
 				' string comparison treats Nothing and "" as equal, so the second clause is what
 				' still opens a new group when an empty (or DBNull) value meets a level that was
 				' just reset.
-				If UCase(oPivotColumn.previousField.compareValue) <> UCase(tempValue) _
-				Or (oPivotColumn.previousField.compareValue Is Nothing And tempValue = "") Then
+				If UCase(oPivotColumn.previousField.compareValue) <> UCase(columnValue) _
+				Or (oPivotColumn.previousField.compareValue Is Nothing And columnValue = "") Then
 
 					childPivotField = New PivotField
 					childPivotFields = New PivotFields
 
-					childPivotField.compareValue = tempValue
+					childPivotField.compareValue = columnValue
 					childPivotField.parent = parentPivotField
 					childPivotField.children = childPivotFields
 					' For a PlayerID level the group is still matched on the ID, but it is shown
@@ -193,7 +193,7 @@ Public Class NFLStatsPivot
 							childPivotField.value = row("Name")
 						End If
 					Else
-						childPivotField.value = tempValue
+						childPivotField.value = columnValue
 					End If
 
 					parentPivotField.children.Add(childPivotField)
