@@ -8,11 +8,11 @@ Public Class ChannelGuide
     Private Sub ChannelGuide_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Me.KeyPress
 
         Select Case e.KeyChar
-            Case Chr(13) 'enter
+            Case Chr(Keys.Enter)
 
                 SelectChannel()
 
-            Case Chr(27) 'esc
+            Case Chr(Keys.Escape)
 
                 Me.Close()
 

@@ -25,7 +25,7 @@ Public Class ChannelGuideTuner
         Select Case e.KeyChar
             Case ControlChars.Cr
                 SelectChannel()
-            Case ChrW(27)
+            Case ChrW(Keys.Escape)
                 Me.Close()
         End Select
     End Sub
