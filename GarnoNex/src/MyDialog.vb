@@ -6,7 +6,7 @@ Public Class MyDialog
     Private Sub SetButtons(Optional Connected As Boolean = False)
 
         If Connected = False Then
-            Connected = gLorleNia.XBox360ControllerConnected(0)
+            Connected = gLorleNia.XBox360ControllerConnected(LorleNia.XBox360Controller.XBox360Controller1)
         End If
 
         ' With a controller the button images sit on the right and the text moves left; without

@@ -290,7 +290,7 @@ Public Class Preferences
 
     Private Sub SetButtons(Optional ByVal Connected As Boolean = False)
         If Not Connected Then
-            Connected = util.gLorleNia.XBox360ControllerConnected(0&)
+            Connected = util.gLorleNia.XBox360ControllerConnected(LorleNia.XBox360Controller.XBox360Controller1)
         End If
         If Connected Then
             Me.llOK.Image = My.Resources.ButtonA
@@ -317,7 +317,7 @@ Public Class Preferences
 
     ''' <summary>
     ''' Passing False does not force the plain look. SetButtons then polls
-    ''' XBox360ControllerConnected(0&amp;) again, so the button images stay if that still reports a
+    ''' XBox360ControllerConnected for controller 1 again, so the button images stay if that still reports a
     ''' controller.
     ''' </summary>
     Private Sub Removed(ByVal sender As System.Object, ByVal e As AxLorleNia._ILorleNiaAxEvents_RemovedEvent)
