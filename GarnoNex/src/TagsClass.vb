@@ -1,7 +1,7 @@
 Imports System.Xml.Serialization
 
 ''' <summary>
-''' The tags of a recording, kept in Recordings.xml. GarnoNex's form of 014's TagsClass, with the
+''' The tags of a recording, kept in Recordings.xml. GarnoNex's form of CalmeTia's TagsClass, with the
 ''' injury-tag members its screens use.
 ''' </summary>
 Public Class TagsClass
