@@ -117,7 +117,7 @@ Public Class ConfigurationClass
     End Class
 
     Private mSettings As SettingsCollection
-    Private x As XmlSerializer
+    Private serializer As XmlSerializer
     Private mXmlPath As String
 
     ''' <summary>
@@ -132,7 +132,7 @@ Public Class ConfigurationClass
             End If
 
             Using textWriter As New System.IO.StreamWriter(mXmlPath)
-                x.Serialize(textWriter, mSettings)
+                serializer.Serialize(textWriter, mSettings)
                 textWriter.Close()
             End Using
         Catch ex As Exception
@@ -149,14 +149,14 @@ Public Class ConfigurationClass
             ' Opened without a sharing mode, so another process holding the file open makes this
             ' throw.
             Using fs As New System.IO.FileStream(mXmlPath, System.IO.FileMode.Open)
-                mSettings = CType(x.Deserialize(fs), SettingsCollection)
+                mSettings = CType(serializer.Deserialize(fs), SettingsCollection)
                 fs.Close()
             End Using
         Else
             Dim writer As System.IO.TextWriter
 
             writer = New System.IO.StreamWriter(mXmlPath)
-            x.Serialize(writer, mSettings)
+            serializer.Serialize(writer, mSettings)
 
             writer.Close()
         End If
@@ -499,7 +499,7 @@ Public Class ConfigurationClass
         ' with any missing keys filled by the defaults.
         Try
             mSettings = New SettingsCollection
-            x = New XmlSerializer(GetType(SettingsCollection))
+            serializer = New XmlSerializer(GetType(SettingsCollection))
 
             Load()
         Catch ex As Exception

@@ -185,7 +185,7 @@ Public Class RecordingsClass
     End Class
 
     Private mRecordings As RecordingArray
-    Private x As XmlSerializer
+    Private serializer As XmlSerializer
     Private mXmlPath As String
 
     ''' <summary>
@@ -209,7 +209,7 @@ Public Class RecordingsClass
     Private Sub UpdateXMLFile()
         Try
             Dim textWriter As New System.IO.StreamWriter(mXmlPath)
-            x.Serialize(textWriter, mRecordings)
+            serializer.Serialize(textWriter, mRecordings)
             textWriter.Close()
         Catch ex As Exception
         End Try
@@ -242,7 +242,7 @@ Public Class RecordingsClass
             ' Opened with FileShare.ReadWrite so the file can be read while another handle has it
             ' open.
             Using stream As System.IO.FileStream = info.Open(System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.ReadWrite)
-                mRecordings = CType(x.Deserialize(stream), RecordingArray)
+                mRecordings = CType(serializer.Deserialize(stream), RecordingArray)
             End Using
 
             For Each rec As Recording In mRecordings
@@ -265,7 +265,7 @@ Public Class RecordingsClass
             Dim writer As System.IO.TextWriter
 
             writer = New System.IO.StreamWriter(mXmlPath)
-            x.Serialize(writer, mRecordings)
+            serializer.Serialize(writer, mRecordings)
 
             writer.Close()
         End If
@@ -425,7 +425,7 @@ Public Class RecordingsClass
     ''' </summary>
     Sub New(Optional ByVal path As String = "")
         mRecordings = New RecordingArray
-        x = New XmlSerializer(GetType(RecordingArray))
+        serializer = New XmlSerializer(GetType(RecordingArray))
 
         If String.IsNullOrEmpty(path) Then
             mXmlPath = String.Format("{0}\Recordings.xml", util.gConfiguration.MediaPathDVR)
