@@ -17,7 +17,7 @@ Public Class Recordings
     Private mUnmatchedTagsLock As New Object
     Private LastUpdate As DateTime = DateTime.MinValue
 
-    Public Property es() As RecordingsClass
+    Public Property RecordingsCatalogue() As RecordingsClass
         Get
             Return mRecordings
         End Get
