@@ -84,7 +84,7 @@ Module util
     ''' Set while a box is open. A nested call shows nothing and returns 0, which is no
     ''' MsgBoxResult member.
     ''' </summary>
-    Private at As Boolean
+    Private messageBoxOpen As Boolean
     ''' <summary>
     ''' Consolidates the message boxes to allow graceful disabling of other Form elements prior to the DLL being ran in another window.
     ''' </summary>
@@ -93,10 +93,10 @@ Module util
     ''' <param name="Title">Form title.</param>
     Friend Function MessageBox(Prompt As Object, Optional Buttons As MsgBoxStyle = MsgBoxStyle.OkOnly, Optional Title As Object = Nothing, Optional EnableRemote As Boolean = True) As MsgBoxResult
         ' Add logic to ensure the Message Box isn't launched improperly.
-        If Not at Then
+        If Not messageBoxOpen Then
             ShowCursor()
             Try
-                at = True
+                messageBoxOpen = True
                 ' The remote is off while the box is up. Finally sets it to EnableRemote
                 ' rather than to its earlier state.
                 If gLorleNia IsNot Nothing Then gLorleNia.RemoteEnabled = False
@@ -105,7 +105,7 @@ Module util
 
             Finally
                 If gLorleNia IsNot Nothing Then gLorleNia.RemoteEnabled = EnableRemote
-                at = False
+                messageBoxOpen = False
             End Try
         End If
     End Function
