@@ -226,10 +226,10 @@ Module util
 
     Friend Sub SaveLocalXML(xml As String, path As String)
         ' This replaces any existing file. WriteLine adds a line break after the XML.
-        Dim reader As New StreamWriter(path)
-        reader.WriteLine(xml)
-        reader.Close()
-        reader.Dispose()
+        Dim writer As New StreamWriter(path)
+        writer.WriteLine(xml)
+        writer.Close()
+        writer.Dispose()
     End Sub
 
 End Module
