@@ -691,16 +691,16 @@ Partial Public Class Main
         ' The 8-pixel margins stand for the track ends. Left of the midpoint, x is offset by 8;
         ' right of it, it is not. For example, at width 208 and Maximum 1000, x = 56 gives 48 /
         ' 200 = 0.24, or 240, and x = 150 gives 150 / 200 = 0.75, or 750.
-        Dim percentWidth = TrackBar1.Width / 2.0
+        Dim halfWidth = TrackBar1.Width / 2.0
         Dim adjustedWidth = TrackBar1.Width - 8
 
         If x < 8 Then
             percent = 0
         ElseIf x > adjustedWidth Then
             percent = 1
-        ElseIf x < percentWidth Then
+        ElseIf x < halfWidth Then
             percent = (x - 8) / adjustedWidth
-        ElseIf x > percentWidth Then
+        ElseIf x > halfWidth Then
             percent = x / adjustedWidth
         Else
             percent = x / TrackBar1.Width
