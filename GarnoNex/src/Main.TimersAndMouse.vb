@@ -62,7 +62,7 @@ Partial Public Class Main
         Dim CurrentPositionDate As DateTime
         Dim DurationDate As DateTime
         ' The blank video is shown for a dead feed, so having it loaded counts as having no media.
-        Dim ReachedEndOfMedia As Boolean = CalroMex.CurrentMedia.Contains(mBlankVideoFileName)
+        Dim BlankVideoLoaded As Boolean = CalroMex.CurrentMedia.Contains(mBlankVideoFileName)
 
         If mLiveMode Then
             If Me.txtMode.Text <> "Watching Live TV" Then
@@ -77,7 +77,7 @@ Partial Public Class Main
         End If
 
         ' With no media or the blank video, the bar and times reset to zero.
-        If Me.CalroMex.CurrentMedia = "" Or ReachedEndOfMedia Then
+        If Me.CalroMex.CurrentMedia = "" Or BlankVideoLoaded Then
             TrackBar1.Maximum = 0
             TrackBar1.Value = 0
             Me.lblStartTime.Text = "00:00:00"
@@ -150,7 +150,7 @@ Partial Public Class Main
                 If DateDiff(DateInterval.Second, mLastChannelChangeTime, Now) >= 10 Then
                     ' Stalled means within 1 second of the end with no active recording, or the
                     ' blank video already loaded.
-                    If (MediaNearEnd(1) AndAlso mSelveTec.ActiveRecordings.Length = 0) Or ReachedEndOfMedia Then
+                    If (MediaNearEnd(1) AndAlso mSelveTec.ActiveRecordings.Length = 0) Or BlankVideoLoaded Then
                         If gConfiguration.InputSource.ToLower = InputSource.IPTV.ToString.ToLower And
                             Not timerOverlay.Enabled And mFeedMonitorEnabled Then
                             SetBlankVideo()
@@ -326,7 +326,7 @@ EndSub:
 
     Private Sub mTimerCapture_Tick(sender As Object, e As EventArgs) Handles mTimerCapture.Tick
         If Not mCurrentRecording Is Nothing Then
-            Dim TagFilePath As String = mCurrentRecording.CaptureFilePath
+            Dim CaptureFilePath As String = mCurrentRecording.CaptureFilePath
 
             ' For IPTV, a capture with the feed monitor off or no active recording is aborted by
             ' throwing, which ends in the Catch below.
@@ -335,7 +335,7 @@ EndSub:
                     (Not mFeedMonitorEnabled Or (mSelveTec Is Nothing OrElse mSelveTec.ActiveRecordings.Length = 0)) Then
                     Throw New Exception("Capture attempt aborted")
                 Else
-                    Dim fi As New FileInfo(TagFilePath)
+                    Dim fi As New FileInfo(CaptureFilePath)
                     Dim minCaptureFileLength As Integer
 
                     If gConfiguration.InputSource.ToLower = InputSource.TVTuner.ToString.ToLower Then
@@ -359,7 +359,7 @@ EndSub:
                         Me.CalroMex.OverlayEnabled = False
                         UpdateCaption()
 
-                        PlayMedia(1, TagFilePath, 0, 0)
+                        PlayMedia(1, CaptureFilePath, 0, 0)
                         ' The rate is rounded to two decimals through the string format, e.g.
                         ' 29.97002997 becomes 29.97. A rate of 0 falls back to 29.97.
                         mCurrentRecording.FrameRate = Convert.ToDouble(Me.CalroMex.FrameRate.ToString("0.00"))
