@@ -306,7 +306,7 @@ Partial Public Class Main
         ' post work back to it.
         synchronizationContext = System.Threading.SynchronizationContext.Current
 
-        AddHandler TagAPI.TagBlockchainUpdated, AddressOf Form1_InjuryTagUpdated
+        AddHandler TagAPI.TagBlockchainUpdated, AddressOf TagAPI_TagBlockchainUpdated
 
         If mCurrentRecording IsNot Nothing AndAlso mCurrentRecording.Game IsNot Nothing AndAlso mCurrentRecording.Game.GameKey > 0 Then
             TagAPI.LoadGameKey(mCurrentRecording.Game.GameKey)

@@ -534,7 +534,7 @@ EndSub:
         End If
     End Sub
 
-    Private Async Sub Form1_InjuryTagUpdated(ByVal sender As Object, ByVal e As EventArgs)
+    Private Async Sub TagAPI_TagBlockchainUpdated(ByVal sender As Object, ByVal e As EventArgs)
         ' Displays refresh only after the tag sync completes.
         Await TagAPI.SyncBlockchain()
         UpdateDisplays()
