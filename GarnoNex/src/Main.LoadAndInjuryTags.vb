@@ -377,10 +377,10 @@ Partial Public Class Main
         Try
             Dim tempTags As List(Of TagsClass.Tag) = New List(Of TagsClass.Tag)
             Dim iTagID As Integer = 1
-            Dim bFavoritesUpdated As Boolean = False
+            Dim bTagsUpdated As Boolean = False
             Dim replayCounters As Dictionary(Of String, String) = New Dictionary(Of String, String)
             Dim tagRecording As RecordingsClass.Recording = Nothing
-            Dim favoriteTags As List(Of TagsClass.Tag) = New List(Of TagsClass.Tag)
+            Dim unmatchedTags As List(Of TagsClass.Tag) = New List(Of TagsClass.Tag)
             ' Every item must be an InjuryTag. Any other type throws, and the whole conversion
             ' stops with the message below.
             For Each injuryTag As InjuryTag In injuryTags
@@ -410,10 +410,10 @@ Partial Public Class Main
                             ' is never cleared here.
                             If mTag.PlayID <= 0 AndAlso injuryTag.PlayId > 0 Then
                                 mTag.PlayID = injuryTag.PlayId
-                                bFavoritesUpdated = True
+                                bTagsUpdated = True
                             ElseIf mTag.PlayID > 0 AndAlso injuryTag.PlayId > 0 AndAlso injuryTag.PlayId <> mTag.PlayID Then
                                 mTag.PlayID = injuryTag.PlayId
-                                bFavoritesUpdated = True
+                                bTagsUpdated = True
                             End If
 
                             If mTag.PlayID > 0 Then
@@ -458,23 +458,23 @@ Partial Public Class Main
                             End If
                             tagRecording.Tags.Add(newtag)
                             tagHasBeenUsed = True
-                            bFavoritesUpdated = True
+                            bTagsUpdated = True
                         End If
 
                     End If
                 Next
                 ' Tags that fit no recording are handed to the recordings form as unmatched.
                 If Not tagHasBeenUsed Then
-                    favoriteTags.Add(newtag)
+                    unmatchedTags.Add(newtag)
                 End If
                 iTagID += 1
             Next
 
             ' The recordings file is written only when a tag was added or its play changed.
-            If bFavoritesUpdated Then
+            If bTagsUpdated Then
                 mRecordings.SaveXMLFile()
             End If
-            mFrmRecordings.ClearAndAddUnmatchedTags(favoriteTags)
+            mFrmRecordings.ClearAndAddUnmatchedTags(unmatchedTags)
         Catch ex As Exception
             MsgBox("Error converting injury tags to tag objects." & vbCrLf & vbCrLf & ex.Message, MsgBoxStyle.Exclamation, "SYRITRA Vision DVR")
         End Try
