@@ -611,17 +611,17 @@ Partial Public Class Main
 
                     ' Wall-clock time of the tag is the recording start plus the elapsed seconds.
                     ' StartDateTime must parse as a date.
-                    Dim tagTimeSpan As DateTime = CDate(mCurrentRecording.StartDateTime).AddSeconds(Me.CalroMex.PositionSeconds)
+                    Dim tagDateTime As DateTime = CDate(mCurrentRecording.StartDateTime).AddSeconds(Me.CalroMex.PositionSeconds)
 
                     ' Seconds since midnight, e.g. a 19:00:00 start plus 125 s gives 68400 + 125 =
                     ' 68525.
-                    currentTag.TimeOfDay = CInt(tagTimeSpan.TimeOfDay.TotalSeconds)
+                    currentTag.TimeOfDay = CInt(tagDateTime.TimeOfDay.TotalSeconds)
                     currentTag.PresentationTimestamp = CInt(vid_offset)
                     currentTag.SmpteTimecodeTicks = currentTimecode.Ticks
 
                     ' CDate yields an unspecified kind, so ToUniversalTime treats the time as
                     ' local before sending it as UTC.
-                    Dim injuryTagItem = VideoTagCore.InjuryTag.Create(tagTimeSpan.ToUniversalTime(), CInt(vid_offset), currentTimecode, injuryTag, 0)
+                    Dim injuryTagItem = VideoTagCore.InjuryTag.Create(tagDateTime.ToUniversalTime(), CInt(vid_offset), currentTimecode, injuryTag, 0)
 
                     ' Added only after its timestamps are filled in, so the saved tag is complete.
                     mCurrentRecording.Tags.Add(currentTag)
