@@ -197,8 +197,6 @@ Partial Public Class Main
     End Sub
 
     Private Sub PlayMedia(ByVal PlayRate As Double, Optional ByVal Path As String = "", Optional ByVal Position As Integer = 0, Optional ByVal PositionSeconds As Double = 0)
-        Dim rate As Double
-        rate = PlayRate
         Try
             ' With a recorder present but nothing recording, an IPTV source drops the recorder
             ' reference.
@@ -238,9 +236,9 @@ Partial Public Class Main
             End If
 
             ' The blank placeholder clip is never set playing, whatever rate is asked for.
-            If rate <> CalroMex.PlayRate And Not CalroMex.CurrentMedia.Contains(mBlankVideoFileName) Then
-                mLastPlayRate = rate
-                CalroMex.Play(rate)
+            If PlayRate <> CalroMex.PlayRate And Not CalroMex.CurrentMedia.Contains(mBlankVideoFileName) Then
+                mLastPlayRate = PlayRate
+                CalroMex.Play(PlayRate)
                 TogglePlayButton()
             End If
 
