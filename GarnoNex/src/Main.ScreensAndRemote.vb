@@ -201,7 +201,7 @@ Partial Public Class Main
     Private Sub BackToTV()
         Me.Cursor = Cursors.WaitCursor
 
-        Dim tmpLive As RecordingsClass.Recording
+        Dim liveRecording As RecordingsClass.Recording
 
         ' Returns from a viewed recording to the live recording. With nothing loaded, it only
         ' retunes the last channel.
@@ -210,38 +210,38 @@ Partial Public Class Main
 
             ToggleLiveMode(True)
 
-            tmpLive = mLiveRecording
+            liveRecording = mLiveRecording
 
-            If tmpLive IsNot Nothing AndAlso tmpLive.Game IsNot Nothing AndAlso tmpLive.Game.GameKey <> 0 Then
+            If liveRecording IsNot Nothing AndAlso liveRecording.Game IsNot Nothing AndAlso liveRecording.Game.GameKey <> 0 Then
                 ' The tag API game is reloaded only when the live game differs from the game just
                 ' viewed.
-                If gSendTags AndAlso Not mCurrentRecording.Game Is Nothing AndAlso tmpLive.Game.GameKey <> mCurrentRecording.Game.GameKey Then
+                If gSendTags AndAlso Not mCurrentRecording.Game Is Nothing AndAlso liveRecording.Game.GameKey <> mCurrentRecording.Game.GameKey Then
                     'TAG API
-                    TagAPI.LoadGameKey(tmpLive.Game.GameKey)
+                    TagAPI.LoadGameKey(liveRecording.Game.GameKey)
 
-                    CurrentGame = tmpLive.Game
+                    CurrentGame = liveRecording.Game
                 End If
 
-                gGSIS.LoadPlays(tmpLive.Game)
+                gGSIS.LoadPlays(liveRecording.Game)
 
-                lblGame.Text = "Game: " & String.Format("{0} @ {1}", tmpLive.Game.VisitorClubCode, tmpLive.Game.HomeClubCode)
+                lblGame.Text = "Game: " & String.Format("{0} @ {1}", liveRecording.Game.VisitorClubCode, liveRecording.Game.HomeClubCode)
 
-                lblGame.Tag = tmpLive.Game
+                lblGame.Tag = liveRecording.Game
             Else
                 lblGame.Text = ""
 
                 lblGame.Tag = Nothing
             End If
 
-            mCurrentRecording = tmpLive
+            mCurrentRecording = liveRecording
             mCurrentTagIndex = -1
 
             UpdateCaption()
 
             ' A missing or empty live capture file means there is nothing to play, so it retunes
             ' the last channel instead.
-            If tmpLive IsNot Nothing AndAlso File.Exists(tmpLive.CaptureFilePath) Then
-                Dim fi As New FileInfo(tmpLive.CaptureFilePath)
+            If liveRecording IsNot Nothing AndAlso File.Exists(liveRecording.CaptureFilePath) Then
+                Dim fi As New FileInfo(liveRecording.CaptureFilePath)
 
                 If fi.Length = 0 Then
                     Me.Cursor = Cursors.Arrow
@@ -258,7 +258,7 @@ Partial Public Class Main
                 Exit Sub
             End If
 
-            PlayMedia(1, tmpLive.CaptureFilePath)
+            PlayMedia(1, liveRecording.CaptureFilePath)
 
             ' Playback starts at normal rate and then moves to the last viewed frame.
             LastViewedFrame()
