@@ -309,14 +309,14 @@ Partial Class frmTags
 
                     Try
                         If gSendTags Then
-                            Dim i As VideoTagCore.InjuryTag = VideoTagAPI.TagAPI.GetTags(VideoTagCore.VideoTagType.Injury).FirstOrDefault(Function(x) x.TagBlockGuid = selTag.TagBlockGuid)
-                            If i IsNot Nothing Then
+                            Dim serviceTag As VideoTagCore.InjuryTag = VideoTagAPI.TagAPI.GetTags(VideoTagCore.VideoTagType.Injury).FirstOrDefault(Function(x) x.TagBlockGuid = selTag.TagBlockGuid)
+                            If serviceTag IsNot Nothing Then
                                 ' The replacement is added before the old tag is deleted, so if
                                 ' the add throws, the delete never runs and the original stays on
                                 ' the service. The new tag keeps the old tag's time of day and
                                 ' play.
-                                VideoTagAPI.TagAPI.AddInjuryTag(VideoTagCore.InjuryTag.Create(i.TimeOfDay, CInt(selTag.PresentationTimestamp), New TimeSpan(selTag.SmpteTimecodeTicks), autopop, i.PlayId))
-                                VideoTagAPI.TagAPI.DeleteTag(i)
+                                VideoTagAPI.TagAPI.AddInjuryTag(VideoTagCore.InjuryTag.Create(serviceTag.TimeOfDay, CInt(selTag.PresentationTimestamp), New TimeSpan(selTag.SmpteTimecodeTicks), autopop, serviceTag.PlayId))
+                                VideoTagAPI.TagAPI.DeleteTag(serviceTag)
                             End If
                         End If
                     Catch ex As Exception
