@@ -523,7 +523,7 @@ Partial Class frmTags
         End If
     End Sub
 
-    Private Sub miChangePlayID_Click(sender As Object, e As EventArgs) Handles miChangeMatchedPlay.Click
+    Private Sub miChangeMatchedPlay_Click(sender As Object, e As EventArgs) Handles miChangeMatchedPlay.Click
         If mChangePlayTargetItem IsNot Nothing AndAlso mChangePlayTargetItem.Tag IsNot Nothing Then
             mFrmPlaySelect = New PlaySelect
             mFrmPlaySelect.SelectedRecording = mCurrentRecording
