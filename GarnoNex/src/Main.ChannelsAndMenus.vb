@@ -202,7 +202,7 @@ Partial Public Class Main
             ' reference.
             If Not mSelveTec Is Nothing AndAlso mSelveTec.ActiveRecordings.Length = 0 Then
                 If gConfiguration.InputSource.ToLower = InputSource.IPTV.ToString.ToLower Then
-                    Debug.Print("gConfiguration.FeedMonitorEnabled=" & CStr(gConfiguration.FeedMonitorEnabled) & "---mFeedMonitorEnabled=" & CStr(mFeedMonitorEnabled) & "---gConfiguration.LastRefreshTime=" & gConfiguration.LastRefreshTime.ToString & "---mLastChannelChangeTime=" & mLastChannelChangeTime.ToString)
+                    Debug.Print("gConfiguration.FeedMonitorEnabled=" & gConfiguration.FeedMonitorEnabled & "---mFeedMonitorEnabled=" & CStr(mFeedMonitorEnabled) & "---gConfiguration.LastRefreshTime=" & gConfiguration.LastRefreshTime.ToString & "---mLastChannelChangeTime=" & mLastChannelChangeTime.ToString)
                     mSelveTec = Nothing
                 End If
             End If
