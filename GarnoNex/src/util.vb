@@ -150,11 +150,11 @@ Module util
     ''' </summary>
     Friend Function FormatHoursMinutesSecondsFrames(iFrames As Integer, dFrameRate As Double) As String
         Dim iSeconds As Integer = 0
-        Dim iFrames2 As Integer = 0
+        Dim iRemainingFrames As Integer = 0
         Dim t As TimeSpan = New TimeSpan
-        iSeconds = Math.DivRem(iFrames, CInt(dFrameRate), iFrames2)
+        iSeconds = Math.DivRem(iFrames, CInt(dFrameRate), iRemainingFrames)
         t = New TimeSpan(0, 0, iSeconds)
-        Return String.Format("{0}:{1}:{2}.{3}", t.Hours.ToString("00"), t.Minutes.ToString("00"), t.Seconds.ToString("00"), iFrames2.ToString("00"))
+        Return String.Format("{0}:{1}:{2}.{3}", t.Hours.ToString("00"), t.Minutes.ToString("00"), t.Seconds.ToString("00"), iRemainingFrames.ToString("00"))
     End Function
 
     Friend Function GetFramesFromSeconds(dSeconds As Double, dFrameRate As Double) As Integer
