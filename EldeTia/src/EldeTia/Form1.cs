@@ -205,9 +205,8 @@ namespace EldeTia
 
             if (this.InvokeRequired)
             {
-                object[] arg1 = { sender, e };
                 // BeginInvoke queues the update without making the copy thread wait for the UI.
-                this.BeginInvoke(new clientUpdateProgressEventHandlerDelegate(clientUpdateProgressEventHandler), arg1);
+                this.BeginInvoke(new clientUpdateProgressEventHandlerDelegate(clientUpdateProgressEventHandler), sender, e);
             }
             else
             {
