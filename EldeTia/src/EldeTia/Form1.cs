@@ -296,11 +296,9 @@ namespace EldeTia
             oDirCopy.updateProgressEvent += new DirCopy.UpdateProgressEventHandler(clientUpdateProgressEventHandler);
 
             ArrayList srcFiles = new ArrayList();
-            FileInfo fi;
             foreach (ListViewItem li in lvwSourceFiles.Items)
             {
-                fi = (FileInfo)li.Tag;
-                srcFiles.Add(fi);
+                srcFiles.Add((FileInfo)li.Tag);
             }
 
             oDirCopy._size = _size;
