@@ -3,9 +3,8 @@ Imports System.IO
 Imports NFLMessageBox
 
 ''' <summary>
-''' Form1's members that its other files call and that were missing: the play loaders behind the
-''' Week, Team, Explore and Search tabs, the keyboard and tagging helpers, and the handlers of the
-''' Search tab and the menus whose events had none.
+''' Form1's members that its other files call: the play loaders behind the Week, Team, Explore and
+''' Search tabs, the keyboard and tagging helpers, and handlers of the Search tab and the menus.
 ''' </summary>
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
