@@ -269,7 +269,7 @@ AfterFinding:
         Dim p As Point = trvPlaylists.PointToClient(New Point(e.X, e.Y))
         Dim NodeDragOver As TreeNode = trvPlaylists.GetNodeAt(p)
 
-        Dim XCoordofCursor As Integer
+        Dim CursorOffsetInNode As Integer
         Dim CurrentPlaylist As MediaPlayList
         'don't actually care to run stuff when item is not valid or a p list or rec bin
         If NodeDragOver Is Nothing Then
@@ -281,9 +281,8 @@ AfterFinding:
             trvPlaylists.Refresh()
             Exit Sub
         End If
-        ' Despite its name, this is the cursor's vertical offset from the top of the hovered node.
-        ' It picks the drop zone below.
-        XCoordofCursor = trvPlaylists.PointToClient(Cursor.Position).Y - NodeDragOver.Bounds.Top
+        ' The cursor's vertical offset from the top of the hovered node picks the drop zone below.
+        CursorOffsetInNode = trvPlaylists.PointToClient(Cursor.Position).Y - NodeDragOver.Bounds.Top
         'only add to nonx plists and rec bin
         CurrentPlaylist = NodeDragOver.Tag
         ' Nodes with an original parent path or a deleted date take no drops.
@@ -447,7 +446,7 @@ AfterFinding:
             trvPlaylists.Refresh()
             'If close to top or bottmo of a node draw a line to show placeholder;else inside a folder
             'can only move next to other folders; cant put a list in a list
-            If (XCoordofCursor) < NodeDragOver.Bounds.Height / 3 Then
+            If (CursorOffsetInNode) < NodeDragOver.Bounds.Height / 3 Then
                 'can not add into files; do nothing)
 
                 If NodeDragOver.Parent IsNot droppedNode.Parent Then
@@ -461,7 +460,7 @@ AfterFinding:
                 NodeDragOver.BackColor = Color.Empty
                 NodeDragOver.ForeColor = Color.Empty
                 Exit Sub
-            ElseIf (XCoordofCursor) > (2 * NodeDragOver.Bounds.Height) / 3 Then
+            ElseIf (CursorOffsetInNode) > (2 * NodeDragOver.Bounds.Height) / 3 Then
                 'can not add below files; do nothing 
                 If NodeDragOver.Parent IsNot droppedNode.Parent Then
                     Exit Sub
