@@ -146,7 +146,7 @@ Partial Public Class Form1
 
                             If mPrevAspectRatioWidth <> CalroMex.VideoAspectRatioWidth Then
                                 SetTopBottomTextSize()
-                                mPrevAspectRatioWidth = CInt(CalroMex.VideoAspectRatioWidth)
+                                mPrevAspectRatioWidth = CalroMex.VideoAspectRatioWidth
                             End If
 
                             If curPlayRate <> 0 Then
@@ -377,7 +377,7 @@ Partial Public Class Form1
 
             If mPrevAspectRatioWidth <> CalroMex.VideoAspectRatioWidth Then
                 SetTopBottomTextSize()
-                mPrevAspectRatioWidth = CInt(CalroMex.VideoAspectRatioWidth)
+                mPrevAspectRatioWidth = CalroMex.VideoAspectRatioWidth
             End If
 
             'When playing BACK to back clips, call Position setter so we get a MediaAtStart Event fired
@@ -444,7 +444,7 @@ Partial Public Class Form1
             ' Top and bottom text sizes are recalculated only when the video aspect width changes.
             If mPrevAspectRatioWidth <> CalroMex.VideoAspectRatioWidth Then
                 SetTopBottomTextSize()
-                mPrevAspectRatioWidth = CInt(CalroMex.VideoAspectRatioWidth)
+                mPrevAspectRatioWidth = CalroMex.VideoAspectRatioWidth
             End If
 
             ' When paused (rate 0), the new clip starts at the rate of the Play action instead of
