@@ -286,7 +286,7 @@ AfterFinding:
         'only add to nonx plists and rec bin
         CurrentPlaylist = NodeDragOver.Tag
         ' Nodes with an original parent path or a deleted date take no drops.
-        If CStr(CurrentPlaylist.OriginalParentPath) <> "" Or GetDeletedDate(CurrentPlaylist) <> "" Then
+        If CurrentPlaylist.OriginalParentPath <> "" Or GetDeletedDate(CurrentPlaylist) <> "" Then
 
             If nodePreviousDragOver IsNot Nothing Then
                 nodePreviousDragOver.BackColor = Color.Empty
