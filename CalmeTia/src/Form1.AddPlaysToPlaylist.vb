@@ -195,7 +195,7 @@ Partial Public Class Form1
                 If Not trvPlaylists.SelectedNode Is Nothing And Not oItem Is Nothing Then
                     If Not oItem.ParentObject Is Nothing Then
                         Dim oPL As MediaPlayList = CType(trvPlaylists.SelectedNode.Tag, MediaPlayList)
-                        If oPL.MediaItemID = CType(oItem.ParentObject, MediaItem).MediaItemID Then
+                        If oPL.MediaItemID = oItem.ParentObject.MediaItemID Then
                             oPL.MediaItems.Refresh()
                             LoadMediaItemsInListView(trvPlaylists.SelectedNode, False)
                         End If
@@ -306,7 +306,7 @@ Partial Public Class Form1
             If Not gFrmAddToPlaylist.mTargetNode Is Nothing Then
                 Dim oPL As MediaPlayList = CType(gFrmAddToPlaylist.mTargetNode.Tag, MediaPlayList)
                 'If playlist selected is of type "RECYCLE BIN", show warning message.
-                If (CType(oPL, MediaItem).Name = "Recycle Bin" And oPL.IsSystemPlaylist) Then
+                If (oPL.Name = "Recycle Bin" And oPL.IsSystemPlaylist) Then
                     SYRITRAMessageBox.Messagebox.Show("The selected items can't be added to the 'Recycle Bin' playlist.", gAppName, SYRITRAMessageBox.Messagebox.MessageBoxButtons.OK, MessageBoxIcon.Warning, "", SYRITRAMessageBox.Messagebox.MsgBoxStyle.DefaultButton1, Nothing)
                     Exit Sub
                 End If
@@ -444,7 +444,7 @@ Partial Public Class Form1
                         currText = "Play added to: "
                         ' The playlist name is cut to 19 characters and drawn at x = 145,
                         ' after "Play added to: ".
-                        startText = Microsoft.VisualBasic.Left(CType(oPL, MediaItem).Name, 19)
+                        startText = Microsoft.VisualBasic.Left(oPL.Name, 19)
                         ' Draw Playlist being added.
                         rRectF = gr.MeasureString(currText, l)
                         gr.TextRenderingHint = Drawing.Text.TextRenderingHint.ClearTypeGridFit
@@ -479,7 +479,7 @@ Partial Public Class Form1
                         End If
                     End If
                 Else
-                    SYRITRAMessageBox.Messagebox.Show(lNumPlaysAdded & " plays were succesfully added to Playlist '" & CType(oPL, MediaItem).Name & "'.", gAppName, SYRITRAMessageBox.Messagebox.MessageBoxButtons.OK, MessageBoxIcon.Information, "", SYRITRAMessageBox.Messagebox.MsgBoxStyle.DefaultButton1, Nothing)
+                    SYRITRAMessageBox.Messagebox.Show(lNumPlaysAdded & " plays were succesfully added to Playlist '" & oPL.Name & "'.", gAppName, SYRITRAMessageBox.Messagebox.MessageBoxButtons.OK, MessageBoxIcon.Information, "", SYRITRAMessageBox.Messagebox.MsgBoxStyle.DefaultButton1, Nothing)
                 End If
             End If
         Catch ex As Exception
