@@ -157,7 +157,7 @@ Partial Public Class Form1
 
             ' When the new playlist was placed inside the source playlist, the tree node is
             ' reloaded so that it shows up.
-            If CType(extractMediaForm.mMPLTarget, JalnoTra.MediaItem).MediaItemID = CType(oSelectedPlaylist, JalnoTra.MediaItem).MediaItemID Then
+            If extractMediaForm.mMPLTarget.MediaItemID = oSelectedPlaylist.MediaItemID Then
                 oSelectedPlaylist.MediaItems.Refresh()
                 If trvPlaylists.SelectedNode.IsExpanded Then
                     trvPlaylists.SelectedNode.Collapse()
@@ -484,7 +484,7 @@ jump:
 
             ' When the new playlist was placed inside the source playlist, the tree node is
             ' reloaded so that it shows up.
-            If CType(extractMediaForm.mMPLTarget, JalnoTra.MediaItem).MediaItemID = CType(oSelectedPlaylist, JalnoTra.MediaItem).MediaItemID Then
+            If extractMediaForm.mMPLTarget.MediaItemID = oSelectedPlaylist.MediaItemID Then
                 oSelectedPlaylist.MediaItems.Refresh()
                 If trvPlaylists.SelectedNode.IsExpanded Then
                     trvPlaylists.SelectedNode.Collapse()
