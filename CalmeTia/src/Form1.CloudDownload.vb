@@ -205,7 +205,7 @@ Partial Public Class Form1
         blnItemExists = False
         'check for existence of mediaitem
         i = CInt(CDbl(lvi.SubItems(1).Text) - 1)
-        If oWSMediaItem.MediaTypeID = 3 Then
+        If oWSMediaItem.MediaTypeID = JalnoTra.MediaType.Play Then
           If i < oPlaylist.MediaItems.Count Then
             For k As Integer = 0 To i
               myMediaItem = oPlaylist.MediaItems(k)
@@ -258,7 +258,7 @@ Partial Public Class Form1
               mCloudDownloadedMediaItemID = oPlay.MediaItemID
             End If
           End If
-        ElseIf oWSMediaItem.MediaTypeID = 2 Then
+        ElseIf oWSMediaItem.MediaTypeID = JalnoTra.MediaType.VideoClip Then
           For k As Integer = 0 To oPlaylist.MediaItems.Count - 1
             myMediaItem = oPlaylist.MediaItems(k)
             If myMediaItem.GetType.ToString = "JalnoTra.VideoClip" Then
