@@ -382,7 +382,7 @@ QueueFile:
 
                 ' Only type 3 (Play) and type 2 (VideoClip) are filed into the playlist. Any other
                 ' type is queued for download but not added to a playlist.
-                If mediaitem.MediaTypeID = 3 Then
+                If mediaitem.MediaTypeID = JalnoTra.MediaType.Play Then
                     'add play items
                     If nextSel < userPlaylist.MediaItems.Count() Then
                         For idx As Integer = 0 To nextSel
@@ -447,7 +447,7 @@ QueueFile:
                         End If
                     End If
 
-                ElseIf mediaitem.MediaTypeID = 2 Then
+                ElseIf mediaitem.MediaTypeID = JalnoTra.MediaType.VideoClip Then
                     'add clip
                     For idx2 As Integer = 0 To userPlaylist.MediaItems.Count - 1
                         oItem = userPlaylist.MediaItems.Item(idx2)
