@@ -61,7 +61,7 @@ Partial Public Class Form1
         Dim arrSelectedFields As ArrayList
         Dim arrExtractedFilenames As ArrayList
 
-        retErr = 0
+        retErr = Global.CalroMex.ErrorCode.Success
         arrSelectedFields = New ArrayList
         arrExtractedFilenames = New ArrayList
         'Create filefolder pattern
@@ -343,7 +343,7 @@ jump:
 
             ' retErr is ByRef and the caller sets it to 0, so any nonzero value here came from a
             ' failed split.
-            If retErr <> 0 Then
+            If retErr <> Global.CalroMex.ErrorCode.Success Then
                 Return eExtractReturnCodes.Error_Extraction
             End If
             Return extractReturnCode
@@ -399,7 +399,7 @@ jump:
         Dim arrSelectedFields As ArrayList
         Dim arrExtractedFilenames As ArrayList
 
-        retErr = 0
+        retErr = Global.CalroMex.ErrorCode.Success
         arrSelectedFields = New ArrayList
         arrExtractedFilenames = New ArrayList
         'Create filefolder pattern
