@@ -184,7 +184,7 @@ Partial Public Class Form1
                 End If
             Next
 
-            If retErr <> 0 Then
+            If retErr <> Global.CalroMex.ErrorCode.Success Then
                 Return eExtractReturnCodes.Error_Extraction
             End If
             Return eResult
