@@ -195,7 +195,7 @@ Partial Public Class Form1
                 mnuAdjustBrightness.Enabled = False
             End If
         Catch ex As Exception
-            SYRITRAMessageBox.Messagebox.Show("Error initializing SYRITRA Player." & ChrW(10) & ChrW(10) & "Error Details:" & ex.Message, [Global].gAppName, MessageBoxButtons.OK, MessageBoxIcon.Error, ex)
+            SYRITRAMessageBox.Messagebox.Show("Error initializing SYRITRA Player." & vbLf & vbLf & "Error Details:" & ex.Message, [Global].gAppName, MessageBoxButtons.OK, MessageBoxIcon.Error, ex)
         End Try
 
         'Put up an icon to tell the user whether or not the play is tagged
@@ -713,7 +713,7 @@ Partial Public Class Form1
 
             End If
         Catch ex As Exception
-            SYRITRAMessageBox.Messagebox.Show("Error loading user preferences. Some settings may not have been applied." & ChrW(10) & ChrW(10) & "Error Details:" & ex.Message, [Global].gAppName, MessageBoxButtons.OK, MessageBoxIcon.Error, ex)
+            SYRITRAMessageBox.Messagebox.Show("Error loading user preferences. Some settings may not have been applied." & vbLf & vbLf & "Error Details:" & ex.Message, [Global].gAppName, MessageBoxButtons.OK, MessageBoxIcon.Error, ex)
         End Try
 
 
