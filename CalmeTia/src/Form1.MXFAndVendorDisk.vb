@@ -147,7 +147,7 @@ Partial Public Class Form1
                 VideoPlay(gGetAction("Play").FuncParam)
             End If
         Catch ex As Exception
-            Messagebox.Show("Error loading MXF file '" & sFileName & "'." & Chr(13) & Chr(10) & Chr(13) & Chr(10) & ex.Message, gAppName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, ex)
+            Messagebox.Show("Error loading MXF file '" & sFileName & "'." & vbCrLf & vbCrLf & ex.Message, gAppName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, ex)
         Finally
             ResizeLastColumn()
             Me.Cursor = Cursors.Arrow
@@ -337,7 +337,7 @@ Partial Public Class Form1
             End Using
 
         Catch ex As Exception
-            Messagebox.Show("Error importing DVD." & Chr(13) & Chr(10) & Chr(13) & Chr(10) & ex.Message, gAppName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, ex)
+            Messagebox.Show("Error importing DVD." & vbCrLf & vbCrLf & ex.Message, gAppName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, ex)
         End Try
     End Sub
 
