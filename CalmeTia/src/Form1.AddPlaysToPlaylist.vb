@@ -103,7 +103,7 @@ Partial Public Class Form1
         With CType(lvwPlays.Items(mIndexCurPlay).Tag, Play)
             ' If this playclip is marked, get play time and set control.
             If (Not mMarkHashTable.Contains(.PlayId)) Then
-                If tabPlayViews.SelectedIndex = 0 Then
+                If tabPlayViews.SelectedIndex = PlayView.vCompressed Then
                     ChangeVideoClip(0, False)
                 Else
                     ChangeTreeVideoClip(0, False)
@@ -206,7 +206,7 @@ Partial Public Class Form1
 
             If lvwPlays.SelectedItems.Count > 0 Then
                 Dim rPlay As Play
-                If tabPlayViews.SelectedIndex = 0 Then
+                If tabPlayViews.SelectedIndex = PlayView.vCompressed Then
                     ' Get selected play.
                     rPlay = CType(lvwPlays.Items(mIndexCurPlay).Tag, Play)
                 Else
@@ -229,7 +229,7 @@ Partial Public Class Form1
             End If
 
 
-            If tabPlayViews.SelectedIndex = 0 Then
+            If tabPlayViews.SelectedIndex = PlayView.vCompressed Then
                 lvwPlays.Focus()
             Else
                 trvAggStats.Focus()

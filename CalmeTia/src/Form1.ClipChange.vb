@@ -231,7 +231,7 @@ Partial Public Class Form1
         ' Clip stepping is ignored while a standalone file is playing.
         If mPlayingFile Then Exit Sub
         ' Tab 0 steps through the timeline list; other tabs step through the tree.
-        If tabPlayViews.SelectedIndex = 0 Then 'Timeline View
+        If tabPlayViews.SelectedIndex = PlayView.vCompressed Then 'Timeline View
             If lvwPlays.SelectedItems.Count = 0 Then Exit Sub
             ChangeVideoClip(DeltaIndex, True)
         Else
@@ -402,7 +402,7 @@ Partial Public Class Form1
         ' Reaching the start only matters when playing backwards. Auto-play decides whether
         ' stepping back may cross into the previous play.
         If curPlayRate < 0 Then
-            If tabPlayViews.SelectedIndex = 0 Then
+            If tabPlayViews.SelectedIndex = PlayView.vCompressed Then
                 ChangeVideoClip(-1, mnuAutoPlay.Checked)
             Else
                 ChangeTreeVideoClip(-1, mnuAutoPlay.Checked)
@@ -473,7 +473,7 @@ Partial Public Class Form1
             End If
             Exit Sub
         End If
-        If tabPlayViews.SelectedIndex = 0 Then
+        If tabPlayViews.SelectedIndex = PlayView.vCompressed Then
             ChangeVideoClip(1, mnuAutoPlay.Checked)
         Else
             ChangeTreeVideoClip(1, mnuAutoPlay.Checked)

@@ -294,7 +294,7 @@ Partial Public Class Form1
         lblPosition.Text = ""
 
         ' gCurPlayListControl follows the visible view, and the other view's selection is cleared.
-        If tabPlayViews.SelectedIndex = 0 Then
+        If tabPlayViews.SelectedIndex = PlayView.vCompressed Then
             trvAggStats.SelectedNode = Nothing
             gCurPlayListControl = lvwPlays
         ElseIf tabPlayViews.SelectedIndex = 1 Then

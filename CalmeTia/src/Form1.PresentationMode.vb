@@ -529,7 +529,7 @@ Partial Public Class Form1
                 ' A user holds only one role at a time, so attendee mode stays disabled while
                 ' presenting.
                 mnuAttendee.Enabled = False
-                If tabPlayViews.SelectedIndex = 0 Then
+                If tabPlayViews.SelectedIndex = PlayView.vCompressed Then
                     lvwPlays.Focus()
                 Else
                     trvAggStats.Focus()
@@ -906,7 +906,7 @@ Partial Public Class Form1
 
                 mnuPresenter.Checked = True
                 mnuAttendee.Enabled = False
-                If tabPlayViews.SelectedIndex = 0 Then
+                If tabPlayViews.SelectedIndex = PlayView.vCompressed Then
                     lvwPlays.Focus()
                 Else
                     trvAggStats.Focus()
