@@ -649,11 +649,11 @@ Partial Public Class Form1
         ''' These overloads match the EventHandler and FormClosedEventHandler signatures so cancel
         ''' can be attached to a button click or form close.
         ''' </summary>
-        Friend Sub CancelQuery(ByVal sener As Object, ByVal e As EventArgs)
+        Friend Sub CancelQuery(ByVal sender As Object, ByVal e As EventArgs)
             CancelQuery()
         End Sub
 
-        Friend Sub CancelQuery(ByVal sener As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
+        Friend Sub CancelQuery(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
             CancelQuery()
         End Sub
 
