@@ -303,7 +303,6 @@ Partial Public Class Form1
     Sub ChangeTreeVideoClip(ByVal DeltaIndex As Double, ByVal bChangePlaysIfNeeded As Boolean)
         Dim vNew As VideoClip
         Dim newMediaLoaded As Boolean
-        Dim playID As Integer = 0
         Dim x As Play = Nothing
         Dim oldPath As String = CalroMex.CurrentMedia
         Dim indexForm As Form = Nothing
@@ -550,7 +549,6 @@ Partial Public Class Form1
     Private Sub AddNodeToPlaylist(ByVal oNode As TreeNode, ByVal omPLTarget As MediaPlayList)
         Dim vRet As Boolean
         Dim oPlay As JalnoTra.Play = Nothing
-        Dim oVideoClip As JalnoTra.VideoClip = Nothing
         Dim x As Play = CType(oNode.Tag, Play)
         ' A play with no clips is searched for synchronously so that it can still be added.
         If x.VideoClips.Count = 0 Then

@@ -511,8 +511,6 @@ Partial Public Class Form1
     ''' remote button is missing.
     ''' </summary>
     Private Function GetSoftRemoteButton(ByVal DeviceInterfaceName As String, ByVal ButtonName As String, ByVal BtnEvent As String) As InterfaceDevice.Button
-        Dim oMethodParams() As Object = New Object() {Nothing}
-
         'Find the sequence of events assigned to the button, and it's behavior
         Dim oInterfaceDevice As InterfaceDevice = gGetInterfaceDevice(DeviceInterfaceName)
 

@@ -468,7 +468,6 @@ Partial Public Class Form1
   Private Sub LoadPlaylistInUIAndPlay(ByVal targetMediaItemID As Integer)
     Dim oPlaylist As JalnoTra.MediaPlayList = Nothing
     Dim oParentPlaylist As JalnoTra.MediaPlayList = Nothing
-    Dim oExpandedPlaylist As JalnoTra.MediaPlayList = Nothing
     Dim arrPlaylists As New ArrayList
     Try
       Me.Cursor = Cursors.WaitCursor

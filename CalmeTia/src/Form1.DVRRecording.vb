@@ -256,7 +256,6 @@ Partial Public Class Form1
                     oListViewItem.SubItems.Add(Format(oPlay.Sequence, "000000.000000"))
 
                     oVideoClips = New VideoClips
-                    Dim oLocatorMediaItem As LocatorMediaItem = Nothing
 
                     Dim dblOffsetTime As Long = 0
                     nDelta = 0

@@ -177,7 +177,6 @@ Partial Public Class Form1
                             ElseIf vc.Orientation = "West" Then
                                 newMarkerPlay.Orientation = JalnoTra.Orientation.West
                             End If
-                            Dim isHighProfile As Boolean = False
                             ' Accepts either the exact mixed-case name or the upper-cased short
                             ' name. An unmatched source leaves the default unchanged.
                             If vc.Source = "CoachScoreboard" Or UCase(vc.Source) = "SCOREBOARD" Then

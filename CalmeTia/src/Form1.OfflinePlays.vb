@@ -203,7 +203,6 @@ Partial Public Class Form1
 
 #Region "Playlist item click events"
     Private Sub cMnuPlayTakeOffline_Click(sender As System.Object, e As System.EventArgs) Handles cMnuPlayTakeOffline.Click
-        Dim arrAllVideoClipsFromPlaylist As New System.Collections.ArrayList
         Dim MediaLibrary As JalnoTra.MediaPlayList = Nothing
         Dim arrFilenamePatternFields As New System.Collections.ArrayList
         Dim frmOfflinePlaylist As New frmOfflinePlaylistAdHoc

@@ -47,9 +47,7 @@ Partial Public Class Form1
       Dim bFileWasLoaded As Boolean
       Dim tCurPlayRate As Double
 
-      Dim tPlayListDescBase As New System.Collections.ArrayList
       Dim sRowPos As String = ""
-      Dim sPlayDesc As String = ""
       Dim tPlayListDesc As String = ""
 
       Dim sPop As String

@@ -21,7 +21,6 @@ Partial Public Class Form1
         gMPLManager.Load(WindowsIdentity.GetCurrent.Name)
 
         Dim nodeTemp As TreeNode
-        Dim oMediaItem As MediaItem
         For Each oMPL As MediaPlayList In gMPLManager.Root.MediaItems
             nodeTemp = New TreeNode
             nodeTemp.Text = oMPL.Name

@@ -21,8 +21,6 @@ Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
     Private Sub AddPlayToListview(ByVal oPlayNode As XmlNode, ByVal League As String, ByVal GameKey As String, ByVal HomeClubName As String, ByVal VisitClubName As String, ByVal HomeClubCode As String, ByVal VisitClubCode As String, ByVal Season As String, ByVal SeasonType As String, ByVal Week As String, ByVal GameDescription As String, ByVal dFramesPerSecondTVBroadcast As Double)
-        Dim oSubItemNode As XmlNode
-        Dim DOMDocument As New XmlDocument
         Dim lvwItemPlay As ListViewItem
         Dim oTVBroadcastMediaItem As LocatorMediaItem
         Dim oPlay As New Play

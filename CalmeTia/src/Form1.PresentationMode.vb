@@ -715,9 +715,6 @@ Partial Public Class Form1
                 Exit Sub
             End If
 
-            ' Surround startTime.Start() with current time
-            Dim junk As DateTime = Now()
-
             ' Show the wait cursor
             Me.Cursor = Cursors.WaitCursor
 

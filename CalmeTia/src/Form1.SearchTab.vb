@@ -437,12 +437,6 @@ Partial Public Class Form1
     Private Sub InitAdvancedSearchTab()
 
         'Initialize the advanced search tab
-        Dim isError As Boolean = False
-        Dim reloadTeamSearchTab As Boolean = False
-
-        Dim sPlayerId As String = ""
-        Dim sPlayerName As String = ""
-
         ' The search controls stay disabled while lists load, so no search or save can run against
         ' half-filled lists.
         DisableSearchTab()

@@ -15,12 +15,6 @@ Partial Public Class Form1
 
     Private Sub InitTeamTab()
 
-        Dim ClubsLoaded As Boolean = False
-        Dim GamesLoaded As Boolean = False
-
-        Dim curClubId As String = ""
-        Dim curSeason As String = ""
-
         ' Set before the combos are filled, so the SelectedIndexChanged events raised at 87 and 99
         ' reach FilterTeamGames and return at once. The Finally block clears it on every path.
         mInitializingTeamTab = True
@@ -267,9 +261,6 @@ Partial Public Class Form1
         Dim returnFile As String = ""
 
         Dim XMLFile() As String
-
-        Dim breaker As Boolean = False
-        Dim mXMLDocument As XmlDocument = Nothing
 
         Try
 

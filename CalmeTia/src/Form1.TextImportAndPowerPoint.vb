@@ -35,7 +35,6 @@ Partial Public Class Form1
         Dim sLastPlayId As String = ""
         Dim sCurrGameKey As String = ""
         Dim sCurrPlayId As String = ""
-        Dim sPlayDescription As String = ""
 		Dim CommentAnnotationValue As String = ""
 		Dim bLeagueCol As Boolean = False
 		Dim bGameKeyCol As Boolean = False
@@ -282,7 +281,6 @@ Partial Public Class Form1
                             objMediaPlays.Orientation = JalnoTra.Orientation.West
                         End If
 
-                        Dim bEndzone As Boolean = False
                         If MediaFile.Source = "CoachScoreboard" Or UCase(MediaFile.Source) = "SCOREBOARD" Then
                             objMediaPlays.VideoSource = JalnoTra.VideoSource.Scoreboard
                         ElseIf MediaFile.Source = "CoachSideline" Or UCase(MediaFile.Source) = "SIDELINE" Then

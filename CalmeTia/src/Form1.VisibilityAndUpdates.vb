@@ -47,7 +47,6 @@ Partial Public Class Form1
     ' Checks for software updates via the software updates version XML
     Private Sub checkForUpdates()
         Dim docUpdate As XmlDocument = Nothing
-        Dim updateVersion As XmlNode = Nothing
         Dim updateValue As String = ""
         Dim xmlVersion As XmlNode = Nothing
         Dim xmlStr As String = ""

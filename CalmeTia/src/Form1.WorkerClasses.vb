@@ -19,7 +19,6 @@ Partial Public Class Form1
         ''' </summary>
         Friend Sub FindVideoForPlay(ByRef oPlay As Play, Optional ByVal sComment As String = "")
             Dim bFoundAFile As Boolean
-            Dim sLogLine As String = ""
             Dim oVideoClipFound As VideoClip
             ' Returns at once when aborted or when this play was already handled, so repeat calls
             ' do no folder work.
@@ -432,8 +431,6 @@ Partial Public Class Form1
                             bWorking = False
                             Exit Sub
                         End If
-                        Dim PlayViewPath As String = ""
-                        Dim PlayType As String = ""
 
                         '----------------------------------------------------------------------------
                         Dim oPlay As Play
