@@ -15,7 +15,7 @@ Partial Public Class Form1
 
     Private Sub InitTeamTab()
 
-        ' Set before the combos are filled, so the SelectedIndexChanged events raised at 87 and 99
+        ' Set before the combos are filled, so the SelectedIndexChanged events raised below
         ' reach FilterTeamGames and return at once. The Finally block clears it on every path.
         mInitializingTeamTab = True
         cboPlayTypeTeam.SelectedIndex = 3
@@ -53,7 +53,7 @@ Partial Public Class Form1
 
         Try
 
-            ' The same command is reused for p_getClub at 91 and stays a stored procedure. Each
+            ' The same command is reused for p_getClub below and stays a stored procedure. Each
             ' reader is closed before the next ExecuteReader on this connection.
             Dim cmd As New SqlClient.SqlCommand("p_getSeason", gOSqlConn)
             gOSqlConn.Open()
@@ -100,7 +100,7 @@ Partial Public Class Form1
                                           NFLMessageBox.Messagebox.MessageBoxButtons.OK, _
                                           MessageBoxIcon.Warning, ex)
 
-            ' Clearing the pool and setting the connection to Nothing makes the check at 60 or 140
+            ' Clearing the pool and setting the connection to Nothing makes the connection check
             ' reconnect on the next call.
             If Not gOSqlConn Is Nothing Then
                 SqlClient.SqlConnection.ClearPool(gOSqlConn)
