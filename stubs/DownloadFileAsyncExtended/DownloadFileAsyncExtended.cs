@@ -1,4 +1,4 @@
-// Stands in for the DownloadFileAsyncExtended library (namespace NFLDownloadFileAsync; 014 also imports it as
+// Stands in for the DownloadFileAsyncExtended library (namespace NFLDownloadFileAsync; CalmeTia also imports it as
 // SYRITRADownloadFileAsync): downloads a URL to a file on a background thread, reports progress at the update
 // frequency and raises completion with the error or the cancellation.
 using System;
