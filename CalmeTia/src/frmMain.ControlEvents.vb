@@ -187,9 +187,9 @@ Partial Public Class frmMain
     End Sub
 
     ''' <summary>
-    ''' Fits the label font to its box. Sizes from 5 up to HTLEFT are tried, and the largest whose
+    ''' Fits the label font to its box. Sizes from 5 up to 10 are tried, and the largest whose
     ''' wrapped text fits the height (minus 3 px, wrapped at width minus 5 px) is kept. If nothing
-    ''' overflows, HTLEFT is used; if size 5 already overflows, size 4 is used.
+    ''' overflows, 10 is used; if size 5 already overflows, size 4 is used.
     ''' </summary>
     Private Sub lblSearchStatus_TextChanged(sender As Object, e As EventArgs) Handles lblSearchStatus.TextChanged
         Try
@@ -198,11 +198,11 @@ Partial Public Class frmMain
             Dim aFontSize As Integer
             ' Empty text leaves the font unchanged.
             If t.Length > 0 Then
-                aFontSize = HTLEFT
+                aFontSize = 10
                 Dim w = lblSearchStatus.DisplayRectangle.Width - 5
                 Dim h = lblSearchStatus.DisplayRectangle.Height - 3
                 Using G As Graphics = lblSearchStatus.CreateGraphics
-                    For hFontSize As Integer = 5 To HTLEFT
+                    For hFontSize As Integer = 5 To 10
                         Using aFont As New Font(lblSearchStatus.Font.FontFamily, CSng(hFontSize))
                             Dim hSize As SizeF = G.MeasureString(lblSearchStatus.Text, aFont, w)
                             If hSize.Height > h Then
@@ -470,9 +470,9 @@ Partial Public Class frmMain
             ' 195.
             ap.StartValue = New Rectangle(rpbxSearch.Left - 5, rpbxSearch.Top - 5, 1, rpnlSearch.Height)
             ap.EndValue = New Rectangle(rpbxSearch.Left - 5 - rpnlSearch.Width, rpbxSearch.Top - 5, rpnlSearch.Width, rpnlSearch.Height)
-            ' Frames are 30 ms apart and the frame count is HTLEFT.
+            ' Frames are 30 ms apart and the frame count is 10.
             ap.Interval = 30
-            ap.NumFrames = HTLEFT
+            ap.NumFrames = 10
             ap.ApplyValue(rpnlSearch.RootElement)
             rtxtSearch.TextBoxElement.Focus()
         Else

@@ -60,8 +60,8 @@ Partial Public Class frmMain
                 ucPlaySelector.CalroMex.BottomSize = 21
                 ucPlaySelector.CalroMex.TopSize = 21
 
-                ucPlaySelector.CalroMex.SetTopFont("Arial Bold", HTTOPRIGHT, True, False, False, False)
-                ucPlaySelector.CalroMex.SetBottomFont("Arial Bold", HTTOPRIGHT, True, False, False, False)
+                ucPlaySelector.CalroMex.SetTopFont("Arial Bold", 14, True, False, False, False)
+                ucPlaySelector.CalroMex.SetBottomFont("Arial Bold", 14, True, False, False, False)
 
                 ucPlaySelector.CalroMex.MaintainVideoAspectRatio = True
 

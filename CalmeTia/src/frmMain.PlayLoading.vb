@@ -738,7 +738,7 @@ Partial Public Class frmMain
         ' While the search box (a control whose name starts with rtxtSearch), MediaItemName or
         ' MediaItemDescription has focus, every key skips the shortcut handling below (the search
         ' keys Ctrl+F, Ctrl+N and Ctrl+B too), so typing there never triggers player actions.
-        If Strings.Left(Me.ActiveControl.Name, HTLEFT) = "rtxtSearch" Or Me.ActiveControl.Name = "MediaItemName" Or Me.ActiveControl.Name = "MediaItemDescription" Then
+        If Strings.Left(Me.ActiveControl.Name, 10) = "rtxtSearch" Or Me.ActiveControl.Name = "MediaItemName" Or Me.ActiveControl.Name = "MediaItemDescription" Then
 
 
         Else
