@@ -54,13 +54,13 @@ Partial Public Class frmMain
     ''' </summary>
     Private ReadOnly Property ResizeTop As Rectangle
         Get
-            Return New Rectangle(0, 0, ClientSize.Width, 6)
+            Return New Rectangle(0, 0, ClientSize.Width, PseudoBorderWidth)
         End Get
     End Property
 
     Private ReadOnly Property ResizeLeft As Rectangle
         Get
-            Return New Rectangle(0, 0, 6, ClientSize.Height)
+            Return New Rectangle(0, 0, PseudoBorderWidth, ClientSize.Height)
         End Get
     End Property
 
@@ -70,7 +70,7 @@ Partial Public Class frmMain
     ''' </summary>
     Private ReadOnly Property ResizeBottom As Rectangle
         Get
-            Return New Rectangle(0, ClientSize.Height - 6, ClientSize.Width, 6)
+            Return New Rectangle(0, ClientSize.Height - PseudoBorderWidth, ClientSize.Width, PseudoBorderWidth)
         End Get
     End Property
 
@@ -79,7 +79,7 @@ Partial Public Class frmMain
     ''' </summary>
     Private ReadOnly Property ResizeRight As Rectangle
         Get
-            Return New Rectangle(ClientSize.Width - 6, 0, 6, ClientSize.Height)
+            Return New Rectangle(ClientSize.Width - PseudoBorderWidth, 0, PseudoBorderWidth, ClientSize.Height)
         End Get
     End Property
 
@@ -90,26 +90,26 @@ Partial Public Class frmMain
     ''' </summary>
     Private ReadOnly Property ResizeTopLeft As Rectangle
         Get
-            Return New Rectangle(0, 0, 6, 6)
+            Return New Rectangle(0, 0, PseudoBorderWidth, PseudoBorderWidth)
         End Get
     End Property
 
     Private ReadOnly Property ResizeTopRight As Rectangle
         Get
-            Return New Rectangle(ClientSize.Width - 6, 0, 6, 6)
+            Return New Rectangle(ClientSize.Width - PseudoBorderWidth, 0, PseudoBorderWidth, PseudoBorderWidth)
         End Get
     End Property
 
     Private ReadOnly Property ResizeBottomLeft As Rectangle
         Get
-            Return New Rectangle(0, ClientSize.Height - 6, 6, 6)
+            Return New Rectangle(0, ClientSize.Height - PseudoBorderWidth, PseudoBorderWidth, PseudoBorderWidth)
         End Get
     End Property
 
     Private ReadOnly Property ResizeBottomRight As Rectangle
         Get
             ' For an 800x600 client area this is (794, 594, 6, 6).
-            Return New Rectangle(ClientSize.Width - 6, ClientSize.Height - 6, 6, 6)
+            Return New Rectangle(ClientSize.Width - PseudoBorderWidth, ClientSize.Height - PseudoBorderWidth, PseudoBorderWidth, PseudoBorderWidth)
         End Get
     End Property
 #End Region
