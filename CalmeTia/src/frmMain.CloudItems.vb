@@ -407,27 +407,24 @@ Partial Public Class frmMain
                 ' Column 1 holds a 1-based position, turned into a 0-based index, e.g. "5" becomes
                 ' 4. Non-numeric text throws, which aborts the batch after earlier items were
                 ' already queued.
-                Dim asGenericStringInitial = item.SubItems(1).Text
-                Dim asGenericStringConverted = CDbl(asGenericStringInitial)
-                Dim asGenericStringConvertedMinusOne = asGenericStringConverted - 1
-                Dim numVideosInDirectoryToDownloadToTargetedAt As Integer = CInt(asGenericStringConvertedMinusOne)
+                Dim insertPos As Integer = CInt(CDbl(item.SubItems(1).Text) - 1)
 
                 ' Type 3 builds Play entries and type 2 builds VideoClip entries. Any other type
                 ' adds nothing to the playlist, but its file download was still queued above.
                 If (objDcfMedia.MediaTypeID = 3) Then
                     'V2.0
-                    If (numVideosInDirectoryToDownloadToTargetedAt < userPlaylistFinal.MediaItems.Count) Then
+                    If (insertPos < userPlaylistFinal.MediaItems.Count) Then
                         ' The bound is inclusive. The first Play of the same game with a higher
                         ' PlayID becomes the insertion point, so plays stay ordered by PlayID
                         ' within a game.
-                        For i As Integer = 0 To numVideosInDirectoryToDownloadToTargetedAt
+                        For i As Integer = 0 To insertPos
                             Dim mediaItem As JalnoTra.MediaItem
                             mediaItem = userPlaylistFinal.MediaItems(i)
                             If (mediaItem.GetType().ToString = "JalnoTra.Play") Then
                                 Dim play As JalnoTra.Play = DirectCast(mediaItem, JalnoTra.Play)
                                 If play.GameKey = objDcfMedia.GameKey And play.PlayID > objDcfMedia.PlayID Then
                                     'This will be the play where we will insert all our media items
-                                    numVideosInDirectoryToDownloadToTargetedAt = i
+                                    insertPos = i
                                     Exit For
                                 ElseIf play.GameKey = objDcfMedia.GameKey And play.PlayID = objDcfMedia.PlayID And play.RelativePath = objDcfMedia.RelativePath Then
                                     playFound = True
@@ -460,10 +457,10 @@ Partial Public Class frmMain
                         play.MarkOut = objDcfMedia.MarkOut
                         play.RelativePath = objDcfMedia.RelativePath
 
-                        If (numVideosInDirectoryToDownloadToTargetedAt < userPlaylistFinal.MediaItems.Count) Then
+                        If (insertPos < userPlaylistFinal.MediaItems.Count) Then
                             ' The new entry goes before the item at the target index. A target
                             ' past the end appends instead.
-                            userPlaylistFinal.MediaItems.Insert(play, userPlaylistFinal.MediaItems(numVideosInDirectoryToDownloadToTargetedAt), JalnoTra.NewItemLocation.Before)
+                            userPlaylistFinal.MediaItems.Insert(play, userPlaylistFinal.MediaItems(insertPos), JalnoTra.NewItemLocation.Before)
                         Else
                             userPlaylistFinal.MediaItems.Add(play)
                         End If
@@ -496,9 +493,9 @@ Partial Public Class frmMain
                             Dim vc As JalnoTra.VideoClip = DirectCast(mediaItem, JalnoTra.VideoClip)
                             If vc.RelativePath = objDcfMedia.RelativePath And vc.MarkIn = objDcfMedia.MarkIn And vc.MarkOut = objDcfMedia.MarkOut Then
                                 'this is the duplicate
-                                If (Not numVideosInDirectoryToDownloadToTargetedAt = (i + 1)) Then
-                                    If (numVideosInDirectoryToDownloadToTargetedAt < userPlaylistFinal.MediaItems.Count) Then
-                                        userPlaylistFinal.MoveHere(mediaItem, userPlaylistFinal, userPlaylistFinal.MediaItems(numVideosInDirectoryToDownloadToTargetedAt), JalnoTra.NewItemLocation.Before)
+                                If (Not insertPos = (i + 1)) Then
+                                    If (insertPos < userPlaylistFinal.MediaItems.Count) Then
+                                        userPlaylistFinal.MoveHere(mediaItem, userPlaylistFinal, userPlaylistFinal.MediaItems(insertPos), JalnoTra.NewItemLocation.Before)
                                     End If
                                 End If
 
@@ -524,8 +521,8 @@ Partial Public Class frmMain
                         videoClip.MarkOut = objDcfMedia.MarkOut
                         videoClip.RelativePath = objDcfMedia.RelativePath
 
-                        If (numVideosInDirectoryToDownloadToTargetedAt < userPlaylistFinal.MediaItems.Count) Then
-                            userPlaylistFinal.MediaItems.Insert(videoClip, userPlaylistFinal.MediaItems(numVideosInDirectoryToDownloadToTargetedAt), JalnoTra.NewItemLocation.Before)
+                        If (insertPos < userPlaylistFinal.MediaItems.Count) Then
+                            userPlaylistFinal.MediaItems.Insert(videoClip, userPlaylistFinal.MediaItems(insertPos), JalnoTra.NewItemLocation.Before)
                         Else
                             userPlaylistFinal.MediaItems.Add(videoClip)
                         End If
