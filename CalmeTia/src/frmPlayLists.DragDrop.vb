@@ -95,8 +95,8 @@ Partial Public Class frmPlayLists
             Dim copyAnnos As Boolean = False
             ' The keys are read once, before a prompt takes the user's hand off them.
             Dim moveItems As Boolean = (ModifierKeys = Keys.None)
-            Const money As Boolean = True
-            If money Then
+            Const confirmDrop As Boolean = True
+            If confirmDrop Then
                 If moveItems Then
 
                     Dim answer As DialogResult =
