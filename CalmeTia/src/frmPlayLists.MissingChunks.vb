@@ -84,14 +84,14 @@ Partial Public Class frmPlayLists
                     Exit Sub
                 End If
 
-                Dim playsForX3 As CalmeTiaAnywhere.Play = plays.First
-                Dim season As String = playsForX3.Season
-                Dim seasonType As String = playsForX3.Season_Type
+                Dim singlePlay As CalmeTiaAnywhere.Play = plays.First
+                Dim season As String = singlePlay.Season
+                Dim seasonType As String = singlePlay.Season_Type
                 ' Pads the week to two digits, e.g. "3" becomes "03". A non-numeric week raises,
                 ' and the outer handler reports it.
-                Dim week As String = Format(CInt(playsForX3.Week), "00")
-                Dim homeClubName As String = playsForX3.HomeClubName
-                Dim visitClubName As String = playsForX3.VisitClubName
+                Dim week As String = Format(CInt(singlePlay.Week), "00")
+                Dim homeClubName As String = singlePlay.HomeClubName
+                Dim visitClubName As String = singlePlay.VisitClubName
                 Dim mostRecentVersion As String = ""
 
                 mostRecentVersion = CalmeTia.Models.GameHelpers.FindXmlFileForGame(p.League.LeagueName, CStr(p.GameKey), season, seasonType, week, homeClubName, visitClubName)
@@ -131,25 +131,25 @@ Partial Public Class frmPlayLists
 
                         Dim myVideoClips As New List(Of JalnoTra.VideoClip)
 
-                        Dim x2Play As New Play()
-                        x2Play.League = p.League.LeagueName
-                        x2Play.Gamekey = p.GameKey
-                        x2Play.Season = season
-                        x2Play.SeasonType = seasonType
-                        x2Play.Week = week
-                        x2Play.HomeClubName = homeClubName
-                        x2Play.VisitClubName = visitClubName
-                        x2Play.PlayId = p.PlayID
-                        x2Play.VideoClips = New VideoClips()
+                        Dim vPlayObj As New Play()
+                        vPlayObj.League = p.League.LeagueName
+                        vPlayObj.Gamekey = p.GameKey
+                        vPlayObj.Season = season
+                        vPlayObj.SeasonType = seasonType
+                        vPlayObj.Week = week
+                        vPlayObj.HomeClubName = homeClubName
+                        vPlayObj.VisitClubName = visitClubName
+                        vPlayObj.PlayId = p.PlayID
+                        vPlayObj.VideoClips = New VideoClips()
                         Dim vf = New VideoFinder(mediaCenterRequests, notifier) With {.findVideoForSearch = True}
-                        ' x2Play.VideoClips starts empty and is read below, so the clips matched
+                        ' vPlayObj.VideoClips starts empty and is read below, so the clips matched
                         ' there come from this call.
-                        vf.FindVideoForPlay(x2Play, "")
+                        vf.FindVideoForPlay(vPlayObj, "")
 
                         Dim CamSources As Xml.XmlNodeList = xmlDoc.SelectNodes("NFLGameVideo/Game/CameraSourcesCollection/CameraSource")
                         ' If the play is absent from the index, playNode is Nothing and the next
                         ' line raises; the outer handler reports it.
-                        Dim playNode As Xml.XmlNode = xmlDoc.SelectSingleNode("NFLGameVideo/Game/PlaysCollection/Play[@PlayId='" & x2Play.PlayId & "']")
+                        Dim playNode As Xml.XmlNode = xmlDoc.SelectSingleNode("NFLGameVideo/Game/PlaysCollection/Play[@PlayId='" & vPlayObj.PlayId & "']")
                         Dim CameraSourceSelected As LocatorCameraSource = Nothing
                         Dim CameraSourceSelectedNode As Xml.XmlElement = Nothing
                         Dim selectedplay As JalnoTra.Play = Nothing
@@ -162,10 +162,10 @@ Partial Public Class frmPlayLists
                         For Each cs In ccs.Values
 
                             If CType(p, JalnoTra.VideoClip).VideoSource = JalnoTra.VideoSource.Sideline And cs.Attributes("ID").Value = "3" Then
-                                CameraSourceSelected = [Global].gLocatorGames.GetGame(x2Play.Gamekey).LocatorCameraSources.GetCameraSource(cs.Attributes("ID").Value)
+                                CameraSourceSelected = [Global].gLocatorGames.GetGame(vPlayObj.Gamekey).LocatorCameraSources.GetCameraSource(cs.Attributes("ID").Value)
                                 CameraSourceSelectedNode = cs
 
-                                For Each vc As VideoClip In x2Play.VideoClips
+                                For Each vc As VideoClip In vPlayObj.VideoClips
                                     ' The first name is compared case-sensitively and the second
                                     ' after UCase, so "sideline" matches but "coachsideline" does
                                     ' not.
@@ -179,10 +179,10 @@ Partial Public Class frmPlayLists
                             End If
 
                             If CType(p, JalnoTra.VideoClip).VideoSource = JalnoTra.VideoSource.Endzone And cs.Attributes("ID").Value = "4" Then
-                                CameraSourceSelected = [Global].gLocatorGames.GetGame(x2Play.Gamekey).LocatorCameraSources.GetCameraSource(cs.Attributes("ID").Value)
+                                CameraSourceSelected = [Global].gLocatorGames.GetGame(vPlayObj.Gamekey).LocatorCameraSources.GetCameraSource(cs.Attributes("ID").Value)
                                 CameraSourceSelectedNode = cs
 
-                                For Each vc As VideoClip In x2Play.VideoClips
+                                For Each vc As VideoClip In vPlayObj.VideoClips
                                     If vc.Source = "CoachEndzone" Or UCase(vc.Source) = "ENDZONE" Then
                                         VideoClipSelected = vc
                                         Exit For
@@ -193,10 +193,10 @@ Partial Public Class frmPlayLists
                             End If
 
                             If CType(p, JalnoTra.VideoClip).VideoSource = JalnoTra.VideoSource.Endzone2 And cs.Attributes("ID").Value = "6" Then
-                                CameraSourceSelected = [Global].gLocatorGames.GetGame(x2Play.Gamekey).LocatorCameraSources.GetCameraSource(cs.Attributes("ID").Value)
+                                CameraSourceSelected = [Global].gLocatorGames.GetGame(vPlayObj.Gamekey).LocatorCameraSources.GetCameraSource(cs.Attributes("ID").Value)
                                 CameraSourceSelectedNode = cs
 
-                                For Each vc As VideoClip In x2Play.VideoClips
+                                For Each vc As VideoClip In vPlayObj.VideoClips
                                     If vc.Source = "CoachEndzone2" Or UCase(vc.Source) = "ENDZONE2" Then
                                         VideoClipSelected = vc
                                         Exit For
@@ -207,10 +207,10 @@ Partial Public Class frmPlayLists
                             End If
 
                             If CType(p, JalnoTra.VideoClip).VideoSource = JalnoTra.VideoSource.Network And cs.Attributes("ID").Value = "1" Then
-                                CameraSourceSelected = [Global].gLocatorGames.GetGame(x2Play.Gamekey).LocatorCameraSources.GetCameraSource(cs.Attributes("ID").Value)
+                                CameraSourceSelected = [Global].gLocatorGames.GetGame(vPlayObj.Gamekey).LocatorCameraSources.GetCameraSource(cs.Attributes("ID").Value)
                                 CameraSourceSelectedNode = cs
 
-                                For Each vc As VideoClip In x2Play.VideoClips
+                                For Each vc As VideoClip In vPlayObj.VideoClips
                                     If UCase(vc.Source) = "NETWORK" Then
                                         VideoClipSelected = vc
                                         Exit For
@@ -221,10 +221,10 @@ Partial Public Class frmPlayLists
                             End If
 
                             If CType(p, JalnoTra.VideoClip).VideoSource = JalnoTra.VideoSource.All29 And cs.Attributes("ID").Value = "2" Then
-                                CameraSourceSelected = [Global].gLocatorGames.GetGame(x2Play.Gamekey).LocatorCameraSources.GetCameraSource(cs.Attributes("ID").Value)
+                                CameraSourceSelected = [Global].gLocatorGames.GetGame(vPlayObj.Gamekey).LocatorCameraSources.GetCameraSource(cs.Attributes("ID").Value)
                                 CameraSourceSelectedNode = cs
 
-                                For Each vc As VideoClip In x2Play.VideoClips
+                                For Each vc As VideoClip In vPlayObj.VideoClips
                                     If UCase(vc.Source) = "ALL29" Then
                                         VideoClipSelected = vc
                                         Exit For
