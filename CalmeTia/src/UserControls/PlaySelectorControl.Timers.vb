@@ -555,16 +555,16 @@ Partial Public Class PlaySelectorControl
 
     Friend Sub CheckIfXMLDownloadedDownloadGame(sender As Object, e As EventArgs)
         Try
-            Dim firstGachaItem As Play = Nothing
+            Dim firstPlay As Play = Nothing
             If (Plays.Count > 0) Then
-                firstGachaItem = Plays(0)
-                Dim gachaPath As String = Path.Combine(Path.GetFullPath([Global].gCloudVideoDownloadPath), "Cloud") & "\" & firstGachaItem.League & "\" & firstGachaItem.Season & "\" & firstGachaItem.SeasonType & "\" & firstGachaItem.Week & "\" & firstGachaItem.HomeClubName & " vs " & firstGachaItem.VisitClubName
+                firstPlay = Plays(0)
+                Dim gameFolder As String = Path.Combine(Path.GetFullPath([Global].gCloudVideoDownloadPath), "Cloud") & "\" & firstPlay.League & "\" & firstPlay.Season & "\" & firstPlay.SeasonType & "\" & firstPlay.Week & "\" & firstPlay.HomeClubName & " vs " & firstPlay.VisitClubName
                 Dim gamexml As String = ""
-                If (Directory.Exists(gachaPath)) Then
+                If (Directory.Exists(gameFolder)) Then
                     ' The game counts as ready once its XML, named G + game key + anything +
                     ' _v3.xml, exists in the Cloud\League\Season\SeasonType\Week\Home vs Visit
                     ' folder.
-                    Dim files As String() = Directory.GetFiles(gachaPath, "G" + CType(firstGachaItem.Gamekey, String) + "*" + "_v3.xml")
+                    Dim files As String() = Directory.GetFiles(gameFolder, "G" + CType(firstPlay.Gamekey, String) + "*" + "_v3.xml")
                     If files.Length > 0 Then
                         gamexml = files(0)
                     End If
@@ -575,18 +575,18 @@ Partial Public Class PlaySelectorControl
                     For Each oPlay As Play In Plays
                         ' Plays with id 0 are skipped.
                         If (Not oPlay.PlayId = 0) Then
-                            Dim gachaGame As LocatorGame = [Global].gLocatorGames.GetGame(oPlay.Gamekey)
+                            Dim locatorGame As LocatorGame = [Global].gLocatorGames.GetGame(oPlay.Gamekey)
                             Dim downloadList As New List(Of String)()
                             For Each res As VideoClip In oPlay.VideoClips
                                 If Not CloudDownloadService.CloudDownloadServiceAPI.PlayIsQueued(oPlay.PlayId) _
                                     And Not videoFinder.IsPlayDownloading(oPlay.PlayId) Then
 
-                                    Dim gachacam As LocatorCameraSource = gachaGame.LocatorCameraSources.GetCameraSource(res.LocationCameraSourceID)
+                                    Dim locatorCamera As LocatorCameraSource = locatorGame.LocatorCameraSources.GetCameraSource(res.LocationCameraSourceID)
                                     For Each oChunk As Chunk In res.collChunks
                                         For Each oMediaFile As Chunk.MediaFile In oChunk.collMediaFiles
                                             ' Only files at one of the user's two chosen bitrates
                                             ' for that camera are checked and queued.
-                                            If (oMediaFile.Bitrate = Helpers.UserVideoQualityBitrate(gachacam) Or oMediaFile.Bitrate = Helpers.UserVideoQualityBitrateOption2(gachacam)) Then
+                                            If (oMediaFile.Bitrate = Helpers.UserVideoQualityBitrate(locatorCamera) Or oMediaFile.Bitrate = Helpers.UserVideoQualityBitrateOption2(locatorCamera)) Then
                                                 oMediaFile.FullPath = Path.Combine(Path.Combine(Path.GetFullPath([Global].gCloudVideoDownloadPath), "Cloud"), oMediaFile.RelativePath)
                                                 ' A file is queued when its path is empty or the
                                                 ' file does not exist.
@@ -594,7 +594,7 @@ Partial Public Class PlaySelectorControl
                                                     ' The key is built from zero-padded camera, chunk
                                                     ' and bitrate ids. Camera 12, chunk 3 and bitrate
                                                     ' 4500 give "_0012_003_04500".
-                                                    downloadList.Add("_" + Format(CInt(gachacam.ID), "0000") + "_" + Format(CInt(oChunk.ID), "000") + "_" + Format(CInt(oMediaFile.Bitrate), "00000"))
+                                                    downloadList.Add("_" + Format(CInt(locatorCamera.ID), "0000") + "_" + Format(CInt(oChunk.ID), "000") + "_" + Format(CInt(oMediaFile.Bitrate), "00000"))
                                                 End If
                                             End If
                                         Next
@@ -626,7 +626,7 @@ Partial Public Class PlaySelectorControl
                 End If
             End If
             ' The timer also stops when there are no plays, since there is nothing to look up.
-            If firstGachaItem Is Nothing Or mNumCheckIfXMLDownloadedDownloadGame = 10 Then
+            If firstPlay Is Nothing Or mNumCheckIfXMLDownloadedDownloadGame = 10 Then
                 mTimerXMLDownloadedDownloadGame.Stop()
                 mNumCheckIfXMLDownloadedDownloadGame = 0
             End If
