@@ -411,7 +411,7 @@ Partial Public Class frmMain
 
                 ' Type 3 builds Play entries and type 2 builds VideoClip entries. Any other type
                 ' adds nothing to the playlist, but its file download was still queued above.
-                If (objDcfMedia.MediaTypeID = 3) Then
+                If (objDcfMedia.MediaTypeID = JalnoTra.MediaType.Play) Then
                     'V2.0
                     If (insertPos < userPlaylistFinal.MediaItems.Count) Then
                         ' The bound is inclusive. The first Play of the same game with a higher
@@ -482,7 +482,7 @@ Partial Public Class frmMain
                             mCloudDownloadedMediaItemID = play.MediaItemID
                         End If
                     End If
-                ElseIf (objDcfMedia.MediaTypeID = 2) Then
+                ElseIf (objDcfMedia.MediaTypeID = JalnoTra.MediaType.VideoClip) Then
                     'NOT a playID MAYBE Game/Production Distributions
 
                     For i As Integer = 0 To (userPlaylistFinal.MediaItems.Count - 1)

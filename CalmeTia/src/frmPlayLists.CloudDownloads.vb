@@ -192,7 +192,7 @@ Partial Public Class frmPlayLists
                 Dim insertPos As Integer = CInt(CDbl(item.SubItems(1).Text) - 1)
                 ' Type 3 is filed as a Play and type 2 as a VideoClip. Any other type is
                 ' downloaded but gets no playlist entry.
-                If oItem.MediaTypeID = 3 Then
+                If oItem.MediaTypeID = JalnoTra.MediaType.Play Then
                     ' Only positions 0 to insertPos are scanned, and only when that position
                     ' exists. A play aimed past the end is appended with no duplicate check.
                     If insertPos < oTargetPlaylist.MediaItems.Count Then
@@ -248,7 +248,7 @@ Partial Public Class frmPlayLists
                             mCloudDownloadedMediaItemID = oPlay.MediaItemID
                         End If
                     End If
-                ElseIf oItem.MediaTypeID = 2 Then
+                ElseIf oItem.MediaTypeID = JalnoTra.MediaType.VideoClip Then
                     ' Clips are matched on path and marks across the whole playlist. An existing
                     ' one is moved rather than added again.
                     For i = 0 To oTargetPlaylist.MediaItems.Count - 1
@@ -488,7 +488,7 @@ Partial Public Class frmPlayLists
 
                 Dim bSkip As Boolean = False
                 Dim insertPos As Integer = CInt(CDbl(item.SubItems(1).Text) - 1)
-                If oItem.MediaTypeID = 3 Then
+                If oItem.MediaTypeID = JalnoTra.MediaType.Play Then
                     If insertPos < oTargetPlaylist.MediaItems.Count Then
                         For i = 0 To insertPos
                             Dim oCurItem As JalnoTra.MediaItem = oTargetPlaylist.MediaItems(i)
@@ -538,7 +538,7 @@ Partial Public Class frmPlayLists
                             mCloudDownloadedMediaItemID = oPlay.MediaItemID
                         End If
                     End If
-                ElseIf oItem.MediaTypeID = 2 Then
+                ElseIf oItem.MediaTypeID = JalnoTra.MediaType.VideoClip Then
                     For i = 0 To oTargetPlaylist.MediaItems.Count - 1
                         Dim oCurItem As JalnoTra.MediaItem = oTargetPlaylist.MediaItems(i)
                         If oCurItem.GetType.ToString = "JalnoTra.VideoClip" Then

@@ -206,7 +206,7 @@ Partial Public Class frmPlayLists
             End If
             For Each oMediaItem As MediaOrganizerService.WSMediaItem In oPlaylists.MediaItems
                 ' Only items with MediaTypeID 1 become tree nodes.
-                If oMediaItem.MediaTypeID = 1 Then
+                If oMediaItem.MediaTypeID = JalnoTra.MediaType.PlayList Then
                     Dim oNode As Telerik.WinControls.UI.RadTreeNode = New Telerik.WinControls.UI.RadTreeNode()
                     oNode.Text = oMediaItem.Name
                     oNode.Tag = oMediaItem

@@ -426,7 +426,7 @@ Partial Public Class frmPlayLists
 
                 For Each mediaPlayList As WSMediaItem In wmi.MediaItems
                     ' Only items with MediaTypeID 1 become tree nodes.
-                    If mediaPlayList.MediaTypeID = 1 Then
+                    If mediaPlayList.MediaTypeID = JalnoTra.MediaType.PlayList Then
                         Dim oNode As New RadTreeNode
                         oNode.Text = mediaPlayList.Name
                         oNode.Tag = mediaPlayList
