@@ -348,7 +348,7 @@ Namespace UserControls
                                     ' seen.
                                     If prevAspectRatioWidth <> CalroMex.VideoAspectRatioWidth Then
                                         SetTopBottomTextSize()
-                                        prevAspectRatioWidth = CInt(CalroMex.VideoAspectRatioWidth)
+                                        prevAspectRatioWidth = CalroMex.VideoAspectRatioWidth
                                     End If
 
                                     ' Reverse was handled above, so a nonzero rate here is
@@ -421,7 +421,7 @@ Namespace UserControls
 
                                     If prevAspectRatioWidth <> CalroMex.VideoAspectRatioWidth Then
                                         SetTopBottomTextSize()
-                                        prevAspectRatioWidth = CInt(CalroMex.VideoAspectRatioWidth)
+                                        prevAspectRatioWidth = CalroMex.VideoAspectRatioWidth
                                     End If
 
                                     If (_currentPlayRate <> 0) Then

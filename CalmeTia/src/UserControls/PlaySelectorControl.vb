@@ -393,7 +393,7 @@ Partial Public Class PlaySelectorControl
             ' cached width is updated afterwards.
             If prevAspectRatioWidth <> Me.CalroMex.VideoAspectRatioWidth Then
                 SetTopBottomTextSize()
-                prevAspectRatioWidth = CInt(Me.CalroMex.VideoAspectRatioWidth)
+                prevAspectRatioWidth = Me.CalroMex.VideoAspectRatioWidth
             End If
             ' Playback starts at the rate configured for the Play action.
             VideoPlay(gGetAction("Play").FuncParam)
