@@ -277,7 +277,7 @@ Partial Public Class frmPlayLists
                                     successExtract = False
                                 End Try
                             Else
-                                successExtract = mediaPlayer.SplitMedia(FileNamewithoutExt, CInt(CurrentVideoClip.MarkIn), CInt(CurrentVideoClip.MarkOut), Path.Combine(extractPath, GenerateOutputFilename(arrFilenamePatternFields, oMPL, lvItem, iCountExtract)) & Path.GetExtension(FileNamewithoutExt), CalroMex.SplitMediaMode.Exact, outMarkIn, outMarkOut, err)
+                                successExtract = mediaPlayer.SplitMedia(FileNamewithoutExt, CurrentVideoClip.MarkIn, CurrentVideoClip.MarkOut, Path.Combine(extractPath, GenerateOutputFilename(arrFilenamePatternFields, oMPL, lvItem, iCountExtract)) & Path.GetExtension(FileNamewithoutExt), CalroMex.SplitMediaMode.Exact, outMarkIn, outMarkOut, err)
                             End If
 
                             If Not successExtract Then
@@ -348,7 +348,7 @@ Partial Public Class frmPlayLists
                 strOutput = count.ToString("000") & "_"
             End If
             'Delete the last "_"
-            strOutput = strOutput.Substring(0, CInt(strOutput.Length - 1))
+            strOutput = strOutput.Substring(0, strOutput.Length - 1)
 
             ' Commas and semicolons are replaced along with the usual path characters. The second
             ' loop then catches anything else Windows rejects in a file name.
