@@ -262,14 +262,14 @@ Partial Public Class PlaySelectorControl
         Dim AbsoluteFrame As Double = -1
         ' mJumpTimecode is read as TimeSpan ticks, 10,000,000 per second.
         Dim myTimecode As New TimeSpan(mJumpTimecode)
-        Dim timecodes() As Global.CalroMex.SmpteTimecode = CType(CalroMex.KeyFrameSmpteTimecode, Global.CalroMex.SmpteTimecode())
+        Dim timecodes() As Global.CalroMex.SmpteTimecode = CalroMex.KeyFrameSmpteTimecode
         Dim maxIndex As Integer = timecodes.Count - 1
         ' Until a closer match is found, the last keyframe's number is the default. Encoded frame
         ' numbers are preferred over display numbers.
         If (CalroMex.KeyFrameNumbersEncoded.Length <> 0 And maxIndex < CalroMex.KeyFrameNumbersEncoded.Length) Then
-            AbsoluteFrame = CType(CalroMex.KeyFrameNumbersEncoded, UInteger())(maxIndex)
+            AbsoluteFrame = CalroMex.KeyFrameNumbersEncoded(maxIndex)
         ElseIf (CalroMex.KeyFrameNumbersDisplay.Length <> 0 And maxIndex < CalroMex.KeyFrameNumbersDisplay.Length) Then
-            AbsoluteFrame = CType(CalroMex.KeyFrameNumbersDisplay, UInteger())(maxIndex)
+            AbsoluteFrame = CalroMex.KeyFrameNumbersDisplay(maxIndex)
         End If
 
 
@@ -301,9 +301,9 @@ Partial Public Class PlaySelectorControl
         Next
         If (smallestIndex > -1) Then
             If (CalroMex.KeyFrameNumbersEncoded.Length <> 0 And smallestIndex < CalroMex.KeyFrameNumbersEncoded.Length) Then
-                AbsoluteFrame = CType(CalroMex.KeyFrameNumbersEncoded, UInteger())(smallestIndex)
+                AbsoluteFrame = CalroMex.KeyFrameNumbersEncoded(smallestIndex)
             ElseIf (CalroMex.KeyFrameNumbersDisplay.Length <> 0 And smallestIndex < CalroMex.KeyFrameNumbersDisplay.Length) Then
-                AbsoluteFrame = CType(CalroMex.KeyFrameNumbersDisplay, UInteger())(smallestIndex)
+                AbsoluteFrame = CalroMex.KeyFrameNumbersDisplay(smallestIndex)
             End If
 
         Else
