@@ -172,8 +172,8 @@ Partial Class frmPlaySearch
             If Me.rddlConference.Text <> "ALL" Then
                 Me.rddlDivision.Items.AddRange((From team In Me.teamLookup.Values
                                                 Order By team.Conference
-                                                Where DirectCast(team, GSISClass.Team).Conference.Equals(Me.rddlConference.Text)
-                                                Select DirectCast(team, GSISClass.Team).Division).Distinct.ToArray)
+                                                Where team.Conference.Equals(Me.rddlConference.Text)
+                                                Select team.Division).Distinct.ToArray)
                 ' The previous division is kept only if the new conference still offers it.
                 ' Otherwise the selection falls back to "ALL" and every club in the conference is
                 ' listed.
@@ -181,33 +181,33 @@ Partial Class frmPlaySearch
                     Me.rddlDivision.SelectedIndex = 0
                     Me.rddlClub.Items.AddRange((From team In Me.teamLookup.Values
                                                 Order By team.Club
-                                                Where DirectCast(team, GSISClass.Team).Conference.Equals(Me.rddlConference.Text)
-                                                Select New Telerik.WinControls.UI.RadListDataItem(DirectCast(team, GSISClass.Team).Club, DirectCast(team, GSISClass.Team).ClubId)).ToArray)
+                                                Where team.Conference.Equals(Me.rddlConference.Text)
+                                                Select New Telerik.WinControls.UI.RadListDataItem(team.Club, team.ClubId)).ToArray)
                 Else
                     ' With the previous division kept, the club list is narrowed to that division
                     ' rather than to the whole conference.
                     Me.rddlDivision.Text = previousDivision
                     Me.rddlClub.Items.AddRange((From team In Me.teamLookup.Values
                                                 Order By team.Club
-                                                Where DirectCast(team, GSISClass.Team).Division.Equals(Me.rddlDivision.Text)
-                                                Select New Telerik.WinControls.UI.RadListDataItem(DirectCast(team, GSISClass.Team).Club, DirectCast(team, GSISClass.Team).ClubId)).ToArray)
+                                                Where team.Division.Equals(Me.rddlDivision.Text)
+                                                Select New Telerik.WinControls.UI.RadListDataItem(team.Club, team.ClubId)).ToArray)
                 End If
             Else
                 ' With conference "ALL", every division across all teams is offered.
                 Me.rddlDivision.Items.AddRange((From team In Me.teamLookup.Values
                                                 Order By team.Division
-                                                Select DirectCast(team, GSISClass.Team).Division).Distinct.ToArray)
+                                                Select team.Division).Distinct.ToArray)
                 If previousDivision = "ALL" OrElse Not Me.rddlDivision.Items.Contains(previousDivision) Then
                     Me.rddlDivision.SelectedIndex = 0
                     Me.rddlClub.Items.AddRange((From team In Me.teamLookup.Values
                                                 Order By team.Club
-                                                Select New Telerik.WinControls.UI.RadListDataItem(DirectCast(team, GSISClass.Team).Club, DirectCast(team, GSISClass.Team).ClubId)).ToArray)
+                                                Select New Telerik.WinControls.UI.RadListDataItem(team.Club, team.ClubId)).ToArray)
                 Else
                     Me.rddlDivision.Text = previousDivision
                     Me.rddlClub.Items.AddRange((From team In Me.teamLookup.Values
                                                 Order By team.Club
-                                                Where DirectCast(team, GSISClass.Team).Division.Equals(previousDivision)
-                                                Select New Telerik.WinControls.UI.RadListDataItem(DirectCast(team, GSISClass.Team).Club, DirectCast(team, GSISClass.Team).ClubId)).ToArray)
+                                                Where team.Division.Equals(previousDivision)
+                                                Select New Telerik.WinControls.UI.RadListDataItem(team.Club, team.ClubId)).ToArray)
                 End If
             End If
             ' FindStringExact gives -1 when the club is no longer listed. Index 0 is always "ALL",
@@ -235,7 +235,7 @@ Partial Class frmPlaySearch
             If Me.rddlConferenceNCAA.Text <> "ALL" Then
                 ' The division is taken from the first team found in the chosen conference. Every
                 ' team in a conference is therefore treated as sharing one division.
-                Dim divisionNCAA As String = (From x In Me.teamLookup.Values Where DirectCast(x, GSISClass.Team).Conference = Me.rddlConferenceNCAA.Text Select DirectCast(x, GSISClass.Team).Division).First
+                Dim divisionNCAA As String = (From x In Me.teamLookup.Values Where x.Conference = Me.rddlConferenceNCAA.Text Select x.Division).First
                 ' Match conference's division
                 If Not String.IsNullOrEmpty(divisionNCAA) Then
                     ' The NCAA division handler is detached at this point, so setting Text here
@@ -244,15 +244,15 @@ Partial Class frmPlaySearch
                 End If
                 Me.rddlClub.Items.AddRange((From team In Me.teamLookup.Values
                                             Order By team.Club
-                                            Where DirectCast(team, GSISClass.Team).Conference.Equals(Me.rddlConferenceNCAA.Text)
-                                            Select New Telerik.WinControls.UI.RadListDataItem(DirectCast(team, GSISClass.Team).Club, DirectCast(team, GSISClass.Team).ClubId)).ToArray)
+                                            Where team.Conference.Equals(Me.rddlConferenceNCAA.Text)
+                                            Select New Telerik.WinControls.UI.RadListDataItem(team.Club, team.ClubId)).ToArray)
             ElseIf Me.rddlDivisionNCAA.Text <> "ALL" Then
                 Me.rddlClub.Items.AddRange((From team In Me.teamLookup.Values
                                             Order By team.Club
                                             Where team.Division.Equals(Me.rddlDivisionNCAA.Text)
-                                            Select New Telerik.WinControls.UI.RadListDataItem(DirectCast(team, GSISClass.Team).Club, DirectCast(team, GSISClass.Team).ClubId)).ToArray)
+                                            Select New Telerik.WinControls.UI.RadListDataItem(team.Club, team.ClubId)).ToArray)
             Else
-                Me.rddlClub.Items.AddRange((From team In Me.teamLookup.Values Order By team.Club Select New Telerik.WinControls.UI.RadListDataItem(DirectCast(team, GSISClass.Team).Club, DirectCast(team, GSISClass.Team).ClubId)).ToArray)
+                Me.rddlClub.Items.AddRange((From team In Me.teamLookup.Values Order By team.Club Select New Telerik.WinControls.UI.RadListDataItem(team.Club, team.ClubId)).ToArray)
             End If
             Dim previousClubIndex As Integer = Me.rddlClub.FindStringExact(previousClub)
             If previousClub = "ALL" OrElse previousClubIndex <= 0 Then
