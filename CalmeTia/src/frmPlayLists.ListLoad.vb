@@ -105,7 +105,7 @@ Partial Public Class frmPlayLists
                     ' Deletion columns appear only when the playlist itself has an original
                     ' location or a deletion date. They go at 6 and 7, ahead of the annotation
                     ' columns. An empty playlist skips this check, and errors here are swallowed.
-                    If (CType(oPlayList, JalnoTra.MediaItem).OriginalParentPath <> "" Or Helpers.GetDeletedDate(oPlayList) <> "") Then
+                    If (oPlayList.OriginalParentPath <> "" Or Helpers.GetDeletedDate(oPlayList) <> "") Then
                         If (rlvwPlaylistItems.Columns.Contains("colDeletedDate") = False) Then
                             Dim columnDeletedDate As New ListViewDetailColumn("colDeletedDate")
                             columnDeletedDate.HeaderText = "Date Deleted"
@@ -225,13 +225,13 @@ Partial Public Class frmPlayLists
                         If (rlvwPlaylistItems.Columns.Contains("colDeletedDate")) Then
                             Dim deletedDate As String = ""
                             deletedDate = Helpers.GetDeletedDate(oPlay)
-                            If (CType(oPlay, JalnoTra.MediaItem).OriginalParentPath <> "" Or deletedDate <> "") Then
+                            If (oPlay.OriginalParentPath <> "" Or deletedDate <> "") Then
                                 lvi.SubItems(rlvwPlaylistItems.Columns.IndexOf("colDeletedDate")) = deletedDate
                             End If
                         End If
 
                         If (rlvwPlaylistItems.Columns.Contains("colOriginalParentPath")) Then
-                            lvi.SubItems(rlvwPlaylistItems.Columns.IndexOf("colOriginalParentPath")) = CType(oPlay, JalnoTra.MediaItem).OriginalParentPath
+                            lvi.SubItems(rlvwPlaylistItems.Columns.IndexOf("colOriginalParentPath")) = oPlay.OriginalParentPath
                         End If
 
                         ' The banding code reads the previous row's Tag as a MediaItem, so every
@@ -360,13 +360,13 @@ Partial Public Class frmPlayLists
                         If (rlvwPlaylistItems.Columns.Contains("colDeletedDate")) Then
                             Dim deletedDate As String = ""
                             deletedDate = Helpers.GetDeletedDate(oVideoClip)
-                            If (CType(oVideoClip, JalnoTra.MediaItem).OriginalParentPath <> "" Or deletedDate <> "") Then
+                            If (oVideoClip.OriginalParentPath <> "" Or deletedDate <> "") Then
                                 lvi.SubItems(rlvwPlaylistItems.Columns.IndexOf("colDeletedDate")) = deletedDate
                             End If
                         End If
 
                         If (rlvwPlaylistItems.Columns.Contains("colOriginalParentPath")) Then
-                            lvi.SubItems(rlvwPlaylistItems.Columns.IndexOf("colOriginalParentPath")) = CType(oVideoClip, JalnoTra.MediaItem).OriginalParentPath
+                            lvi.SubItems(rlvwPlaylistItems.Columns.IndexOf("colOriginalParentPath")) = oVideoClip.OriginalParentPath
                         End If
 
                         lvi.Tag = oVideoClip
