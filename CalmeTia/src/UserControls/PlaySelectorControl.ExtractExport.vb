@@ -51,7 +51,7 @@ Namespace UserControls
                 Else
                     strMessage = "these " & ucPlayList.SelectedPlays.Count & " items"
                 End If
-                strMessage &= " from Playlist " & "'" & DirectCast(playlist, MediaItem).Name & "'?"
+                strMessage &= " from Playlist " & "'" & playlist.Name & "'?"
 
                 If bPerm Then
                     ' Exit Sub inside this Try still runs the Finally block, so the recycle-bin
@@ -117,7 +117,7 @@ Namespace UserControls
                 If (playlist IsNot Nothing) Then
                     ' The recycle bin is refreshed only when the playlist has no original parent
                     ' path and no deleted date.
-                    If DirectCast(playlist, MediaItem).OriginalParentPath = "" And Helpers.GetDeletedDate(playlist) = "" Then
+                    If playlist.OriginalParentPath = "" And Helpers.GetDeletedDate(playlist) = "" Then
                         notifier.Notify(Me, MessageType.PlaylistsRefreshRecycleBin)
                     End If
                 End If
