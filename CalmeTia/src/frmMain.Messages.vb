@@ -783,9 +783,9 @@ Partial Public Class frmMain
 
         For Each playlist In gMPLManager.Root.MediaItems
             playlistNode = New TreeNode
-            playlistNode.Text = DirectCast(playlist, MediaItem).Name
+            playlistNode.Text = playlist.Name
             playlistNode.Tag = playlist
-            playlistNode.ToolTipText = DirectCast(playlist, MediaItem).Description
+            playlistNode.ToolTipText = playlist.Description
             If playlist.HasChildren Then
                 playlistNode.Nodes.Add("")
             End If
