@@ -27,27 +27,27 @@ Partial Public Class frmPlayLists
 
             ' Make sure target playlist is placed to root
             ' "folder" of tree
-            Dim newParentMediaItemID As MediaPlayList = Nothing
+            Dim parentPlaylist As MediaPlayList = Nothing
             Dim newMediaPlaylist As MediaPlayList = Nothing
 
             ' A ParentID of 0 marks a playlist at the root folder of the tree.
             If targetPlaylist.ParentID.Value <> 0 Then
                 ' Retrieve parent playlist of target playlist and add
                 ' at root level of tree
-                newParentMediaItemID = CType(gMPLManager.GetMediaPlaylist(targetPlaylist.ParentID), MediaPlayList)
+                parentPlaylist = CType(gMPLManager.GetMediaPlaylist(targetPlaylist.ParentID), MediaPlayList)
                 ' Each ancestor is inserted at index 0, so the list ends up root first. For
                 ' example, if target 40 has parent 30, which has parent 20, which is at root, the
                 ' list is [20, 30].
-                mPlaylists.Insert(0, newParentMediaItemID)
+                mPlaylists.Insert(0, parentPlaylist)
 
                 ' Loop until parent is 0 ("folder" of trv) then
                 ' grab the arraylist of playlists from gMPLManager
-                While newParentMediaItemID IsNot Nothing
-                    If newParentMediaItemID.ParentID.Value = 0 Then
+                While parentPlaylist IsNot Nothing
+                    If parentPlaylist.ParentID.Value = 0 Then
                         Exit While
                     Else
-                        newParentMediaItemID = CType(gMPLManager.GetMediaPlaylist(newParentMediaItemID.ParentID), MediaPlayList)
-                        mPlaylists.Insert(0, newParentMediaItemID)
+                        parentPlaylist = CType(gMPLManager.GetMediaPlaylist(parentPlaylist.ParentID), MediaPlayList)
+                        mPlaylists.Insert(0, parentPlaylist)
                     End If
                 End While
             End If
