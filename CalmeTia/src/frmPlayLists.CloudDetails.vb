@@ -34,7 +34,7 @@ Partial Public Class frmPlayLists
             If targetPlaylist.ParentID.Value <> 0 Then
                 ' Retrieve parent playlist of target playlist and add
                 ' at root level of tree
-                parentPlaylist = CType(gMPLManager.GetMediaPlaylist(targetPlaylist.ParentID), MediaPlayList)
+                parentPlaylist = gMPLManager.GetMediaPlaylist(targetPlaylist.ParentID)
                 ' Each ancestor is inserted at index 0, so the list ends up root first. For
                 ' example, if target 40 has parent 30, which has parent 20, which is at root, the
                 ' list is [20, 30].
@@ -46,7 +46,7 @@ Partial Public Class frmPlayLists
                     If parentPlaylist.ParentID.Value = 0 Then
                         Exit While
                     Else
-                        parentPlaylist = CType(gMPLManager.GetMediaPlaylist(parentPlaylist.ParentID), MediaPlayList)
+                        parentPlaylist = gMPLManager.GetMediaPlaylist(parentPlaylist.ParentID)
                         mPlaylists.Insert(0, parentPlaylist)
                     End If
                 End While
