@@ -360,11 +360,11 @@ Partial Public Class frmPlayLists
         ' their column index.
         ef.availableFields.Items.Add(New TextValuePair(-1, "Playlist Name"))
         For c As Int16 = 2 To rlvwPlaylistItems.Columns.Count - 1
-            Dim col As ListViewDetailColumn = CType(rlvwPlaylistItems.Columns(c), ListViewDetailColumn)
+            Dim col As ListViewDetailColumn = rlvwPlaylistItems.Columns(c)
             ef.availableFields.Items.Add(New TextValuePair(col.Index, col.HeaderText))
         Next
         If rlvwPlaylistItems.Items.Count > 0 Then
-            Dim example As ListViewDataItem = CType(rlvwPlaylistItems.Items(0), ListViewDataItem)
+            Dim example As ListViewDataItem = rlvwPlaylistItems.Items(0)
             ef.olvwItemExample = example
         End If
         ' Requires a selected playlist node; Tag.Name is resolved late-bound.
