@@ -247,7 +247,7 @@ Partial Public Class frmPlaySearch
         rckddlSeason.CheckedItems.Clear()
         ' The season list may be empty, so item 0, the most recent season, is checked only when it
         ' exists.
-        If (CType(rckddlSeason.Items, RadListDataItemCollection).Count > 0) Then
+        If (rckddlSeason.Items.Count > 0) Then
             rckddlSeason.Items(0).Checked = True
         End If
 
