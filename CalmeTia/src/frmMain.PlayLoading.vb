@@ -77,7 +77,7 @@ Partial Public Class frmMain
             For Each oMedia In oMPL.MediaItemsMemory
                 ' An exact type match with Is, so only MediaPlayListMemory itself counts as a
                 ' sub-playlist, not a type derived from it.
-                If CType(oMedia, Object).GetType Is GetType(JalnoTra.MediaPlayListMemory) Then
+                If oMedia.GetType Is GetType(JalnoTra.MediaPlayListMemory) Then
                     ' This media item is a sub-playlist. Display the selector form and prompt the user for which 
                     ' sub-playlist to display.
                     bSubPlaylists = True
@@ -171,7 +171,7 @@ Partial Public Class frmMain
 
             Dim oMi As JalnoTra.MediaItemMemory
             For Each oMi In oMPL.MediaItemsMemory
-                Select Case CType(oMi, Object).GetType.ToString
+                Select Case oMi.GetType.ToString
                     Case "JalnoTra.PlayMemory"
                         ' Add play to the playlist
                         Dim oPlayMemory As JalnoTra.PlayMemory = oMi
