@@ -367,19 +367,17 @@ Partial Public Class frmPlayLists
                 End If
 
 
-                ' Despite the names, targetPlaylist holds the dragged node's playlist and
-                ' playlistEvents holds the playlist of the node it was dropped on.
-                Dim targetPlaylist As JalnoTra.MediaPlayList = CType(sourceNode.Tag, JalnoTra.MediaPlayList)
-                Dim playlistEvents As JalnoTra.MediaPlayList = CType(targetNode.Tag, JalnoTra.MediaPlayList)
+                Dim draggedPlaylist As JalnoTra.MediaPlayList = CType(sourceNode.Tag, JalnoTra.MediaPlayList)
+                Dim targetPlaylist As JalnoTra.MediaPlayList = CType(targetNode.Tag, JalnoTra.MediaPlayList)
 
-                If playlistEvents.Name = "Recycle Bin" And
-                    playlistEvents.IsSystemPlaylist Then
+                If targetPlaylist.Name = "Recycle Bin" And
+                    targetPlaylist.IsSystemPlaylist Then
 
                     Try
                         ' The parent is read before deleting, so that node can still be reloaded
                         ' after the playlist is gone.
                         Dim parent As RadTreeNode = sourceNode.Parent
-                        If DeletePlaylist(targetPlaylist, parent) Then
+                        If DeletePlaylist(draggedPlaylist, parent) Then
                             LoadMediaPlayListsInTreeNode(targetNode)
                             LoadMediaPlayListsInTreeNode(parent)
                         End If
@@ -389,11 +387,11 @@ Partial Public Class frmPlayLists
                     End Try
 
                 ElseIf Not (ModifierKeys = Keys.Control) Or
-                    targetPlaylist.OriginalParentPath <> "" Or Helpers.GetDeletedDate(targetPlaylist) <> "" Then
+                    draggedPlaylist.OriginalParentPath <> "" Or Helpers.GetDeletedDate(draggedPlaylist) <> "" Then
 
                     ' Drops onto any system playlist other than the Recycle Bin are refused here.
-                    If playlistEvents.IsSystemPlaylist Then
-                        RadMessageBox.Show("Playlist '" & targetPlaylist.Name & "' can't be moved because it's a system playlist.", [Global].gAppName, MessageBoxButtons.OK, RadMessageIcon.Exclamation)
+                    If targetPlaylist.IsSystemPlaylist Then
+                        RadMessageBox.Show("Playlist '" & draggedPlaylist.Name & "' can't be moved because it's a system playlist.", [Global].gAppName, MessageBoxButtons.OK, RadMessageIcon.Exclamation)
                         Exit Sub
                     End If
 
@@ -405,9 +403,9 @@ Partial Public Class frmPlayLists
                     ' playlist inside the target after a prompt.
                     If nodeYPos < targetNode.GetTreeNodeBounds().Height / 3 Then
 
-                        Dim lastparentPlaylist As MediaPlayList = DirectCast(targetPlaylist.ParentObject, MediaPlayList)
+                        Dim lastparentPlaylist As MediaPlayList = DirectCast(draggedPlaylist.ParentObject, MediaPlayList)
 
-                        lastparentPlaylist.MoveHere(targetPlaylist, lastparentPlaylist, playlistEvents,
+                        lastparentPlaylist.MoveHere(draggedPlaylist, lastparentPlaylist, targetPlaylist,
                                                     NewItemLocation.Before)
 
                         Dim oldParent As RadTreeNode
@@ -429,9 +427,9 @@ Partial Public Class frmPlayLists
                         Next
                     ElseIf nodeYPos > targetNode.GetTreeNodeBounds().Height * 2 / 3 Then
 
-                        Dim lastparentPlaylist As MediaPlayList = DirectCast(targetPlaylist.ParentObject, MediaPlayList)
+                        Dim lastparentPlaylist As MediaPlayList = DirectCast(draggedPlaylist.ParentObject, MediaPlayList)
 
-                        lastparentPlaylist.MoveHere(targetPlaylist, lastparentPlaylist, playlistEvents,
+                        lastparentPlaylist.MoveHere(draggedPlaylist, lastparentPlaylist, targetPlaylist,
                                                     NewItemLocation.After)
 
                         Dim oldParent As RadTreeNode
@@ -453,8 +451,8 @@ Partial Public Class frmPlayLists
                     Else
                         Dim answer As DialogResult =
                                 RadMessageBox.Show(Me,
-                                                   "Are you sure you want to move the '" & targetPlaylist.Name & "' playlist to '" &
-                                                   playlistEvents.Name & "'?",
+                                                   "Are you sure you want to move the '" & draggedPlaylist.Name & "' playlist to '" &
+                                                   targetPlaylist.Name & "'?",
                                                    "Move Playlist?",
                                                    MessageBoxButtons.YesNo,
                                                    RadMessageIcon.Question,
@@ -471,20 +469,20 @@ Partial Public Class frmPlayLists
 
                         ' With no reference item, the playlist is placed after the target's
                         ' existing children.
-                        playlistEvents.MoveHere(targetPlaylist, playlistEvents, Nothing, NewItemLocation.After)
+                        targetPlaylist.MoveHere(draggedPlaylist, targetPlaylist, Nothing, NewItemLocation.After)
 
 
                         ' Both the old parent and the new parent are refreshed and reloaded, so
                         ' each shows the move.
-                        targetPlaylist.ParentObject.MediaItems.Refresh()
+                        draggedPlaylist.ParentObject.MediaItems.Refresh()
 
                         LoadMediaPlayListsInTreeNode(sourceNode.Parent)
 
-                        playlistEvents.MediaItems.Refresh()
+                        targetPlaylist.MediaItems.Refresh()
 
                         LoadMediaPlayListsInTreeNode(targetNode)
 
-                        SelectTargetPlaylist(targetPlaylist)
+                        SelectTargetPlaylist(draggedPlaylist)
 
                     End If
 
