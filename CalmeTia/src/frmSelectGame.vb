@@ -815,16 +815,16 @@ Partial Class frmSelectGame
                         If Directory.Exists(sRootDirectory.Path & "\" & gLeague & "\" & Me.rcboSeason.Text & "\" & Me.rcboSeasonType.Text & "\" & Me.rcboWeek.Text) Then
                             currentDataPath = sRootDirectory.Path & "\" & gLeague & "\" & Me.rcboSeason.Text & "\" & Me.rcboSeasonType.Text & "\" & Me.rcboWeek.Text
 
-                            Dim weeks() As String = Directory.GetDirectories(currentDataPath)
+                            Dim gameFolders() As String = Directory.GetDirectories(currentDataPath)
                             Dim fullPath As String
                             ' Week folders normally hold one subfolder per game with the XML
                             ' inside. When there are no subfolders, _v2 files lying directly
                             ' in the week folder are read instead.
-                            If UBound(weeks) <> -1 Then
+                            If UBound(gameFolders) <> -1 Then
                                 Dim dirFiles() As String
                                 Dim subDirId As Long
-                                For subDirId = 0 To UBound(weeks)
-                                    dirFiles = Directory.GetFiles(weeks(subDirId), "*_v3.xml")
+                                For subDirId = 0 To UBound(gameFolders)
+                                    dirFiles = Directory.GetFiles(gameFolders(subDirId), "*_v3.xml")
                                     If dirFiles.Length <> 0 Then
                                         For Each fullPath In dirFiles
                                             ' Keyed by file name only, so a file with the same
@@ -835,7 +835,7 @@ Partial Class frmSelectGame
                                             If Not fNames.ContainsKey(Path.GetFileName(fullPath)) Then fNames.Add(Path.GetFileName(fullPath), fullPath)
                                         Next 'Next fullPath
                                     End If
-                                    dirFiles = Directory.GetFiles(weeks(subDirId), "*_v2.xml")
+                                    dirFiles = Directory.GetFiles(gameFolders(subDirId), "*_v2.xml")
                                     If dirFiles.Length <> 0 Then
                                         For Each fullPath In dirFiles
                                             If Not fNames.ContainsKey(Path.GetFileName(fullPath)) Then fNames.Add(Path.GetFileName(fullPath), fullPath)
