@@ -523,14 +523,14 @@ Partial Public Class frmTrimVideo
 
         Dim oArrTC() As CalroMex.SmpteTimecode = CalroMex.KeyFrameSmpteTimecode
 
-        Dim ma As Integer = oArrTC.Count - 1
+        Dim maxIndex As Integer = oArrTC.Count - 1
 
         ' Before the search, lframe falls back to the last key frame's number, taken from the
         ' encoded numbers first, then the display numbers.
-        If CalroMex.KeyFrameNumbersEncoded.Length <> 0 And ma < CalroMex.KeyFrameNumbersEncoded.Length Then
-            lframe = CalroMex.KeyFrameNumbersEncoded(ma)
-        ElseIf CalroMex.KeyFrameNumbersDisplay.Length <> 0 And ma < CalroMex.KeyFrameNumbersDisplay.Length Then
-            lframe = CalroMex.KeyFrameNumbersDisplay(ma)
+        If CalroMex.KeyFrameNumbersEncoded.Length <> 0 And maxIndex < CalroMex.KeyFrameNumbersEncoded.Length Then
+            lframe = CalroMex.KeyFrameNumbersEncoded(maxIndex)
+        ElseIf CalroMex.KeyFrameNumbersDisplay.Length <> 0 And maxIndex < CalroMex.KeyFrameNumbersDisplay.Length Then
+            lframe = CalroMex.KeyFrameNumbersDisplay(maxIndex)
         End If
 
         Dim lKeyFrameMatched As Integer = -1
