@@ -230,8 +230,7 @@ Partial Public Class frmTrimVideo
     Private Sub updatePositionLabel()
         ' Make TimeCode 
         Try
-            Dim TimeCode As String = CalroMex.PositionSMPTEDrop.ToString()
-            lblCurPos.Text = TimeCode
+            lblCurPos.Text = CalroMex.PositionSMPTEDrop.ToString()
         Catch ex As Exception
         End Try
     End Sub
