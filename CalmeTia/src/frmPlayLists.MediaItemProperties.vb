@@ -69,14 +69,14 @@ Partial Public Class frmPlayLists
 
                             If System.IO.Directory.Exists(srcVideoDirPath) Then
 
-                                Dim bSub = System.IO.Path.GetFileName(oVideoClip.RelativePath)
-                                Dim bSplit = bSub.Split("_"c)
+                                Dim fileName = System.IO.Path.GetFileName(oVideoClip.RelativePath)
+                                Dim fileParts = fileName.Split("_"c)
 
                                 ' A name of exactly five underscore-separated parts whose first
                                 ' two are numeric has its fifth part swapped for a wildcard, so a
                                 ' file that differs only in that part still matches. For
                                 ' "100_7_x_y_z.mp4" the else branch searches for "100_7_x_y_*.*".
-                                If bSplit.Count = 5 AndAlso IsNumeric(bSplit(0)) AndAlso IsNumeric(bSplit(1)) Then
+                                If fileParts.Count = 5 AndAlso IsNumeric(fileParts(0)) AndAlso IsNumeric(fileParts(1)) Then
 
                                     ' GetExtension includes the dot, so a length of 3 means a
                                     ' two-letter extension such as ".ts".
@@ -278,11 +278,11 @@ Partial Public Class frmPlayLists
                             ElseIf nextMI.GetType.ToString = "JalnoTra.VideoClip" Then
                                 Dim nextPC = CType(nextMI, JalnoTra.VideoClip)
 
-                                Dim bSub = System.IO.Path.GetFileName(nextPC.RelativePath)
-                                Dim bSplit = bSub.Split("_")
+                                Dim fileName = System.IO.Path.GetFileName(nextPC.RelativePath)
+                                Dim fileParts = fileName.Split("_")
                                 ' For a clip, the first two name fields stand for game key and
                                 ' play ID. "100_7_x_y_z.mp4" gives "100" and "7".
-                                If bSplit.Count = 5 AndAlso IsNumeric(bSplit(0)) AndAlso IsNumeric(bSplit(1)) Then
+                                If fileParts.Count = 5 AndAlso IsNumeric(fileParts(0)) AndAlso IsNumeric(fileParts(1)) Then
 
                                     videoFn = System.IO.Path.GetFileName(nextPC.RelativePath).Split("_")(0)
                                     clipPlayId = System.IO.Path.GetFileName(nextPC.RelativePath).Split("_")(1)
@@ -426,9 +426,9 @@ Partial Public Class frmPlayLists
                             ElseIf nextMI.GetType.ToString = "JalnoTra.VideoClip" Then
                                 Dim nextPC = CType(nextMI, JalnoTra.VideoClip)
 
-                                Dim bSub = System.IO.Path.GetFileName(nextPC.RelativePath)
-                                Dim bSplit = bSub.Split("_"c)
-                                If bSplit.Count = 5 AndAlso IsNumeric(bSplit(0)) AndAlso IsNumeric(bSplit(1)) Then
+                                Dim fileName = System.IO.Path.GetFileName(nextPC.RelativePath)
+                                Dim fileParts = fileName.Split("_"c)
+                                If fileParts.Count = 5 AndAlso IsNumeric(fileParts(0)) AndAlso IsNumeric(fileParts(1)) Then
 
                                     videoFn = System.IO.Path.GetFileName(nextPC.RelativePath).Split("_")(0)
                                     clipPlayId = System.IO.Path.GetFileName(nextPC.RelativePath).Split("_")(1)
