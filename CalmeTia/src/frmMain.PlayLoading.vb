@@ -557,11 +557,11 @@ Partial Public Class frmMain
             End If
 
             tmpNode = tmpContentTypeNode.SelectSingleNode("MostRecentGamesFirst")
-            Dim sMostRecentGamesFirst As Boolean
+            Dim bMostRecentGamesFirst As Boolean
             If tmpNode IsNot Nothing Then
                 ' CBool accepts "True"/"False" or numeric text. Any other value throws and ends up
                 ' as the generic invalid-data exception.
-                sMostRecentGamesFirst = CBool(tmpNode.Attributes("value").Value)
+                bMostRecentGamesFirst = CBool(tmpNode.Attributes("value").Value)
             End If
 
             tmpNode = tmpContentTypeNode.SelectSingleNode("Loop")
