@@ -48,49 +48,49 @@ Partial Public Class frmTrimVideo
 
         ' Map the saved flag to a tool: 0 line, 1 arrow, 2 ellipse, 3 rectangle, 4 pencil, 5
         ' spotlight, 6 X. Any other value keeps the pencil chosen at the top of this method.
-        If mTelestration.Flag = 1 Then
+        If mTelestration.Flag = SYRITRA.Telestration.DrawFlags.Arrow Then
             Me.picArrowTool.BorderStyle = BorderStyle.FixedSingle
             Me.lblArrow.Font = New Font(Me.lblArrow.Font, FontStyle.Bold)
             Me.lblArrow.ForeColor = Color.Yellow
             curSelectedTool = picArrowTool
             curSelectedLabel = lblArrow
             curTool = frmTelestrationTools.TelestrationTool.Arrow
-        ElseIf mTelestration.Flag = 2 Then
+        ElseIf mTelestration.Flag = SYRITRA.Telestration.DrawFlags.Ellipse Then
             Me.picEllipseTool.BorderStyle = BorderStyle.FixedSingle
             Me.lblEllipse.Font = New Font(Me.lblEllipse.Font, FontStyle.Bold)
             Me.lblEllipse.ForeColor = Color.Yellow
             curSelectedTool = picEllipseTool
             curSelectedLabel = lblEllipse
             curTool = frmTelestrationTools.TelestrationTool.Ellipse
-        ElseIf mTelestration.Flag = 0 Then
+        ElseIf mTelestration.Flag = SYRITRA.Telestration.DrawFlags.Line Then
             Me.picLineTool.BorderStyle = BorderStyle.FixedSingle
             Me.lblLine.Font = New Font(Me.lblLine.Font, FontStyle.Bold)
             Me.lblLine.ForeColor = Color.Yellow
             curSelectedTool = picLineTool
             curSelectedLabel = lblLine
             curTool = frmTelestrationTools.TelestrationTool.Line
-        ElseIf mTelestration.Flag = 4 Then
+        ElseIf mTelestration.Flag = SYRITRA.Telestration.DrawFlags.PEN Then
             Me.picPencilTool.BorderStyle = BorderStyle.FixedSingle
             Me.lblPencil.Font = New Font(Me.lblPencil.Font, FontStyle.Bold)
             Me.lblPencil.ForeColor = Color.Yellow
             curSelectedTool = picPencilTool
             curSelectedLabel = lblPencil
             curTool = frmTelestrationTools.TelestrationTool.Pencil
-        ElseIf mTelestration.Flag = 3 Then
+        ElseIf mTelestration.Flag = SYRITRA.Telestration.DrawFlags.RECT Then
             Me.picRectangleTool.BorderStyle = BorderStyle.FixedSingle
             Me.lblRectangle.Font = New Font(Me.lblRectangle.Font, FontStyle.Bold)
             Me.lblRectangle.ForeColor = Color.Yellow
             curSelectedTool = picRectangleTool
             curSelectedLabel = lblRectangle
             curTool = frmTelestrationTools.TelestrationTool.Rectangle
-        ElseIf mTelestration.Flag = 5 Then
+        ElseIf mTelestration.Flag = SYRITRA.Telestration.DrawFlags.Spotlight Then
             Me.picSpotlightTool.BorderStyle = BorderStyle.FixedSingle
             Me.lblSpotlight.Font = New Font(Me.lblSpotlight.Font, FontStyle.Bold)
             Me.lblSpotlight.ForeColor = Color.Yellow
             curSelectedTool = picSpotlightTool
             curSelectedLabel = lblSpotlight
             curTool = frmTelestrationTools.TelestrationTool.Spotlight
-        ElseIf mTelestration.Flag = 6 Then
+        ElseIf mTelestration.Flag = SYRITRA.Telestration.DrawFlags.X Then
             Me.picXTool.BorderStyle = BorderStyle.FixedSingle
             Me.lblX.Font = New Font(Me.lblX.Font, FontStyle.Bold)
             Me.lblX.ForeColor = Color.Yellow
@@ -242,8 +242,6 @@ Partial Public Class frmTrimVideo
         Me.picPencilTool.BorderStyle = BorderStyle.FixedSingle
         Me.lblPencil.Font = New Font(Me.lblPencil.Font, FontStyle.Bold)
         Me.lblPencil.ForeColor = Color.Yellow
-        ' The saved flag is compared with the numbers 0 to 6 in InitTelestration to restore the
-        ' tool. A change to a DrawFlags value must be matched in those branches.
         mTelestration.Flag = SYRITRA.Telestration.DrawFlags.PEN
         gTelestrationTool = mTelestration.Flag
         InsertConfigValue("TelestrationTool", gTelestrationTool, "User.config", "")
