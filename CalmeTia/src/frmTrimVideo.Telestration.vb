@@ -163,10 +163,10 @@ Partial Public Class frmTrimVideo
             ' the clip has no overlays left, that row's first column is set to the row's 1-based
             ' position.
             Dim frmPL As frmPlayLists = Me.Owner
-            Dim curTelestrationIndex As Integer = frmPL.rlvwPlaylistItems.Items.IndexOf(frmPL.rlvwPlaylistItems.SelectedItems(0))
+            Dim selectedRowIndex As Integer = frmPL.rlvwPlaylistItems.Items.IndexOf(frmPL.rlvwPlaylistItems.SelectedItems(0))
 
             If mVideoClip.Overlays.Count = 0 Then
-                frmPL.rlvwPlaylistItems.Items(curTelestrationIndex)(0) = curTelestrationIndex + 1
+                frmPL.rlvwPlaylistItems.Items(selectedRowIndex)(0) = selectedRowIndex + 1
             End If
 
         Catch ex As Exception
@@ -735,8 +735,8 @@ Partial Public Class frmTrimVideo
             ' with " *" after its number, as the playlist lists it.
             Dim frmPL As frmPlayLists = TryCast(Me.Owner, frmPlayLists)
             If frmPL IsNot Nothing AndAlso mVideoClip.Overlays.Count = 1 Then
-                Dim curTelestrationIndex As Integer = frmPL.rlvwPlaylistItems.Items.IndexOf(frmPL.rlvwPlaylistItems.SelectedItems(0))
-                frmPL.rlvwPlaylistItems.Items(curTelestrationIndex)(0) = (curTelestrationIndex + 1) & " *"
+                Dim selectedRowIndex As Integer = frmPL.rlvwPlaylistItems.Items.IndexOf(frmPL.rlvwPlaylistItems.SelectedItems(0))
+                frmPL.rlvwPlaylistItems.Items(selectedRowIndex)(0) = (selectedRowIndex + 1) & " *"
             End If
         Catch ex As Exception
             Telerik.WinControls.RadMessageBox.Show("Error saving telestration." & vbCrLf & vbCrLf & ex.Message, gAppName, MessageBoxButtons.OK, Telerik.WinControls.RadMessageIcon.Error)
