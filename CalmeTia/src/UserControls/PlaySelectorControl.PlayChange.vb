@@ -28,7 +28,6 @@ Partial Public Class PlaySelectorControl
     ''' are shown in a message box, and the cursor is restored in Finally.
     ''' </summary>
     Private Sub ChangeSelectedIndex()
-        Dim values As System.Collections.ArrayList = New System.Collections.ArrayList
         Dim curVideoClip As VideoClip
         Dim topText As String = ""
         Dim bottomText As String = ""

@@ -124,7 +124,6 @@ Namespace UserControls
             Try
                 ' Unlike the other shuttle handlers, this one has no early exit for the Tagging
                 ' state.
-                Dim ccl As eAppState = gAppState
                 ' The ShuttleXpress reports different button identifiers for the same functions,
                 ' so each device gets its own mapping.
                 If gShuttleXpressPresent Then
@@ -354,7 +353,6 @@ Namespace UserControls
 
         Private Sub RadMenuItem1_Click(sender As Object, e As EventArgs)
             Try
-                Dim dt As DateTime = Now
                 Me.Cursor = Cursors.WaitCursor
                 ' Ticks once per second.
                 timerAttendee.Interval = 1000

@@ -18,7 +18,6 @@ Partial Public Class PlaySelectorControl
 
         'Declare user selections
         Dim selectedVideoQuality As New ArrayList
-        Dim arrUserSelectedElements As New ArrayList
 
         Dim frmSelection As New frmOfflinePlaylistAdHoc
         Dim myOfflineFolder As JalnoTra.MediaPlayList = Nothing
