@@ -34,7 +34,6 @@ Partial Public Class frmMain
             If Me.InvokeRequired Then
                 Me.Invoke(Sub() StartAttendeeTimer())
             Else
-                Dim startTime As DateTime = Now
                 Me.Cursor = Cursors.WaitCursor
                 ' One second after start, the tick checks whether attendee mode took hold.
                 timerAttendee.Interval = 1000

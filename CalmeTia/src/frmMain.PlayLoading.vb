@@ -598,7 +598,6 @@ Partial Public Class frmMain
         Me.Cursor = Cursors.WaitCursor
 
         Try
-            Dim searchBegTime As DateTime = DateTime.Now
             ' The Play Search window runs the search; its PlaySearchCompleted loads the plays here.
             Me.InvokeFormAction(Sub()
                                     rmnuPlaySearch_Click(Nothing, Nothing)
