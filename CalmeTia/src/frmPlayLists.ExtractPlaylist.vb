@@ -158,15 +158,12 @@ Partial Public Class frmPlayLists
 
             Dim successExtract As Boolean
             Dim iCountExtract As Integer = 1
-            Dim MediaItemType As Integer = 0
-            Dim bAllVideoExtractedOk As Boolean = False
 
             Dim FileNamewithoutExt As String = ""
             Dim CurrentVideoClip As JalnoTra.VideoClip
 
             Dim MediaFilePath As String = ""
             Dim files As String()
-            Dim filePath As String = ""
 
             Dim c As MediaItem
             Dim strOutputFilename As String

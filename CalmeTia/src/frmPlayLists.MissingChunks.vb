@@ -129,7 +129,6 @@ Partial Public Class frmPlayLists
                         RadMessageBox.Show("No additional video clips found for this play", [Global].gAppName, MessageBoxButtons.OK, RadMessageIcon.Exclamation)
                     Else
 
-                        Dim myVideoClips As New List(Of JalnoTra.VideoClip)
 
                         Dim vPlayObj As New Play()
                         vPlayObj.League = p.League.LeagueName
