@@ -793,8 +793,6 @@ Partial Class frmSelectGame
                 Dim fNames As New Hashtable
                 Dim curTaskWeek As String = Me.rcboWeek.Text
 
-                Dim gameDetails As New ArrayList
-                Dim doc As New XmlDocument
                 Dim sRootDirectory As VideoPath
 
                 For Each sRootDirectory In gArrVideoBasePath
