@@ -348,12 +348,12 @@ Partial Public Class PlaySelectorControl
             End If
 
             'is file pointing to its own index or does it have its own index?
-            Dim orgFileName As Form = Nothing
+            Dim indexForm As Form = Nothing
 
             ' A chunk media file, when one was picked while stepping back, takes precedence over
             ' the whole clip.
             If (Not firstMediaFile Is Nothing) Then
-                CheckForIndexFile(firstMediaFile.FullPath, orgFileName)
+                CheckForIndexFile(firstMediaFile.FullPath, indexForm)
                 If curRate < 0 Then
                     PlayFileMediaAtStart(CalroMex.CurrentMedia, firstMediaFile)
                 Else
@@ -371,7 +371,7 @@ Partial Public Class PlaySelectorControl
                 End If
 
             Else
-                CheckForIndexFile(firstVidClip.FullPath, orgFileName)
+                CheckForIndexFile(firstVidClip.FullPath, indexForm)
                 If curRate < 0 Then
                     PlayFileMediaAtStart(CalroMex.CurrentMedia, firstVidClip)
                 Else
@@ -424,10 +424,10 @@ Partial Public Class PlaySelectorControl
             End If
 
             Try
-                If Not orgFileName Is Nothing Then
+                If Not indexForm Is Nothing Then
                     ' The form from CheckForIndexFile is closed only after the media is set. Close
                     ' errors are ignored.
-                    orgFileName.Close()
+                    indexForm.Close()
                 End If
             Catch ex As Exception
 
@@ -504,19 +504,19 @@ Partial Public Class PlaySelectorControl
     ''' media loaded.
     ''' </summary>
     Private Overloads Sub PlayFileMediaAtStart(curMedia As String, oMediaFile As Chunk.MediaFile)
-        Dim orgFileName As Form = Nothing
+        Dim indexForm As Form = Nothing
 
         If System.IO.File.Exists(oMediaFile.FullPath) Then
             'is file pointing to its own index or does it have its own index?
-            CheckForIndexFile(oMediaFile.FullPath, orgFileName)
+            CheckForIndexFile(oMediaFile.FullPath, indexForm)
             Me.Cursor = Cursors.WaitCursor
             If presentationMode.SetCurrentMediaAndPosition(oMediaFile, -1) = False Then
                 DisplayMediaNotLoadedMessage()
             End If
 
             Try
-                If Not orgFileName Is Nothing Then
-                    orgFileName.Close()
+                If Not indexForm Is Nothing Then
+                    indexForm.Close()
                 End If
             Catch ex As Exception
 
@@ -546,11 +546,11 @@ Partial Public Class PlaySelectorControl
     ''' gLoadedMediaFiles.
     ''' </summary>
     Private Overloads Sub PlayFileMediaAtStart(curMedia As String, oVideoClip As VideoClip)
-        Dim orgFileName As Form = Nothing
+        Dim indexForm As Form = Nothing
 
         If System.IO.File.Exists(oVideoClip.FullPath) Then
             'is file pointing to its own index or does it have its own index?
-            CheckForIndexFile(oVideoClip.FullPath, orgFileName)
+            CheckForIndexFile(oVideoClip.FullPath, indexForm)
             Me.Cursor = Cursors.WaitCursor
 
             ' TV broadcast and network files are kept in slot 0 and All29 files in slot 1.
@@ -580,8 +580,8 @@ Partial Public Class PlaySelectorControl
             End If
 
             Try
-                If Not orgFileName Is Nothing Then
-                    orgFileName.Close()
+                If Not indexForm Is Nothing Then
+                    indexForm.Close()
                 End If
             Catch ex As Exception
 
@@ -608,19 +608,19 @@ Partial Public Class PlaySelectorControl
     ''' Uses the same steps as the media-file overload of PlayFileMediaAtStart.
     ''' </summary>
     Private Overloads Sub PlayFileMediaAtStartChunks(curMedia As String, oMediaFile As Chunk.MediaFile)
-        Dim orgFileName As Form = Nothing
+        Dim indexForm As Form = Nothing
 
         If System.IO.File.Exists(oMediaFile.FullPath) Then
             'is file pointing to its own index or does it have its own index?
-            CheckForIndexFile(oMediaFile.FullPath, orgFileName)
+            CheckForIndexFile(oMediaFile.FullPath, indexForm)
             Me.Cursor = Cursors.WaitCursor
             If presentationMode.SetCurrentMediaAndPosition(oMediaFile, -1) = False Then
                 DisplayMediaNotLoadedMessage()
             End If
 
             Try
-                If Not orgFileName Is Nothing Then
-                    orgFileName.Close()
+                If Not indexForm Is Nothing Then
+                    indexForm.Close()
                 End If
             Catch ex As Exception
 
