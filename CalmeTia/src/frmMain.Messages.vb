@@ -30,7 +30,7 @@ Partial Public Class frmMain
     ''' </summary>
     Friend Function LoadPlaysMessageReceived(ByVal data As String) As String
 
-        Dim bError As String = "OK"
+        Dim sResult As String = "OK"
         Dim play As Play
         Dim xmlDoc As New XmlDocument
         Dim bAppendPlays As Boolean = False
@@ -79,7 +79,7 @@ Partial Public Class frmMain
                                     Me.InvokeFormAction(Sub() bVideoAttached = ucPlaySelector.FindVideoForCurrentPlay())
 
                                     If bVideoAttached Then
-                                        rVal = bError
+                                        rVal = sResult
 
                                         Return rVal
                                     End If
@@ -216,12 +216,12 @@ Partial Public Class frmMain
                     StatusBarUpdatePlay("Importing playlist from XML...")
                     videoPlays.LoadVideoForPlays(findVideo)
 
-                    ' SubmitPlaysToPlaylist receives bError and reports its failure text through
+                    ' SubmitPlaysToPlaylist receives sResult and reports its failure text through
                     ' it. That text is then wrapped as error XML, one Result per ';'-separated
                     ' part.
                     If Not videoPlays.SubmitPlaysToPlaylist(playlistNameNode.Attributes("value").Value, parentPlaylist,
-                                                            bError) Then _
-                        bError = CreateErrorXML(bError)
+                                                            sResult) Then _
+                        sResult = CreateErrorXML(sResult)
 
                     'Load the video clips from the actual playlist
                     LoadPlaysFromCollection(videoPlays.Where(Function(x) x.IsValid).ToList)
@@ -270,7 +270,7 @@ Partial Public Class frmMain
                                     ClearInterfaceAndLoad(plays)
                                 End If
 
-                                rVal = bError
+                                rVal = sResult
                                 Return rVal
 
                             Else
@@ -281,7 +281,7 @@ Partial Public Class frmMain
                                     Me.InvokeFormAction(Sub() bVideoAttached = ucPlaySelector.FindVideoForCurrentPlay())
 
                                     If bVideoAttached Then
-                                        rVal = bError
+                                        rVal = sResult
 
                                         Return rVal
                                     End If
@@ -607,8 +607,8 @@ Partial Public Class frmMain
                             rootNode.AppendChild(nodeError)
 
                             'Return the xml document to the calling machine
-                            bError = outputDocument.InnerXml.ToString
-                            rVal = bError
+                            sResult = outputDocument.InnerXml.ToString
+                            rVal = sResult
                             Return rVal
                         End If
 
@@ -665,7 +665,7 @@ Partial Public Class frmMain
                     rootNode.AppendChild(nodeTimeCode)
 
                     ' The response XML replaces "OK" as the return value.
-                    bError = outputDocument.InnerXml.ToString
+                    sResult = outputDocument.InnerXml.ToString
 
 
                 ElseIf nodeContentType.Attributes("value").Value = "LaunchParameter" Then
@@ -679,7 +679,7 @@ Partial Public Class frmMain
                 End If
             End If
 
-            rVal = bError
+            rVal = sResult
         Catch ex As Exception
             ' The caller receives the exception message as error XML.
             rVal = CreateErrorXML(ex.Message)
