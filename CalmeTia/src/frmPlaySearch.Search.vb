@@ -425,7 +425,7 @@ Partial Public Class frmPlaySearch
 
         For Each row As PlaySearchResult In searchResults
 
-            If prevPlayId <> CStr(row.Playid) Then
+            If prevPlayId <> row.Playid Then
 
                 prevPlayId = row.Playid
 
