@@ -35,10 +35,10 @@ Partial Public Class frmPlayLists
         Dim oVideoClip As VideoClip
 
         Dim sLeague As String
-        Dim iPlayID As String = ""
-        Dim iPrevPlayID As String = ""
-        Dim iGameKey As String = ""
-        Dim iPrevGameKey As String = ""
+        Dim sPlayID As String = ""
+        Dim sPrevPlayID As String = ""
+        Dim sGameKey As String = ""
+        Dim sPrevGameKey As String = ""
         Dim bGetPlayGSISData As Boolean = False
         Dim saMediaItemAnnotations As ArrayList
         Dim strName As String
@@ -76,15 +76,15 @@ Partial Public Class frmPlayLists
 
                         '== Get Play Details ==
                         oPlay = CType(oListViewCurrent.Tag, nsMedia.Play)
-                        iPlayID = oPlay.PlayID
-                        iGameKey = oPlay.GameKey
+                        sPlayID = oPlay.PlayID
+                        sGameKey = oPlay.GameKey
                         sLeague = oPlay.League.LeagueName
 
                         '== New Play ==
-                        If (iPlayID <> iPrevPlayID) Or (iPlayID = iPrevPlayID And iGameKey <> iPrevGameKey) Then
+                        If (sPlayID <> sPrevPlayID) Or (sPlayID = sPrevPlayID And sGameKey <> sPrevGameKey) Then
 
-                            iPrevPlayID = iPlayID
-                            iPrevGameKey = iGameKey
+                            sPrevPlayID = sPlayID
+                            sPrevGameKey = sGameKey
                             oPlay2Add = New Play
                             oPlay2Add.League = sLeague
                             oPlay2Add.Gamekey = oPlay.GameKey
@@ -160,7 +160,7 @@ Partial Public Class frmPlayLists
                         ' This resets the grouping. A following Play item with the same PlayID as
                         ' the one before this clip then starts a new Play. Without it, that item
                         ' would be appended to this clip's collection.
-                        iPrevPlayID = ""
+                        sPrevPlayID = ""
                         oPlayVideoClip = CType(oListViewCurrent.Tag, nsMedia.VideoClip)
 
                         '== Set Initial Play Index ==
