@@ -60,10 +60,10 @@ Partial Public Class frmPlayLists
 
       ' Get the unique value
       Dim uniqueValue As String = ""
-      Dim uniqueValue2 As String = ""
-      Dim uniqueValue3 As String = ""
-      Dim uniqueValue4 As String = ""
-      Dim uniqueValue5 As String = ""
+      Dim selectedGameKey As String = ""
+      Dim selectedPlayID As String = ""
+      Dim clipGameKey As String = ""
+      Dim clipPlayID As String = ""
 
       ' Set unique value 
       If Not userAnnotation Is Nothing And userAnnotation.Value <> textBox.Text Then
@@ -98,8 +98,8 @@ Partial Public Class frmPlayLists
 
           If selectedMediaItem.GetType().ToString() = "JalnoTra.Play" Then
             Dim selectedPlay As JalnoTra.Play = CType(selectedMediaItem, JalnoTra.Play)
-            uniqueValue2 = selectedPlay.GameKey
-            uniqueValue3 = selectedPlay.PlayID
+            selectedGameKey = selectedPlay.GameKey
+            selectedPlayID = selectedPlay.PlayID
           ElseIf selectedMediaItem.GetType().ToString() = "JalnoTra.VideoClip" Then
             ' Extract game key and play id from "0000_00000_00_00_000.mp4"   => "0000" & "00000"
             Dim selectedVideoClip As JalnoTra.VideoClip = CType(selectedMediaItem, JalnoTra.VideoClip)
@@ -109,9 +109,9 @@ Partial Public Class frmPlayLists
             Dim splitClipNameArray As String() = System.IO.Path.GetFileName(selectedVideoClip.RelativePath).Split("_")
             If splitClipNameArray.Count = 5 AndAlso IsNumeric(splitClipNameArray(0)) AndAlso IsNumeric(splitClipNameArray(1)) Then
               Dim tmpInt As Integer = CInt(System.IO.Path.GetFileName(selectedVideoClip.RelativePath).Split("_")(0))
-              uniqueValue2 = tmpInt.ToString
+              selectedGameKey = tmpInt.ToString
               tmpInt = CInt(System.IO.Path.GetFileName(selectedVideoClip.RelativePath).Split("_")(1))
-              uniqueValue3 = tmpInt.ToString
+              selectedPlayID = tmpInt.ToString
             End If
           End If
 
@@ -128,7 +128,7 @@ Partial Public Class frmPlayLists
               If selectedItemMediaItem.GetType().ToString() = "JalnoTra.Play" Then
 
                 Dim selectedItemPlay As JalnoTra.Play = CType(selectedItemMediaItem, JalnoTra.Play)
-                If Not (uniqueValue2 = selectedItemPlay.GameKey And uniqueValue3 = selectedItemPlay.PlayID) Then
+                If Not (selectedGameKey = selectedItemPlay.GameKey And selectedPlayID = selectedItemPlay.PlayID) Then
                   Exit While
                 End If
 
@@ -166,14 +166,14 @@ Partial Public Class frmPlayLists
                 ' sides compare in the same zero-stripped form.
                 If tmpSplitClipNameArray.Count = 5 AndAlso IsNumeric(tmpSplitClipNameArray(0)) AndAlso IsNumeric(tmpSplitClipNameArray(1)) Then
                   Dim tmpInt As Integer = CInt(System.IO.Path.GetFileName(selectedItemVideoClip.RelativePath).Split("_")(0))
-                  uniqueValue4 = tmpInt.ToString
+                  clipGameKey = tmpInt.ToString
                   tmpInt = CInt(System.IO.Path.GetFileName(selectedItemVideoClip.RelativePath).Split("_")(1))
-                  uniqueValue5 = tmpInt.ToString
+                  clipPlayID = tmpInt.ToString
                 Else
                   Exit While
                 End If
 
-                If Not (uniqueValue2 = uniqueValue4 And uniqueValue3 = uniqueValue5) Then
+                If Not (selectedGameKey = clipGameKey And selectedPlayID = clipPlayID) Then
                   Exit While
                 End If
 
@@ -225,7 +225,7 @@ Partial Public Class frmPlayLists
               If prevSelectedItemMediaItem.GetType().ToString() = "JalnoTra.Play" Then
 
                 Dim prevSelectedItemPlay As JalnoTra.Play = CType(prevSelectedItemMediaItem, JalnoTra.Play)
-                If Not (uniqueValue2 = prevSelectedItemPlay.GameKey And uniqueValue3 = prevSelectedItemPlay.PlayID) Then
+                If Not (selectedGameKey = prevSelectedItemPlay.GameKey And selectedPlayID = prevSelectedItemPlay.PlayID) Then
                   Exit While
                 End If
 
@@ -262,15 +262,15 @@ Partial Public Class frmPlayLists
 
                 If tmpSplitClipNameArray.Count = 5 AndAlso IsNumeric(tmpSplitClipNameArray(0)) AndAlso IsNumeric(tmpSplitClipNameArray(1)) Then
                   Dim tmpInt As Integer = CInt(System.IO.Path.GetFileName(prevSelectedItemVideoClip.RelativePath).Split("_")(0))
-                  uniqueValue4 = tmpInt.ToString
+                  clipGameKey = tmpInt.ToString
                   tmpInt = CInt(System.IO.Path.GetFileName(prevSelectedItemVideoClip.RelativePath).Split("_")(1))
-                  uniqueValue5 = tmpInt.ToString
+                  clipPlayID = tmpInt.ToString
                 Else
                   Exit While
                 End If
 
                 ' check if game key & play id match - if not exit out of loop
-                If Not (uniqueValue2 = uniqueValue4 And uniqueValue3 = uniqueValue5) Then
+                If Not (selectedGameKey = clipGameKey And selectedPlayID = clipPlayID) Then
                   Exit While
                 End If
 
