@@ -222,7 +222,7 @@ Partial Public Class frmPlayLists
         Dim txtEdit As TextBox = DirectCast(sender, TextBox)
         Dim oLvitem As ListViewDataItem
         Dim upDn, dnUp As Boolean
-        Dim videoFn As String = ""
+        Dim clipGameKey As String = ""
         Dim clipPlayId As String = ""
         Try
 
@@ -284,12 +284,12 @@ Partial Public Class frmPlayLists
                                 ' play ID. "100_7_x_y_z.mp4" gives "100" and "7".
                                 If fileParts.Count = 5 AndAlso IsNumeric(fileParts(0)) AndAlso IsNumeric(fileParts(1)) Then
 
-                                    videoFn = System.IO.Path.GetFileName(nextPC.RelativePath).Split("_")(0)
+                                    clipGameKey = System.IO.Path.GetFileName(nextPC.RelativePath).Split("_")(0)
                                     clipPlayId = System.IO.Path.GetFileName(nextPC.RelativePath).Split("_")(1)
                                 Else
                                     Exit Do
                                 End If
-                                If oPlay.GameKey = videoFn And oPlay.PlayID = clipPlayId Then
+                                If oPlay.GameKey = clipGameKey And oPlay.PlayID = clipPlayId Then
                                     nextPC.Name = txtEdit.Text
                                     lvi.SubItems(4) = nextPC.Name
                                 Else
@@ -377,7 +377,7 @@ Partial Public Class frmPlayLists
         Dim oLvitem As ListViewDataItem
         Dim sNewDescription As String
         Dim upDn, dnUp As Boolean
-        Dim videoFn As String = ""
+        Dim clipGameKey As String = ""
         Dim clipPlayId As String = ""
         Try
 
@@ -430,13 +430,13 @@ Partial Public Class frmPlayLists
                                 Dim fileParts = fileName.Split("_"c)
                                 If fileParts.Count = 5 AndAlso IsNumeric(fileParts(0)) AndAlso IsNumeric(fileParts(1)) Then
 
-                                    videoFn = System.IO.Path.GetFileName(nextPC.RelativePath).Split("_")(0)
+                                    clipGameKey = System.IO.Path.GetFileName(nextPC.RelativePath).Split("_")(0)
                                     clipPlayId = System.IO.Path.GetFileName(nextPC.RelativePath).Split("_")(1)
                                 Else
                                     Exit Do
                                 End If
 
-                                If oPlay.GameKey = videoFn And oPlay.PlayID = clipPlayId Then
+                                If oPlay.GameKey = clipGameKey And oPlay.PlayID = clipPlayId Then
                                     nextPC.Description = sNewDescription
                                     lvi.SubItems(5) = nextPC.Description
                                 Else
