@@ -1,5 +1,5 @@
 #!/usr/bin/env bash
-# Builds CalmeTia (014) and starts it under Mono: the splash, then the main window frmMain.
+# Builds CalmeTia and starts it under Mono: the splash, then the main window frmMain.
 # Starts the HTTP, SQL Server and cloud-service stand-ins first when they are present (stubs/*/start.sh).
 # Arguments are passed on to CalmeTia.exe. Under Xvfb: xvfb-run -a bash CalmeTia/run.sh
 set -euo pipefail
