@@ -181,7 +181,7 @@ Partial Public Class frmExplore : Inherits VisionDialogFormBase : Implements ISu
                     If Not parentTreeNode Is Nothing Then
 
                         'search only in specified folder of specified base, skip to the other base folders
-                        If rtbViewExplore.ToggleState = 1 And Not parentTreeNode.Text.EndsWith("(" + vp.Path + ")", StringComparison.CurrentCultureIgnoreCase) Then
+                        If rtbViewExplore.ToggleState = Enumerations.ToggleState.On And Not parentTreeNode.Text.EndsWith("(" + vp.Path + ")", StringComparison.CurrentCultureIgnoreCase) Then
 
                             'skip this base folder since it is not the folder browsed to previously
                             Continue For
@@ -208,7 +208,7 @@ Partial Public Class frmExplore : Inherits VisionDialogFormBase : Implements ISu
 
                                 End If
 
-                                If Not folderNames.ContainsKey(folder.Name) Or rtbViewExplore.ToggleState = 1 Then
+                                If Not folderNames.ContainsKey(folder.Name) Or rtbViewExplore.ToggleState = Enumerations.ToggleState.On Then
 
                                     Try
 
@@ -237,11 +237,11 @@ Partial Public Class frmExplore : Inherits VisionDialogFormBase : Implements ISu
 
                                     If parentTreeNode Is Nothing Then
                                         'add to root of the treeview
-                                        If rtbViewExplore.ToggleState = 1 Then tvn.Text = folder.Name + "     (" + vp.Path + ")"
+                                        If rtbViewExplore.ToggleState = Enumerations.ToggleState.On Then tvn.Text = folder.Name + "     (" + vp.Path + ")"
                                         trvExplore.Nodes.Add(tvn)
                                     Else
                                         'add to existing node
-                                        If rtbViewExplore.ToggleState = 1 Then tvn.Text = folder.Name + "     (" + vp.Path + ")"
+                                        If rtbViewExplore.ToggleState = Enumerations.ToggleState.On Then tvn.Text = folder.Name + "     (" + vp.Path + ")"
                                         parentTreeNode.Nodes.Add(tvn)
                                     End If
 
@@ -784,7 +784,7 @@ Partial Public Class frmExplore : Inherits VisionDialogFormBase : Implements ISu
     Private Sub rtbView_ToolTipTextNeeded(sender As Object, e As Telerik.WinControls.ToolTipTextNeededEventArgs) Handles rtbViewExplore.ToolTipTextNeeded
 
         'set the tool tip based on the mode to return to when toggled
-        If rtbViewExplore.ToggleState = 1 Then e.ToolTipText = "Return to Simple View" Else e.ToolTipText = "Display Detailed View"
+        If rtbViewExplore.ToggleState = Enumerations.ToggleState.On Then e.ToolTipText = "Return to Simple View" Else e.ToolTipText = "Display Detailed View"
 
     End Sub
 
