@@ -258,7 +258,7 @@ Partial Public Class frmExplore : Inherits VisionDialogFormBase : Implements ISu
                                     ' reaches this line only in detailed view (ToggleState = 1).
                                     ' By then the node has already been added, and the Catch
                                     ' around this folder absorbs the exception, so the node stays.
-                                    folderNames.Add(folder.Name, CType(folder.Name, Object))
+                                    folderNames.Add(folder.Name, folder.Name)
 
                                 Else
 
@@ -380,7 +380,7 @@ Partial Public Class frmExplore : Inherits VisionDialogFormBase : Implements ISu
                             gLoadedXMLFileName = ""
                             gLoadedXMLFilePath = ""
 
-                            LoadPlays(CStr(arrXMLFiles(0)))
+                            LoadPlays(arrXMLFiles(0))
                             ' Exit Sub still runs the inner Finally and the outer Finally, so the
                             ' cursor is reset and the columns are resized.
                             Exit Sub
@@ -676,7 +676,7 @@ Partial Public Class frmExplore : Inherits VisionDialogFormBase : Implements ISu
         Try
 
             'determine the XML format version
-            sVersion = CStr(Strings.Right(sFileName, 7))
+            sVersion = Strings.Right(sFileName, 7)
 
             'clear prior results from plays listview and reset flag to start
             '   a new search
