@@ -178,7 +178,7 @@ Public Class frmTaggingShortcuts
 
             ' The row's Tag holds the playlist's MediaItemID, which OK writes as the MediaItemID
             ' attribute.
-            lviShortcut.Tag = CType(mTargetPlaylist, JalnoTra.MediaItem).MediaItemID
+            lviShortcut.Tag = mTargetPlaylist.MediaItemID
 
             mDirty = True
 
