@@ -27,7 +27,7 @@ Public Class FormPositions
                         formPosition.Height = Convert.ToInt32(formPositionNode.Attributes.GetNamedItem("height").Value)
                         ' Enum.Parse accepts either the name or the number, and the file holds the
                         ' number, e.g. Maximized is stored as "2".
-                        formPosition.WindowState = CType(System.Enum.Parse(GetType(FormWindowState), formPositionNode.Attributes.GetNamedItem("windowState").Value.ToString()), FormWindowState)
+                        formPosition.WindowState = CType(System.Enum.Parse(GetType(FormWindowState), formPositionNode.Attributes.GetNamedItem("windowState").Value), FormWindowState)
                         Dim splittersXmlNode = formPositionNode.SelectNodes("./Splitter")
                         If splittersXmlNode IsNot Nothing Then
                             ParseSplitterPositions(splittersXmlNode, formPosition)
