@@ -403,12 +403,12 @@ Module [Global]
 
                     ' videoBasePath and Connections stay in App.config; every other appsettings
                     ' entry moves to User.config. The XPath element names here are case-sensitive.
-                    If node.Name.ToString <> "videoBasePath" And node.Name.ToString <> "Connections" Then
+                    If node.Name <> "videoBasePath" And node.Name <> "Connections" Then
 
                         Try
                             ' An element without a value attribute throws here and is left in
                             ' App.config.
-                            InsertConfigValue(node.Name.ToString, node.Attributes.GetNamedItem("value").Value, "User.config")
+                            InsertConfigValue(node.Name, node.Attributes.GetNamedItem("value").Value, "User.config")
                             node.ParentNode.RemoveChild(node)
                         Catch ex As Exception
                             'Ignore error
