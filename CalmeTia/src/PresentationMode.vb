@@ -442,7 +442,7 @@ Public Class PresentationMode
                         mPresenterIPAddress = IPAddress.Parse(sMessageParts(2))
                         mPresenterUserName = sMessageParts(3)
                         mPresenterMachineName = sMessageParts(4)
-                        oUDPSocket.SendMessage("SYRITRAVideoAttendeeIPAddressConfirmed" & DELIMITER & sMessageParts(1) & DELIMITER & WindowsIdentity.GetCurrent().Name & DELIMITER & Dns.GetHostName() & DELIMITER & Application.ProductVersion.ToString(), ATTENDEE_PORTNUMBER, mPresenterIPAddress)
+                        oUDPSocket.SendMessage("SYRITRAVideoAttendeeIPAddressConfirmed" & DELIMITER & sMessageParts(1) & DELIMITER & WindowsIdentity.GetCurrent().Name & DELIMITER & Dns.GetHostName() & DELIMITER & Application.ProductVersion, ATTENDEE_PORTNUMBER, mPresenterIPAddress)
                         mIsAttendee = True
                         RaiseEvent enteredAttendee()
                         RaiseEvent eClearTelestration()
