@@ -56,49 +56,49 @@ Public Class VisionDialogFormBase
     ''' </summary>
     Private ReadOnly Property ResizeTop() As Rectangle
         Get
-            Return New Rectangle(0, 0, Me.ClientSize.Width, 3)
+            Return New Rectangle(0, 0, Me.ClientSize.Width, PseudoBorderWidth)
         End Get
     End Property
 
     Private ReadOnly Property ResizeLeft() As Rectangle
         Get
-            Return New Rectangle(0, 0, 3, Me.ClientSize.Height)
+            Return New Rectangle(0, 0, PseudoBorderWidth, Me.ClientSize.Height)
         End Get
     End Property
 
     Private ReadOnly Property ResizeBottom() As Rectangle
         Get
-            Return New Rectangle(0, Me.ClientSize.Height - 3, Me.ClientSize.Width, 3)
+            Return New Rectangle(0, Me.ClientSize.Height - PseudoBorderWidth, Me.ClientSize.Width, PseudoBorderWidth)
         End Get
     End Property
 
     Private ReadOnly Property ResizeRight() As Rectangle
         Get
-            Return New Rectangle(Me.ClientSize.Width - 3, 0, 3, Me.ClientSize.Height)
+            Return New Rectangle(Me.ClientSize.Width - PseudoBorderWidth, 0, PseudoBorderWidth, Me.ClientSize.Height)
         End Get
     End Property
 
     Private ReadOnly Property ResizeTopLeft() As Rectangle
         Get
-            Return New Rectangle(0, 0, 3, 3)
+            Return New Rectangle(0, 0, PseudoBorderWidth, PseudoBorderWidth)
         End Get
     End Property
 
     Private ReadOnly Property ResizeTopRight() As Rectangle
         Get
-            Return New Rectangle(Me.ClientSize.Width - 3, 0, 3, 3)
+            Return New Rectangle(Me.ClientSize.Width - PseudoBorderWidth, 0, PseudoBorderWidth, PseudoBorderWidth)
         End Get
     End Property
 
     Private ReadOnly Property ResizeBottomLeft() As Rectangle
         Get
-            Return New Rectangle(0, Me.ClientSize.Height - 3, 3, 3)
+            Return New Rectangle(0, Me.ClientSize.Height - PseudoBorderWidth, PseudoBorderWidth, PseudoBorderWidth)
         End Get
     End Property
 
     Private ReadOnly Property ResizeBottomRight() As Rectangle
         Get
-            Return New Rectangle(Me.ClientSize.Width - 3, Me.ClientSize.Height - 3, 3, 3)
+            Return New Rectangle(Me.ClientSize.Width - PseudoBorderWidth, Me.ClientSize.Height - PseudoBorderWidth, PseudoBorderWidth, PseudoBorderWidth)
         End Get
     End Property
 
