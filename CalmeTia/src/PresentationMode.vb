@@ -518,7 +518,7 @@ Public Class PresentationMode
 
     Private Sub mUDPClientOrdering_MessageReceived(ByVal Message As String, ByVal PortNumber As Long, ByVal IPAddress As System.Net.IPAddress) Handles oUDPSocket.MessageReceived
         Dim sMessageParts() As String = Split(Message, Chr(184))
-        If PortNumber = 49900 Then
+        If PortNumber = PRESENTER_PORTNUMBER Then
             If sMessageParts(1) = "SYRITRAVideoControl" Then
                 ProcessMessage(sMessageParts)
             End If
