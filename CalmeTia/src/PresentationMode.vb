@@ -171,7 +171,7 @@ Public Class PresentationMode
 
     Friend Event MessageReceived(ByRef Message As String)
 
-    Private fc As Long
+    Private mMessageNumber As Long
 
 
     Friend Sub Play(ByVal Rate As Double)
@@ -333,9 +333,9 @@ Public Class PresentationMode
     End Function
 
     Private Sub SendMessageToAttendees(ByVal Message As String)
-        fc += 1
+        mMessageNumber += 1
         Dim oAttendee As PresentationAttendee
-        Dim sMessage As String = Format(fc, "00000000") & DELIMITER & "SYRITRAVideoControl" & DELIMITER & Message
+        Dim sMessage As String = Format(mMessageNumber, "00000000") & DELIMITER & "SYRITRAVideoControl" & DELIMITER & Message
         RaiseEvent MessageReceived(sMessage)
         For Each oAttendee In mPresentationAttendees
             oUDPSocket.SendMessage(sMessage, PRESENTER_PORTNUMBER, oAttendee.IPAddress)
