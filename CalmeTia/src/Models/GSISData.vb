@@ -50,7 +50,7 @@ Namespace Models
                 Dim bError As Boolean
                 Dim arrPlays As New ArrayList
                 If arrPlayItems.Count > 0 Then
-                    Dim Playstemp As Play = Nothing
+                    Dim oFirstPlay As Play = Nothing
                     Dim index As Integer = 0
                     While index < arrPlayItems.Count
                         For i As Integer = index To arrPlayItems.Count - 1
@@ -65,8 +65,8 @@ Namespace Models
                                     Continue For
                                 End If
                             End If
-                            If Playstemp Is Nothing Then
-                                Playstemp = olvwitemtemp.Tag
+                            If oFirstPlay Is Nothing Then
+                                oFirstPlay = olvwitemtemp.Tag
                             End If
                             sGamekeys = sGamekeys + CType(olvwitemtemp.Tag, Play).Gamekey.ToString & ","
                             sPlayIds = sPlayIds & CType(olvwitemtemp.Tag, Play).PlayId.ToString & ","
@@ -79,7 +79,7 @@ Namespace Models
                             ' Drops the trailing comma left by the loop above.
                             sGamekeys = Microsoft.VisualBasic.Left(sGamekeys, sGamekeys.Length - 1)
                             sPlayIds = Microsoft.VisualBasic.Left(sPlayIds, sPlayIds.Length - 1)
-                            bFetched = GetPlayGSISDataMultiplegames(arrPlays, Playstemp.League, sGamekeys, sPlayIds, _
+                            bFetched = GetPlayGSISDataMultiplegames(arrPlays, oFirstPlay.League, sGamekeys, sPlayIds, _
                                                                     bError, bGetPlayDescription)
                         End If
                         ' Returning here still runs Finally, so bWorking is cleared and
@@ -120,7 +120,7 @@ Namespace Models
                         sGamekeys = ""
                         sPlayIds = ""
                         arrPlays.Clear()
-                        Playstemp = Nothing
+                        oFirstPlay = Nothing
                     End While
                 End If
             Catch ex As Exception
@@ -151,20 +151,20 @@ Namespace Models
                 Dim sPlayIds As String = ""
                 Dim bError As Boolean
                 Dim arrPlays As New ArrayList
-                Dim sbFetched As String = ""
+                Dim sLeague As String = ""
                 If plays.Count > 0 Then
                     Dim index As Integer = 0
 
-                    For Each olvwitemtemp As Play In plays
+                    For Each oPlay As Play In plays
 
                         If index > 0 AndAlso index Mod 150 = 0 Then
                             sGamekeys = Microsoft.VisualBasic.Left(sGamekeys, sGamekeys.Length - 1)
                             sPlayIds = Microsoft.VisualBasic.Left(sPlayIds, sPlayIds.Length - 1)
                             ' The league comes from the play that opens this batch. The next
-                            ' batch's league is kept in sbFetched for the final batch.
+                            ' batch's league is kept in sLeague for the final batch.
                             bFetched = GetPlayGSISDataMultiplegames(arrPlays, CType(arrPlays(0), Play).League, sGamekeys, sPlayIds, _
                                                                     bError, bGetPlayDescription)
-                            sbFetched = olvwitemtemp.League
+                            sLeague = oPlay.League
                             If bError Then
                                 bAbort = False
                                 bWorking = False
@@ -183,9 +183,9 @@ Namespace Models
                             sPlayIds = ""
                             arrPlays.Clear()
                         End If
-                        sGamekeys += olvwitemtemp.Gamekey.ToString & ","
-                        sPlayIds += olvwitemtemp.PlayId.ToString & ","
-                        arrPlays.Add(olvwitemtemp)
+                        sGamekeys += oPlay.Gamekey.ToString & ","
+                        sPlayIds += oPlay.PlayId.ToString & ","
+                        arrPlays.Add(oPlay)
                         index += 1
                     Next
 
@@ -195,14 +195,14 @@ Namespace Models
                         sPlayIds = Microsoft.VisualBasic.Left(sPlayIds, sPlayIds.Length - 1)
                         ' If no full batch was sent, the last non-empty League in plays is used,
                         ' because the loop does not stop at the first match.
-                        If sbFetched = "" Then
-                            For Each olvwitemtemp As Play In plays
-                                If olvwitemtemp.League <> "" Then
-                                    sbFetched = olvwitemtemp.League
+                        If sLeague = "" Then
+                            For Each oPlay As Play In plays
+                                If oPlay.League <> "" Then
+                                    sLeague = oPlay.League
                                 End If
                             Next
                         End If
-                        bFetched = GetPlayGSISDataMultiplegames(arrPlays, sbFetched, sGamekeys, sPlayIds, _
+                        bFetched = GetPlayGSISDataMultiplegames(arrPlays, sLeague, sGamekeys, sPlayIds, _
                                                                bError, bGetPlayDescription)
                         If bError Then
                             bAbort = False
