@@ -775,29 +775,29 @@ Module [Global]
     ''' gInterfaceDevices, first copying the embedded defaults there when missing or older.
     ''' </summary>
     Friend Sub LoadActionsInterfaceDevices()
-        Dim xmlDocGet As New Xml.XmlDocument
-        Dim xmlDoc_ As New Xml.XmlDocument
+        Dim defaultXmlDoc As New Xml.XmlDocument
+        Dim userXmlDoc As New Xml.XmlDocument
         Dim oXmlNode As Xml.XmlNode = Nothing
-        Dim xmlNode_ As Xml.XmlNode = Nothing
-        Dim xmlNode__ As Xml.XmlNode = Nothing
+        Dim buttonNode As Xml.XmlNode = Nothing
+        Dim behaviorNode As Xml.XmlNode = Nothing
         Dim dblCurVersion As Double
         Dim oXmlNodeList As Xml.XmlNodeList
         Dim streamD As System.IO.Stream = Nothing
         Dim oStreamReader As IO.StreamReader = Nothing
 
         ' No resolver, so DTDs or external entities in these files are never fetched.
-        xmlDocGet.XmlResolver = Nothing
-        xmlDoc_.XmlResolver = Nothing
+        defaultXmlDoc.XmlResolver = Nothing
+        userXmlDoc.XmlResolver = Nothing
 
         Try
             ' The manifest resource name must match the namespace plus file name, or Nothing is
             ' returned and the reader throws into the Catch below.
             streamD = Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("CalmeTia.Actions.xml")
             oStreamReader = New IO.StreamReader(streamD)
-            xmlDocGet.LoadXml(oStreamReader.ReadToEnd)
+            defaultXmlDoc.LoadXml(oStreamReader.ReadToEnd)
             oStreamReader.Close()
 
-            oXmlNodeList = xmlDocGet.ChildNodes
+            oXmlNodeList = defaultXmlDoc.ChildNodes
             For Each oXmlNode In oXmlNodeList
                 If (UCase(oXmlNode.Name) = "ACTIONS") Then Exit For
             Next
@@ -812,31 +812,31 @@ Module [Global]
             ' The parent of UserAppDataPath drops the version folder, so one copy of the file is
             ' shared by every application version.
             If (Not System.IO.File.Exists(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & "Actions.xml")) Then
-                xmlDocGet.Save(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & "Actions.xml")
+                defaultXmlDoc.Save(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & "Actions.xml")
             Else
                 streamD = New IO.FileStream(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & "Actions.xml", IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
                 oStreamReader = New IO.StreamReader(streamD)
-                xmlDoc_.LoadXml(oStreamReader.ReadToEnd)
+                userXmlDoc.LoadXml(oStreamReader.ReadToEnd)
                 oStreamReader.Close()
 
-                oXmlNodeList = xmlDoc_.ChildNodes
+                oXmlNodeList = userXmlDoc.ChildNodes
                 For Each oXmlNode In oXmlNodeList
                     If (UCase(oXmlNode.Name) = "ACTIONS") Then Exit For
                 Next
 
                 oXmlNode = oXmlNode.ChildNodes(0)
                 If (UCase(oXmlNode.Name) = "VERSION") Then
-                    Dim dblVersionDoc_ As Double = CDbl(oXmlNode.Attributes.GetNamedItem("Value").Value)
+                    Dim dblUserVersion As Double = CDbl(oXmlNode.Attributes.GetNamedItem("Value").Value)
                     ' The user's copy is replaced by the embedded default only when the embedded
                     ' version is strictly higher. Edits in the user's copy are lost on such an
                     ' upgrade.
-                    If (dblCurVersion > dblVersionDoc_) Then
-                        xmlDocGet.Save(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & "Actions.xml")
+                    If (dblCurVersion > dblUserVersion) Then
+                        defaultXmlDoc.Save(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & "Actions.xml")
                     End If
                 Else
                     ' A user file without a leading version element is always overwritten with the
                     ' default.
-                    xmlDocGet.Save(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & "Actions.xml")
+                    defaultXmlDoc.Save(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & "Actions.xml")
                 End If
             End If
 
@@ -845,10 +845,10 @@ Module [Global]
             ' gets loaded.
             streamD = New IO.FileStream(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & "Actions.xml", IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
             oStreamReader = New IO.StreamReader(streamD)
-            xmlDoc_.LoadXml(oStreamReader.ReadToEnd)
+            userXmlDoc.LoadXml(oStreamReader.ReadToEnd)
             oStreamReader.Close()
 
-            oXmlNodeList = xmlDoc_.ChildNodes
+            oXmlNodeList = userXmlDoc.ChildNodes
             For Each oXmlNode In oXmlNodeList
                 If (UCase(oXmlNode.Name) = "ACTIONS") Then Exit For
             Next
@@ -867,10 +867,10 @@ Module [Global]
             'Get Interface Device configurations from xml file
             streamD = Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("CalmeTia.InterfaceDevices.xml")
             oStreamReader = New IO.StreamReader(streamD)
-            xmlDocGet.LoadXml(oStreamReader.ReadToEnd)
+            defaultXmlDoc.LoadXml(oStreamReader.ReadToEnd)
             oStreamReader.Close()
 
-            oXmlNodeList = xmlDocGet.ChildNodes
+            oXmlNodeList = defaultXmlDoc.ChildNodes
             For Each oXmlNode In oXmlNodeList
                 If (UCase(oXmlNode.Name) = "ACTIONS") Then Exit For
             Next
@@ -881,36 +881,36 @@ Module [Global]
             End If
 
             If (Not System.IO.File.Exists(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & "InterfaceDevices.xml")) Then
-                xmlDocGet.Save(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & "InterfaceDevices.xml")
+                defaultXmlDoc.Save(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & "InterfaceDevices.xml")
             Else
                 streamD = New IO.FileStream(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & "InterfaceDevices.xml", IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
                 oStreamReader = New IO.StreamReader(streamD)
-                xmlDoc_.LoadXml(oStreamReader.ReadToEnd)
+                userXmlDoc.LoadXml(oStreamReader.ReadToEnd)
                 oStreamReader.Close()
 
-                oXmlNodeList = xmlDoc_.ChildNodes
+                oXmlNodeList = userXmlDoc.ChildNodes
                 For Each oXmlNode In oXmlNodeList
                     If (UCase(oXmlNode.Name) = "ACTIONS") Then Exit For
                 Next
 
                 oXmlNode = oXmlNode.ChildNodes(0)
                 If (UCase(oXmlNode.Name) = "VERSION") Then
-                    Dim dblVersionDoc_ As Double = CDbl(oXmlNode.Attributes.GetNamedItem("Value").Value)
-                    If (dblCurVersion > dblVersionDoc_) Then
-                        xmlDocGet.Save(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & "InterfaceDevices.xml")
+                    Dim dblUserVersion As Double = CDbl(oXmlNode.Attributes.GetNamedItem("Value").Value)
+                    If (dblCurVersion > dblUserVersion) Then
+                        defaultXmlDoc.Save(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & "InterfaceDevices.xml")
                     End If
                 Else
-                    xmlDocGet.Save(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & "InterfaceDevices.xml")
+                    defaultXmlDoc.Save(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & "InterfaceDevices.xml")
                 End If
             End If
 
 
             streamD = New IO.FileStream(Application.UserAppDataPath.Substring(0, Application.UserAppDataPath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & "InterfaceDevices.xml", IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
             oStreamReader = New IO.StreamReader(streamD)
-            xmlDoc_.LoadXml(oStreamReader.ReadToEnd)
+            userXmlDoc.LoadXml(oStreamReader.ReadToEnd)
             oStreamReader.Close()
 
-            oXmlNodeList = xmlDoc_.ChildNodes
+            oXmlNodeList = userXmlDoc.ChildNodes
             For Each oXmlNode In oXmlNodeList
                 If (UCase(oXmlNode.Name) = "INTERFACEDEVICES") Then Exit For
             Next
@@ -919,12 +919,12 @@ Module [Global]
             For Each oXmlNode In oXmlNodeList
                 If (UCase(oXmlNode.Name) = "INTERFACEDEVICE") Then
                     Dim iDevice As New InterfaceDevice(oXmlNode.Attributes.GetNamedItem("Name").Value)
-                    For Each xmlNode_ In oXmlNode.ChildNodes
-                        If (UCase(xmlNode_.Name) = "BUTTON") Then
-                            Dim iButton As New InterfaceDevice.Button(xmlNode_.Attributes.GetNamedItem("Name").Value, CBool(xmlNode_.Attributes.GetNamedItem("Visible").Value), CSng(xmlNode_.Attributes.GetNamedItem("PositionX").Value), CSng(xmlNode_.Attributes.GetNamedItem("PositionY").Value), xmlNode_.Attributes.GetNamedItem("TextLine1").Value, xmlNode_.Attributes.GetNamedItem("TextLine2").Value)
-                            For Each xmlNode__ In xmlNode_.ChildNodes
+                    For Each buttonNode In oXmlNode.ChildNodes
+                        If (UCase(buttonNode.Name) = "BUTTON") Then
+                            Dim iButton As New InterfaceDevice.Button(buttonNode.Attributes.GetNamedItem("Name").Value, CBool(buttonNode.Attributes.GetNamedItem("Visible").Value), CSng(buttonNode.Attributes.GetNamedItem("PositionX").Value), CSng(buttonNode.Attributes.GetNamedItem("PositionY").Value), buttonNode.Attributes.GetNamedItem("TextLine1").Value, buttonNode.Attributes.GetNamedItem("TextLine2").Value)
+                            For Each behaviorNode In buttonNode.ChildNodes
                                 ' An empty CurPlayRate is stored as Double.NaN rather than parsed.
-                                Dim iBehavior As New InterfaceDevice.Behavior(xmlNode__.Attributes.GetNamedItem("BtnEvent").Value, IIf(xmlNode__.Attributes.GetNamedItem("CurPlayRate").Value = "", Double.NaN, xmlNode__.Attributes.GetNamedItem("CurPlayRate").Value), gGetAction(xmlNode__.Attributes.GetNamedItem("Action").Value))
+                                Dim iBehavior As New InterfaceDevice.Behavior(behaviorNode.Attributes.GetNamedItem("BtnEvent").Value, IIf(behaviorNode.Attributes.GetNamedItem("CurPlayRate").Value = "", Double.NaN, behaviorNode.Attributes.GetNamedItem("CurPlayRate").Value), gGetAction(behaviorNode.Attributes.GetNamedItem("Action").Value))
                                 iButton.mBehaviors.Add(iBehavior)
                             Next
                             iDevice.mButtons.Add(iButton)
