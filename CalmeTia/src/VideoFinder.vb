@@ -55,8 +55,7 @@ Friend Class VideoFinder
             End While
             'set flag indicating notifier thread is running
             working = True
-            Dim RC As Integer = plays.Count
-            If RC > 0 Then
+            If plays.Count > 0 Then
                 For Each play As Play In plays
                     If abortFindVideo Then
                         RaiseEvent FindVideoCompleted(Me, New FindVideoCompletedEventArgs(play, plays.IndexOf(play), True))
@@ -149,8 +148,7 @@ Friend Class VideoFinder
             notifier.Notify(Me, CalmeTia.Models.MessageType.ProgressHeader, "Finding video...")
             notifier.Notify(Me, CalmeTia.Models.MessageType.ProgressValue, 0)
             notifier.Notify(Me, CalmeTia.Models.MessageType.ProgressMaximum, plays.Count)
-            Dim RC As Integer = plays.Count
-            If RC > 0 Then
+            If plays.Count > 0 Then
                 Dim i As Integer = 0
                 For Each play As Play In plays
                     If abortFindVideo Then
