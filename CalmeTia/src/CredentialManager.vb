@@ -51,9 +51,7 @@ Public Class CredentialManager
                                                       DataProtectionScope.CurrentUser)
         Dim sData As String = System.Text.Encoding.UTF8.GetString(bData, 0, bData.Length)
 
-        Dim userData As String() = sData.Split("•"c)
-
-        Return userData
+        Return sData.Split("•"c)
     End Function
 
     Private Shared Function ReadCredentialFromFile() As Byte()
