@@ -39,7 +39,7 @@ Public Class frmPressShortcut
             Return
         End If
 
-        If e.KeyChar = Chr(32) Then Return ' don't even bother for the spacebar (otherwise the form would close, not desired)
+        If e.KeyChar = Chr(Keys.Space) Then Return ' don't even bother for the spacebar (otherwise the form would close, not desired)
 
         Try
             vFound = False
