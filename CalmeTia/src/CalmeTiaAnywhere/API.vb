@@ -44,7 +44,7 @@ Public Class API
     End Function
 
     Public Shared Function GetGames(league As String, season As String, clubId As Integer) As List(Of Game)
-        Dim clubs As List(Of Game) = Nothing
+        Dim games As List(Of Game) = Nothing
         Dim httpClientHandler = New HttpClientHandler()
         httpClientHandler.UseDefaultCredentials = True
         Using httpClient As HttpClient = New HttpClient(httpClientHandler)
@@ -56,10 +56,10 @@ Public Class API
             If response.IsSuccessStatusCode Then
                 Dim readStreamTask = response.Content.ReadAsStreamAsync()
                 readStreamTask.Wait()
-                clubs = ConvertXMLStringToObject(Of Game)(readStreamTask.Result)
+                games = ConvertXMLStringToObject(Of Game)(readStreamTask.Result)
             End If
         End Using
-        Return clubs
+        Return games
     End Function
 
     Friend Shared Function GetGameRoster(league As String, gamekey As String, playId As String) As List(Of GameRoster)
