@@ -49,12 +49,12 @@ Public Class MediaOrganizerServiceClientFactory
 
         'THIS IS AN ACTUAL REQUEST
         'Try to login up to 3 times; errors are only reported on the last attempt
-        Dim doit As Boolean = False
-        ' Attempts 1 and 2 pass doit = False, so their failures are silent and re-prompt for
-        ' credentials. After the second failure doit becomes True, so a third failure throws the
+        Dim throwException As Boolean = False
+        ' Attempts 1 and 2 pass throwException = False, so their failures are silent and re-prompt for
+        ' credentials. After the second failure throwException becomes True, so a third failure throws the
         ' detailed error. A successful attempt leaves the loop with the opened client.
         For i = 0 To 2
-            If TryLogin(client, doit) Then Exit For
+            If TryLogin(client, throwException) Then Exit For
 
             'Replace the client
             client.Abort()
@@ -67,7 +67,7 @@ Public Class MediaOrganizerServiceClientFactory
 
             AskForUserCredentials(credentials)
 
-            If i = 1 Then doit = True
+            If i = 1 Then throwException = True
         Next
 
         gCloudusername = client.ClientCredentials.UserName.UserName
