@@ -460,22 +460,22 @@ Public Class frmPreferences
     Private Sub SaveVideoPaths()
         'iterate through all the media paths and save them to the file to persist
         Try
-            Dim mypath As String = ""
+            Dim sVideoPaths As String = ""
             For Each vp As VideoPath In gArrVideoBasePath
                 If vp.State = VideoPathState.Connected OrElse vp.State = VideoPathState.Offline Then
                     ' Each path is saved as "path|flag", joined by commas. Connected or Offline
                     ' gives 1, and any other state gives 0. For example, C:\A Connected and D:\B
                     ' in another state give "C:\A|1,D:\B|0". A path containing "|" or "," would
                     ' break this format.
-                    mypath &= vp.Path & "|1,"
+                    sVideoPaths &= vp.Path & "|1,"
                 Else
-                    mypath &= vp.Path & "|0,"
+                    sVideoPaths &= vp.Path & "|0,"
                 End If
             Next
             ' This drops the trailing comma. An empty list writes an empty string.
-            If Not mypath = "" Then mypath = Strings.Left(mypath, mypath.Length - 1)
+            If Not sVideoPaths = "" Then sVideoPaths = Strings.Left(sVideoPaths, sVideoPaths.Length - 1)
             ' Video paths go to App.config, not to User.config like the other settings.
-            InsertConfigValue("videoBasePath", mypath, "App.config", "")
+            InsertConfigValue("videoBasePath", sVideoPaths, "App.config", "")
 
         Catch ex As Exception
             ' This has its own Catch, so a failure here shows a message while btnOK_Click goes on
