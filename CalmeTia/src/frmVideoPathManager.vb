@@ -90,8 +90,8 @@ Public Class frmVideoPathManager
             For Each item As ListViewDataItem In lstVideoPaths.Items
 
                 Dim _path As String = item(1)
-                ' The state is stored as the raw enum value 0 when checked and 2 otherwise.
-                Dim _enabled As VideoPathState = If(item.CheckState = ToggleState.On, 0, 2)
+                ' The state is Connected when checked and Disabled otherwise.
+                Dim _enabled As VideoPathState = If(item.CheckState = ToggleState.On, VideoPathState.Connected, VideoPathState.Disabled)
                 Dim _videoPath = New VideoPath(_path, _enabled)
 
                 ' Only the first row matching the cloud folder is flagged as the cloud download
