@@ -91,8 +91,8 @@ Public Class frmVideoPathManager
 
                 Dim _path As String = item(1)
                 ' The state is Connected when checked and Disabled otherwise.
-                Dim _enabled As VideoPathState = If(item.CheckState = ToggleState.On, VideoPathState.Connected, VideoPathState.Disabled)
-                Dim _videoPath = New VideoPath(_path, _enabled)
+                Dim _state As VideoPathState = If(item.CheckState = ToggleState.On, VideoPathState.Connected, VideoPathState.Disabled)
+                Dim _videoPath = New VideoPath(_path, _state)
 
                 ' Only the first row matching the cloud folder is flagged as the cloud download
                 ' path, and later duplicates are not.
