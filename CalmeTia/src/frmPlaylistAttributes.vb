@@ -268,11 +268,11 @@ Public Class frmPlaylistAttributes
             End If
 
             'Now remove all selected annotations from available annotations
-            For Each id As TextValuePair In selectedAnnotations.Items
+            For Each selectedPair As TextValuePair In selectedAnnotations.Items
                 ' Exit For right after Remove stops the enumeration of the collection just
                 ' changed.
                 For Each item As TextValuePair In availableAnnotations.Items
-                    If item.mText = id.mText Then
+                    If item.mText = selectedPair.mText Then
                         availableAnnotations.Items.Remove(item)
                         Exit For
                     End If
