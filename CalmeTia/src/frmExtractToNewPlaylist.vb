@@ -131,10 +131,10 @@ Public Class frmExtractToNewPlaylist
             Application.DoEvents()
 
             If Not gFrmAddToPlaylist.mTargetNode Is Nothing Then
-                ' This local shadows the field. The field is only assigned after the Recycle Bin
-                ' check passes, so a rejected choice leaves the earlier target in place.
-                Dim mMPLTarget As MediaPlayList = CType(gFrmAddToPlaylist.mTargetNode.Tag, MediaPlayList)
-                If mMPLTarget.Name = "Recycle Bin" And mMPLTarget.IsSystemPlaylist = True Then
+                ' mMPLTarget is only assigned after the Recycle Bin check passes, so a rejected
+                ' choice leaves the earlier target in place.
+                Dim oSelectedPlaylist As MediaPlayList = CType(gFrmAddToPlaylist.mTargetNode.Tag, MediaPlayList)
+                If oSelectedPlaylist.Name = "Recycle Bin" And oSelectedPlaylist.IsSystemPlaylist = True Then
                     RadMessageBox.Show("Extracted Video Clips can't be added to the 'Recycle Bin' playlist.", gAppName, MessageBoxButtons.OK, Telerik.WinControls.RadMessageIcon.Exclamation)
                     Exit Sub
                 End If
