@@ -177,23 +177,23 @@ Partial Public Class Form1
             Else
                 ' Either shoulder button sets the modifier flag read by the stick handler and
                 ' starts 0.3x play. Releasing either one stills the video.
-                If e.button = 256 Or e.button = 512 Then 'LB or RB
+                If e.button = Global.LorleNia.XBox360Button.LEFT_SHOULDER Or e.button = Global.LorleNia.XBox360Button.RIGHT_SHOULDER Then
                     bXBOX360LeftShoulderDown = True
 
                     panCommand.Text = "Command: Slow-Mo"
                     VideoPlay(0.3)
-                ElseIf e.button = 16384 Then
+                ElseIf e.button = Global.LorleNia.XBox360Button.X Then
                     'Full screen
                     If gAppState <> eAppState.Telestration And gAppState <> eAppState.TrainingVideo Or gDemoMode = True Then
                         panCommand.Text = "Command: Full Screen"
                         VideoFull()
                     End If
-                ElseIf e.button = 8192 Then
+                ElseIf e.button = Global.LorleNia.XBox360Button.B Then
                     'Tag play
                     panCommand.Text = "Command: Tag Play"
                     TagCurrentPlay()
-                ElseIf e.button = 4096 Then
-                    ' Button 4096 returns focus from the notes box to the play list. With focus
+                ElseIf e.button = Global.LorleNia.XBox360Button.A Then
+                    ' Button A returns focus from the notes box to the play list. With focus
                     ' elsewhere it sends Enter to the focused control.
                     If txtNotes.Focused = True Then
                         lvwPlays.Focus()
@@ -248,7 +248,7 @@ Partial Public Class Form1
             Else
                 ' Releasing a shoulder button clears the modifier and stills the video, ending the
                 ' slow-mo started on press.
-                If e.button = 256 Or e.button = 512 Then
+                If e.button = Global.LorleNia.XBox360Button.LEFT_SHOULDER Or e.button = Global.LorleNia.XBox360Button.RIGHT_SHOULDER Then
                     bXBOX360LeftShoulderDown = False
 
                     panCommand.Text = "Command: Pause"
