@@ -103,7 +103,7 @@ Public Class SearchWorker
     ' Method to cancel the thread
     ' that can take access as an event...
     ' *******
-    Friend Sub CancelQuery(ByVal sener As Object, ByVal e As EventArgs)
+    Friend Sub CancelQuery(ByVal sender As Object, ByVal e As EventArgs)
         ' This overload matches EventHandler, so it can be wired to a Click or similar event.
         CancelQuery()
     End Sub
@@ -112,7 +112,7 @@ Public Class SearchWorker
     ' Method to cancel the thread
     ' that can take access as an event...
     ' *******
-    Friend Sub CancelQuery(ByVal sener As Object, ByVal e As FormClosedEventArgs)
+    Friend Sub CancelQuery(ByVal sender As Object, ByVal e As FormClosedEventArgs)
         ' This overload matches FormClosedEventHandler, so closing a form can stop the wait.
         CancelQuery()
     End Sub
