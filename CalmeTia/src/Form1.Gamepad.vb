@@ -178,7 +178,7 @@ Partial Public Class Form1
                 ' Either shoulder button sets the modifier flag read by the stick handler and
                 ' starts 0.3x play. Releasing either one stills the video.
                 If e.button = Global.LorleNia.XBox360Button.LEFT_SHOULDER Or e.button = Global.LorleNia.XBox360Button.RIGHT_SHOULDER Then
-                    bXBOX360LeftShoulderDown = True
+                    bXBOX360ShoulderDown = True
 
                     panCommand.Text = "Command: Slow-Mo"
                     VideoPlay(0.3)
@@ -249,7 +249,7 @@ Partial Public Class Form1
                 ' Releasing a shoulder button clears the modifier and stills the video, ending the
                 ' slow-mo started on press.
                 If e.button = Global.LorleNia.XBox360Button.LEFT_SHOULDER Or e.button = Global.LorleNia.XBox360Button.RIGHT_SHOULDER Then
-                    bXBOX360LeftShoulderDown = False
+                    bXBOX360ShoulderDown = False
 
                     panCommand.Text = "Command: Pause"
 
@@ -296,7 +296,7 @@ Partial Public Class Form1
 
                         panCommand.Text = "Command: Next Clip"
                     ElseIf e.x = -32768 Then 'Max
-                        If bXBOX360LeftShoulderDown = True Then
+                        If bXBOX360ShoulderDown = True Then
                             ' Each rate check skips VideoPlay when curPlayRate already holds the
                             ' target rate, so repeated stick events at one deflection don't call
                             ' it again.
@@ -313,7 +313,7 @@ Partial Public Class Form1
                         End If
                     ElseIf e.x < -20000 Then
                         'Rev 2x
-                        If bXBOX360LeftShoulderDown = False Then
+                        If bXBOX360ShoulderDown = False Then
                             panCommand.Text = "Command: Rev 2x"
 
                             If curPlayRate <> -2 Then
@@ -329,13 +329,13 @@ Partial Public Class Form1
                         End If
                     ElseIf e.x < 0 Then
                         'Reverse
-                        If bXBOX360LeftShoulderDown = False Then
+                        If bXBOX360ShoulderDown = False Then
                             panCommand.Text = "Command: Rev"
 
                             If curPlayRate <> -1 Then VideoPlay(-1)
                         End If
                     ElseIf e.x = 32767 Then 'Max
-                        If bXBOX360LeftShoulderDown = True Then
+                        If bXBOX360ShoulderDown = True Then
                             If curPlayRate <> 0.3 Then
                                 'Slow-Mo
                                 panCommand.Text = "Command: Slow-Mo"
@@ -349,7 +349,7 @@ Partial Public Class Form1
                         End If
                     ElseIf e.x > 20000 Then
                         'FF 2x
-                        If bXBOX360LeftShoulderDown = False Then
+                        If bXBOX360ShoulderDown = False Then
                             panCommand.Text = "Command: FF 2x"
 
                             If curPlayRate <> 2 Then VideoPlay(2)
@@ -363,7 +363,7 @@ Partial Public Class Form1
                         End If
                     Else
                         'Forward
-                        If bXBOX360LeftShoulderDown = False Then
+                        If bXBOX360ShoulderDown = False Then
                             panCommand.Text = "Command: "
 
                             If curPlayRate <> 1 Then VideoPlay(1)

@@ -387,7 +387,7 @@ Partial Public Class Form1
     ''' Starts at 0, not 1, until assigned.
     ''' </summary>
     Private curZoomLevel As Double
-    Private bXBOX360LeftShoulderDown As Boolean
+    Private bXBOX360ShoulderDown As Boolean
     Private bYValueReset As Boolean
     Private bResetTrigger As Boolean
     Private mShuttleProPauseMode As Boolean 'Protecting against button-mashing-July 20,2012

@@ -104,7 +104,7 @@ Partial Public Class frmTrimVideo
     Friend Sub XBox360ButtonDown(ByVal sender As Object, ByVal e As AxLorleNia._ILorleNiaAxEvents_XBox360ButtonDownEvent)
         Select Case e.button
             Case Global.LorleNia.XBox360Button.LEFT_SHOULDER, Global.LorleNia.XBox360Button.RIGHT_SHOULDER
-                bXBOX360LeftShoulderDown = True
+                bXBOX360ShoulderDown = True
             Case Global.LorleNia.XBox360Button.A
                 btnOK_Click(sender, EventArgs.Empty)
             Case Global.LorleNia.XBox360Button.Y
@@ -118,7 +118,7 @@ Partial Public Class frmTrimVideo
 
     Friend Sub XBox360ButtonUp(ByVal sender As Object, ByVal e As AxLorleNia._ILorleNiaAxEvents_XBox360ButtonUpEvent)
         If e.button = Global.LorleNia.XBox360Button.LEFT_SHOULDER Or e.button = Global.LorleNia.XBox360Button.RIGHT_SHOULDER Then
-            bXBOX360LeftShoulderDown = False
+            bXBOX360ShoulderDown = False
             btnPause_Click(sender, EventArgs.Empty)
         End If
     End Sub
@@ -129,8 +129,8 @@ Partial Public Class frmTrimVideo
     ''' </summary>
     Friend Sub XBox360Stick(ByVal sender As Object, ByVal e As AxLorleNia._ILorleNiaAxEvents_XBox360StickEvent)
         If e.x > 20000 Then
-            If bXBOX360LeftShoulderDown Then btnNextFrame_Click(sender, EventArgs.Empty) Else btnPlay_Click(sender, EventArgs.Empty)
-        ElseIf e.x < -20000 And bXBOX360LeftShoulderDown Then
+            If bXBOX360ShoulderDown Then btnNextFrame_Click(sender, EventArgs.Empty) Else btnPlay_Click(sender, EventArgs.Empty)
+        ElseIf e.x < -20000 And bXBOX360ShoulderDown Then
             btnPrevFrame_Click(sender, EventArgs.Empty)
         End If
     End Sub

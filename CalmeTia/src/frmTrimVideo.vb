@@ -66,6 +66,6 @@ Partial Public Class frmTrimVideo
 
     Dim curSelectedTool As PictureBox
 
-    Dim bXBOX360LeftShoulderDown As Boolean
+    Dim bXBOX360ShoulderDown As Boolean
 
 End Class

@@ -23,7 +23,7 @@ Partial Public Class Main
     Private Const mHideCursorDelay As Integer = 2000
 
 
-    Private bXBOX360LeftShoulderDown As Boolean
+    Private bXBOX360ShoulderDown As Boolean
 
     Private bYValueReset As Boolean
 
@@ -96,7 +96,7 @@ Partial Public Class Main
 
             ' Holding a shoulder plays at 0.3 and switches the stick to slow-motion rates.
             ' Releasing it pauses playback.
-            bXBOX360LeftShoulderDown = True
+            bXBOX360ShoulderDown = True
 
             PlayMedia(0.3, "", 0, 0)
         ElseIf e.button = XBox360Button.X Then
@@ -435,7 +435,7 @@ Partial Public Class Main
                 Return
             End If
 
-            bXBOX360LeftShoulderDown = False
+            bXBOX360ShoulderDown = False
 
             PlayMedia(0, "", 0, 0)
         ElseIf e.button = XBox360Button.DPAD_UP Then
@@ -478,7 +478,7 @@ Partial Public Class Main
             ' -20000 and 0 gives -1, with nothing while a shoulder is held. Right mirrors this.
             ' Near centre the rate returns to 1 unless a shoulder is held.
             If e.x = -32768 Then
-                If bXBOX360LeftShoulderDown Then
+                If bXBOX360ShoulderDown Then
                     ' The current rate is compared first so the stream of stick events does not
                     ' call PlayMedia again at an unchanged rate.
                     If Not CalroMex.PlayRate = -0.3 Then
@@ -490,7 +490,7 @@ Partial Public Class Main
                     End If
                 End If
             ElseIf e.x < -20000 Then
-                If Not bXBOX360LeftShoulderDown Then
+                If Not bXBOX360ShoulderDown Then
                     If Not CalroMex.PlayRate = -2.0F Then
                         PlayMedia(-2.0F, "", 0, 0)
                     End If
@@ -500,13 +500,13 @@ Partial Public Class Main
                     End If
                 End If
             ElseIf e.x < 0 Then
-                If Not bXBOX360LeftShoulderDown Then
+                If Not bXBOX360ShoulderDown Then
                     If Not CalroMex.PlayRate = -1.0F Then
                         PlayMedia(-1.0F, "", 0, 0)
                     End If
                 End If
             ElseIf e.x = 32767 Then
-                If bXBOX360LeftShoulderDown Then
+                If bXBOX360ShoulderDown Then
                     If Not CalroMex.PlayRate = 0.3 Then
                         PlayMedia(0.3, "", 0, 0)
                     End If
@@ -516,7 +516,7 @@ Partial Public Class Main
                     End If
                 End If
             ElseIf e.x > 20000 Then
-                If Not bXBOX360LeftShoulderDown Then
+                If Not bXBOX360ShoulderDown Then
                     If Not CalroMex.PlayRate = 2.0F Then
                         PlayMedia(2.0F, "", 0, 0)
                     End If
@@ -525,7 +525,7 @@ Partial Public Class Main
                         PlayMedia(0.05, "", 0, 0)
                     End If
                 End If
-            ElseIf Not bXBOX360LeftShoulderDown Then
+            ElseIf Not bXBOX360ShoulderDown Then
                 If Not CalroMex.PlayRate = 1.0F Then
                     PlayMedia(1.0F, "", 0, 0)
                 End If
