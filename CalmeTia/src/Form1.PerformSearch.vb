@@ -118,7 +118,6 @@ Partial Public Class Form1
 
         End If
 
-        'bug 1894
         If lvwStatisticsGSIS.SelectedItems.Count = 0 Then
             Messagebox.Show("'Statistics' selection is missing.", [Global].gAppName, , MessageBoxIcon.Exclamation)
             Exit Sub

@@ -73,7 +73,7 @@ Partial Public Class frmPlaySearch
         End If
     End Sub
 
-    ' Defect 4469, this is based on LoadPlaysFromList from DirectorForm.vb
+    ' This is based on LoadPlaysFromList from DirectorForm.vb
 
     Friend Sub LoadSearchParameters(ByVal oDoc As Xml.XmlDocument)
 

@@ -148,9 +148,7 @@ Namespace UserControls
                             Dim newVideoClip1 As VideoClip = _currentPlay.VideoClips.Item(currentVideoClipIndex)
                             rlblBottomText.Text = newVideoClip1.Annotations
                             CalroMex.BottomText = rlblBottomText.Text
-                            'close bug tracking 7/31/2014
                             presentationMode.SetBottomText(newVideoClip1.Annotations)
-                            'end close bug tracking
                             rlblBottomText.Refresh()
 
                         Catch ex As Exception
@@ -853,7 +851,7 @@ Namespace UserControls
 
         Private Sub CalroMex_Initialized(sender As Object, e As EventArgs) Handles CalroMex.Initialized
 
-            'this line was added to mute the audio before adding the code on close bug #4165. on 2/8/2014
+            'mute the audio at once if the user has muted it
             CalroMex.AudioEnabled = Not gVideoVolumeMuted
 
             calroMexInitialized = True
