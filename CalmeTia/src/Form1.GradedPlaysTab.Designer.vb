@@ -238,7 +238,7 @@ Partial Class Form1
         Me.grpTargetPlaylistOffSearch.Location = New System.Drawing.Point(7, 383)
         Me.grpTargetPlaylistOffSearch.Name = "grpTargetPlaylistOffSearch"
         Me.grpTargetPlaylistOffSearch.Size = New System.Drawing.Size(499, 88)
-        Me.grpTargetPlaylistOffSearch.TabIndex = WM_COPYDATA
+        Me.grpTargetPlaylistOffSearch.TabIndex = 74
         Me.grpTargetPlaylistOffSearch.TabStop = False
         Me.grpTargetPlaylistOffSearch.Text = "Send results to the following playlist"
         '
@@ -310,7 +310,7 @@ Partial Class Form1
         Me.Label38.Location = New System.Drawing.Point(7, 27)
         Me.Label38.Name = "Label38"
         Me.Label38.Size = New System.Drawing.Size(104, 16)
-        Me.Label38.TabIndex = WM_COPYDATA
+        Me.Label38.TabIndex = 74
         Me.Label38.Text = "Parent Playlist:"
         '
         'grpFoulOffSearch
@@ -773,7 +773,7 @@ Partial Class Form1
         Me.cboSeasonTypeOffSearch.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cboSeasonTypeOffSearch.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.cboSeasonTypeOffSearch.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.cboSeasonTypeOffSearch.Location = New System.Drawing.Point(WM_COPYDATA, 34)
+        Me.cboSeasonTypeOffSearch.Location = New System.Drawing.Point(74, 34)
         Me.cboSeasonTypeOffSearch.Name = "cboSeasonTypeOffSearch"
         Me.cboSeasonTypeOffSearch.Size = New System.Drawing.Size(96, 21)
         Me.cboSeasonTypeOffSearch.TabIndex = 2

@@ -582,7 +582,7 @@ Partial Public Class Form1
         Me.radOrSearch.AutoSize = True
         Me.radOrSearch.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.radOrSearch.ForeColor = System.Drawing.Color.White
-        Me.radOrSearch.Location = New System.Drawing.Point(WM_COPYDATA, 90)
+        Me.radOrSearch.Location = New System.Drawing.Point(74, 90)
         Me.radOrSearch.Name = "radOrSearch"
         Me.radOrSearch.Size = New System.Drawing.Size(41, 17)
         Me.radOrSearch.TabIndex = 68
@@ -716,7 +716,7 @@ Partial Public Class Form1
         Me.btnClearFind.Location = New System.Drawing.Point(326, 4)
         Me.btnClearFind.Name = "btnClearFind"
         Me.btnClearFind.Size = New System.Drawing.Size(18, 18)
-        Me.btnClearFind.TabIndex = WM_COPYDATA
+        Me.btnClearFind.TabIndex = 74
         Me.ToolTip1.SetToolTip(Me.btnClearFind, "Clear find")
         Me.btnClearFind.UseVisualStyleBackColor = True
         Me.btnClearFind.Visible = False

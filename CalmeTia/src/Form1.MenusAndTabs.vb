@@ -758,7 +758,7 @@ Partial Public Class Form1
         Me.btnRefreshGames.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.btnRefreshGames.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.btnRefreshGames.ForeColor = System.Drawing.Color.White
-        Me.btnRefreshGames.Location = New System.Drawing.Point(237, WM_COPYDATA)
+        Me.btnRefreshGames.Location = New System.Drawing.Point(237, 74)
         Me.btnRefreshGames.Name = "btnRefreshGames"
         Me.btnRefreshGames.Size = New System.Drawing.Size(65, 23)
         Me.btnRefreshGames.TabIndex = 60
@@ -794,7 +794,7 @@ Partial Public Class Form1
         Me.cboPlayType.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cboPlayType.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.cboPlayType.Items.AddRange(New Object() {"Offense", "Defense", "Kicks", "All"})
-        Me.cboPlayType.Location = New System.Drawing.Point(47, WM_COPYDATA)
+        Me.cboPlayType.Location = New System.Drawing.Point(47, 74)
         Me.cboPlayType.Name = "cboPlayType"
         Me.cboPlayType.Size = New System.Drawing.Size(68, 21)
         Me.cboPlayType.TabIndex = 5
@@ -943,7 +943,7 @@ Partial Public Class Form1
         Me.cboGamesTeam.DrawMode = System.Windows.Forms.DrawMode.OwnerDrawVariable
         Me.cboGamesTeam.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cboGamesTeam.FlatStyle = System.Windows.Forms.FlatStyle.Flat
-        Me.cboGamesTeam.Location = New System.Drawing.Point(47, WM_COPYDATA)
+        Me.cboGamesTeam.Location = New System.Drawing.Point(47, 74)
         Me.cboGamesTeam.MaxDropDownItems = 17
         Me.cboGamesTeam.Name = "cboGamesTeam"
         Me.cboGamesTeam.Size = New System.Drawing.Size(263, 21)
@@ -1018,7 +1018,7 @@ Partial Public Class Form1
         Me.cboViewExplore.Location = New System.Drawing.Point(85, 502)
         Me.cboViewExplore.Name = "cboViewExplore"
         Me.cboViewExplore.Size = New System.Drawing.Size(98, 21)
-        Me.cboViewExplore.TabIndex = WM_COPYDATA
+        Me.cboViewExplore.TabIndex = 74
         '
         'cboPlayTypeExplore
         '
