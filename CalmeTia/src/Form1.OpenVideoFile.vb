@@ -237,16 +237,16 @@ Partial Public Class Form1
         Try
             Dim playlistData As New MediaPlayListMemory
             playlistData.CreateFromXMLString(System.IO.File.ReadAllText(sFileName))
-            Dim bend As Boolean = False
+            Dim bContainsPlaylists As Boolean = False
             ' A playlist that contains nested playlists needs the user to pick one; cancelling or
             ' choosing none leaves without playing anything.
             For Each curMediaItem In playlistData.MediaItemsMemory
                 If curMediaItem.GetType Is GetType(MediaPlayListMemory) Then
-                    bend = True
+                    bContainsPlaylists = True
                     Exit For
                 End If
             Next
-            If bend = True Then
+            If bContainsPlaylists = True Then
                 Dim frmSel As New frmOfflinePlaylistSelector(playlistData)
                 If frmSel.ShowDialog() = Windows.Forms.DialogResult.OK AndAlso frmSel.SelectedPlaylist IsNot Nothing Then
                     playlistData = frmSel.SelectedPlaylist
