@@ -110,7 +110,6 @@ Public Class httpListener
 
             sResponse = Task.Run(Function() Me.requestProcessor.Invoke(requestText)).Result
 
-            resp.AddHeader("Access-Control-Allow-Origin", "*")
             Dim sendbuf() As Byte = System.Text.Encoding.UTF8.GetBytes(sResponse)
             resp.ContentLength64 = sendbuf.Length
             Dim writer = resp.OutputStream
