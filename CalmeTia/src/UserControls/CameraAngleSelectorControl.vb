@@ -407,6 +407,7 @@ Public Class CameraAngleSelectorControl
 
             Return True
         Else
+            currentPlayIndex -= 1
             CalroMex.ClearCurrentMedia()
             isPlaying = False
 
