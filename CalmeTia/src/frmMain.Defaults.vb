@@ -390,6 +390,7 @@ Partial Public Class frmMain
                     Dim absBrightness As Integer
                     absBrightness = Math.Abs(gBrightnessLevel)
                     Dim colorLevel As Integer = (IIf(gBrightnessLevel > 0, 1, -1)) * ((absBrightness * 65536.0#) + (absBrightness * 256.0#) + absBrightness)
+                    ucPlaySelector.CalroMex.ColorLevel = colorLevel
 
                 End If
 

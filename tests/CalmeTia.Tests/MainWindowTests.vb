@@ -9,9 +9,9 @@ Public Class MainWindowTests
     ''' folder is the test's own (other test hosts share the default one), holding the User.config a user
     ''' would have after answering the start-up warnings (network speed, monitor refresh rate: they depend
     ''' on the machine) "don't show on startup", so that their modal box does not stop the test; the HTTP
-    ''' listener is on a port free now, as tests run side by side.
+    ''' listener is on a port free now, as tests run side by side. Settings, when given, go in beside them.
     ''' </summary>
-    Friend Shared Function StartMainWindow(configName As String) As CalmeTia.frmMain
+    Friend Shared Function StartMainWindow(configName As String, Optional settings As String = "") As CalmeTia.frmMain
         For Each stub In {({"CalroMex.CalroMexAx", "{5C1F7B52-6C0E-4E8B-9C55-2F4C6D1E0A01}", "CalroMexStandIn.dll"}),
                           ({"LorleNia.LorleNiaAx", "{5C1F7B52-6C0E-4E8B-9C55-2F4C6D1E0A02}", "LorleNiaStandIn.dll"})}
             Registry.SetValue("HKEY_CLASSES_ROOT\" & stub(0) & "\CLSID", "", stub(1))
@@ -26,7 +26,7 @@ Public Class MainWindowTests
         Dim port As Integer = CType(freePort.LocalEndpoint, Net.IPEndPoint).Port
         freePort.Stop()
         IO.File.WriteAllText(UserConfig(),
-            "<configuration><appsettings><ShowWarningsOnStartup value=""False"" />" &
+            "<configuration><appsettings><ShowWarningsOnStartup value=""False"" />" & settings &
             "<Preferences><Messaging><HTTPListenerPort value=""" & port & """ /></Messaging></Preferences></appsettings></configuration>")
 
         Dim main As New CalmeTia.frmMain()
