@@ -1186,6 +1186,9 @@ Module [Global]
         'Returns the seconds from a string in SMPTE format (00:00:00:00)
         Dim dtSMPTE As DateTime
         Try
+            Dim parts() As String = SMPTE.Split(":"c, ";"c, "."c)
+            Dim h, m, s As Integer
+            If parts.Length >= 3 AndAlso Integer.TryParse(parts(0), h) AndAlso Integer.TryParse(parts(1), m) AndAlso Integer.TryParse(parts(2), s) Then Return h * 3600 + m * 60 + s
             dtSMPTE = DateTime.Parse(SMPTE)
             ' Only hours, minutes and seconds are used. A string that fails to parse falls through
             ' and returns 0, the Integer default.
