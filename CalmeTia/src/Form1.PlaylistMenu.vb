@@ -92,7 +92,7 @@ Partial Public Class Form1
 
     Private Sub trvPlaylists_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles trvPlaylists.KeyDown
 
-        If e.KeyCode = Keys.Delete Then
+        If e.KeyCode = Keys.Delete And trvPlaylists.SelectedNode IsNot Nothing Then
 
             DeletePlaylist(CType(trvPlaylists.SelectedNode.Tag, MediaPlayList), trvPlaylists.SelectedNode.Parent)
 
