@@ -58,13 +58,13 @@ namespace SYRITRA.MXF
           }
           break;
         case 0x3D11:
-          data = reader.ReadBytes(len);
+          FixedChannelStatusData = new ByteInfo(reader.ReadBytes(len));
           break;
         case 0x3D12:
-          data = reader.ReadBytes(len);
+          UserDataMode = new ByteInfo(reader.ReadBytes(len));
           break;
         case 0x3D13:
-          data = reader.ReadBytes(len);
+          FixedUserData = new ByteInfo(reader.ReadBytes(len));
           break;
         default:
             b = base.CreateStructure(reader, tag, len);

@@ -76,5 +76,16 @@ namespace SYRITRA.MXF.Tests
 
             Assert.Empty(Football.Parse(parsed));
         }
+
+        [Fact]
+        public void Aes3DescriptorKeepsItsChannelStatusAndUserData()
+        {
+            var value = Set(Item(0x3D11, new byte[] { 0x0a, 0xff }), Item(0x3D12, new byte[] { 0x01 }), Item(0x3D13, new byte[] { 0x02, 0x03 }));
+            var desc = (AES3PCMDescriptor)AES3PCMDescriptor.Parse(Key(0x02, 0x53, 0x01, 0x01, 0x0D, 0x01, 0x01, 0x01, 0x01, 0x01, 0x47, 0x00), new BinaryReader(new MemoryStream(value)), value.Length);
+
+            Assert.Equal("(2) 0a ff", desc.FixedChannelStatusData.ToString());
+            Assert.Equal("(1) 01", desc.UserDataMode.ToString());
+            Assert.Equal("(2) 02 03", desc.FixedUserData.ToString());
+        }
     }
 }
