@@ -185,7 +185,10 @@ namespace JalnoTra
 
 				rdr = cmd.ExecuteReader(CommandBehavior.CloseConnection);
 
-				// Read right after ExecuteReader, while the reader is still open.
+				// The error code comes after the rows, so it is there only once the reader is closed:
+				// a lookup that found no user closes it here to read the code.
+				if(!rdr.HasRows)
+					rdr.Close();
 				if(GetErrorCodeValue(cmd, 0) != 0)
 				{
 					throw (new Exception(GetErrorMessage((int)cmd.Parameters["@ErrorCode"].Value, "p_GetUserInfo")));

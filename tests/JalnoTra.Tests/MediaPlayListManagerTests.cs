@@ -79,6 +79,14 @@ public class MediaPlayListManagerTests
 	}
 
 	[Fact]
+	public void LoadingAnUnknownUserFailsWithProcedureMessage()
+	{
+		var manager = new MediaPlayListManager { ConnectionString = ConnectionString };
+		var ex = Assert.Throws<Exception>(() => manager.Load("nobody" + Guid.NewGuid().ToString("N")));
+		Assert.Equal("The following error has occurred in stored procedure p_GetUserInfo: The user was not found.", ex.Message);
+	}
+
+	[Fact]
 	public void CopyKeepsTheSourceAndCopiesAnnotations()
 	{
 		var manager = LoggedInUser();
