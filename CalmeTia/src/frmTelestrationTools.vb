@@ -166,16 +166,25 @@ Public Class frmTelestrationTools
 
             lblArrow.Font = New Font(lblArrow.Font, FontStyle.Bold)
             lblArrow.ForeColor = Color.Black
+            curSelectedTool = picArrowTool
+            curSelectedLabel = lblArrow
+            curTool = TelestrationTool.Arrow
         ElseIf mTelestration.Flag = SYRITRA.Telestration.DrawFlags.Ellipse Then
             picEllipseTool.BorderStyle = Windows.Forms.BorderStyle.FixedSingle
 
             lblEllipse.Font = New Font(lblEllipse.Font, FontStyle.Bold)
             lblEllipse.ForeColor = Color.Black
+            curSelectedTool = picEllipseTool
+            curSelectedLabel = lblEllipse
+            curTool = TelestrationTool.Ellipse
         ElseIf mTelestration.Flag = SYRITRA.Telestration.DrawFlags.Line Then
             picLineTool.BorderStyle = Windows.Forms.BorderStyle.FixedSingle
 
             lblLine.Font = New Font(lblLine.Font, FontStyle.Bold)
             lblLine.ForeColor = Color.Black
+            curSelectedTool = picLineTool
+            curSelectedLabel = lblLine
+            curTool = TelestrationTool.Line
         ElseIf mTelestration.Flag = SYRITRA.Telestration.DrawFlags.PEN Then
             picPencilTool.BorderStyle = Windows.Forms.BorderStyle.FixedSingle
 
@@ -186,17 +195,28 @@ Public Class frmTelestrationTools
 
             lblRectangle.Font = New Font(lblRectangle.Font, FontStyle.Bold)
             lblRectangle.ForeColor = Color.Black
+            curSelectedTool = picRectangleTool
+            curSelectedLabel = lblRectangle
+            curTool = TelestrationTool.Rectangle
         ElseIf mTelestration.Flag = SYRITRA.Telestration.DrawFlags.Spotlight Then
             picSpotlightTool.BorderStyle = Windows.Forms.BorderStyle.FixedSingle
 
             lblSpotlight.Font = New Font(lblSpotlight.Font, FontStyle.Bold)
             lblSpotlight.ForeColor = Color.Black
+            curSelectedTool = picSpotlightTool
+            curSelectedLabel = lblSpotlight
+            curTool = TelestrationTool.Spotlight
         ElseIf mTelestration.Flag = SYRITRA.Telestration.DrawFlags.X Then
             picXTool.BorderStyle = Windows.Forms.BorderStyle.FixedSingle
 
             lblX.Font = New Font(lblX.Font, FontStyle.Bold)
             lblX.ForeColor = Color.Black
+            curSelectedTool = picXTool
+            curSelectedLabel = lblX
+            curTool = TelestrationTool.X
         End If
+        ' Drops the pencil's border from above when another tool was selected.
+        ClearAllTools()
 
         ' The form receives key events before the focused child control does.
         Me.KeyPreview = True

@@ -41,4 +41,20 @@ Public Class PresentationAndTelestrationFormTests
         form.Dispose()
     End Sub
 
+    <Fact>
+    Public Sub TheSavedToolIsTheOneSelectedAndKeepsItsBorderWhenHoveringAnother()
+        Dim saved = GetFriend(CalmeTiaGlobal, "gTelestrationTool")
+        SetFriend(CalmeTiaGlobal, "gTelestrationTool", SYRITRA.Telestration.DrawFlags.Arrow)
+        Dim form As New frmTelestrationTools
+        SetFriend(form, "mTelestration", New SYRITRA.Telestration.Telestration)
+        SetFriend(form, "mPresentationMode", NewPresentationMode())
+        form.Show()
+        CallFriend(form, "picLineTool_MouseEnter", form, EventArgs.Empty)
+        Assert.Equal(frmTelestrationTools.TelestrationTool.Arrow, form.curTool)
+        Assert.Equal(BorderStyle.FixedSingle, CType(GetFriend(form, "picArrowTool"), PictureBox).BorderStyle)
+        Assert.Equal(BorderStyle.None, CType(GetFriend(form, "picPencilTool"), PictureBox).BorderStyle)
+        form.Dispose()
+        SetFriend(CalmeTiaGlobal, "gTelestrationTool", saved)
+    End Sub
+
 End Class
