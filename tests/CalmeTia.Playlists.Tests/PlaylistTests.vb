@@ -165,6 +165,14 @@ Public Class PlaylistTests
     End Sub
 
     <Fact>
+    Public Sub ClosingAtApplicationExitIsNotCancelled()
+        OpenWindows()
+        Dim args As New FormClosingEventArgs(CloseReason.ApplicationExitCall, False)
+        CallMember(form, "frmPlayLists_FormClosing", form, args)
+        Assert.False(args.Cancel)
+    End Sub
+
+    <Fact>
     Public Sub CloudNodeListsTheServicesPlaylistsOfTheUser()
         Dim playlist = NewPlaylist("Cloud " & Now.Ticks)
         CalmeTiaGlobal.GetField("gCloudServiceURL", Any).SetValue(Nothing, "net.tcp://127.0.0.1:8735/MediaOrganizerService.svc")
