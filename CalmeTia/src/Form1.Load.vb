@@ -576,9 +576,9 @@ Partial Public Class Form1
 
                 xNodes = xmlDoc.SelectNodes("/configuration/appsettings/TelestrationColor")
                 If xNodes.Count > 0 Then
-                    ' Color.FromName does not throw on an unknown name. It returns a colour with
-                    ' all ARGB components 0, which is fully transparent.
+                    ' A colour picked in the colour dialog has no name: its saved Name is its ARGB in hex.
                     gTelestrationColor = Color.FromName(xNodes(0).Attributes.GetNamedItem("value").Value)
+                    If Not gTelestrationColor.IsKnownColor Then gTelestrationColor = Color.FromArgb(Convert.ToInt32(xNodes(0).Attributes.GetNamedItem("value").Value, 16))
                 Else
                     gTelestrationColor = Color.Yellow
                 End If

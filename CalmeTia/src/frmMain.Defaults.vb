@@ -749,9 +749,9 @@ Partial Public Class frmMain
 
                 oConfigNode = oConfigDoc.SelectNodes("/configuration/appsettings/TelestrationColor")
                 If oConfigNode.Count > 0 Then
-                    ' Color.FromName does not throw on an unknown name. It returns a color whose
-                    ' alpha, red, green and blue are all zero.
+                    ' A colour picked in the colour dialog has no name: its saved Name is its ARGB in hex.
                     gTelestrationColor = System.Drawing.Color.FromName(oConfigNode(0).Attributes.GetNamedItem("value").Value)
+                    If Not gTelestrationColor.IsKnownColor Then gTelestrationColor = System.Drawing.Color.FromArgb(Convert.ToInt32(oConfigNode(0).Attributes.GetNamedItem("value").Value, 16))
 
                 Else
                     gTelestrationColor = System.Drawing.Color.Yellow
