@@ -268,8 +268,7 @@ namespace VideoTagAPI
         {
             //Change
             _currentGameKey = gameKey;
-            // Both chains are cleared before loading, so a failed local load leaves the current
-            // chain null, and the sync and AddBlock calls that follow assume it is not.
+            // Both chains are cleared before loading; a failed local load starts an empty chain.
             mCurrentInjuryBlockchain = null;
             mLastDatabaseInjuryBlockchain = null;
 
@@ -283,6 +282,7 @@ namespace VideoTagAPI
             catch
             {
                 Console.WriteLine("Failed to load local blockchain.  Continue...");
+                mCurrentInjuryBlockchain = new TagBlockchain { GameKey = gameKey };
             }
 
             try
@@ -336,13 +336,13 @@ namespace VideoTagAPI
             //Load
             try
             {
-                // On failure the current chain stays null, and the SyncBlockchains call below
-                // would then throw.
+                // On failure the current chain starts empty, as when no chain was saved.
                 mCurrentInjuryBlockchain = TagBlockchain.GetLocalBlockchain(gameKey, appDataPath);
             }
             catch
             {
                 Console.WriteLine("Failed to load local blockchain.  Continue...");
+                mCurrentInjuryBlockchain = new TagBlockchain { GameKey = gameKey };
             }
 
             // This runs the same steps as ChangeGameKeyAndLoad but without the lock, and it

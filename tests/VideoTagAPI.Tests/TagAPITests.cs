@@ -137,6 +137,20 @@ namespace VideoTagAPI.Tests
         }
 
         [Fact]
+        public async Task UnreadableLocalChainStillLoadsGame()
+        {
+            // An empty chain file, as a write cut short leaves it, cannot be read.
+            string folder = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Contoso Media", "SYRITRA Vision DVR");
+            Directory.CreateDirectory(folder);
+            File.WriteAllText(Path.Combine(folder, "InjuryBlockchain_90005.json"), "");
+            await LoadGame(90005);
+            InjuryTag tag = NewInjuryTag("11");
+            TagAPI.AddInjuryTag(tag);
+
+            Assert.Contains(TagAPI.GetTags(VideoTagType.Injury), x => x.TagBlockGuid == tag.TagBlockGuid);
+        }
+
+        [Fact]
         public async Task SyncWithServiceRoundTripsTag()
         {
             await LoadGame(90004);
