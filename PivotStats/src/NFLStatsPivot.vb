@@ -139,6 +139,9 @@ Public Class NFLStatsPivot
 		If mRootPivotField.children IsNot Nothing Then
 			mRootPivotField.children.Clear()
 		End If
+		mRootPivotField.playCount = 0
+		mRootPivotField.sumOfYards = 0
+		mRootPivotField.avgYards = 0
 		' The view is rebuilt on each call, so changes to pivotColumns apply to the next pivot.
 		view = New DataView(resultsTable)
 		' The sort puts rows with equal pivot values next to each other. Grouping only compares

@@ -38,6 +38,16 @@ Public Class NFLStatsPivotTests
     End Sub
 
     <Fact>
+    Public Sub PivotingAgainGivesTheSameRootTotals()
+        Dim statsPivot = Pivot()
+
+        statsPivot.pivotData()
+
+        Assert.Equal(7, statsPivot.rootPivotField.playCount)
+        Assert.Equal(24, statsPivot.rootPivotField.sumOfYards)
+    End Sub
+
+    <Fact>
     Public Sub SortingBySumOfYardsOrdersTheChildren()
         Dim statsPivot = Pivot()
         statsPivot.comparer.sortType = PivotFieldComparer.enumSortType.SumYardsASC
