@@ -248,7 +248,7 @@ Public Class Recordings
         Browse()
     End Sub
 
-    Friend Sub llBrowse_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles llBrowse.LinkClicked
+    Friend Sub llBrowse_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)
         Browse()
     End Sub
 
@@ -256,7 +256,7 @@ Public Class Recordings
         SelectRecording()
     End Sub
 
-    Private Sub llLoad_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles llLoad.LinkClicked
+    Private Sub llLoad_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)
         SelectRecording()
     End Sub
 

@@ -346,7 +346,7 @@ Partial Class frmTags
         SelectTag()
     End Sub
 
-    Private Sub llLoad_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles llLoad.LinkClicked
+    Private Sub llLoad_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs)
         SelectTag()
     End Sub
     Sub EditSelectedTag()
@@ -362,7 +362,7 @@ Partial Class frmTags
         EditSelectedTag()
     End Sub
 
-    Private Sub llEdit_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles llEdit.LinkClicked
+    Private Sub llEdit_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs)
         EditSelectedTag()
     End Sub
 
