@@ -362,9 +362,11 @@ Partial Public Class Form1
             trvPlaylists.SelectedNode = Nothing
 
             ' For example, a node at 2 is cloned into 1, which pushes the original to 3; removing
-            ' it leaves the clone at 1, before its former previous sibling.
-            nodeCurrent.Parent.Nodes.Insert(nodeCurrent.Index - 1, nodeAfter)
-            nodeCurrent.Parent.Nodes.Remove(nodeCurrent)
+            ' it leaves the clone at 1, before its former previous sibling. A top-level node's
+            ' siblings are the tree's own nodes.
+            Dim siblings As TreeNodeCollection = If(nodeCurrent.Parent Is Nothing, trvPlaylists.Nodes, nodeCurrent.Parent.Nodes)
+            siblings.Insert(nodeCurrent.Index - 1, nodeAfter)
+            siblings.Remove(nodeCurrent)
 
             ' This refresh is required so the list view will update
             ParentMPL.MediaItems.Refresh()
@@ -414,9 +416,11 @@ Partial Public Class Form1
             trvPlaylists.SelectedNode = Nothing
 
             ' Index + 2 because the original still holds its slot. For example, a node at 1 with a
-            ' sibling at 2 is cloned into 3; removing the original leaves the clone at 2.
-            nodeCurrent.Parent.Nodes.Insert(nodeCurrent.Index + 2, nodeAfter)
-            nodeCurrent.Parent.Nodes.Remove(nodeCurrent)
+            ' sibling at 2 is cloned into 3; removing the original leaves the clone at 2. The last
+            ' node's clone goes at the end, so it stays last.
+            Dim siblings As TreeNodeCollection = If(nodeCurrent.Parent Is Nothing, trvPlaylists.Nodes, nodeCurrent.Parent.Nodes)
+            siblings.Insert(Math.Min(nodeCurrent.Index + 2, siblings.Count), nodeAfter)
+            siblings.Remove(nodeCurrent)
 
             ' This refresh is required so the list view will update
             ParentMPL.MediaItems.Refresh()
