@@ -75,15 +75,17 @@ Public Class UDPSocket
             Dim u As UdpClient = CType(ar.AsyncState, UdpClient)
             Dim e As IPEndPoint = New IPEndPoint(IPAddress.Any, mReadPort)
 
-            Dim m As Byte() = u.EndReceive(ar, e)
+            Try
+                Dim m As Byte() = u.EndReceive(ar, e)
 
-            ' Message received
-            RaiseEvent MessageReceived(Text.Encoding.UTF8.GetString(m), mReadPort, e.Address)
+                ' Message received
+                RaiseEvent MessageReceived(Text.Encoding.UTF8.GetString(m), mReadPort, e.Address)
 
-            ' Listening continues only if this line is reached; an exception from EndReceive or
-            ' from a handler, including the one after the port closes, ends the receive loop
-            ' silently.
-            u.BeginReceive(AddressOf ReceiveCallback, u)
+            Finally
+                ' Listening goes on after a failed receive or a failing handler; only a closed
+                ' port, where BeginReceive throws, ends the receive loop.
+                u.BeginReceive(AddressOf ReceiveCallback, u)
+            End Try
 
         Catch ex As Exception ' Receiving message failed
         End Try

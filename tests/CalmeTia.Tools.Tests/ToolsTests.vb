@@ -162,6 +162,28 @@ Public Class PresentationTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' A message that its handler fails on leaves the port listening for the next one.
+    ''' </summary>
+    <Fact>
+    Public Sub ThePortListensOnAfterAHandlerFails()
+        Dim socket As New UDPSocket
+        Dim received As New Concurrent.ConcurrentQueue(Of String)
+        AddHandler socket.MessageReceived, Sub(message, port, address)
+                                               received.Enqueue(message)
+                                               If message = "first" Then Throw New InvalidOperationException(message)
+                                           End Sub
+        socket.ReadPort(47113)
+        Try
+            socket.SendMessage("first", 47113, IPAddress.Loopback)
+            Assert.True(WaitFor(Function() received.Count = 1))
+            socket.SendMessage("second", 47113, IPAddress.Loopback)
+            Assert.True(WaitFor(Function() received.Count = 2))
+        Finally
+            socket.CloseAllPorts()
+        End Try
+    End Sub
+
     Private Function NewPresentationMode(player As AxCalroMex.AxCalroMexAx, address As String) As PresentationMode
         CallFriend(CalmeTiaGlobal, "InsertConfigValue", "CollaborationIPAddress", address, "User.config", "")
         Return Activator.CreateInstance(GetType(PresentationMode), Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance, Nothing, {player}, Nothing)
