@@ -289,6 +289,35 @@ Public Class GamesTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub AFullGameDownloadPollsForTheGameFileStillDownloading()
+        gArrVideoBasePath.Clear()
+        gArrVideoBasePath.Add(New [Global].VideoPath(SampleMedia, [Global].VideoPathState.Connected))
+        ' The game file as Select Game finds it.
+        Dim game = Models.GameHelpers.LoadGameFromFile(Models.GameHelpers.FindXmlFileForGame("NFL", "58001", "2026", "Reg", "15", "Hawks", "Bears"))
+        Dim p = game.Plays(0)
+        Dim cloud As String = Path.Combine(Path.GetTempPath(), "CalmeTia.Games.Tests", "FullGame")
+        ' The game's cloud folder is there, its game file not yet.
+        Directory.CreateDirectory(Path.Combine(cloud, "Cloud", p.League, CStr(p.Season), p.SeasonType, p.Week, p.HomeClubName & " vs " & p.VisitClubName))
+        gCloudVideoDownloadPath = cloud
+        Dim polls = GetType(UserControls.PlaySelectorControl).GetField("mNumCheckIfXMLDownloadedDownloadGame", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+        Using host As New Windows.Forms.Form()
+            Dim selector = ShowSelector(host)
+            Try
+                selector.LoadGame(game, "Home", True)
+                Dim until = Now.AddSeconds(5)
+                While CShort(polls.GetValue(selector)) = 0 AndAlso Now < until
+                    Windows.Forms.Application.DoEvents()
+                    Threading.Thread.Sleep(50)
+                End While
+                Assert.Equal(1S, CShort(polls.GetValue(selector)))
+            Finally
+                selector.mTimerXMLDownloadedDownloadGame.Stop()
+                CloudDownloadService.CloudDownloadServiceAPI.ClearDownloadQueues()
+            End Try
+        End Using
+    End Sub
+
     ' A play selector shown in host, as frmMain hosts it.
     Private Shared Function ShowSelector(host As Windows.Forms.Form, Optional withPresentation As Boolean = False) As UserControls.PlaySelectorControl
         Dim selector As New UserControls.PlaySelectorControl()

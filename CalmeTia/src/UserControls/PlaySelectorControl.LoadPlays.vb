@@ -304,10 +304,7 @@ Namespace UserControls
                 SetupPlay()
                 LoadCameraSources()
                 If bDownloadFullGame Then
-                    ' The full game download runs on a pool thread.
-                    Task.Run(Sub()
-                                 LoadFullGame()
-                             End Sub)
+                    LoadFullGame()
                 End If
                 ' This is skipped when an earlier step throws.
                 _currentPlayRate = 1
