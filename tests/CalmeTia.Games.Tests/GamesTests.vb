@@ -318,6 +318,24 @@ Public Class GamesTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub APlayNumberedOneKeepsItsIdWhenItsVideoIsMissing()
+        ' With cloud video on, a play whose video is missing is queued for download by its own id.
+        Dim play As New Play With {.League = "SYRITRA", .Gamekey = 58001, .PlayId = 1, .PlayDescription = "9-P.Quint kicks 65 yards", .VideoClips = New VideoClips()}
+        play.VideoClips.Add(New VideoClip With {.Source = "CoachSideline", .FullPath = Path.Combine(SampleMedia, "G58001_P00001_0003_000_04500.mpg")})
+        Using host As New Windows.Forms.Form()
+            Dim selector = ShowSelector(host)
+            selector._currentPlay = play
+            gCloudVideoEnabled = True
+            Try
+                selector.ChangePlay(0)
+            Finally
+                gCloudVideoEnabled = False
+            End Try
+            Assert.Equal(1, play.PlayId)
+        End Using
+    End Sub
+
     ' A play selector shown in host, as frmMain hosts it.
     Private Shared Function ShowSelector(host As Windows.Forms.Form, Optional withPresentation As Boolean = False) As UserControls.PlaySelectorControl
         Dim selector As New UserControls.PlaySelectorControl()

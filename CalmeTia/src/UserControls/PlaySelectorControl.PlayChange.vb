@@ -296,7 +296,7 @@ Partial Public Class PlaySelectorControl
             If Not File.Exists(firstVidClip.FullPath) Or _currentPlay.VideoMissingAngles.Count > 0 Then
                 If gCloudVideoEnabled = True And _currentPlay.League = "SYRITRA" AndAlso Not _isPlaying Then 'Allows playing week clips
                     ' Undoes the PREGAME remap so the queue and download checks use the real id 0.
-                    If _currentPlay.PlayId = 1 Then
+                    If _currentPlay.PlayId = 1 And _currentPlay.PlayDescription = "PREGAME" Then
                         _currentPlay.PlayId = 0
                     End If
                     ' Nothing is queued or shown when the play is already queued or downloading.

@@ -484,7 +484,7 @@ Partial Public Class PlaySelectorControl
                     ' Cloud download is offered only for the NFL league and only while nothing is
                     ' playing. Otherwise the not-found labels are shown.
                     If [Global].gCloudVideoEnabled And _currentPlay.League = "NFL" AndAlso Not _isPlaying Then
-                        If _currentPlay.PlayId = 1 Then
+                        If _currentPlay.PlayId = 1 And _currentPlay.PlayDescription = "PREGAME" Then
                             _currentPlay.PlayId = 0
                         End If
 
