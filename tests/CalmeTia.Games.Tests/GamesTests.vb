@@ -290,6 +290,20 @@ Public Class GamesTests
     End Sub
 
     <Fact>
+    Public Sub ClearingThePlaysEmptiesTheList()
+        Dim plays As New List(Of Play)
+        For Each playId In {36, 51}
+            plays.Add(New Play With {.League = "NFL", .Gamekey = 58001, .PlayId = playId, .VideoClips = New VideoClips()})
+        Next
+        Using host As New Windows.Forms.Form()
+            Dim selector = ShowSelector(host)
+            selector.LoadPlayList(plays, False)
+            selector.ClearPlays()
+            Assert.Equal(0, selector.ucPlayList.FilteredPlayCount)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AFullGameDownloadPollsForTheGameFileStillDownloading()
         gArrVideoBasePath.Clear()
         gArrVideoBasePath.Add(New [Global].VideoPath(SampleMedia, [Global].VideoPathState.Connected))

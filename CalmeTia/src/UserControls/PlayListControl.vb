@@ -640,6 +640,7 @@ Partial Public Class PlayListControl
 
     Friend Sub ClearPlays()
         Me.rlvwPlayList.DataBindings.Clear()
+        Me.rlvwPlayList.DataSource = New List(Of Play)
     End Sub
 
     Friend Sub RemovePlay(play As Play)
