@@ -25,4 +25,33 @@ Public Class CameraAngleSelectorTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' A camera pinned in one game, then another game: only the new game's camera is left, and
+    ''' nothing stays pinned.
+    ''' </summary>
+    <Fact>
+    Public Sub AnotherGameDropsTheCamerasAndPinsOfTheFirst()
+        Dim any = BindingFlags.Instance Or BindingFlags.NonPublic
+        Dim helpers = GetType(Models.GameCameraHelpers)
+        Using host As New Form()
+            Dim selector As New UserControls.CameraAngleSelectorControl()
+            host.Controls.Add(selector)
+            host.Show()
+            For Each gameKey In {58001, 57990}
+                Dim game As New Models.Game With {.GameKey = gameKey, .Season = 2026, .SeasonType = "Reg", .Week = "15", .HomeClubName = "Hawks", .VisitClubName = "Bears",
+                                                  .Plays = New List(Of Play) From {New Play With {.Gamekey = gameKey, .PlayId = 36}}}
+                ' The game's cameras, as GetGameCameras reads them from its cameras file.
+                helpers.GetField("gameCameras", BindingFlags.Static Or BindingFlags.NonPublic).SetValue(Nothing, New List(Of Models.GameCamera) From {
+                    New Models.GameCamera With {.GameKey = gameKey, .MasterId = 3, .CameraSource = New Models.CameraSource With {.MasterId = 3, .CameraName = "Sideline"}}})
+                helpers.GetField("currentGameKey", BindingFlags.Static Or BindingFlags.NonPublic).SetValue(Nothing, gameKey)
+                selector.Initialize(game, 36)
+                Dim camera = selector.pnlOffFieldCameras.Controls.OfType(Of UserControls.CameraAngleControl).Single()
+                If gameKey = 58001 Then GetType(UserControls.CameraAngleControl).GetMethod("pbxPin_Click", any).Invoke(camera, {Nothing, EventArgs.Empty})
+            Next
+            Dim cameras = CType(GetType(UserControls.CameraAngleSelectorControl).GetField("cameraAngleControls", any).GetValue(selector), List(Of UserControls.CameraAngleControl))
+            Assert.Equal(57990, cameras.Single().GameCamera.GameKey)
+            Assert.Empty(CType(GetType(UserControls.CameraAngleSelectorControl).GetField("pinnedCameras", any).GetValue(selector), List(Of UserControls.CameraAngleControl)))
+        End Using
+    End Sub
+
 End Class

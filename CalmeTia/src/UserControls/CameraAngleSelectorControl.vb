@@ -221,6 +221,9 @@ Public Class CameraAngleSelectorControl
                 pnlOffFieldCameras.Controls.Remove(ctl)
             End If
         Next
+        cameraAngleControls.Clear()
+        pinnedCameras.Clear()
+        currentCameraAngleIndex = -1
 
     End Sub
 
