@@ -318,6 +318,9 @@ Public Class GamesTests
         Using host As New Windows.Forms.Form()
             Dim selector = ShowSelector(host)
             Try
+                ' Asked for twice, as for a second game in one session: the game file is looked for
+                ' once every two seconds.
+                selector.LoadGame(game, "Home", True)
                 selector.LoadGame(game, "Home", True)
                 Dim until = Now.AddSeconds(5)
                 While CShort(polls.GetValue(selector)) = 0 AndAlso Now < until

@@ -242,6 +242,7 @@ Namespace UserControls
                     Exit Sub
                 End If
                 mTimerXMLDownloadedDownloadGame.Interval = 2000
+                RemoveHandler mTimerXMLDownloadedDownloadGame.Tick, AddressOf CheckIfXMLDownloadedDownloadGame
                 AddHandler mTimerXMLDownloadedDownloadGame.Tick, AddressOf CheckIfXMLDownloadedDownloadGame
                 ' The first play supplies the game's folder metadata. With no plays nothing is
                 ' queued.
