@@ -1,25 +1,13 @@
-Imports System.IO
 Imports System.Reflection
 Imports GarnoNex
 Imports Xunit
 
-Public Class LinkClickTests
-    Implements IDisposable
-
-    Private ReadOnly mFolder As String = Path.Combine(Path.GetTempPath(), "GarnoNexLinks_" & Guid.NewGuid().ToString("N"))
+' The link tests of the Recordings catalogue's window, and of frmTags beside it.
+Partial Public Class RecordingsTests
 
     Public Sub New()
         util.gLorleNia = New AxLorleNia.AxLorleNiaAx
     End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        If Directory.Exists(mFolder) Then Directory.Delete(mFolder, True)
-    End Sub
-
-    Private Function NewCatalogue() As RecordingsClass
-        Directory.CreateDirectory(mFolder)
-        Return New RecordingsClass(Path.Combine(mFolder, "Recordings.xml"))
-    End Function
 
     ' A user's left click on the link text: the button-down and button-up messages at a point of the link.
     Private Shared Sub ClickLink(link As LinkLabel)
