@@ -561,7 +561,6 @@ Partial Public Class Main
                 mCurrentRecording.Tags.Sort(AddressOf sortTags)
             End If
 
-            Me.PlayMedia(1, "", 0, 0)
             ' Everything needed from the dialog is read above, before it is disposed.
             mFrmTag.Dispose()
             mFrmTag = Nothing
@@ -649,6 +648,7 @@ Partial Public Class Main
             Catch ex As Exception
                 Console.WriteLine(ex)
             End Try
+            Me.PlayMedia(1, "", 0, 0)
 
             ' Runs even when any step in the block above failed, because those errors are only
             ' logged.
