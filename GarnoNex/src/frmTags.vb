@@ -325,6 +325,7 @@ Partial Class frmTags
 
 
                 End If
+                mFrmTag = Nothing
             End If
         End If
 
