@@ -363,9 +363,10 @@ Partial Public Class Form1
 
             ' For example, a node at 2 is cloned into 1, which pushes the original to 3; removing
             ' it leaves the clone at 1, before its former previous sibling. A top-level node's
-            ' siblings are the tree's own nodes.
+            ' siblings are the tree's own nodes. The first node has no playlist before it, so
+            ' MoveHere puts it last and its clone goes at the end.
             Dim siblings As TreeNodeCollection = If(nodeCurrent.Parent Is Nothing, trvPlaylists.Nodes, nodeCurrent.Parent.Nodes)
-            siblings.Insert(nodeCurrent.Index - 1, nodeAfter)
+            siblings.Insert(If(nodeCurrent.Index = 0, siblings.Count, nodeCurrent.Index - 1), nodeAfter)
             siblings.Remove(nodeCurrent)
 
             ' This refresh is required so the list view will update

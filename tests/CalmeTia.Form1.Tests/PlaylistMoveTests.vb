@@ -33,4 +33,34 @@ Partial Public Class Form1HandlerTests
             Next
         End Try
     End Sub
+
+    ' The first playlist in a playlist has no playlist above it: moved up, the database puts it last.
+    <Fact>
+    Public Sub MovingTheFirstChildPlaylistUpMovesItsNodeAsTheDatabaseDoes()
+        Dim globals As Type = GetType(Form1).Assembly.GetType("CalmeTia.Global")
+        CType(Member(globals, "gSqlConnsAppConfig"), Hashtable)("GamevideoUser") = "Data Source=127.0.0.1,14330;User ID=sa;Password=StandIn1"
+        Dim form = NewForm1()
+        GetType(Form1).GetMethod("InitializePlaylistManager", AnyMember).Invoke(form, Nothing)
+        Dim root = CType(Member(globals, "gMPLManager"), JalnoTra.MediaPlayListManager).Root
+        Try
+            root.MediaItems.Add(New JalnoTra.MediaPlayList With {.Name = "Move test"})
+            root.MediaItems.Refresh()
+            Dim parent = CType(root.MediaItems("Move test"), JalnoTra.MediaPlayList)
+            For Each name In {"Move test 1", "Move test 2"}
+                parent.MediaItems.Add(New JalnoTra.MediaPlayList With {.Name = name})
+            Next
+            parent.MediaItems.Refresh()
+            Dim node = New TreeNode("Move test") With {.Tag = parent}
+            CType(Member(form, "trvPlaylists"), TreeView).Nodes.Add(node)
+            ' Expanding replaces the placeholder with the child playlists from the database, as the tree does.
+            node.Nodes.Add("")
+            node.Expand()
+            node.TreeView.SelectedNode = node.Nodes(0)
+            GetType(Form1).GetMethod("cMnuMoveUpPlaylist_Click", AnyMember).Invoke(form, {form, EventArgs.Empty})
+            Assert.Equal("Move test 1", node.TreeView.SelectedNode?.Text)
+            Assert.Equal(parent.MediaItems.Cast(Of JalnoTra.MediaItem).Select(Function(i) i.Name), node.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
+        Finally
+            If root.MediaItems("Move test") IsNot Nothing Then root.MediaItems.Remove(root.MediaItems("Move test"), False)
+        End Try
+    End Sub
 End Class
