@@ -439,13 +439,13 @@ Partial Class frmTags
                 Dim tagToDelete As TagsClass.Tag = CType(Lv.SelectedItems(0).Tag, TagsClass.Tag)
                 ' delete tag from tag API
                 If gSendTags Then
-                    ' The service copy is removed first, then the local list entry by ID, then all
+                    ' The service copy is removed first, then the row's own list entry, then all
                     ' three lists are reloaded.
                     Dim t As VideoTagCore.InjuryTag = VideoTagAPI.TagAPI.GetTags(VideoTagCore.VideoTagType.Injury).FirstOrDefault(Function(x) x.TagBlockGuid = tagToDelete.TagBlockGuid)
                     If t IsNot Nothing Then VideoTagAPI.TagAPI.DeleteTag(t)
                 End If
                 ' delete tag from list
-                Dim listTag As TagsClass.Tag = mTags.FirstOrDefault(Function(x) x.ID = tagToDelete.ID)
+                Dim listTag As TagsClass.Tag = mTags.FirstOrDefault(Function(x) x Is tagToDelete)
                 If listTag IsNot Nothing Then
                     mTags.Remove(listTag)
                 End If

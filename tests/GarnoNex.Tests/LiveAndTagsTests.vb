@@ -79,4 +79,28 @@ Public Class LiveAndTagsTests
         End Using
         [Global].gPlayUpdater.StopUpdater()
     End Sub
+    <Fact>
+    Public Sub DeletingATagRemovesThatTagWhenAnotherHasItsID()
+        util.gLorleNia = New AxLorleNia.AxLorleNiaAx
+        [Global].gPlayUpdater = New PlayUpdater()
+        ' A tag made after a delete takes the tag count plus one, the ID of the last tag.
+        Using form As New frmTags, confirm As New Timer With {.Interval = 100}
+            form.Tags = New List(Of TagsClass.Tag) From {New TagsClass.Tag With {.ID = 2, .Name = "RVH #22 T.Marsh - Knee", .TimeOfDay = 68400},
+                                                        New TagsClass.Tag With {.ID = 2, .Name = "LKB #07 M.Tate - Knee", .TimeOfDay = 68525}}
+            form.Show()
+            ' Stands for the user: the delete question is answered Yes.
+            AddHandler confirm.Tick, Sub()
+                                         For Each box In Application.OpenForms.OfType(Of Form).Where(Function(f) f.GetType().Name.Contains("MessageBox")).ToList()
+                                             box.Controls.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Yes").PerformClick()
+                                         Next
+                                     End Sub
+            confirm.Start()
+            form.lvTags.Items(1).Selected = True
+
+            CallPrivate(form, "lvTags_KeyDown", form.lvTags, New KeyEventArgs(Keys.Delete))
+
+            Assert.Equal({"RVH #22 T.Marsh - Knee"}, form.Tags.Select(Function(t) t.Name))
+        End Using
+        [Global].gPlayUpdater.StopUpdater()
+    End Sub
 End Class
