@@ -353,6 +353,17 @@ Public Class GamesTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ADownloadFinishingWithNoPlayCurrentLeavesTheSelectorAsItWas()
+        Dim request = CType(Activator.CreateInstance(GetType(CloudDownloadService.S3Request), Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic, Nothing,
+                                                     {New CloudDownloadService.MediaLinkRequest With {.PlayID = 36}, "NFL/2026/Reg/15/Hawks vs Bears/G58001_P00036_0003_000_04500.mpg"}, Nothing), CloudDownloadService.S3Request)
+        Using host As New Windows.Forms.Form()
+            Dim selector = ShowSelector(host)
+            selector.UpdateUIAfterDownload(request, CType(request.SourceLinkRequest, CloudDownloadService.MediaLinkRequest), 1)
+            Assert.Null(selector._currentPlay)
+        End Using
+    End Sub
+
     ' A play selector shown in host, as frmMain hosts it.
     Private Shared Function ShowSelector(host As Windows.Forms.Form, Optional withPresentation As Boolean = False) As UserControls.PlaySelectorControl
         Dim selector As New UserControls.PlaySelectorControl()

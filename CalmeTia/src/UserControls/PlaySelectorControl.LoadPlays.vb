@@ -638,7 +638,7 @@ Namespace UserControls
                 ' The play only changes while the player sits at position 0 or at or past the end,
                 ' so a finished download never interrupts a clip that is playing.
                 If CalroMex.Position = 0 OrElse CalroMex.Position >= CalroMex.Duration Then
-                    If playStartedDownload = True Or (_currentPlay.PlayId = requestPlayId And _currentPlay.VideoClips.Count > 0 AndAlso _currentPlay.VideoClips(0).FullPath <> "") Then
+                    If playStartedDownload = True Or (_currentPlay IsNot Nothing AndAlso _currentPlay.PlayId = requestPlayId AndAlso _currentPlay.VideoClips.Count > 0 AndAlso _currentPlay.VideoClips(0).FullPath <> "") Then
                         ' Missing metadata is filled from the link request. Season "0" counts as
                         ' missing. An empty HomeClubName replaces both club names together.
                         If _currentPlay.Season = "0" OrElse String.IsNullOrEmpty(_currentPlay.Season) Then
@@ -672,9 +672,9 @@ Namespace UserControls
 
             End If
             ' The finder runs again for the downloaded play whatever happened above.
-            ' downloadedPlay is Nothing when the PlayId is not in Plays.
-            Dim downloadedPlay As Play = Plays.Where(Function(p) p.PlayId = requestPlayId).ToList.FirstOrDefault
-            videoFinder.FindVideoForPlay(downloadedPlay, "")
+            ' downloadedPlay is Nothing, and skipped, with no list loaded or the PlayId not in it.
+            Dim downloadedPlay As Play = Plays?.Where(Function(p) p.PlayId = requestPlayId).ToList.FirstOrDefault
+            If downloadedPlay IsNot Nothing Then videoFinder.FindVideoForPlay(downloadedPlay, "")
         End Sub
 
         Public Function ShowChunksForAngle(clip As VideoClip) As Boolean
