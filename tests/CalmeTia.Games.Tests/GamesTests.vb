@@ -364,6 +364,21 @@ Public Class GamesTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub AGameWithoutCamerasGetsItsScoreboardThumbnailAfterTheDefaultOnes()
+        gArrVideoBasePath.Clear()
+        gArrVideoBasePath.Add(New [Global].VideoPath(SampleMedia, [Global].VideoPathState.Connected))
+        Dim game = Models.GameHelpers.LoadGameFromFile(Models.GameHelpers.FindXmlFileForGame("NFL", "58001", "2026", "Reg", "15", "Hawks", "Bears"))
+        game.Cameras = New Models.CameraSources()
+        Using host As New Windows.Forms.Form()
+            Dim selector = ShowSelector(host)
+            selector.LoadGame(game, "Home", False)
+            Dim scoreboard = selector.cameraAngleThumbs.GetCameraAngle(Models.CameraSourceId.Scoreboard).CameraSourceControl
+            Assert.All(selector.cameraAngleThumbs.Cast(Of Models.CameraAngleThumbnail).Where(Function(t) t.CameraSourceControl IsNot scoreboard),
+                       Sub(t) Assert.True(t.CameraSourceControl.Right < scoreboard.Left))
+        End Using
+    End Sub
+
     ' A play selector shown in host, as frmMain hosts it.
     Private Shared Function ShowSelector(host As Windows.Forms.Form, Optional withPresentation As Boolean = False) As UserControls.PlaySelectorControl
         Dim selector As New UserControls.PlaySelectorControl()

@@ -412,7 +412,7 @@ Namespace UserControls
 
 
         Private Sub LoadCameraSources()
-            Dim leftPosition = 4
+            Dim leftPosition = 4 + cameraAngleThumbs.Cast(Of CameraAngleThumbnail).Sum(Function(t) t.CameraSourceControl.Width + 6)
             Dim topPosition As Integer
 
             Dim currentCamera As CameraSource = Nothing
