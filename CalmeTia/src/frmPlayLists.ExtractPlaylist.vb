@@ -149,8 +149,8 @@ Partial Public Class frmPlayLists
 
     ''' <summary>
     ''' Walks the playlist recursively and writes one file per clip into extractPath, with one
-    ''' subfolder per nested playlist. Errors inside a nested playlist reach the caller only through
-    ''' the shared ByRef retErr.
+    ''' subfolder per nested playlist. Errors inside a nested playlist reach the caller through the
+    ''' shared ByRef retErr and the nested call's result.
     ''' </summary>
     Private Function ExtractVideoClipsPlaylist(ByVal oMPL As MediaPlayList, ByVal extractPath As String, ByRef arrFilenamePatternFields As ArrayList, ByRef arrExtractedFilenames As ArrayList, ByRef retErr As CalroMex.ErrorCode, ByRef arrActualMarkIn As ArrayList, ByRef arrActualMarkOut As ArrayList) As eExtractReturnCodes
         Try
@@ -200,8 +200,15 @@ Partial Public Class frmPlayLists
                             folder = folder.Replace(invalidChar, "-")
                         Next
                     End If
-                    ExtractVideoClipsPlaylist(c, Path.Combine(extractPath, folder), arrFilenamePatternFields, arrExtractedFilenames, retErr, arrActualMarkIn, arrActualMarkOut)
+                    Dim nestedRetCode As eExtractReturnCodes = ExtractVideoClipsPlaylist(c, Path.Combine(extractPath, folder), arrFilenamePatternFields, arrExtractedFilenames, retErr, arrActualMarkIn, arrActualMarkOut)
                     trvPlayLists.SelectedNode = selNode
+                    ' A stop inside the nested playlist stops this one too; its other results carry up.
+                    If nestedRetCode = eExtractReturnCodes.Error_Extraction_Stop Then
+                        ExtractVideoClipsPlaylist = nestedRetCode
+                        Exit Function
+                    ElseIf nestedRetCode <> eExtractReturnCodes.Success Then
+                        retCode = nestedRetCode
+                    End If
                 Else
                     ' Rows are indexed by the count of clips only, so nested playlists take no
                     ' row. This assumes the list view shows this playlist's items.

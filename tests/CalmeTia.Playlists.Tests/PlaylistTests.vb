@@ -282,6 +282,32 @@ Public Class PlaylistTests
     End Sub
 
     <Fact>
+    Public Sub ExtractionStoppedInANestedPlaylistStopsThePlaylistAroundIt()
+        Dim outer = NewPlaylist("Extract stop " & Now.Ticks)
+        Dim inner As New MediaPlayList With {.Name = "Inner"}
+        outer.MediaItems.Add(inner)
+        ' Files are named by the clip's name and description: the nested one's name is too long to be written, and No stops the extraction.
+        For Each playlist In {inner, outer}
+            playlist.MediaItems.Add(New JalnoTra.VideoClip With {.Name = playlist.Name & " clip", .Description = If(playlist Is inner, New String("x"c, 300), ""), .MarkIn = 0, .MarkOut = -1,
+                                                                 .RelativePath = "NFL\2026\Reg\14\Gulls vs Hawks\G57990_Sideline.mpg"})
+        Next
+        Dim tree As Telerik.WinControls.UI.RadTreeView = Member(form, "trvPlayLists")
+        CallMember(form, "LoadMediaItemsInListView", tree.SelectedNode, False)
+        CallMember(form, "LoadMediaPlayListsInTreeNode", tree.SelectedNode)
+        Dim folder = Path.Combine(Path.GetTempPath(), "ExtractStop" & Now.Ticks)
+        Dim errorCode = GetType(frmPlayLists).GetMethod("ExtractVideoClipsPlaylist", Any).GetParameters()(4).ParameterType.GetElementType()
+        Dim result As Object = Nothing
+        Dim shown = WithDialogs(Sub() result = CallMember(form, "ExtractVideoClipsPlaylist", outer, folder, New ArrayList From {4, 5}, New ArrayList, Activator.CreateInstance(errorCode), New ArrayList, New ArrayList),
+                                look:=Sub(dialog) dialog.DialogResult = DialogResult.No)
+        Try
+            Assert.True(result.ToString() = "Error_Extraction_Stop", result.ToString() & ": " & String.Join("; ", shown))
+            Assert.False(IO.File.Exists(Path.Combine(folder, outer.Name & " clip.mpg")))
+        Finally
+            Directory.Delete(folder, True)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub UserSelectionListsTheUsersEachTimeItOpens()
         NewPlaylist("Users " & Now.Ticks)
         Dim counts As New List(Of Integer)
