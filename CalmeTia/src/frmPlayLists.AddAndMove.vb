@@ -171,6 +171,19 @@ Partial Public Class frmPlayLists
                         End If
                     End If
 
+                Else
+                    ' A play without a league or valid keys adds each raw clip, as AddPlayToTreeNode
+                    ' does, with its row.
+                    Dim RawClip As New JalnoTra.VideoClip
+                    RawClip.Name = clip.Name
+                    RawClip.Description = clip.Description
+                    RawClip.MarkIn = clip.MarkIn
+                    RawClip.MarkOut = clip.MarkOut
+                    RawClip.RelativePath = clip.RelativePath
+                    CType(trvPlayLists.SelectedNode.Tag, MediaPlayList).MediaItems.Add(RawClip)
+                    RawClip.UserAnnotations.Add(New JalnoTra.UserAnnotation(0, "Comment", "", RawClip.MediaItemID))
+                    lvwItem.Tag = RawClip
+                    rlvwPlaylistItems.Items.Add(lvwItem)
                 End If
 
             Next

@@ -23,6 +23,22 @@ Partial Public Class PlaylistTests
     End Sub
 
     <Fact>
+    Public Sub PlayWithNoLeagueDroppedOnTheShownPlaylistAddsItsClip()
+        Dim target = NewPlaylist("Drop clip " & Now.Ticks)
+        Dim play As New CalmeTia.Play With {.VideoClips = New VideoClips()}
+        Dim clip As New CalmeTia.VideoClip
+        GetType(CalmeTia.VideoClip).GetField("Name", Any).SetValue(clip, "Sample clip")
+        GetType(CalmeTia.VideoClip).GetField("RelativePath", Any).SetValue(clip, "Clips\Sample clip.mpg")
+        play.VideoClips.Add(clip)
+        Dim shown = WithDialogs(Sub() CallMember(form, "AddPlayToListView", play))
+
+        target.MediaItems.Refresh()
+        Assert.True(target.MediaItems.Count = 1, String.Join("; ", shown))
+        Assert.Equal("Clips\Sample clip.mpg", CType(target.MediaItems(0), JalnoTra.VideoClip).RelativePath)
+        Assert.Single(CType(Member(form, "rlvwPlaylistItems"), RadListView).Items)
+    End Sub
+
+    <Fact>
     Public Sub PlaylistDraggedOverTheTreesEmptyAreaCannotDropThere()
         NewPlaylist("Drag " & Now.Ticks)
         Dim tree As RadTreeView = Member(form, "trvPlayLists")
