@@ -203,6 +203,21 @@ Public Class GamesTests
     End Sub
 
     <Fact>
+    Public Sub APlayNoLongerSelectedLosesTheSelectedColour()
+        Dim plays As New List(Of Play)
+        For Each playId In {36, 51}
+            plays.Add(New Play With {.League = "NFL", .Gamekey = 58001, .PlayId = playId, .VideoClips = New VideoClips()})
+        Next
+        Using host As New Windows.Forms.Form()
+            Dim selector = ShowSelector(host)
+            selector.LoadPlayList(plays, False)
+            selector.ucPlayList.GotoPlay(1)
+            Dim row = selector.ucPlayList.Controls.Find("rlvwPlayList", True).Single().Controls.OfType(Of Windows.Forms.ListView).Single().Items(0)
+            Assert.NotEqual(selector.ucPlayList.SelectedItemBackColor, row.BackColor)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AGamesListStartsOnTheFirstPlayShownPastThePregameEntry()
         ' Explore hands over every play of the game file, its pregame entry too, which the list does not show.
         Dim plays As New List(Of Play)

@@ -683,6 +683,10 @@ Partial Public Class PlayListControl
                 ElseIf simpleVisualItem.ContainsMouse Then
                     e.VisualItem.BackColor = Me.HoverItemBackColor
                     e.VisualItem.GradientStyle = GradientStyles.Solid
+                Else
+                    ' A visual item shown for another play before drops that play's colours.
+                    e.VisualItem.ResetValue(LightVisualElement.GradientStyleProperty, Telerik.WinControls.ValueResetFlags.Local)
+                    e.VisualItem.ResetValue(VisualElement.BackColorProperty, Telerik.WinControls.ValueResetFlags.Local)
                 End If
 
                 If Me.ShowItemSeparator Then
@@ -705,6 +709,9 @@ Partial Public Class PlayListControl
                     e.VisualItem.BackColor = Me.SelectedItemBackColor
                     e.VisualItem.NumberOfColors = 1
                     e.VisualItem.GradientStyle = GradientStyles.Solid
+                Else
+                    e.VisualItem.ResetValue(LightVisualElement.GradientStyleProperty, Telerik.WinControls.ValueResetFlags.Local)
+                    e.VisualItem.ResetValue(VisualElement.BackColorProperty, Telerik.WinControls.ValueResetFlags.Local)
                 End If
             End If
 
