@@ -218,6 +218,21 @@ Public Class GamesTests
     End Sub
 
     <Fact>
+    Public Sub APlayChosenFromCodeIsSelectedInAGamesListPastThePregameEntry()
+        Dim game As New Models.Game With {.GameKey = 58001, .Plays = New List(Of Play)}
+        For Each playId In {0, 36, 51}
+            game.Plays.Add(New Play With {.League = "NFL", .Gamekey = 58001, .PlayId = playId, .VideoClips = New VideoClips()})
+        Next
+        Using host As New Windows.Forms.Form(), list As New UserControls.PlayListControl()
+            host.Controls.Add(list)
+            host.Show()
+            list.ShowPlayList(game)
+            list.PlayId = 36
+            Assert.Equal({36}, list.SelectedPlays.Select(Function(p) p.PlayId).ToArray())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AGamesListStartsOnTheFirstPlayShownPastThePregameEntry()
         ' Explore hands over every play of the game file, its pregame entry too, which the list does not show.
         Dim plays As New List(Of Play)

@@ -97,7 +97,7 @@ Partial Public Class PlayListControl
                     (From p As Play In Game.Plays
                      Where p.PlayId = Me._playId).Single
 
-                Dim playIndex As Integer = Game.Plays.IndexOf(play)
+                Dim playIndex As Integer = FilteredPlays.IndexOf(play)
 
                 ' Suppressed so that choosing a play from code does not raise PlayChanged back to
                 ' the caller.
