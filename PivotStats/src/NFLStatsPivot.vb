@@ -10,11 +10,12 @@ Public Class NFLStatsPivot
 
 #Region "Constructor"
 	''' <summary>
-	''' An empty table returns before any column check, and resultsTable stays Nothing. Otherwise
-	''' every listed column must be present, or construction throws.
+	''' An empty table is kept and returns before any column check, so it pivots to an empty tree.
+	''' Otherwise every listed column must be present, or construction throws.
 	''' </summary>
 	Sub New(ByVal dataTable As DataTable)
 		If dataTable.Rows.Count = 0 Then
+			resultsTable = dataTable
 			Exit Sub
 		End If
 		If dataTable.Columns.Contains("GameKey") = False Then

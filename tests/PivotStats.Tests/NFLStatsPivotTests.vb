@@ -48,6 +48,19 @@ Public Class NFLStatsPivotTests
     End Sub
 
     <Fact>
+    Public Sub EmptyTablePivotsToAnEmptyTree()
+        Dim table As New DataTable
+        table.Columns.Add("Season")
+        Dim statsPivot As New NFLStatsPivot(table)
+
+        statsPivot.pivotColumns = New PivotColumns From {New PivotColumn With {.columnName = "Season"}}
+        statsPivot.pivotData()
+
+        Assert.Equal(0, statsPivot.rootPivotField.playCount)
+        Assert.Empty(statsPivot.rootPivotField.children)
+    End Sub
+
+    <Fact>
     Public Sub SortingBySumOfYardsOrdersTheChildren()
         Dim statsPivot = Pivot()
         statsPivot.comparer.sortType = PivotFieldComparer.enumSortType.SumYardsASC
