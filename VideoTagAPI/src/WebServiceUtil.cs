@@ -56,8 +56,8 @@ namespace VideoTagAPI
 		}
 
 		/// <summary>
-		/// Completes every waiting GetBlockchain call with the same chain and empties the queue. A
-		/// null chain cancels them all instead, so the callers get null.
+		/// Completes every waiting GetBlockchain call for the chain's game with that chain; calls for
+		/// other games stay queued. A null chain cancels them all instead, so the callers get null.
 		/// </summary>
 		private static void WebServiceUtil_DatabaseBlockchainArrived(object sender, DatabaseTagBlockchain databaseTagBlockchain)
 		{
@@ -72,11 +72,19 @@ namespace VideoTagAPI
 						tagBlock.IsConfirmed = true;
 					}
 
+					var otherGames = new List<TaskCompletionSource<DatabaseTagBlockchain>>();
 					while (databaseReturnedQueue.Count > 0)
 					{
 						TaskCompletionSource<DatabaseTagBlockchain> databaseReturned = databaseReturnedQueue.Dequeue();
+						// Each source holds the game key it asked for as its state.
+						if (databaseReturned != null && !databaseTagBlockchain.GameKey.Equals(databaseReturned.Task.AsyncState))
+						{
+							otherGames.Add(databaseReturned);
+							continue;
+						}
 						databaseReturned?.TrySetResult(databaseTagBlockchain);
 					}
+					otherGames.ForEach(databaseReturnedQueue.Enqueue);
 				}
 				else
 				{
@@ -92,7 +100,7 @@ namespace VideoTagAPI
 
 		/// <summary>
 		/// Each call queues its own completion source, so concurrent callers for different game
-		/// keys all receive whichever chain arrives first. Returns null if the wait is cancelled or
+		/// keys each receive the first chain of their own game. Returns null if the wait is cancelled or
 		/// the request throws.
 		/// </summary>
 		public static async Task<DatabaseTagBlockchain> GetBlockchain(int gameKey)
@@ -116,7 +124,7 @@ namespace VideoTagAPI
 				}
 
 				// Create a new TaskCompletionSource that will be "triggered" on DatabaseBlockchainArrived event
-				TaskCompletionSource<DatabaseTagBlockchain> databaseReturned = new TaskCompletionSource<DatabaseTagBlockchain>();
+				TaskCompletionSource<DatabaseTagBlockchain> databaseReturned = new TaskCompletionSource<DatabaseTagBlockchain>(gameKey);
 				// The source is queued before the request goes out, so a reply that arrives
 				// quickly still finds a waiter.
 				lock (databaseReturnedQueueLock)

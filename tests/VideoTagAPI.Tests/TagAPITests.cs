@@ -167,5 +167,15 @@ namespace VideoTagAPI.Tests
             }
             Assert.Contains(served, x => x.TagBlockGuid == tag.TagBlockGuid && x.JerseyNumber == "34");
         }
+
+        [Fact]
+        public async Task OverlappingGetBlockchainCallsGetTheirOwnGames()
+        {
+            Task<DatabaseTagBlockchain> first = WebServiceUtil.GetBlockchain(90006), second = WebServiceUtil.GetBlockchain(90007);
+            Assert.Same(second, await Task.WhenAny(second, Task.Delay(10000)));
+
+            Assert.Equal(90006, (await first).GameKey);
+            Assert.Equal(90007, (await second).GameKey);
+        }
     }
 }
