@@ -345,8 +345,8 @@ namespace VideoTagAPI
                 mCurrentInjuryBlockchain = new TagBlockchain { GameKey = gameKey };
             }
 
-            // This runs the same steps as ChangeGameKeyAndLoad but without the lock, and it
-            // returns a Task the caller can await.
+            // This runs the same steps as ChangeGameKeyAndLoad, and it returns a Task the caller
+            // can await.
             if (System.Diagnostics.Debugger.IsAttached)
             {
                 Console.WriteLine("Start thread: WebServiceUtil.GetBlockchain(" + gameKey + ")");
@@ -362,16 +362,19 @@ namespace VideoTagAPI
             }
 
             //Sync
-            if (mLastDatabaseInjuryBlockchain != null && mLastDatabaseInjuryBlockchain.ValidateBlockchain())
+            lock (mBlockchainLock)
             {
-                if (System.Diagnostics.Debugger.IsAttached)
+                if (mLastDatabaseInjuryBlockchain != null && mLastDatabaseInjuryBlockchain.ValidateBlockchain())
                 {
-                    Console.WriteLine("DB Chain valid.  Syncing with local...");
-                }
-                mCurrentInjuryBlockchain.SyncBlockchains(mLastDatabaseInjuryBlockchain);
-                if (mLastDatabaseInjuryBlockchain.RequiresSyncTo)
-                {
-                    WebServiceUtil.SyncToServer(Serialize.ToJson(mLastDatabaseInjuryBlockchain), mLastDatabaseInjuryBlockchain.GameKey.ToString());
+                    if (System.Diagnostics.Debugger.IsAttached)
+                    {
+                        Console.WriteLine("DB Chain valid.  Syncing with local...");
+                    }
+                    mCurrentInjuryBlockchain.SyncBlockchains(mLastDatabaseInjuryBlockchain);
+                    if (mLastDatabaseInjuryBlockchain.RequiresSyncTo)
+                    {
+                        WebServiceUtil.SyncToServer(Serialize.ToJson(mLastDatabaseInjuryBlockchain), mLastDatabaseInjuryBlockchain.GameKey.ToString());
+                    }
                 }
             }
 
