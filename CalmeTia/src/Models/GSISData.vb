@@ -24,8 +24,8 @@ Namespace Models
         ''' </summary>
         Friend bGetPlayDescription As Boolean = False
         ''' <summary>
-        ''' Set to True when a batch query reports an error. These methods never set it back to
-        ''' False.
+        ''' Set to True when a batch query reports an error or a run ends in an exception. These
+        ''' methods never set it back to False.
         ''' </summary>
         Friend mError As Boolean = False
         Friend Event FinishedGettingGSISData()
@@ -124,6 +124,7 @@ Namespace Models
                     End While
                 End If
             Catch ex As Exception
+                mError = True
             Finally
                 ' Runs after success, after an error return, and after a swallowed exception
                 ' alike.
@@ -224,6 +225,7 @@ Namespace Models
                     arrPlays.Clear()
                 End If
             Catch ex As Exception
+                mError = True
             Finally
                 bWorking = False
                 RaiseEvent FinishedGettingGSISData()
