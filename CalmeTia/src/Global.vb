@@ -1262,9 +1262,9 @@ Module [Global]
             End If
 
             'Save original location, source and spacing
-            If Not newLoc.IsEmpty Then hashOriginalLocations.Add(sTopLevel & " " & oCtrl.Name, oCtrl.Location)
-            If Not newSize.IsEmpty Then hashOriginalSizes.Add(sTopLevel & " " & oCtrl.Name, oCtrl.Size)
-            hashOriginalFonts.Add(sTopLevel & " " & oCtrl.Name, oCtrl.Font)
+            If Not newLoc.IsEmpty AndAlso Not hashOriginalLocations.ContainsKey(sTopLevel & " " & oCtrl.Name) Then hashOriginalLocations.Add(sTopLevel & " " & oCtrl.Name, oCtrl.Location)
+            If Not newSize.IsEmpty AndAlso Not hashOriginalSizes.ContainsKey(sTopLevel & " " & oCtrl.Name) Then hashOriginalSizes.Add(sTopLevel & " " & oCtrl.Name, oCtrl.Size)
+            If Not hashOriginalFonts.ContainsKey(sTopLevel & " " & oCtrl.Name) Then hashOriginalFonts.Add(sTopLevel & " " & oCtrl.Name, oCtrl.Font)
 
             'Set control with new values
             If Not newLoc.IsEmpty Then oCtrl.Location = newLoc
