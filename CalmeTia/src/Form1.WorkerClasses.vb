@@ -458,6 +458,7 @@ Partial Public Class Form1
                     Next
                 End If
             Catch ex As Exception
+                mError = True
             Finally
                 ' Exit Sub inside the Try still runs this Finally, so bWorking is always cleared
                 ' and FinishedGettingGSISData is raised on normal end, abort, error and exception
