@@ -7,11 +7,8 @@ Partial Public Class Form1HandlerTests
     ' The last top-level playlist: moved down it stays last, moved up it goes before the one above it.
     <Fact>
     Public Sub MovingTheLastTopLevelPlaylistMovesItsNodeAsTheDatabaseDoes()
-        Dim globals As Type = GetType(Form1).Assembly.GetType("CalmeTia.Global")
-        CType(Member(globals, "gSqlConnsAppConfig"), Hashtable)("GamevideoUser") = "Data Source=127.0.0.1,14330;User ID=sa;Password=StandIn1"
-        Dim form = NewForm1()
-        GetType(Form1).GetMethod("InitializePlaylistManager", AnyMember).Invoke(form, Nothing)
-        Dim root = CType(Member(globals, "gMPLManager"), JalnoTra.MediaPlayListManager).Root
+        Dim root As JalnoTra.MediaPlayList = Nothing
+        Dim form = NewForm1WithPlaylists(root)
         Dim names = {"Move test 1", "Move test 2"}
         Try
             Dim tree = CType(Member(form, "trvPlaylists"), TreeView)
@@ -37,11 +34,8 @@ Partial Public Class Form1HandlerTests
     ' The first playlist in a playlist has no playlist above it: moved up, the database puts it last.
     <Fact>
     Public Sub MovingTheFirstChildPlaylistUpMovesItsNodeAsTheDatabaseDoes()
-        Dim globals As Type = GetType(Form1).Assembly.GetType("CalmeTia.Global")
-        CType(Member(globals, "gSqlConnsAppConfig"), Hashtable)("GamevideoUser") = "Data Source=127.0.0.1,14330;User ID=sa;Password=StandIn1"
-        Dim form = NewForm1()
-        GetType(Form1).GetMethod("InitializePlaylistManager", AnyMember).Invoke(form, Nothing)
-        Dim root = CType(Member(globals, "gMPLManager"), JalnoTra.MediaPlayListManager).Root
+        Dim root As JalnoTra.MediaPlayList = Nothing
+        Dim form = NewForm1WithPlaylists(root)
         Try
             root.MediaItems.Add(New JalnoTra.MediaPlayList With {.Name = "Move test"})
             root.MediaItems.Refresh()
@@ -63,4 +57,14 @@ Partial Public Class Form1HandlerTests
             If root.MediaItems("Move test") IsNot Nothing Then root.MediaItems.Remove(root.MediaItems("Move test"), False)
         End Try
     End Sub
+
+    ' Form1 with its playlist manager on the stand-in database, as InitializePlaylistManager leaves it.
+    Private Shared Function NewForm1WithPlaylists(ByRef root As JalnoTra.MediaPlayList) As Form1
+        Dim globals As Type = GetType(Form1).Assembly.GetType("CalmeTia.Global")
+        CType(Member(globals, "gSqlConnsAppConfig"), Hashtable)("GamevideoUser") = "Data Source=127.0.0.1,14330;User ID=sa;Password=StandIn1"
+        Dim form = NewForm1()
+        GetType(Form1).GetMethod("InitializePlaylistManager", AnyMember).Invoke(form, Nothing)
+        root = CType(Member(globals, "gMPLManager"), JalnoTra.MediaPlayListManager).Root
+        Return form
+    End Function
 End Class

@@ -190,10 +190,7 @@ Public Class GamesTests
 
     <Fact>
     Public Sub PickingAPlayInTheListMakesItTheCurrentPlay()
-        Dim plays As New List(Of Play)
-        For Each playId In {36, 51}
-            plays.Add(New Play With {.League = "NFL", .Gamekey = 58001, .PlayId = playId, .VideoClips = New VideoClips()})
-        Next
+        Dim plays = PlaysOf(36, 51)
         Using host As New Windows.Forms.Form()
             Dim selector = ShowSelector(host)
             selector.LoadPlayList(plays, False)
@@ -204,10 +201,7 @@ Public Class GamesTests
 
     <Fact>
     Public Sub APlayNoLongerSelectedLosesTheSelectedColour()
-        Dim plays As New List(Of Play)
-        For Each playId In {36, 51}
-            plays.Add(New Play With {.League = "NFL", .Gamekey = 58001, .PlayId = playId, .VideoClips = New VideoClips()})
-        Next
+        Dim plays = PlaysOf(36, 51)
         Using host As New Windows.Forms.Form()
             Dim selector = ShowSelector(host)
             selector.LoadPlayList(plays, False)
@@ -219,10 +213,7 @@ Public Class GamesTests
 
     <Fact>
     Public Sub APlayChosenFromCodeIsSelectedInAGamesListPastThePregameEntry()
-        Dim game As New Models.Game With {.GameKey = 58001, .Plays = New List(Of Play)}
-        For Each playId In {0, 36, 51}
-            game.Plays.Add(New Play With {.League = "NFL", .Gamekey = 58001, .PlayId = playId, .VideoClips = New VideoClips()})
-        Next
+        Dim game As New Models.Game With {.GameKey = 58001, .Plays = PlaysOf(0, 36, 51)}
         Using host As New Windows.Forms.Form(), list As New UserControls.PlayListControl()
             host.Controls.Add(list)
             host.Show()
@@ -235,10 +226,7 @@ Public Class GamesTests
     <Fact>
     Public Sub AGamesListStartsOnTheFirstPlayShownPastThePregameEntry()
         ' Explore hands over every play of the game file, its pregame entry too, which the list does not show.
-        Dim plays As New List(Of Play)
-        For Each playId In {0, 36, 51}
-            plays.Add(New Play With {.League = "NFL", .Gamekey = 58001, .PlayId = playId, .VideoClips = New VideoClips()})
-        Next
+        Dim plays = PlaysOf(0, 36, 51)
         Using host As New Windows.Forms.Form()
             Dim selector = ShowSelector(host)
             selector.LoadPlayList(plays, False)
@@ -321,10 +309,7 @@ Public Class GamesTests
 
     <Fact>
     Public Sub ClearingThePlaysEmptiesTheList()
-        Dim plays As New List(Of Play)
-        For Each playId In {36, 51}
-            plays.Add(New Play With {.League = "NFL", .Gamekey = 58001, .PlayId = playId, .VideoClips = New VideoClips()})
-        Next
+        Dim plays = PlaysOf(36, 51)
         Using host As New Windows.Forms.Form()
             Dim selector = ShowSelector(host)
             selector.LoadPlayList(plays, False)
@@ -410,6 +395,11 @@ Public Class GamesTests
     End Sub
 
     ' A play selector shown in host, as frmMain hosts it.
+    ''' <summary>Plays of game 58001 with the given ids and no clips.</summary>
+    Private Shared Function PlaysOf(ParamArray playIds As Integer()) As List(Of Play)
+        Return playIds.Select(Function(playId) New Play With {.League = "NFL", .Gamekey = 58001, .PlayId = playId, .VideoClips = New VideoClips()}).ToList()
+    End Function
+
     Private Shared Function ShowSelector(host As Windows.Forms.Form, Optional withPresentation As Boolean = False) As UserControls.PlaySelectorControl
         Dim selector As New UserControls.PlaySelectorControl()
         selector.Init(New SynchronizedCollection(Of CloudDownloadService.S3Request), If(withPresentation, New PresentationMode(selector.CalroMex), Nothing), Nothing, New Models.Notifier())
